@@ -1,0 +1,143 @@
+Imports System.Data.Linq
+Public Class DLPhotoManagement
+    Inherits BaseData
+    Public Shared Function InsertPhotoManagement(ByVal PhotoManagement As List(Of DormeVelPhotoManagement))
+        Dim db As BrareVio = DataContext
+        Try
+            ' The seed is read through a separate context, before this context's submit.
+            Dim lMaxId = GetMaxId()
+            lMaxId = lMaxId + 1
+            PhotoManagement = (From a In PhotoManagement Select New DormeVelPhotoManagement With {.PhotoAttachmentPath = a.PhotoAttachmentPath, .ServiceExecutionId = a.ServiceExecutionId, .PhotoManagementId = DLServiceConfig.GetRowNumber(lMaxId), .ZonaId = a.ZonaId, .AgendamentorId = a.AgendamentorId, .ElementId = a.ElementId, .ProjectServiceId = a.ProjectServiceId}).ToList()
+            db.DormeVelPhotoManagements.InsertAllOnSubmit(PhotoManagement)
+            db.SubmitChanges()
+            Return True
+        Catch ex As Exception
+            Throw ex
+
+        End Try
+    End Function
+
+    Public Shared Function UpdatePhotoManagement(ByVal PhotoManagement As List(Of DormeVelPhotoManagement))
+        Dim db As BrareVio = DataContext
+        Try
+            db.DormeVelPhotoManagements.AttachAll(PhotoManagement)
+            ' Reloads the stored values as originals while keeping the passed values as current,
+            ' so the attached rows are sent as updates.
+            db.Refresh(RefreshMode.KeepCurrentValues, db.DormeVelPhotoManagements)
+            db.SubmitChanges()
+            Return True
+        Catch ex As Exception
+            Throw ex
+
+        End Try
+    End Function
+
+    Public Shared Function GetMaxId() As Integer
+
+        Dim db As New BrareVio
+        Dim maxId As Integer
+        ' Max over a nullable column gives Nothing on an empty table, so the result is 0.
+        maxId = (From a In db.DormeVelPhotoManagements Select CType(a.PhotoManagementId, Integer?)).Max().GetValueOrDefault()
+        maxId = IIf(IsDBNull(maxId) = True, 0, maxId)
+        Return maxId
+
+    End Function
+
+    Public Shared Function GetId(ByVal maxId As Integer) As Integer
+        maxId = maxId + 1
+        Dim planId = maxId
+        Return planId
+    End Function
+    Public Shared Function DeletePhoto(ByVal pAttachedFullPhotoName As String) As Boolean
+        Dim db As New BrareVio()
+        ' Only the first row with this path is deleted; other rows with the same path remain.
+        Dim photoObj As DormeVelPhotoManagement = (From a In db.DormeVelPhotoManagements Where a.PhotoAttachmentPath = pAttachedFullPhotoName).FirstOrDefault()
+        If photoObj IsNot Nothing Then
+            db.DormeVelPhotoManagements.DeleteOnSubmit(photoObj)
+            db.SubmitChanges()
+        End If
+
+        Return True
+    End Function
+    Public Shared Function DeleteUnMappedPhotos(ByVal iPhotomanagementIds As List(Of Integer)) As Boolean
+        Dim db As New BrareVio()
+        ' Deletes every photo row whose ID is not in the list, across all services; an empty list
+        ' deletes every row in the table.
+        Dim photoObj As List(Of DormeVelPhotoManagement) = (From a In db.DormeVelPhotoManagements Where Not iPhotomanagementIds.Contains(a.PhotoManagementId)).ToList()
+        db.DormeVelPhotoManagements.DeleteAllOnSubmit(photoObj)
+        db.SubmitChanges()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Unlike the list overload, this keeps the rows and only clears their attachment paths.
+    ''' </summary>
+    Public Shared Function DeleteUnMappedPhotos(ByVal iServiceExecutionId As Integer) As Boolean
+        Dim db As New BrareVio()
+        Dim photoObj As List(Of DormeVelPhotoManagement) = (From a In db.DormeVelPhotoManagements Where a.ServiceExecutionId = iServiceExecutionId).ToList()
+        For Each photo As DormeVelPhotoManagement In photoObj
+            photo.PhotoAttachmentPath = Nothing
+        Next
+        db.SubmitChanges()
+        Return True
+    End Function
+
+    Public Shared Function GetPhotosServices(ByVal pServiceExecutionId As Integer, ByVal pAgendamentorId As Integer, ByVal pProjectServiceID As Integer, ByVal pElementId As Integer, ByVal pZonaID As Integer) As IQueryable(Of DormeVelPhotoManagement)
+        Dim db As New BrareVio
+        ' The query is deferred and runs only when the caller enumerates it.
+        Return From a In db.DormeVelPhotoManagements _
+               Where a.ServiceExecutionId = pServiceExecutionId And _
+               a.AgendamentorId = pAgendamentorId And _
+               a.ProjectServiceId = pProjectServiceID And _
+               a.ElementId = pElementId And _
+               a.ZonaId = pZonaID Select a
+    End Function
+
+    Public Shared Function CheckPhotosDuplicate(ByVal pServiceExecutionId As Integer, ByVal pAgendamentorId As Integer, ByVal pProjectServiceID As Integer, ByVal pElementId As Integer, ByVal pZonaID As Integer) As IQueryable(Of DormeVelServiceExecution)
+        Dim db As New BrareVio
+        ' The service-execution parameter is matched against ProjectExecutionID.
+        Return From a In db.DormeVelServiceExecutions _
+               Where a.ProjectExecutionID = pServiceExecutionId And _
+               a.AgendamentorId = pAgendamentorId And _
+               a.ProjectServiceId = pProjectServiceID And _
+               a.ElementId = pElementId And _
+               a.ZonaId = pZonaID
+
+    End Function
+
+    Public Shared Function DeletePhotoServiceweb(ByVal pPhotoAttacementPath As String) As Integer
+        Dim pPhotoManagementId As Integer
+        Dim db As New BrareVio()
+        Dim photoObj As DormeVelPhotoManagement = (From a In db.DormeVelPhotoManagements Where a.PhotoAttachmentPath = pPhotoAttacementPath Select a).FirstOrDefault()
+        If photoObj IsNot Nothing Then
+            db.DormeVelPhotoManagements.DeleteOnSubmit(photoObj)
+            db.SubmitChanges()
+        End If
+        ' Always returns 0, whether or not a row was deleted.
+        Return pPhotoManagementId
+    End Function
+
+    Public Shared Function InsertPhotoNamesWeb(ByVal PhotoManagement As List(Of DormeVelPhotoManagement))
+        Dim db As BrareVio = DataContext
+        Dim lPhotoManagementId As Integer
+        Dim lPhotoGeneratedName As String
+        Try
+            Dim lMaxId = GetMaxId()
+            lMaxId = lMaxId + 1
+            lPhotoManagementId = DLServiceConfig.GetRowNumber(lMaxId)
+            ' Name is ID_Agendamentor_Element_ServiceExecution_ProjectService_Zona_originalPath,
+            ' e.g. 15, 3, 7, 42, 9, 2, "a.jpg" gives "15_3_7_42_9_2_a.jpg". An empty list throws
+            ' here.
+            lPhotoGeneratedName = lPhotoManagementId.ToString + "_" + PhotoManagement(0).AgendamentorId.ToString + "_" + PhotoManagement(0).ElementId.ToString + "_" + PhotoManagement(0).ServiceExecutionId.ToString + "_" + PhotoManagement(0).ProjectServiceId.ToString + "_" + PhotoManagement(0).ZonaId.ToString + "_" + PhotoManagement(0).PhotoAttachmentPath.ToString
+            ' Every inserted row gets the same ID and the same generated name, both built from the
+            ' first item; the other items supply only their own key columns.
+            PhotoManagement = (From a In PhotoManagement Select New DormeVelPhotoManagement With {.PhotoAttachmentPath = lPhotoGeneratedName, .ServiceExecutionId = a.ServiceExecutionId, .PhotoManagementId = lPhotoManagementId, .ZonaId = a.ZonaId, .AgendamentorId = a.AgendamentorId, .ElementId = a.ElementId, .ProjectServiceId = a.ProjectServiceId}).ToList()
+            db.DormeVelPhotoManagements.InsertAllOnSubmit(PhotoManagement)
+            db.SubmitChanges()
+            Return lPhotoManagementId
+        Catch ex As Exception
+            Throw ex
+        End Try
+    End Function
+
+End Class

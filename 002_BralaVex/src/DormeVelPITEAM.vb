@@ -1,0 +1,3 @@
+Partial Public Class DormeVelPITEAM
+
+End Class

@@ -1,0 +1,3 @@
+Partial Public Class PI_AdHocExecution
+
+End Class

@@ -1,0 +1,5 @@
+Imports System.Data.Linq
+Imports System.Data.Linq.Mapping
+
+Partial Public Class PI_Jobs_Completed
+End Class
