@@ -191,7 +191,7 @@ Public Class ConditionalBookMark
     End Property
 
     <Column(Storage:="_ConditionalBookMark", DbType:="NVarChar(100)")> _
-    Public Property dhs() As String
+    Public Property ConditionalBookMark() As String
         Get
             Return Me._ConditionalBookMark
         End Get

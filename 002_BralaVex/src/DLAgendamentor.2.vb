@@ -9,7 +9,7 @@ Partial Public Class DLAgendamentor
     ''' </summary>
     Public Shared Function DeleteAgendamentorTimingsPrevioulySheduled(ByVal p_ProjectId As Integer, ByVal p_ProjectObjectid As Integer, p_ProjectServiceID As Integer, p_TechnicoID As Integer, p_StatusId As Long) As Boolean
         Dim blnsucess As Boolean
-        Dim objBrareVio As New DataClasses.BrareVio()
+        Dim objBrareVio As New BrareVio()
         Try
             'Delete PI_StatusHistory
             Dim sh_del = (From a In objBrareVio.PI_StatusHistories _
@@ -31,9 +31,9 @@ Partial Public Class DLAgendamentor
     Public Shared Function DeleteAgendamentor(ByVal pProjectObjectId As Integer, ByVal pScheduleDate As DateTime) As Boolean
 
         Dim blnsucess As Boolean
-        Dim objBrareVio As New DataClasses.BrareVio()
-        Dim listagendamentor As List(Of CH.DormeVelAgendamentor)
-        Dim objTiming As List(Of CH.DormeVelAgendamentorTiming)
+        Dim objBrareVio As New BrareVio()
+        Dim listagendamentor As List(Of DormeVelAgendamentor)
+        Dim objTiming As List(Of DormeVelAgendamentorTiming)
         Try
             ' Matches slots by calendar date only, across all project objects; the
             ' project-object filter is applied next.
@@ -116,7 +116,7 @@ Partial Public Class DLAgendamentor
     ''' </summary>
     Public Shared Function DeleteAgendamentorService(ByVal pAgendamentorid As Integer) As Boolean
         Dim blnsucess As Boolean
-        Dim objBrareVio As New DataClasses.BrareVio()
+        Dim objBrareVio As New BrareVio()
         Try
             Dim agendarow = (From a In objBrareVio.DormeVelAgendamentors _
                              Where a.AgendamentorId = pAgendamentorid).FirstOrDefault()

@@ -153,9 +153,9 @@ Partial Public Class DLAgendamentor
             ' alone.
             oAgendamentor = (From a In oDataContext.DormeVelAgendamentors _
                             Where a.AgendamentorId = p_AgendamentorID And a.AgendamentorStatusId = 6).ToList
-            ' Only id and AgendamentorDate are copied. Refresh with KeepCurrentValues makes the
+            ' Only id and ScheduleDate are copied. Refresh with KeepCurrentValues makes the
             ' remaining columns' defaults count as changes.
-            oAgendamentorUpdate = (From a In oAgendamentor Select New DormeVelAgendamentor With {.AgendamentorId = a.AgendamentorId, .AgendamentorDate = a.AgendamentorDate}).ToList
+            oAgendamentorUpdate = (From a In oAgendamentor Select New DormeVelAgendamentor With {.AgendamentorId = a.AgendamentorId, .ScheduleDate = a.ScheduleDate}).ToList
             With DataContext
                 .DormeVelAgendamentors.AttachAll(oAgendamentorUpdate)
                 .Refresh(RefreshMode.KeepCurrentValues, .DormeVelAgendamentors)
@@ -193,5 +193,51 @@ Partial Public Class DLAgendamentor
 
     End Sub
 
+
+    ''' <summary>
+    ''' Once a technician has started work on a project, moves that technician's other slots of the
+    ''' project still at ApprovedByTechnico (4) to ExecutionStarted (6). Returns how many moved.
+    ''' </summary>
+    Public Shared Function UpdateStatus(ByVal pProjectId As Long?, ByVal pTechnicoId As Long?) As Integer
+        Using oDataContext As New BrareVio
+            Dim lstAgendamentor = (From a In oDataContext.DormeVelAgendamentors
+                                   Where a.ProjectId = pProjectId And a.TechnicoId = pTechnicoId And a.AgendamentorStatusId = AgendamentoStatus.ApprovedByTechnico).ToList
+            For Each oAgendamentor In lstAgendamentor
+                oAgendamentor.AgendamentorStatusId = AgendamentoStatus.ExecutionStarted
+                oAgendamentor.ModifiedUserId = pTechnicoId
+                oAgendamentor.ModifiedDate = GetCurrentDateTime(Date.MinValue, 0)
+            Next
+            oDataContext.SubmitChanges()
+            Return lstAgendamentor.Count
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Ids of the projects whose client name and project name contain the texts given (an empty
+    ''' text matches all) and, unless it is 0, whose commercial manager is GestorDeCommercialId.
+    ''' </summary>
+    Public Shared Function FilterProjects(ByVal ClientName As String, ByVal ProjectName As String, ByVal GestorDeCommercialId As Integer) As List(Of Integer)
+        Dim query = From a In DataContext.DormeVelProjectBasics Select a
+        If Not String.IsNullOrEmpty(ClientName) Then
+            query = From a In query Where a.DormeVelClientBasic.ClientName.Contains(ClientName)
+        End If
+        If Not String.IsNullOrEmpty(ProjectName) Then
+            query = From a In query Where a.ProjectName.Contains(ProjectName)
+        End If
+        If GestorDeCommercialId <> 0 Then
+            query = From a In query Where a.GestorCommercialId = GestorDeCommercialId
+        End If
+        Return (From a In query Select a.ProjectId).ToList
+    End Function
+
+    ''' <summary>
+    ''' The technician's slots scheduled in the given month of the given year.
+    ''' </summary>
+    Public Shared Function GetAgendamentorServices(ByVal Month As Integer, ByVal Year As Integer, ByVal TechnicoId As Integer) As IQueryable(Of DormeVelAgendamentor)
+        Return From a In DataContext.DormeVelAgendamentors
+               Where a.TechnicoId = TechnicoId And a.ScheduleDate.Value.Month = Month And a.ScheduleDate.Value.Year = Year
+               Order By a.ScheduleDate
+               Select a
+    End Function
 
 End Class

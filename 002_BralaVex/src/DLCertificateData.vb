@@ -9,14 +9,14 @@ Public Class DLCertificateData
     Inherits BaseData
 
 
-    Public Function GetData() As IQueryable(Of Entities.PI_CertificateData)
+    Public Function GetData() As IQueryable(Of PI_CertificateData)
         Return (From a In DataContext.PI_CertificateDatas Select a).OrderBy(Function(a) a.CreatedDate)
     End Function
 
     ''' <summary>
     ''' ID 0 inserts with a fresh CreatedDate; otherwise the stored row is updated.
     ''' </summary>
-    Public Function SaveOrUpdate(ByVal pData As Entities.PI_CertificateData) As Long
+    Public Function SaveOrUpdate(ByVal pData As PI_CertificateData) As Long
         Using db As New BrareVio
             db.Connection.Open()
             If pData.ID = 0 Then

@@ -9,14 +9,14 @@ Public Class DLCertificateParseData
     Inherits BaseData
 
 
-    Public Function GetData() As IQueryable(Of Entities.PI_CertificateParseData)
+    Public Function GetData() As IQueryable(Of PI_CertificateParseData)
         Return (From a In DataContext.PI_CertificateParseDatas Select a).OrderBy(Function(a) a.ID_PI_CertificateData)
     End Function
 
     ''' <summary>
     ''' ID 0 inserts; otherwise the stored row is updated. No audit dates are set here.
     ''' </summary>
-    Public Function SaveOrUpdate(ByVal pData As Entities.PI_CertificateParseData) As Long
+    Public Function SaveOrUpdate(ByVal pData As PI_CertificateParseData) As Long
         Using db As New BrareVio
             db.Connection.Open()
             If pData.ID = 0 Then

@@ -8,7 +8,7 @@ Public Class DLCertificates
 
     Inherits BaseData
 
-    Public Function SaveOrUpdate(ByVal pData As Entities.PI_Certificate) As Long
+    Public Function SaveOrUpdate(ByVal pData As PI_Certificate) As Long
         Using db As New BrareVio
             db.Connection.Open()
             If pData.ID = 0 Then
@@ -33,7 +33,7 @@ Public Class DLCertificates
     ''' <summary>
     ''' Reads through the shared DataContext, not the one SaveOrUpdate submits on.
     ''' </summary>
-    Private Function GetData() As IQueryable(Of Entities.PI_Certificate)
+    Private Function GetData() As IQueryable(Of PI_Certificate)
         Return (From a In DataContext.PI_Certificates Select a).OrderBy(Function(a) a.ID)
     End Function
 

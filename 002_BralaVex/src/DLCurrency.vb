@@ -35,7 +35,7 @@ Public Class DLCurrency : Inherits BaseData
         ' unfiltered.
         If Not String.IsNullOrEmpty(filterCondition) Then
 
-            Return GetData.Where(filterCondition)
+            Return GetData().Where(filterCondition)
         Else
             Return GetData()
         End If

@@ -3,7 +3,7 @@ Public Class DLEnterprise
 
     Public Shared Function InsertEnterprise(ByVal enterprise As Enterprise) As Boolean
         ' Shares the BaseData context rather than creating one.
-        Dim DataContext As BrareVio = Data.BaseData.DataContext
+        Dim DataContext As BrareVio = BaseData.DataContext
         Try
             DataContext.Enterprises.InsertOnSubmit(enterprise)
             DataContext.SubmitChanges()
@@ -14,7 +14,7 @@ Public Class DLEnterprise
     End Function
 
     Public Shared Function UpdateEnterprise(ByVal enterprise As Enterprise) As Boolean
-        Dim DataContext As BrareVio = Data.BaseData.DataContext
+        Dim DataContext As BrareVio = BaseData.DataContext
         Try
             ' Attach has no original values, so Refresh with KeepChanges loads the stored values
             ' while keeping the caller's. Only the fields that differ are then written.
@@ -29,11 +29,11 @@ Public Class DLEnterprise
 
     Public Shared Function GetEnterprise() As IQueryable(Of Enterprise)
         ' Returns an unexecuted query; callers filter and enumerate it.
-        Return Data.BaseData.DataContext.Enterprises
+        Return BaseData.DataContext.Enterprises
     End Function
 
     Public Shared Function GetEnterpriseById(ByVal Id As Integer) As Enterprise
         ' Nothing when no enterprise has this Id.
-        Return (From e In Data.BaseData.DataContext.Enterprises Where e.Id = Id).FirstOrDefault()
+        Return (From e In BaseData.DataContext.Enterprises Where e.Id = Id).FirstOrDefault()
     End Function
 End Class

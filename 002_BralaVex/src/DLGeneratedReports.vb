@@ -31,7 +31,7 @@ Public Class DLGeneratedReports
         Where IIf(ToDate.Month.Equals(12), schedule.ScheduleDate <= ToDate, schedule.ScheduleDate < ToDate) AndAlso _
         schedule.ScheduleDate >= FromDate _
          Group schedule By key = schedule.ScheduleDate.Value.Year, Month = schedule.ScheduleDate.Value.Month Into Group _
-        Select New UsageStatistics With {.Month = Month, .Type = "Schedule", .Counts = Group.Count, .Year = key} Order By Year Descending, Month Descending
+        Order By key Descending, Month Descending Select New UsageStatistics With {.Month = Month, .Type = "Schedule", .Counts = Group.Count, .Year = key}
         ' The query runs only when enumerated and reads the shared dates then.
         Return scheduleList
 

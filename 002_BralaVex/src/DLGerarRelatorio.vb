@@ -67,7 +67,7 @@ Public Class DLGerarRelatorio
             ' as Nothing below.
             Dim RelatorioTemplateVersionId As Integer = (From TV In DataContext.DormeVelRelatorioTemplateVersions
                                     Where TV.RelatorioTemplateId = pRelatorioTemplateId
-                                    Select TV.RelatorioTemplateVersionId).FirstOrDefault()
+                                    Select tvId = TV.RelatorioTemplateVersionId).FirstOrDefault()
 
             If ReportGenerationId = 0 Then
                 Dim _Report As New PI_ReportGeneration
@@ -176,7 +176,7 @@ Public Class DLGerarRelatorio
 
             Dim RelatorioTemplateVersionId As Integer = (From TV In DataContext.DormeVelRelatorioTemplateVersions
                         Where TV.RelatorioTemplateId = pRelatorioTemplateId
-                        Select TV.RelatorioTemplateVersionId).FirstOrDefault()
+                        Select tvId = TV.RelatorioTemplateVersionId).FirstOrDefault()
 
             ' An existing match is returned unchanged. Nothing, including the mail date, is
             ' written in that case.
@@ -232,7 +232,7 @@ Public Class DLGerarRelatorio
                                                        Select RG.ID).FirstOrDefault()
             Dim RelatorioTemplateVersionId As Integer = (From TV In DataContext.DormeVelRelatorioTemplateVersions
                                     Where TV.RelatorioTemplateId = pRelatorioTemplateId
-                                    Select TV.RelatorioTemplateVersionId).FirstOrDefault()
+                                    Select tvId = TV.RelatorioTemplateVersionId).FirstOrDefault()
             If ReportGenerationId = 0 Then
                 ' The new version is the count of every row for this execution, default or not,
                 ' plus one, taken before the insert. With 3 existing rows it is "4". Deleting rows

@@ -12,7 +12,7 @@ Public Class DLImageTypeMaster
 #End Region
 
 #Region "Insert"
-    Public Shared Function InsertImageType(entityImageType As Data.PI_TblImageTypeMaster) As Long
+    Public Shared Function InsertImageType(entityImageType As PI_TblImageTypeMaster) As Long
         Dim objDataContext As BrareVio = DataContext
         objDataContext.PI_TblImageTypeMasters.InsertOnSubmit(entityImageType)
         objDataContext.SubmitChanges()

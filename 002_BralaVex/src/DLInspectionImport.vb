@@ -19,7 +19,7 @@ Public Class DLInspectionImport
     ''' InspectionImportInsert
     ''' </summary>
     Public Function SaveOrUpdate(ByVal pData As PI_INSP_IMPORT) As Long
-        Dim currentDataCtx = New Data.BrareVio
+        Dim currentDataCtx = New BrareVio
         currentDataCtx.Connection.Open()
         ' A zero ID (Nothing on a numeric key) marks a new record to insert.
         If pData.ID = Nothing Then

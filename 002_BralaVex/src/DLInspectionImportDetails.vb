@@ -19,7 +19,7 @@ Public Class DLInspectionImportDetails
     ''' Inspection Import Details
     ''' </summary>
     Public Function SaveOrUpdate(ByVal pData As PI_INSP_IMPORT_DETAIL) As Long
-        Dim currentDataCtx = New Data.BrareVio
+        Dim currentDataCtx = New BrareVio
         currentDataCtx.Connection.Open()
         ' A zero ID marks a new detail line. Any other ID means the stored line is read and used
         ' as the original state for Attach.
@@ -39,7 +39,7 @@ Public Class DLInspectionImportDetails
     ''' Delete Inspection Import Details
     ''' </summary>
     Public Function DeleteInspectionImportDetails(ByVal pID As Object) As Boolean
-        Dim currentDataCtx = New Data.BrareVio
+        Dim currentDataCtx = New BrareVio
         currentDataCtx.Connection.Open()
         ' The line is matched by its import ID, not its own ID, and only the first match is
         ' deleted.

@@ -30,7 +30,7 @@ Public Class DLInvoiceData
     ''' </summary>
     Public Function DeleteInvoiceData(ByVal id As Long) As String
         Try
-            Dim dataContext As BrareVio = DataContext
+            Dim dataContext As BrareVio = BaseData.DataContext
             Dim entity = (From a In dataContext.PI_Erp_InvoiceDatas
                            Where a.ID = id).FirstOrDefault
             dataContext.PI_Erp_InvoiceDatas.DeleteOnSubmit(entity)

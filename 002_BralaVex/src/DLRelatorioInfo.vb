@@ -18,12 +18,12 @@ Public Class DLRelatorioInfo
 
 
     ''' <summary>
-    ''' This returns an empty table when the connection does not open, and Nothing on any exception.
+    ''' This returns an empty list when the connection does not open, and Nothing on any exception.
     ''' Callers must handle both.
     ''' </summary>
-    Public Shared Function PIGetRelatorioInfo(ByVal p_ReportGenId As Long) As System.Data.DataTable
+    Public Shared Function PIGetRelatorioInfo(ByVal p_ReportGenId As Long) As List(Of PI_vwCommonColumnsForTemplateMappping)
         Dim l_DLADOConnection As New DLADOConnection
-        Dim l_DataTable As New DataTable
+        Dim l_Rows As New List(Of PI_vwCommonColumnsForTemplateMappping)
         Try
 
 
@@ -36,12 +36,14 @@ Public Class DLRelatorioInfo
                 p_sqlCommand.CommandType = System.Data.CommandType.Text
                 p_sqlCommand.Parameters.AddWithValue("@ReportGenId", p_ReportGenId)
 
-                'Load data to DataTable
-                l_DataTable = l_DLADOConnection.ExecuteCommand(p_sqlCommand)
+                'Load the typed rows of the view
+                Using reader = p_sqlCommand.ExecuteReader()
+                    l_Rows = DataContext.Translate(Of PI_vwCommonColumnsForTemplateMappping)(reader).ToList()
+                End Using
 
             End If
 
-            Return l_DataTable
+            Return l_Rows
 
         Catch ex As Exception
             Return Nothing

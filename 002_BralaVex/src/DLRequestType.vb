@@ -18,7 +18,7 @@ Public Class DLRequestType
         If Not String.IsNullOrEmpty(filterCondition) Then
             ' The filter is a Dynamic LINQ expression parsed at run time. A null or empty
             ' condition returns all rows.
-            Return GetData.Where(filterCondition)
+            Return GetData().Where(filterCondition)
         Else
             Return GetData()
         End If

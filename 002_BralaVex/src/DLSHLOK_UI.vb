@@ -4,52 +4,52 @@ Imports System.Data.Linq.SqlClient
 Imports System.Linq
 
 ''' <summary>
-''' This data layer class handles the SHLOK_UI records, looked up by their ID.
+''' This data layer class handles the WELMERIA_UI records, looked up by their ID.
 ''' </summary>
 Public Class DLSHLOK_UI
     Inherits BaseData
-    'This data layer function will return all of the SHLOK_UI
-    Public Shared Function GetAllSHLOK_UI() As IQueryable(Of SHLOK_UI)
+    'This data layer function will return all of the WELMERIA_UI
+    Public Shared Function GetAllWELMERIA_UI() As IQueryable(Of WELMERIA_UI)
         ' The query is deferred and has no ordering.
-        Return (From a In DataContext.SHLOK_UIs
+        Return (From a In DataContext.WELMERIA_UIs
                 Select a)
     End Function
 
-    'This data layer function will return the matching SHLOK_UI record
-    Public Shared Function GetSHLOK_UI(ByVal SHLOK_UIid As Long) As IQueryable(Of SHLOK_UI)
+    'This data layer function will return the matching WELMERIA_UI record
+    Public Shared Function GetWELMERIA_UI(ByVal WELMERIA_UIid As Long) As IQueryable(Of WELMERIA_UI)
         Try
-            Return (From a In DataContext.SHLOK_UIs
-                    Where a.ID = SHLOK_UIid
+            Return (From a In DataContext.WELMERIA_UIs
+                    Where a.ID = WELMERIA_UIid
                     Select a)
         Catch ex As Exception
             Throw ex
         End Try
     End Function
 
-    Public Shared Function InsertSHLOK_UI(ByVal pEntity As SHLOK_UI) As Long
+    Public Shared Function InsertWELMERIA_UI(ByVal pEntity As WELMERIA_UI) As Long
         Dim context As BrareVio = DataContext
-        context.SHLOK_UIs.InsertOnSubmit(pEntity)
+        context.WELMERIA_UIs.InsertOnSubmit(pEntity)
         context.SubmitChanges()
         ' ID is read after SubmitChanges, so a key assigned on insert is the one returned.
         Return pEntity.ID
     End Function
 
-    Public Shared Function UpdateSHLOK_UI(ByVal pEntity As SHLOK_UI) As Long
+    Public Shared Function UpdateWELMERIA_UI(ByVal pEntity As WELMERIA_UI) As Long
         Dim context As BrareVio = DataContext
-        Dim original As SHLOK_UI = (From a In GetSHLOK_UI(pEntity.ID) Select a).FirstOrDefault
+        Dim original As WELMERIA_UI = (From a In GetWELMERIA_UI(pEntity.ID) Select a).FirstOrDefault
         ' Passing the stored row as the original lets SubmitChanges update the columns that
         ' differ.
-        context.SHLOK_UIs.Attach(pEntity, original)
+        context.WELMERIA_UIs.Attach(pEntity, original)
         context.SubmitChanges()
         Return pEntity.ID
     End Function
 
-    Public Shared Function DeleteSHLOK_UI(ByVal pId As Long) As Long
+    Public Shared Function DeleteWELMERIA_UI(ByVal pId As Long) As Long
         Dim context As BrareVio = DataContext
         Try
-            Dim original As SHLOK_UI = (From a In context.SHLOK_UIs Where a.ID = pId Select a).FirstOrDefault
+            Dim original As WELMERIA_UI = (From a In context.WELMERIA_UIs Where a.ID = pId Select a).FirstOrDefault
             ' A missing id leaves original as Nothing, and the delete then throws.
-            context.SHLOK_UIs.DeleteOnSubmit(original)
+            context.WELMERIA_UIs.DeleteOnSubmit(original)
             context.SubmitChanges()
             Return original.ID
         Catch ex As Exception

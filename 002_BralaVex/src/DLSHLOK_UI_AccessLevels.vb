@@ -1,14 +1,14 @@
 Imports System.Linq
 
 ''' <summary>
-''' Reads and writes SHLOK_UI_AccessLevel rows through the shared DataContext inherited from
+''' Reads and writes WELMERIA_UI_AccessLevel rows through the shared DataContext inherited from
 ''' BaseData.
 ''' </summary>
 Public Class DLSHLOK_UI_AccessLevels
     Inherits BaseData
 
-    Public Shared Function GetSHLOK_UI_AccessLevel(ByVal pid As Long) As IQueryable(Of SHLOK_UI_AccessLevel)
-        Return From a In DataContext.SHLOK_UI_AccessLevels _
+    Public Shared Function GetSHLOK_UI_AccessLevel(ByVal pid As Long) As IQueryable(Of WELMERIA_UI_AccessLevel)
+        Return From a In DataContext.WELMERIA_UI_AccessLevels _
                Where a.ID = pid _
                Select a
     End Function
@@ -17,27 +17,27 @@ Public Class DLSHLOK_UI_AccessLevels
     ''' Deferred query: nothing runs until the caller enumerates it, and a group with no rows yields
     ''' an empty result.
     ''' </summary>
-    Public Shared Function GetAllSHLOK_UI_AccessLevel(ByVal pGroupId As Long) As IQueryable(Of SHLOK_UI_AccessLevel)
-        Return From a In DataContext.SHLOK_UI_AccessLevels _
+    Public Shared Function GetAllSHLOK_UI_AccessLevel(ByVal pGroupId As Long) As IQueryable(Of WELMERIA_UI_AccessLevel)
+        Return From a In DataContext.WELMERIA_UI_AccessLevels _
                 Where a.GroupID_DormeVelAccessLevel = pGroupId _
                Select a
     End Function
 
-    Public Shared Function GetSHLOK_UI_AccessLevel(ByVal pId_Shlok_UI As Long, ByVal pGroupId As Long) As IQueryable(Of SHLOK_UI_AccessLevel)
-        Return From a In DataContext.SHLOK_UI_AccessLevels _
-               Where a.ID_SHLOK_UI = pId_Shlok_UI And a.GroupID_DormeVelAccessLevel = pGroupId _
+    Public Shared Function GetSHLOK_UI_AccessLevel(ByVal pId_Shlok_UI As Long, ByVal pGroupId As Long) As IQueryable(Of WELMERIA_UI_AccessLevel)
+        Return From a In DataContext.WELMERIA_UI_AccessLevels _
+               Where a.ID_WELMERIA_UI = pId_Shlok_UI And a.GroupID_DormeVelAccessLevel = pGroupId _
                Select a
     End Function
 
-    Public Shared Function InsertSHLOK_UI_AccessLevel(ByVal pEntity As SHLOK_UI_AccessLevel) As Long
+    Public Shared Function InsertSHLOK_UI_AccessLevel(ByVal pEntity As WELMERIA_UI_AccessLevel) As Long
         With DataContext
-            .SHLOK_UI_AccessLevels.InsertOnSubmit(pEntity)
+            .WELMERIA_UI_AccessLevels.InsertOnSubmit(pEntity)
             .SubmitChanges()
         End With
         Return pEntity.ID
     End Function
 
-    Public Shared Function UpdateSHLOK_UI_AccessLevel(ByVal pEntity As SHLOK_UI_AccessLevel) As Long
+    Public Shared Function UpdateSHLOK_UI_AccessLevel(ByVal pEntity As WELMERIA_UI_AccessLevel) As Long
         With DataContext
             ' The stored row is the original state for Attach, so only changed columns are
             ' written. The creator and creation date are copied back from it, so the caller cannot
@@ -47,7 +47,7 @@ Public Class DLSHLOK_UI_AccessLevels
             pEntity.CreateUserId = currentData.CreateUserId
             pEntity.CreationDate = currentData.CreationDate
 
-            .SHLOK_UI_AccessLevels.Attach(pEntity, currentData)
+            .WELMERIA_UI_AccessLevels.Attach(pEntity, currentData)
             .SubmitChanges()
             Return pEntity.ID
         End With
@@ -57,9 +57,9 @@ Public Class DLSHLOK_UI_AccessLevels
     Public Shared Function DeleteSHLOK_UI_AccessLevel(ByVal pId As Long) As Long
         With DataContext
             Try
-                Dim entity = (From a In .SHLOK_UI_AccessLevels Where a.ID = pId).FirstOrDefault()
+                Dim entity = (From a In .WELMERIA_UI_AccessLevels Where a.ID = pId).FirstOrDefault()
 
-                .SHLOK_UI_AccessLevels.DeleteOnSubmit(entity)
+                .WELMERIA_UI_AccessLevels.DeleteOnSubmit(entity)
                 .SubmitChanges()
 
                 Return entity.ID

@@ -14,6 +14,13 @@ Partial Public Class DLServiceType : Inherits BaseData
 
     End Function
 
+    Public Shared Function GetServiceType(ByVal serviceTypeId As Long) As IQueryable(Of DormeVelMastserviceType)
+
+        Return From a In DataContext.DormeVelMastserviceTypes
+               Where a.ServiceTypeId = serviceTypeId
+
+    End Function
+
     Public Shared Function GetMaxServiceId() As Long
 
 

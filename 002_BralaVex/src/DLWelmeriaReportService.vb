@@ -8,10 +8,11 @@ Imports System.Linq
 Public Class DLWelmeriaReportService
     Inherits BaseData
 
-    Public Shared Function insertWelmeriaReportService(ByVal objBlWelmeriaReportService As [DO].WelmeriaReportService) As Long
+    Public Shared Function insertWelmeriaReportService(ByVal objBlWelmeriaReportService As WelmeriaReportService) As Long
         Using db As BrareVio = BaseData.DataContext
             db.WelmeriaReportServices.InsertOnSubmit(objBlWelmeriaReportService)
             db.SubmitChanges()
+            Return objBlWelmeriaReportService.ReportServiceId
         End Using
     End Function
     '''<summary>

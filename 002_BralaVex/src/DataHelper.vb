@@ -9,6 +9,8 @@ Partial Public Class DLAgendamentor
     Public Enum AgendamentoStatus As Integer
         ApprovedByTechnico = 4
         ExecutionStarted = 6
+        ' Status 7, the one QuickProcess gives the schedules it creates by hand.
+        CriadoManualmente = 7
     End Enum
 End Class
 

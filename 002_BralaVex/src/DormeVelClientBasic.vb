@@ -97,7 +97,7 @@ Public Class DormeVelClientBasic
 	
 	Private _TicketPrintingFormat As System.Nullable(Of Integer)
 	
-	Private _ID_SHLOK_UI As System.Nullable(Of Long)
+	Private _ID_WELMERIA_UI As System.Nullable(Of Long)
 	
 	Private _TimeZone As String
 	
@@ -219,7 +219,7 @@ Public Class DormeVelClientBasic
 	
 	Private _PI_Currency As EntityRef(Of PI_Currency)
 	
-	Private _SHLOK_UI As EntityRef(Of SHLOK_UI)
+	Private _WELMERIA_UI As EntityRef(Of WELMERIA_UI)
 	
     Public Sub New()
         MyBase.New
@@ -261,7 +261,7 @@ Public Class DormeVelClientBasic
         Me._DormeVelEmployeeBasic = CType(Nothing,EntityRef(Of DormeVelEmployeeBasic))
         Me._Language = CType(Nothing,EntityRef(Of Language))
         Me._PI_Currency = CType(Nothing,EntityRef(Of PI_Currency))
-        Me._SHLOK_UI = CType(Nothing,EntityRef(Of SHLOK_UI))
+        Me._WELMERIA_UI = CType(Nothing,EntityRef(Of WELMERIA_UI))
     End Sub
     
     ''' <summary>
@@ -846,21 +846,21 @@ Public Class DormeVelClientBasic
         End Set
     End Property
     
-    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ID_SHLOK_UI", DbType:="BigInt")>  _
-    Public Property ID_SHLOK_UI() As System.Nullable(Of Long)
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ID_WELMERIA_UI", DbType:="BigInt")>  _
+    Public Property ID_WELMERIA_UI() As System.Nullable(Of Long)
         Get
-            Return Me._ID_SHLOK_UI
+            Return Me._ID_WELMERIA_UI
         End Get
         Set
-            If (Me._ID_SHLOK_UI.Equals(value) = false) Then
-                ' Same rule for SHLOK_UI: a different ID_SHLOK_UI throws once that reference is
+            If (Me._ID_WELMERIA_UI.Equals(value) = false) Then
+                ' Same rule for WELMERIA_UI: a different ID_WELMERIA_UI throws once that reference is
                 ' loaded or assigned.
-                If Me._SHLOK_UI.HasLoadedOrAssignedValue Then
+                If Me._WELMERIA_UI.HasLoadedOrAssignedValue Then
                     Throw New Global.System.Data.Linq.ForeignKeyReferenceAlreadyHasValueException
                 End If
                 Me.SendPropertyChanging
-                Me._ID_SHLOK_UI = value
-                Me.SendPropertyChanged("ID_SHLOK_UI")
+                Me._ID_WELMERIA_UI = value
+                Me.SendPropertyChanged("ID_WELMERIA_UI")
             End If
         End Set
     End Property
@@ -1760,32 +1760,32 @@ Public Class DormeVelClientBasic
         End Set
     End Property
     
-    <Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="SHLOK_UI_DormeVelClientBasic", Storage:="_SHLOK_UI", ThisKey:="ID_SHLOK_UI", OtherKey:="ID", IsForeignKey:=true)>  _
-    Public Property SHLOK_UI() As SHLOK_UI
+    <Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="WELMERIA_UI_DormeVelClientBasic", Storage:="_WELMERIA_UI", ThisKey:="ID_WELMERIA_UI", OtherKey:="ID", IsForeignKey:=true)>  _
+    Public Property WELMERIA_UI() As WELMERIA_UI
         Get
-            Return Me._SHLOK_UI.Entity
+            Return Me._WELMERIA_UI.Entity
         End Get
         Set
-            ' Same sequence as the profile reference. ID_SHLOK_UI takes SHLOK_UI's ID, or Nothing
+            ' Same sequence as the profile reference. ID_WELMERIA_UI takes WELMERIA_UI's ID, or Nothing
             ' when it is cleared.
-            Dim previousValue As SHLOK_UI = Me._SHLOK_UI.Entity
+            Dim previousValue As WELMERIA_UI = Me._WELMERIA_UI.Entity
             If ((Object.Equals(previousValue, value) = false)  _
-                        OrElse (Me._SHLOK_UI.HasLoadedOrAssignedValue = false)) Then
+                        OrElse (Me._WELMERIA_UI.HasLoadedOrAssignedValue = false)) Then
                 Me.SendPropertyChanging
                 If ((previousValue Is Nothing)  _
                             = false) Then
-                    Me._SHLOK_UI.Entity = Nothing
+                    Me._WELMERIA_UI.Entity = Nothing
                     previousValue.DormeVelClientBasics.Remove(Me)
                 End If
-                Me._SHLOK_UI.Entity = value
+                Me._WELMERIA_UI.Entity = value
                 If ((value Is Nothing)  _
                             = false) Then
                     value.DormeVelClientBasics.Add(Me)
-                    Me._ID_SHLOK_UI = value.ID
+                    Me._ID_WELMERIA_UI = value.ID
                 Else
-                    Me._ID_SHLOK_UI = CType(Nothing,Nullable(Of Long))
+                    Me._ID_WELMERIA_UI = CType(Nothing,Nullable(Of Long))
                 End If
-                Me.SendPropertyChanged("SHLOK_UI")
+                Me.SendPropertyChanged("WELMERIA_UI")
             End If
         End Set
     End Property

@@ -152,6 +152,10 @@ Public Class DormeVelProjectObject
     
     Private _ID_PI_Entity_Comercializadora As System.Nullable(Of Long)
     
+    Private _ID_Establishment_InvoiceAddress As System.Nullable(Of Long)
+    
+    Private _ID_PI_Entity_Distributor As System.Nullable(Of Long)
+    
     Private _DormeVelProjectObjectAttributes As Global.System.Data.Linq.EntitySet(Of DormeVelProjectObjectAttribute)
     
     Private _DormeVelProjectObjectDocuments As Global.System.Data.Linq.EntitySet(Of DormeVelProjectObjectDocument)
@@ -1336,6 +1340,34 @@ Public Class DormeVelProjectObject
                 Me.SendPropertyChanging
                 Me._ID_PI_Entity_Comercializadora = value
                 Me.SendPropertyChanged("ID_PI_Entity_Comercializadora")
+            End If
+        End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ID_Establishment_InvoiceAddress", DbType:="BigInt")>  _
+    Public Property ID_Establishment_InvoiceAddress() As System.Nullable(Of Long)
+        Get
+            Return Me._ID_Establishment_InvoiceAddress
+        End Get
+        Set
+            If (Me._ID_Establishment_InvoiceAddress.Equals(value) = false) Then
+                Me.SendPropertyChanging
+                Me._ID_Establishment_InvoiceAddress = value
+                Me.SendPropertyChanged("ID_Establishment_InvoiceAddress")
+            End If
+        End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ID_PI_Entity_Distributor", DbType:="BigInt")>  _
+    Public Property ID_PI_Entity_Distributor() As System.Nullable(Of Long)
+        Get
+            Return Me._ID_PI_Entity_Distributor
+        End Get
+        Set
+            If (Me._ID_PI_Entity_Distributor.Equals(value) = false) Then
+                Me.SendPropertyChanging
+                Me._ID_PI_Entity_Distributor = value
+                Me.SendPropertyChanged("ID_PI_Entity_Distributor")
             End If
         End Set
     End Property

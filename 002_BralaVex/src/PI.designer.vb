@@ -339,14 +339,14 @@ Partial Public Class PI_CoverageValue
 End Class
 
 <Global.System.Data.Linq.Mapping.TableAttribute(Name:="dbo.SHLOK_UI_AccessLevels")>  _
-Partial Public Class SHLOK_UI_AccessLevel
+Partial Public Class WELMERIA_UI_AccessLevel
 	Implements System.ComponentModel.INotifyPropertyChanging, System.ComponentModel.INotifyPropertyChanged
 	
 	Private Shared emptyChangingEventArgs As PropertyChangingEventArgs = New PropertyChangingEventArgs(String.Empty)
 	
 	Private _ID As Long
 	
-	Private _ID_SHLOK_UI As System.Nullable(Of Long)
+	Private _ID_WELMERIA_UI As System.Nullable(Of Long)
 	
 	Private _GroupID_DormeVelAccessLevel As System.Nullable(Of Integer)
 	
@@ -366,7 +366,7 @@ Partial Public Class SHLOK_UI_AccessLevel
 	
 	Private _ModifiedDate As System.Nullable(Of Date)
 	
-	Private _SHLOK_UI As EntityRef(Of SHLOK_UI)
+	Private _WELMERIA_UI As EntityRef(Of WELMERIA_UI)
 	
 	Private _DormeVelAccessLevel As EntityRef(Of DormeVelAccessLevel)
 	
@@ -377,7 +377,7 @@ Partial Public Class SHLOK_UI_AccessLevel
 	
 	Public Sub New()
 		MyBase.New
-		Me._SHLOK_UI = CType(Nothing,EntityRef(Of SHLOK_UI))
+		Me._WELMERIA_UI = CType(Nothing,EntityRef(Of WELMERIA_UI))
 		Me._DormeVelAccessLevel = CType(Nothing,EntityRef(Of DormeVelAccessLevel))
 		OnCreated
 	End Sub
@@ -397,19 +397,19 @@ Partial Public Class SHLOK_UI_AccessLevel
 		End Set
 	End Property
 	
-	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ID_SHLOK_UI", DbType:="BigInt")>  _
-	Public Property ID_SHLOK_UI() As System.Nullable(Of Long)
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_ID_WELMERIA_UI", DbType:="BigInt")>  _
+	Public Property ID_WELMERIA_UI() As System.Nullable(Of Long)
 		Get
-			Return Me._ID_SHLOK_UI
+			Return Me._ID_WELMERIA_UI
 		End Get
 		Set
-			If (Me._ID_SHLOK_UI.Equals(value) = false) Then
-				If Me._SHLOK_UI.HasLoadedOrAssignedValue Then
+			If (Me._ID_WELMERIA_UI.Equals(value) = false) Then
+				If Me._WELMERIA_UI.HasLoadedOrAssignedValue Then
 					Throw New System.Data.Linq.ForeignKeyReferenceAlreadyHasValueException()
 				End If
 				Me.SendPropertyChanging
-				Me._ID_SHLOK_UI = value
-				Me.SendPropertyChanged("ID_SHLOK_UI")
+				Me._ID_WELMERIA_UI = value
+				Me.SendPropertyChanged("ID_WELMERIA_UI")
 			End If
 		End Set
 	End Property
@@ -543,33 +543,33 @@ Partial Public Class SHLOK_UI_AccessLevel
 		End Set
 	End Property
 	
-	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="SHLOK_UI_SHLOK_UI_AccessLevel", Storage:="_SHLOK_UI", ThisKey:="ID_SHLOK_UI", OtherKey:="ID", IsForeignKey:=true)>  _
-	Public Property SHLOK_UI() As SHLOK_UI
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="WELMERIA_UI_WELMERIA_UI_AccessLevel", Storage:="_WELMERIA_UI", ThisKey:="ID_WELMERIA_UI", OtherKey:="ID", IsForeignKey:=true)>  _
+	Public Property WELMERIA_UI() As WELMERIA_UI
 		Get
-			Return Me._SHLOK_UI.Entity
+			Return Me._WELMERIA_UI.Entity
 		End Get
 		Set
-			Dim previousValue As SHLOK_UI = Me._SHLOK_UI.Entity
+			Dim previousValue As WELMERIA_UI = Me._WELMERIA_UI.Entity
 			If ((Object.Equals(previousValue, value) = false)  _
-						OrElse (Me._SHLOK_UI.HasLoadedOrAssignedValue = false)) Then
+						OrElse (Me._WELMERIA_UI.HasLoadedOrAssignedValue = false)) Then
 				Me.SendPropertyChanging
 				If (Not (previousValue) Is Nothing) Then
-					Me._SHLOK_UI.Entity = Nothing
-					previousValue.SHLOK_UI_AccessLevels.Remove(Me)
+					Me._WELMERIA_UI.Entity = Nothing
+					previousValue.WELMERIA_UI_AccessLevels.Remove(Me)
 				End If
-				Me._SHLOK_UI.Entity = value
+				Me._WELMERIA_UI.Entity = value
 				If (Not (value) Is Nothing) Then
-					value.SHLOK_UI_AccessLevels.Add(Me)
-					Me._ID_SHLOK_UI = CType(value.ID,Long)
+					value.WELMERIA_UI_AccessLevels.Add(Me)
+					Me._ID_WELMERIA_UI = CType(value.ID,Long)
 				Else
-					Me._ID_SHLOK_UI = CType(Nothing, System.Nullable(Of Long))
+					Me._ID_WELMERIA_UI = CType(Nothing, System.Nullable(Of Long))
 				End If
-				Me.SendPropertyChanged("SHLOK_UI")
+				Me.SendPropertyChanged("WELMERIA_UI")
 			End If
 		End Set
 	End Property
 	
-	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="DormeVelAccessLevel_SHLOK_UI_AccessLevel", Storage:="_DormeVelAccessLevel", ThisKey:="GroupID_DormeVelAccessLevel", OtherKey:="AccessLevelId", IsForeignKey:=true)>  _
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="DormeVelAccessLevel_WELMERIA_UI_AccessLevel", Storage:="_DormeVelAccessLevel", ThisKey:="GroupID_DormeVelAccessLevel", OtherKey:="AccessLevelId", IsForeignKey:=true)>  _
 	Public Property DormeVelAccessLevel() As DormeVelAccessLevel
 		Get
 			Return Me._DormeVelAccessLevel.Entity
@@ -581,11 +581,11 @@ Partial Public Class SHLOK_UI_AccessLevel
 				Me.SendPropertyChanging
 				If (Not (previousValue) Is Nothing) Then
 					Me._DormeVelAccessLevel.Entity = Nothing
-					previousValue.SHLOK_UI_AccessLevels.Remove(Me)
+					previousValue.WELMERIA_UI_AccessLevels.Remove(Me)
 				End If
 				Me._DormeVelAccessLevel.Entity = value
 				If (Not (value) Is Nothing) Then
-					value.SHLOK_UI_AccessLevels.Add(Me)
+					value.WELMERIA_UI_AccessLevels.Add(Me)
 					Me._GroupID_DormeVelAccessLevel = CType(value.AccessLevelId,Integer)
 				Else
 					Me._GroupID_DormeVelAccessLevel = CType(Nothing, System.Nullable(Of Integer))
