@@ -194,4 +194,14 @@ Public Class DLCheckListExeImage
 
     End Function
 
+    ''' <summary>
+    ''' The images of the checklist execution of one schedule, project and project service.
+    ''' </summary>
+    Public Function GetCheckListExeImage(ByVal p_AgendamentorId As Integer, ByVal p_ProjectId As Integer, ByVal p_ProjectServiceId As Integer) As IQueryable(Of PI_CheckListExecutionImage)
+        Return From a In Getdata()
+               Where a.PI_ChecklistExecutionDetail.PI_ChecklistExecution.AgendamentorId_DormeVelAgendamentor = p_AgendamentorId AndAlso
+                     a.PI_ChecklistExecutionDetail.PI_ChecklistExecution.ProjectID_DormeVelProjectBasics = p_ProjectId AndAlso
+                     a.PI_ChecklistExecutionDetail.PI_ChecklistExecution.ProjectServiceID_DormeVelProjectServices = p_ProjectServiceId
+    End Function
+
 End Class

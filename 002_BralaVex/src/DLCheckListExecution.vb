@@ -323,4 +323,13 @@ Public Class DLCheckListExecution
 #End Region
 
 
+    ''' <summary>
+    ''' The executions of the schedules of one project object with one checklist (service type).
+    ''' </summary>
+    Public Shared Function GetAgendamentorChecklistExecution(ByVal p_ProjectObjectId As Integer, ByVal p_Checklistid As Integer) As IQueryable(Of PI_ChecklistExecution)
+        Return From a In New BrareVio().PI_ChecklistExecutions
+               Where a.DormeVelAgendamentor.ProjectObjectId = p_ProjectObjectId AndAlso a.ServiceTypeID_DormeVelMastServiceType = p_Checklistid
+               Select a
+    End Function
+
 End Class

@@ -508,4 +508,31 @@ Public Class DLCheckListExecutionDetails
         End Using
     End Function
 
+    ''' <summary>
+    ''' "answered$total" for one execution of a checklist: the questions (Type "Q") of the
+    ''' checklist that have an answer in the execution, and all its active questions. "3$10" means
+    ''' 3 of 10.
+    ''' </summary>
+    Public Shared Function GetQuestionsCount(ByVal p_CheckListExeId As Long, ByVal p_CheckListId As Long) As String
+        Dim Ctx As New BrareVio()
+        Dim questions = From c In Ctx.PI_ChecklistConfigurations
+                        Where c.ServiceTypeID_DormeVelMastServiceType = p_CheckListId AndAlso c.Type = "Q"c AndAlso c.IsActive
+        Dim answeredQuestionIds = From d In Ctx.PI_ChecklistExecutionDetails
+                                  Where d.ID_PI_ChecklistExecution = p_CheckListExeId AndAlso d.ID_PI_ChecklistConfiguration IsNot Nothing
+                                  Select d.PI_ChecklistConfiguration.ParentId
+        Dim answered As Integer = (From q In questions Where answeredQuestionIds.Contains(q.ID)).Count()
+        Return answered.ToString() & "$" & questions.Count().ToString()
+    End Function
+
+    ''' <summary>
+    ''' How many answers the schedule's executions hold under one parent (question or level);
+    ''' with a LevelGuid, only those of that repetition of the level.
+    ''' </summary>
+    Public Shared Function GetNumberofExcecution(ByVal agendamentorId As Long, ByVal parentId As Long, ByVal LevelGuid As String) As Long
+        Return (From d In New BrareVio().PI_ChecklistExecutionDetails
+                Where d.PI_ChecklistExecution.AgendamentorId_DormeVelAgendamentor = agendamentorId AndAlso
+                      d.PI_ChecklistConfiguration.ParentId = parentId AndAlso
+                      (String.IsNullOrEmpty(LevelGuid) OrElse d.RepeatQuestionId = LevelGuid)).LongCount()
+    End Function
+
 End Class

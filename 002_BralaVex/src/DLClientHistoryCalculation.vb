@@ -37,4 +37,26 @@ Public Class DLClientHistoryCalculation
 
     End Function
 
+    ''' <summary>
+    ''' One row per answer of the execution: its question (ParentId), the scale of the answer
+    ''' picked (Value), the highest scale among that question's answers (MaxValue) and whether the
+    ''' answer type is a bonus (Type True) or a penalty (Type False).
+    ''' </summary>
+    Public Shared Function GetValueForDRP(ByVal p_ChecklistExecutionId As Long) As List(Of CCValues)
+        Dim dc As New BrareVio
+        Dim answers = (From d In dc.PI_ChecklistExecutionDetails
+                       Where d.ID_PI_ChecklistExecution = p_ChecklistExecutionId AndAlso d.ID_PI_ChecklistConfiguration IsNot Nothing
+                       Select d.PI_ChecklistConfiguration).ToList
+        Dim parentIds = answers.Select(Function(a) a.ParentId).Distinct.ToList
+        Dim maxValues = (From c In dc.PI_ChecklistConfigurations
+                         Where parentIds.Contains(c.ParentId) AndAlso c.ScaleID_PI_tblMastScale IsNot Nothing
+                         Group c By c.ParentId Into MaxScale = Max(c.PI_TblMastScale.Scale)
+                         Select New CCMaxValues With {.ParentId = ParentId, .MaxValue = CType(MaxScale, Long?)}).ToList
+        Return (From a In answers
+                Select New CCValues With {.ParentId = a.ParentId,
+                                          .Value = If(a.PI_TblMastScale Is Nothing, Nothing, CType(a.PI_TblMastScale.Scale, Long?)),
+                                          .MaxValue = maxValues.Where(Function(m) m.ParentId.Equals(a.ParentId)).Select(Function(m) m.MaxValue).FirstOrDefault,
+                                          .Type = (a.PI_TblMastType IsNot Nothing AndAlso a.PI_TblMastType.Type.GetValueOrDefault(False))}).ToList
+    End Function
+
 End Class

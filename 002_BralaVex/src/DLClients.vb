@@ -58,7 +58,7 @@ Public Class DLClients
     Public Shared Function UpdateClients(ByVal entityClient As DormeVelClientBasic) As Long
         With DataContext
             ' The id must exist. Creator and creation date keep their stored values.
-            Dim original As DormeVelClientBasic = (From a In .DormeVelClientBasics Where a.ClientID = entityClient.ClientID).FirstOrDefault
+            Dim original As DormeVelClientBasic = (From a In DataContext.DormeVelClientBasics Where a.ClientID = entityClient.ClientID).FirstOrDefault
             entityClient.CreatorUserId = original.CreatorUserId
             entityClient.CreationDate = original.CreationDate
             .DormeVelClientBasics.Attach(entityClient, original)

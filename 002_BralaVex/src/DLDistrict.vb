@@ -81,4 +81,12 @@ Public Class DLDistrict
             Return count
         End If
     End Function
+    ''' <summary>
+    ''' Districts whose description contains the text, sorted by description.
+    ''' </summary>
+    Public Function FilterDistrict(ByVal description As String) As IQueryable(Of PI_District)
+        Return From a In GetAllDistricts()
+               Where a.Description.Contains(description)
+    End Function
+
 End Class

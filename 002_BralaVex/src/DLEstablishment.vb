@@ -236,4 +236,13 @@ Public Class DLEstablishment
     End Function
 
 
+    ''' <summary>
+    ''' The establishments of the objects of one project.
+    ''' </summary>
+    Public Shared Function GetEstablishmentProjects(ByVal pProjectId As Long) As IQueryable(Of PI_Establishment)
+        Dim dc As BrareVio = DataContext
+        Return From a In dc.PI_Establishments
+               Where dc.DormeVelProjectObjects.Any(Function(o) o.ProjectId = pProjectId AndAlso o.EstablishmentID = a.ID)
+    End Function
+
 End Class

@@ -140,4 +140,16 @@ Public Class DLPhotoManagement
         End Try
     End Function
 
+    ''' <summary>
+    ''' The photos of every schedule of the project, as GetRestoreServiceExecutionAttachment does
+    ''' for the attachments.
+    ''' </summary>
+    Public Shared Function GetRestorePhotos(ByVal pProjectID As Integer) As IQueryable(Of DormeVelPhotoManagement)
+        Dim dbContext As BrareVio = BaseData.DataContext
+        Return From S In dbContext.DormeVelAgendamentors
+               Join P In dbContext.DormeVelPhotoManagements On S.AgendamentorId Equals P.AgendamentorId
+               Where S.ProjectId = pProjectID
+               Select P
+    End Function
+
 End Class

@@ -385,4 +385,17 @@ Public Class DLProjectObjects
         End Try
     End Function
 #End Region
+    ''' <summary>
+    ''' The group objects ("GO") holding the objects scheduled for the technician in the project
+    ''' (TechinicoId 0: for any technician), each once.
+    ''' </summary>
+    Public Shared Function GetTechnicoWiseGO(ByVal ProjectId As Integer, ByVal TechinicoId As Integer) As IQueryable(Of DormeVelProjectObject)
+        Dim _sm As New BrareVio()
+        Return (From a In _sm.DormeVelAgendamentors
+                Join b In _sm.DormeVelProjectObjects On a.ProjectObjectId Equals b.ProjectObjectId
+                Join g In _sm.DormeVelProjectObjects On b.ParentId Equals g.ProjectObjectId
+                Where a.ProjectId = ProjectId And (TechinicoId = 0 OrElse a.TechnicoId = TechinicoId) And a.AgendamentorStatusId <> 8 And g.GoObjectType = "GO"
+                Select g).Distinct
+    End Function
+
 End Class

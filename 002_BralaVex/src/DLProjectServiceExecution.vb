@@ -194,4 +194,38 @@ Public Class DLProjectServiceExecution
   End Function
 
 
+  ''' <summary>
+  ''' Service executions of a project, narrowed by every id that is not 0, by Type (NCType) and
+  ''' GraydoAnamalia (NCLevel) unless empty or "0", and by SearchText in the texts whose flag is
+  ''' set: parameter (Analises), diagnostic (Observacoes), measures (MedidaCorrechvas), photo
+  ''' names (Photos) and attachment (Attachment).
+  ''' </summary>
+  Public Shared Function FilterServiceExecutionData(ByVal ProjectId As Integer, ByVal TechinicoId As Integer, ByVal ServiceId As Integer, ByVal ZonaId As Integer, ByVal ElementId As Integer, ByVal Type As String, ByVal GraydoAnamalia As String, ByVal Analises As Boolean, ByVal Observacoes As Boolean, ByVal MedidaCorrechvas As Boolean, ByVal Photos As Boolean, ByVal Attachment As Boolean, ByVal SearchText As String, ByVal pObjects As Integer) As Linq.IQueryable(Of DormeVelServiceExecution)
+    Dim dbContext As BrareVio = BaseData.DataContext
+    Dim query = From E In dbContext.DormeVelServiceExecutions
+                Where E.DormeVelAgendamentor.ProjectId = ProjectId
+                Select E
+    If TechinicoId <> 0 Then query = query.Where(Function(E) E.DormeVelAgendamentor.TechnicoId = TechinicoId)
+    If ServiceId <> 0 Then query = query.Where(Function(E) E.DormeVelProjectService.ServiceId = ServiceId)
+    If ZonaId <> 0 Then query = query.Where(Function(E) E.ZonaId = ZonaId)
+    If ElementId <> 0 Then query = query.Where(Function(E) E.ElementId = ElementId)
+    If pObjects <> 0 Then query = query.Where(Function(E) E.DormeVelAgendamentor.ProjectObjectId = pObjects)
+    If Not String.IsNullOrEmpty(Type) AndAlso Type <> "0" Then
+      Dim ncType As Char = Type(0)
+      query = query.Where(Function(E) E.NCType = ncType)
+    End If
+    If Not String.IsNullOrEmpty(GraydoAnamalia) AndAlso GraydoAnamalia <> "0" Then
+      Dim ncLevel As Char = GraydoAnamalia(0)
+      query = query.Where(Function(E) E.NCLevel = ncLevel)
+    End If
+    If Not String.IsNullOrEmpty(SearchText) AndAlso (Analises Or Observacoes Or MedidaCorrechvas Or Photos Or Attachment) Then
+      query = query.Where(Function(E) (Analises AndAlso E.DormeVelMastParameter.Description.Contains(SearchText)) OrElse
+                                      (Observacoes AndAlso E.DiagnosticoDescription.Contains(SearchText)) OrElse
+                                      (MedidaCorrechvas AndAlso E.MedidasDescription.Contains(SearchText)) OrElse
+                                      (Photos AndAlso E.PhotoNames.Contains(SearchText)) OrElse
+                                      (Attachment AndAlso E.AttachmentPath.Contains(SearchText)))
+    End If
+    Return query
+  End Function
+
 End Class

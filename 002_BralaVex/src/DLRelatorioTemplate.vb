@@ -137,8 +137,7 @@ Public Class DLRelatorioTemplate
     Public Shared Function UpdateRelatorioTemplate(ByVal entityRelatorioTemplate As DormeVelRelatorioTemplate) As String
         With DataContext
             ' The id must exist. Creator and creation date keep their stored values.
-            Dim original As DormeVelRelatorioTemplate = (From a In .DormeVelRelatorioTemplates
-                                                        Where a.RelatorioTemplateId = entityRelatorioTemplate.RelatorioTemplateId).FirstOrDefault
+            Dim original As DormeVelRelatorioTemplate = GetRelatorioTemplate(entityRelatorioTemplate.RelatorioTemplateId).FirstOrDefault
             entityRelatorioTemplate.CreatorUserId = original.CreatorUserId
             entityRelatorioTemplate.CreationDate = original.CreationDate
             .DormeVelRelatorioTemplates.Attach(entityRelatorioTemplate, original)

@@ -68,4 +68,27 @@ Public Class DLSHLOK_UI_AccessLevels
             End Try
         End With
     End Function
+    ''' <summary>
+    ''' The UI access levels of the employee's access-level group, for UIs of the given type (every
+    ''' type when empty), read from the enterprise's database.
+    ''' </summary>
+    Public Shared Function GetAccessLevelData(ByVal employeeId As Integer, ByVal uiType As String, ByVal enterpriseId As Integer) As IQueryable(Of WELMERIA_UI_AccessLevel)
+        Dim dc As BrareVio = DataContext(enterpriseId)
+        Dim groupId = (From e In dc.DormeVelEmployeeBasics Where e.EmployeeId = employeeId Select e.AccessLevelId).FirstOrDefault
+        Return From a In dc.WELMERIA_UI_AccessLevels
+               Where a.GroupID_DormeVelAccessLevel = groupId AndAlso (uiType = "" OrElse a.WELMERIA_UI.UI_Type = uiType)
+               Select a
+    End Function
+
+    ''' <summary>
+    ''' The same for a client-portal (external) user and that user's access-level group.
+    ''' </summary>
+    Public Shared Function GetClientPortalAccessLeveLData(ByVal externalUserId As Integer, ByVal uiType As String, ByVal enterpriseId As Integer) As IQueryable(Of WELMERIA_UI_AccessLevel)
+        Dim dc As BrareVio = DataContext(enterpriseId)
+        Dim groupId = (From u In dc.PI_ExternalUsers Where u.Id = externalUserId Select u.AccessLevelId_DormeVelAccessLevel).FirstOrDefault
+        Return From a In dc.WELMERIA_UI_AccessLevels
+               Where a.GroupID_DormeVelAccessLevel = groupId AndAlso (uiType = "" OrElse a.WELMERIA_UI.UI_Type = uiType)
+               Select a
+    End Function
+
 End Class

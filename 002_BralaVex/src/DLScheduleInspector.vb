@@ -28,7 +28,7 @@ Public Class DLScheduleInspector
     Public Function UpdateResourcesAllocated(ByVal entity As PI_RESOURCE_ALLOCATOR) As Long
         Using dtx As New BrareVio
             ' The id must exist. Creator and creation date keep their stored values.
-            Dim original As PI_RESOURCE_ALLOCATOR = (From a In dtx.PI_RESOURCE_ALLOCATORs Where a.ID = entity.ID).FirstOrDefault
+            Dim original As PI_RESOURCE_ALLOCATOR = GetResourcesAllocated(entity.ID).FirstOrDefault
             entity.CreatorUserId = original.CreatorUserId
             entity.CreationDate = original.CreationDate
             dtx.PI_RESOURCE_ALLOCATORs.Attach(entity, original)

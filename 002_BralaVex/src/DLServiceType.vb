@@ -237,4 +237,27 @@ Partial Public Class DLServiceType : Inherits BaseData
 
 #End Region
 
+    ''' <summary>
+    ''' The service types of the services of one project object.
+    ''' </summary>
+    Public Shared Function GetServiceTypeForObject(ByVal pObjectId As Long) As IQueryable(Of DormeVelMastserviceType)
+        Return From ps In DataContext.DormeVelProjectServices
+               Where ps.ProjectObjectId = pObjectId
+               Select ps.DormeVelMastserviceType
+    End Function
+
+    ''' <summary>
+    ''' The service types scheduled in a project, narrowed by project object, project service,
+    ''' group object (the object's parent) and technician wherever the id is not 0; each once.
+    ''' </summary>
+    Public Shared Function GetServiceTypesFormObjectService(ByVal ProjectId As Integer, ByVal ProjectObjectId As Integer, ByVal ProjectServiceId As Integer, ByVal Goid As Integer, ByVal TechnicoId As Integer) As IQueryable(Of DormeVelMastserviceType)
+        Return (From a In DataContext.DormeVelAgendamentors
+                Where a.ProjectId = ProjectId AndAlso
+                      (ProjectObjectId = 0 OrElse a.ProjectObjectId = ProjectObjectId) AndAlso
+                      (ProjectServiceId = 0 OrElse a.ProjectServiceId = ProjectServiceId) AndAlso
+                      (Goid = 0 OrElse a.DormeVelProjectObject.ParentId = Goid) AndAlso
+                      (TechnicoId = 0 OrElse a.TechnicoId = TechnicoId)
+                Select a.DormeVelProjectService.DormeVelMastserviceType).Distinct
+    End Function
+
 End Class

@@ -273,4 +273,14 @@ Public Class DLprojectDocuments : Inherits BaseData
 
     End Function
 
+    ''' <summary>
+    ''' Every document attached to a project, by project.
+    ''' </summary>
+    Public Shared Function GetProjectWiseDocuments() As IQueryable(Of DormeVelProjectDocument)
+        Return (From a In DataContext.DormeVelProjectDocuments
+                Where a.ProjectId IsNot Nothing
+                Order By a.ProjectId, a.ProjectDocumentId
+                Select a)
+    End Function
+
 End Class

@@ -139,6 +139,8 @@ Public Class DormeVelAgendamentor
 
 	Private _PinColorCode As String
 	
+	Private _IsDeleted As Boolean
+	
 	Private _DormeVelAgendamentorTimings As EntitySet(Of DormeVelAgendamentorTiming)
 	
 	Private _DormeVelServiceExecutions As EntitySet(Of DormeVelServiceExecution)
@@ -1215,6 +1217,20 @@ Public Class DormeVelAgendamentor
 				Me.SendPropertyChanging
 				Me._PinColorCode = value
 				Me.SendPropertyChanged("PinColorCode")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_IsDeleted", DbType:="Bit NOT NULL")>  _
+	Public Property IsDeleted() As Boolean
+		Get
+			Return Me._IsDeleted
+		End Get
+		Set
+			If ((Me._IsDeleted = value) = false) Then
+				Me.SendPropertyChanging
+				Me._IsDeleted = value
+				Me.SendPropertyChanged("IsDeleted")
 			End If
 		End Set
 	End Property

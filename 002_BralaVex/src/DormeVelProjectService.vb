@@ -40,6 +40,8 @@ Public Class DormeVelProjectService
     
     Private _ModifiedDate As System.Nullable(Of Date)
     
+    Private _PracticeSchedule As Boolean
+    
     Private _DormeVelProjectRastrabilidades As EntitySet(Of DormeVelProjectRastrabilidade)
     
     Private _DormeVelServiceExecutions As EntitySet(Of DormeVelServiceExecution)
@@ -250,6 +252,20 @@ Public Class DormeVelProjectService
                 Me.SendPropertyChanging
                 Me._ModifiedDate = value
                 Me.SendPropertyChanged("ModifiedDate")
+            End If
+        End Set
+    End Property
+    
+    <Column(Storage:="_PracticeSchedule", DbType:="Bit NOT NULL")>  _
+    Public Property PracticeSchedule() As Boolean
+        Get
+            Return Me._PracticeSchedule
+        End Get
+        Set
+            If ((Me._PracticeSchedule = value) = false) Then
+                Me.SendPropertyChanging
+                Me._PracticeSchedule = value
+                Me.SendPropertyChanged("PracticeSchedule")
             End If
         End Set
     End Property

@@ -308,6 +308,16 @@ Public Class PI_ChecklistConfiguration
 	End Property
 	
 	''' <summary>
+	''' The answer type (the PI_TblMastTypes id) of an answer row; reports filter answers by it.
+	''' Not mapped: it reads TypeID_PI_TblMastTypes.
+	''' </summary>
+	Public ReadOnly Property AnswerType() As System.Nullable(Of Integer)
+		Get
+			Return Me._TypeID_PI_TblMastTypes
+		End Get
+	End Property
+	
+	''' <summary>
 	''' NOT NULL with CanBeNull false. A new object starts with Nothing here and must get a text
 	''' before submit. VarChar stores non-Unicode text, so characters outside the database code page
 	''' are not kept; the NVarChar columns in this class do not share that limit.

@@ -59,6 +59,8 @@ Public Class PI_ChecklistExecution
 	
 	Private _IsOnline As Global.System.Nullable(Of Boolean)
 	
+	Private _IsArchive As Boolean
+	
 	Private _PI_ChecklistExecutionResults As Global.System.Data.Linq.EntitySet(Of PI_ChecklistExecutionResult)
 	
 	Private _PI_ExecutionRecommendations As Global.System.Data.Linq.EntitySet(Of PI_ExecutionRecommendation)
@@ -504,6 +506,20 @@ Public Class PI_ChecklistExecution
 				Me.SendPropertyChanging
 				Me._IsOnline = value
 				Me.SendPropertyChanged("IsOnline")
+			End If
+		End Set
+	End Property
+	
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_IsArchive", DbType:="Bit NOT NULL")>  _
+	Public Property IsArchive() As Boolean
+		Get
+			Return Me._IsArchive
+		End Get
+		Set
+			If ((Me._IsArchive = value) = false) Then
+				Me.SendPropertyChanging
+				Me._IsArchive = value
+				Me.SendPropertyChanged("IsArchive")
 			End If
 		End Set
 	End Property
