@@ -213,7 +213,7 @@ SELECT s.scheduleid, CAST(s.projectshortname AS varchar(50)) AS projectshortname
        CAST(public.bv_join(', ', public.bv_join(' ', s.distributoraddress, s.distributordoor, s.distributorfloor, s.distributorblock),
                            public.bv_join(' ', s.distributorpostalcode, s.distributorlocation)) AS varchar(359)) AS distributorfulladdress,
        CAST(dbo.getsupportcontact(s.productid, s.scheduleid, 'T') AS varchar(20)) AS telephone_support,
-       coalesce(s.entityeconomicgroup, '') AS "grupo_económico",
+       coalesce(s.entityeconomicgroup, '') AS "grupo_económico", CAST(coalesce(s.distributorcounty, '') AS varchar(200)) AS distributorcounty,
        coalesce(s.supplierno, '') AS "nº_id_fornecimento",
        CAST(public.bv_join(', ', public.bv_join(' ', s.invoiceaddress, s.invoicedoor, s.invoicefloor, s.invoiceblock),
                            public.bv_join(' ', s.invoicepostalcode, s.invoicelocation)) AS varchar(209)) AS invoiceobjfulladdress,
@@ -246,8 +246,9 @@ SELECT CAST(coalesce(n.name, a.attname) AS varchar(128)) COLLATE public.ci AS co
   LEFT JOIN public.standin_names n ON n.lower_name = a.attname
  WHERE a.attrelid = 'dbo.pi_vwcommoncolumnsfortemplatemappping'::regclass AND a.attnum > 0 AND NOT a.attisdropped;
 
--- The contract columns a specification report can show (SPFTReportGeneration: select * from PI_vwContractColumns,
--- read as column names): the common template columns of a schedule's project and object.
+-- The contract columns a specification report can fill (SPFTReportGeneration.GetContractPlaceHolderValues: select *
+-- from PI_vwContractColumns; nothing calls it yet and no contract table is mapped): the common template columns of a
+-- schedule's project and object.
 CREATE OR REPLACE VIEW dbo.pi_vwcontractcolumns AS
 SELECT c.scheduleid, c.projectid, c.projectobjectid, c.projectcode, c.clientname, c.entityname, c.establishment,
        c.establishmentfulladdress, c.productname, c.checklistname, c.schedulecode, c.scheduledate, c.inspectiondate,
