@@ -533,7 +533,7 @@ Public Interface IConfiguration
    Function GetQuarterlyObjectiveImportByPaging(ClientID As Integer, LanguageID As Integer, VerticalID As Integer, pageIndex As Integer, pageSize As Integer, ByRef recordCount As Integer, filterContition As String, ImportFromDate As DateTime, ImportToDate As DateTime) As List(Of PI.Entity.QuarterlyObjectiveImport)
     <OperationContract()> _
     Function GetQuarterlyObjectiveImportDetailsByPaging(ID As Long, pageIndex As Integer, pageSize As Integer, ByRef recordCount As Integer, filterContition As String, ImportFromDate As DateTime, ImportToDate As DateTime) As List(Of PI.Entity.QuarterlyObjectiveImportDetails)
-    <OperationContract()> _
+    <OperationContract(Name:="GetQuarterlyObjectiveImportDetailsByPagingForUser")> _
     Function GetQuarterlyObjectiveImportDetailsByPaging(ClientID As Integer, LanguageID As Integer, VerticalID As Integer, UserID As Integer, ID As Long) As Boolean
     <OperationContract()> _
     Function DoRollBack(userId As Integer, clientId As Integer, verticalId As Integer, languageId As Integer, importId As Integer) As Boolean
