@@ -14,8 +14,10 @@ mkdir -p .run
 dotnet build Backend.slnx -nologo -v:q -clp:ErrorsOnly
 runner=$(ls -d ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472)/xunit.console.exe
 set +e
-mono "$runner" tests/Backend.Tests/bin/Debug/Backend.Tests.dll -noshadow -xml .run/tests.xml | tee .run/tests.log
+mono "$runner" tests/Backend.Tests/bin/Debug/Backend.Tests.dll -noshadow -parallel none -xml .run/tests.xml | tee .run/tests.log
 rc=${PIPESTATUS[0]}
+# the SQL Server stand-in the tests started (tests/Backend.Tests/DatabaseFixture.vb)
+[ -f .run/standin-tests.pid ] && kill "$(cat .run/standin-tests.pid)" 2>/dev/null
 set -e
 python3 - <<'PY'
 import xml.etree.ElementTree as ET

@@ -267,6 +267,72 @@ Public Class BLInspectionCommunication
     End Function
 
     ''' <summary>
+    ''' Records a communication of a schedule that was sent elsewhere (a mail already built, so
+    ''' the job status is C unless another is given) as the latest one of its kind. A mail id or
+    ''' mail type of 0 is stored as none. Returns True when the record was saved.
+    ''' </summary>
+    Public Function SaveInspectionCommunicationFromOthers(ByVal loginUserId As Integer, ByVal scheduleId As Integer, ByVal filePath As String,
+                                                          ByVal relatorioTemplateId As Integer?, ByVal entityType As String, ByVal displayFileName As String,
+                                                          ByVal mailId As Long, ByVal jobStatus As String, ByVal notificationType As String,
+                                                          ByVal productEntityId As Long?, ByVal notificationFrom As String, ByVal communicationType As String,
+                                                          Optional ByVal mailTypeId As Integer = 0, Optional ByVal communicationDate As String = "") As Boolean
+        Dim objectEstablishmentId As Long? = Nothing
+        Using dc = New BrareVio
+            objectEstablishmentId = (From a In dc.DormeVelAgendamentors Join b In dc.DormeVelProjectObjects On a.ProjectObjectId Equals b.ProjectObjectId
+                               Where a.AgendamentorId = scheduleId Select b.EstablishmentID).FirstOrDefault()
+        End Using
+        Dim communicationInfo As New BLInspectionCommunication() With {
+            .dbID = 0,
+            .dbAgendamentorId_CH_tblagendamentor = scheduleId,
+            .dbEntityType = entityType,
+            .dbID_PI_MailType = If(mailTypeId > 0, mailTypeId, CType(Nothing, Integer?)),
+            .dbMAIL_ID_tblMail = If(mailId > 0, mailId, CType(Nothing, Long?)),
+            .dbJobStatus = If(String.IsNullOrEmpty(jobStatus), BLJobProcess.enmJobStatus.C.ToString(), jobStatus),
+            .dbCommunicationType = communicationType,
+            .dbCommunicationDate = If(String.IsNullOrEmpty(communicationDate), GetCurrentDateTime, CDate(communicationDate)),
+            .dbReferenceFileName = filePath,
+            .dbIsLatest = True,
+            .dbCreatedUserId = If(loginUserId > 0, loginUserId, CType(Nothing, Integer?)),
+            .dbNotificationType = notificationType,
+            .dbRelatorioTemplateId = relatorioTemplateId,
+            .dbID_PI_ProductEntity = productEntityId,
+            .dbNotificationFrom = notificationFrom,
+            .dbID_PI_Establishment = objectEstablishmentId,
+            .dbDisplayFileName = If(String.IsNullOrEmpty(displayFileName), Nothing, displayFileName)
+        }
+        Return SaveInspectionCommunication(communicationInfo) > 0
+    End Function
+
+    ''' <summary>
+    ''' After a schedule's time changed, each party that was told of the schedule (its latest
+    ''' InspectionScheduled communication per entity and communication type) gets a pending (N)
+    ''' ScheduledChanged communication for the job process to send. A pending one not yet sent
+    ''' is reused rather than doubled.
+    ''' </summary>
+    Public Function InsertInspectionCommunicationOnScheduleChange(ByVal scheduleId As Integer, ByVal loginUserId As Integer) As Boolean
+        Dim scheduledCommunications = GetInspectionCommunication(scheduleId).Where(Function(a) a.dbIsLatest AndAlso a.dbID_PI_MailType = BLMailType.MailTypes.InspectionScheduled).ToList()
+        For Each scheduled As BLInspectionCommunication In scheduledCommunications
+            Dim changed As New BLInspectionCommunication() With {
+                .dbID = GetReSchduleInspectionCommunicationId(scheduleId, scheduled.dbEntityType),
+                .dbAgendamentorId_CH_tblagendamentor = scheduleId,
+                .dbEntityType = scheduled.dbEntityType,
+                .dbID_PI_MailType = BLMailType.MailTypes.ScheduledChanged,
+                .dbJobStatus = BLJobProcess.enmJobStatus.N.ToString(),
+                .dbCommunicationType = scheduled.dbCommunicationType,
+                .dbIsLatest = True,
+                .dbCreatedUserId = If(loginUserId > 0, loginUserId, CType(Nothing, Integer?)),
+                .dbNotificationType = scheduled.dbNotificationType,
+                .dbID_PI_ProductEntity = scheduled.dbID_PI_ProductEntity,
+                .dbRelatorioTemplateId = scheduled.dbRelatorioTemplateId,
+                .dbNotificationFrom = scheduled.dbNotificationFrom,
+                .dbID_PI_Establishment = scheduled.dbID_PI_Establishment
+            }
+            SaveInspectionCommunication(changed)
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
     ''' Returns 0 when no matching record exists, because the projected ID is a Long and
     ''' FirstOrDefault gives its default.
     ''' </summary>

@@ -1,6 +1,6 @@
 Imports IxteVex.Utilities
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.ServiceModel
 Imports [Shared] = IxteVex.Utilities.Constants.Shared
 Imports PI.Connector

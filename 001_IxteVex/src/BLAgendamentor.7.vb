@@ -6,7 +6,7 @@ Imports WELMERIA.Web.Libraries
 Imports System.Configuration
 Imports WELMERIA.Notifications
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Linq.Expressions
 Imports System.ServiceModel
 Imports Data.System.Linq

@@ -119,24 +119,7 @@ Partial Public Class BLAgendamentor
     Private _dbERP_Code As String
     Private _dbClosedDate As Nullable(Of Date)
 
-    ''' <summary>
-    ''' Private nested type. Its list starts empty, so the getter returns Nothing only after Nothing
-    ''' has been assigned to it.
-    ''' </summary>
-    Private Class BLRemoveTechnoName
-
-        Private _agendmants As New List(Of Integer)
-        Public Property agendaments() As List(Of Integer)
-            Get
-                Return _agendmants
-            End Get
-            Set(ByVal value As List(Of Integer))
-                _agendmants = value
-            End Set
-        End Property
-
-
-    End Class
+    ' The nested class BLRemoveTechnoName stands in BLAgendamentor.13.vb.
 
 #End Region
 

@@ -4,7 +4,7 @@ Imports System.ServiceModel.Web
 Imports LORLARIA.Logging
 Imports LORLARIA.Connector
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports TaskManager
 
 <DataContract()> _
@@ -488,9 +488,9 @@ Public Class BLAgendamentorSchedule
         If l_iqProjectIdAgendamentor IsNot Nothing Then
             If l_iqProjectIdAgendamentor.ProjectId > 0 Then
                 'Deleted record against for Checklist procedure 
-                BLStatusHistory.DeleteInStatusHistoryForObjects(l_iqProjectIdAgendamentor.ProjectId.Value, l_iqProjectIdAgendamentor.ProjectObjectId, l_iqProjectIdAgendamentor.ProjectServiceId.Value, BLStatusInformation.StatusInformation.AgendamentorAdded, l_iqProjectIdAgendamentor.AgendamentorId)
+                BLStatusHistory.DeleteInStatusHistoryForObjects(l_iqProjectIdAgendamentor.ProjectId.Value, l_iqProjectIdAgendamentor.ProjectObjectId, l_iqProjectIdAgendamentor.ProjectServiceId.Value, BLStatusInformation.StatusInformation.AgendamentorScheduleAllocated, l_iqProjectIdAgendamentor.AgendamentorId)
                 ' Insert record against for Checklist procedure
-                BLStatusHistory.InsertStatusHistory(l_iqProjectIdAgendamentor.AgendamentorId, l_iqProjectIdAgendamentor.ProjectId, l_iqProjectIdAgendamentor.ProjectObjectId, l_iqProjectIdAgendamentor.ProjectServiceId, BLStatusInformation.StatusInformation.AgendamentorDeleted, Nothing, Nothing, Date.MinValue, 0L)
+                BLStatusHistory.InsertStatusHistory(l_iqProjectIdAgendamentor.AgendamentorId, l_iqProjectIdAgendamentor.ProjectId, l_iqProjectIdAgendamentor.ProjectObjectId, l_iqProjectIdAgendamentor.ProjectServiceId, BLStatusInformation.StatusInformation.AgendamentorScheduleDeleted, Nothing, Nothing, Date.MinValue, 0L)
             End If
         End If
 

@@ -1,7 +1,7 @@
 Imports System.Runtime.Serialization
 Imports BralaVex
 Imports System.Data.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Data.Linq
 Imports WELMERIA.Notifications
 Imports WELMERIA.Utilities

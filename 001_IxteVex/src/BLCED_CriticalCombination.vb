@@ -1,5 +1,5 @@
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Imports System.Runtime.Serialization
 
@@ -156,6 +156,26 @@ Public Class BLCED_CriticalCombination : Inherits BaseBusiness
         Catch ex As Exception
             Throw ex
         End Try
+    End Function
+    ''' <summary>
+    ''' The recommendations chosen for an execution's critical combinations, for the report's
+    ''' risk table: Group is the corrective action group, Category the corrective action, with
+    ''' the question and the comment entered. Rows come grouped by category in the pass cut-off
+    ''' order (SortOrder), as the table needs them.
+    ''' </summary>
+    Public Function GetCriticalCombinationRecomandations(ByVal technicianId As Integer, ByVal checklistExecutionId As Long) As List(Of RiskFactorCustomTable)
+        Using _db As New BrareVio()
+            Return (From a In _db.PI_CED_CriticalCombinations
+                    Where a.ID_PI_ChecklistExecution = checklistExecutionId
+                    Order By a.PI_PassCutoffConfiguration.SortOrder, a.PI_CorrectiveActionsGroup.Description, a.PI_TblCorrectiveActions.Description, a.ID
+                    Select New RiskFactorCustomTable With {
+                        .Group = a.PI_CorrectiveActionsGroup.Description,
+                        .Category = a.PI_TblCorrectiveActions.Description,
+                        .SortOrder = a.PI_PassCutoffConfiguration.SortOrder.GetValueOrDefault(0),
+                        .QuestionId = a.PI_ChecklistExecutionDetail.ID_PI_ChecklistConfiguration.GetValueOrDefault(0),
+                        .QuestionDescription = a.PI_ChecklistExecutionDetail.PI_ChecklistConfiguration.Description,
+                        .Comment = a.Comment}).ToList()
+        End Using
     End Function
     Public Function SaveCED_CriticalCombination(ByVal technicianId As Integer, ByVal checklistExecutionId As Long, ByVal checklistExecutionDetId As Long, ByVal lstCriticalCombination As List(Of BLCED_CriticalCombination)) As Boolean
         Try

@@ -8,7 +8,7 @@ Imports Ionic.Zip
 Imports IxteVex.CHReports
 Imports Data.System.Linq
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <DataContract()>
 Partial Public Class BLCertificateGeneration

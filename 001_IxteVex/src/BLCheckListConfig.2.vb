@@ -9,18 +9,18 @@ Partial Public Class BLCheckListConfig
     Inherits BaseBusiness
 
     <DataMember()>
-    Public Property dbUploadDocumentTo() As String
+    Public Property dbUploadDocumentTo() As String = String.Empty
     <DataMember()>
     Public Property lstCheckListConfig() As List(Of BLCheckListConfig)
     <DataMember()>
     Public Property lstFormulaConfigDetails() As List(Of BLFormulaConfigDetails)
 
     <DataMember()> Public Property dbIsQuestions As Boolean
-    <DataMember()> Public Property dbMinValue As Nullable(Of Integer)
-    <DataMember()> Public Property dbMaxValue As Nullable(Of Integer)
+    <DataMember()> Public Property dbMinValue As Nullable(Of Integer) = Int32.MaxValue
+    <DataMember()> Public Property dbMaxValue As Nullable(Of Integer) = Int32.MaxValue
     <DataMember()> Public Property dbInterval As Nullable(Of Decimal)
-    <DataMember()> Public Property dbTaskType As String
-    <DataMember()> Public Property dbClause As String
+    <DataMember()> Public Property dbTaskType As String = String.Empty
+    <DataMember()> Public Property dbClause As String = String.Empty
     <DataMember()> Public Property dbSelectOutput As String
     <DataMember()> Public Property dbID_InternalTable As Nullable(Of Long)
 
@@ -35,7 +35,7 @@ Partial Public Class BLCheckListConfig
         End Set
     End Property
 
-    <DataMember()> Public Property dbIsCopyResponseToInspection As Nullable(Of Boolean)
-    <DataMember()> Public Property dbHideQuestion As Nullable(Of Boolean)
+    <DataMember()> Public Property dbIsCopyResponseToInspection As Nullable(Of Boolean) = False
+    <DataMember()> Public Property dbHideQuestion As Nullable(Of Boolean) = False
 
 End Class

@@ -119,11 +119,11 @@ Partial Public Class BLCheckListConfig
             ' Existing columns of the new item are removed first so a repeated copy doesn't
             ' duplicate them. When the source has no columns, nothing is deleted.
             DLCheckListConfiqObser.DeleteServiceConfiqObsColumns(CInt(pNewServiceConfiqId), _Ctx, Nothing)
-            ' Description and Order are the only column fields carried over.
+            ' The observation column and its row order are the only column fields carried over.
             DLCheckListConfiqObser.InsertServiceConfqObsColumns(obs.Select(Function(ObsColumns) New PI_CheckListObservation With {
-                                                                        .Description = ObsColumns.dbDescription,
-                                                                        .Order = ObsColumns.dbOrder,
-                                                                        .ID_PI_ChecklistConfiguration = pNewServiceConfiqId
+                                                                        .IDObservationColumns = ObsColumns.dbIDObservationColumns,
+                                                                        .RowOrderId = ObsColumns.dbRowOrderid,
+                                                                        .ServiceConfiqID = pNewServiceConfiqId
                                                             }).ToList())
         End If
     End Sub

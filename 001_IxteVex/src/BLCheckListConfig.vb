@@ -970,15 +970,9 @@ Partial Public Class BLCheckListConfig
         End Set
     End Property
     ''' <summary>
-    ''' The fields from here on carry no DataMember, so DataContractSerializer neither writes nor
-    ''' reads them. Their initializers apply only to records built with New.
+    ''' The field below carries no DataMember, so DataContractSerializer neither writes nor
+    ''' reads it. Its initializer, like those of the properties in BLCheckListConfig.2.vb,
+    ''' applies only to records built with New.
     ''' </summary>
-    Dim _dbUploadDocumentTo As String = String.Empty
-    Dim _dbMinValue As Int32? = Int32.MaxValue
-    Dim _dbMaxValue As Int32? = Int32.MaxValue
-    Dim _dbTaskType As String = String.Empty
-    Dim _dbClause As String = String.Empty
     Dim _dbIsForceComments As Boolean? = False
-    Dim _dbIsCopyResponseToInspection As Boolean? = False
-    Dim _dbHideQuestion As Boolean? = False
 End Class

@@ -1,4 +1,4 @@
-Imports BralaVex, Data.System.Linq
+Imports BralaVex, System.Linq.Dynamic.Core
 Imports PI.Framework.Utility.TimeZoneHelper
 Imports System.Xml
 Imports System.Web

@@ -4,7 +4,7 @@ Imports System.Web
 Imports BralaVex
 Imports WELMERIA.Utilities
 
-Imports Data.System.Linq
+Imports System.Linq.Dynamic.Core
 Imports System.Linq
 Imports System.Linq.Expressions
 

@@ -6,37 +6,7 @@ Partial Public Class BLCheckListExecutionDetails
 
 #Region "Variable Declaration"
 
-    Public Property dbID() As Long
-
-    Public Property dbParentId() As Long?
-
-    Public Property dbIsFreeText() As Boolean
-
-    Public Property dbLevelType() As String
-
-    Public Property dbAnswerDescription() As String
-
-    Public Property dbOrderId() As Decimal?
-
-    Public Property dbScale() As Decimal?
-
-    Public Property dbScaleDescription() As String
-
-    Public Property LstAnswers() As List(Of BLAnswerSet)
-
-    Public Property dbColorType() As Boolean?
-
-    Public Property dbNonConfirmation() As String
-
-    Public Property dbScaleDisplayText() As String
-
-    Public Property dbScaleShortDisplayText() As String
-
-    Public Property dbScaleColorCode() As String
-
-    Public Property dbCascadingDropdownValues() As String
-
-    Public Property dbAlternateText() As String
+    ' The properties of this class stand with their fields in BLCheckListExecutionDetails.vb.
 
 #End Region
 

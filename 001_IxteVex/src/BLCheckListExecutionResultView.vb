@@ -12,7 +12,7 @@ Imports System.Web
 Imports BralaVex.Constants
 Imports PI.TranslationLayer
 Imports System.ServiceModel.Activation
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <DataContract()> _
 Public Class BLCheckListExecutionResultView

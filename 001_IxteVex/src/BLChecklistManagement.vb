@@ -4,7 +4,7 @@ Imports PI.TranslationLayer
 Imports PI.Utilities
 Imports PI.Common
 Imports TELTATRA.Common
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 
 

@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports WELMERIA.Utilities
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Data.SqlClient
 <Serializable(), System.Runtime.Serialization.DataContract()> _
 Partial Public Class BLChecklistStatisticalReport

@@ -2,7 +2,7 @@ Imports BralaVex
 Imports PI.Logging
 Imports PI.Utilities
 Imports PI.TranslationLayer
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.ServiceModel
 Imports System.Runtime.Serialization
 Imports System.Web.UI.WebControls

@@ -119,6 +119,15 @@ Public Class BLClientParameters
     Public Property dbIsEnableERPTransactionProcess As Nullable(Of Boolean)
 
     ''' <summary>
+    ''' Parameters of the client this installation is set up for (the client of the setup row).
+    ''' Nothing when that client does not exist.
+    ''' </summary>
+    Public Function GetClientParameters() As BLClientParameters
+        Dim objClients As New BLClients
+        Return objClients.GetDataByClientid(objClients.GetClientID())
+    End Function
+
+    ''' <summary>
     ''' Values run 1, 2, 3 implicitly; 0 is not a member. Inserting or reordering entries shifts
     ''' every later value, which changes what stored numbers mean.
     ''' </summary>

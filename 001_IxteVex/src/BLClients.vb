@@ -5,7 +5,7 @@ Imports System.Linq.Expressions
 Imports System.Collections.Generic
 
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 
 <DataContract> _

@@ -1,5 +1,5 @@
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports BralaVex
 Imports LORLARIA.TranslationLayer.BEProduct
 Imports LORLARIA.TranslationLayer
@@ -101,7 +101,7 @@ Public Class BLCompleteInspection
             If isPaymentsRegistration = True Then
 
                 If enableCustomInvoice = True AndAlso invoiceApplicationId = 1 AndAlso transactionCode = "IC" Then
-                    BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_SPFT(technicianId, companyId, isCompanyInvoice,
+                    BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_RENRORO(technicianId, companyId, isCompanyInvoice,
                                                                                       idEstablishment_InvoiceAddress, productDescription, documentNumber, 
                                                                                       transactionCode, documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)
                 End If
@@ -115,9 +115,9 @@ Public Class BLCompleteInspection
                     ' appCode is trimmed and upper-cased before comparison, so " sgs " matches
                     ' SGS. contractRef is passed only to the BVR builder.
                     If appCode.ToUpper.Trim = CustomInvoice.SGS.ToString AndAlso transactionCode = "IC" Then
-                        BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_SGS(technicianId, companyId, isCompanyInvoice,
-                                                                                         idEstablishment_InvoiceAddress, productDescription, documentNumber,
-                                                                                         transactionCode, documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)
+                        BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_PELSARA(technicianId, companyId, isCompanyInvoice,
+                                                                                         idEstablishment_InvoiceAddress, transactionCode, productDescription, documentNumber,
+                                                                                         documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)
 
                     ElseIf appCode.ToUpper.Trim = CustomInvoice.BVR.ToString AndAlso transactionCode = "IC" Then
                         BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_BVR(technicianId, companyId, isCompanyInvoice,

@@ -1,6 +1,6 @@
 Imports System.Runtime.Serialization
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 ''' <summary>
 ''' Serves both as the WCF data contract for one corrective action and as the business service

@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <System.Runtime.Serialization.DataContractAttribute>
 Public Class BLCorrectiveActionsGroup

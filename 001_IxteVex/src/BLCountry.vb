@@ -1,5 +1,5 @@
 Imports System.Data.Linq.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports BralaVex
 
 ''' <summary>

@@ -2,7 +2,7 @@ Imports BralaVex
 Imports System.Runtime.Serialization
 Imports System.ServiceModel
 Imports System.ServiceModel.Web
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Linq
 
 ''' <summary>

@@ -4,7 +4,7 @@ Imports System.Runtime.Serialization
 Imports BralaVex
 Imports System.Data.Linq
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 #End Region
 
 #Region "Main Class"

@@ -206,6 +206,24 @@ Public Class BLDateCalculation
 
     End Function
 
+    ''' <summary>
+    ''' Sets the start and end dates of the schedule's project object to its first and last
+    ''' scheduled visit (the timings of all schedules of the object). Nothing changes while the
+    ''' object has no dated timing. UpdateObjectEndDate then pushes the end by the report days.
+    ''' </summary>
+    Public Shared Sub UpdateStartDateAndEndDate(ByVal pAgendamentorId As Integer)
+        Dim DB As New BrareVio()
+        Dim scheduleObjectId As Integer = (From a In DB.DormeVelAgendamentors Where a.AgendamentorId = pAgendamentorId Select a.ProjectObjectId).FirstOrDefault
+        Dim Datelist As List(Of Date) = DB.DormeVelAgendamentorTimings.Where(Function(a) a.DormeVelAgendamentor.ProjectObjectId = scheduleObjectId AndAlso a.ScheduleDate IsNot Nothing) _
+                                        .Select(Function(a) a.ScheduleDate.Value).ToList
+        Dim ProjectObject = (From a In DB.DormeVelProjectObjects Where a.ProjectObjectId = scheduleObjectId).FirstOrDefault
+        If Datelist.Count > 0 AndAlso ProjectObject IsNot Nothing Then
+            ProjectObject.StartDate = Datelist.Min
+            ProjectObject.EndDate = Datelist.Max
+            DB.SubmitChanges()
+        End If
+    End Sub
+
     Public Shared Sub MailDeadLine(ByVal pAgendamentorId As Integer, ByVal pObjectEndDate As Date, ByVal projectName As String)
     End Sub
 End Class

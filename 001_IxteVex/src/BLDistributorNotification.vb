@@ -334,6 +334,62 @@ Public Class BLDistributorNotification
     End Function
 
     ''' <summary>
+    ''' The fields of the distributor mail of one checklist execution: its schedule, the
+    ''' inspected establishment, the establishment's owner as client, the technician, the
+    ''' inspection result label and the distributor of the schedule (else of its project
+    ''' object). SendDate is now. Nothing when the execution has no schedule.
+    ''' </summary>
+    Public Function GetDataSourceForSendDistributorEmail(ByVal ExecutionId As Long) As BLDistributorNotification
+        Using db As New BrareVio()
+            Dim row = (From CE In db.PI_ChecklistExecutions
+                       Join AG In db.DormeVelAgendamentors On CE.AgendamentorId_DormeVelAgendamentor Equals AG.AgendamentorId
+                       Join PO In db.DormeVelProjectObjects On AG.ProjectObjectId Equals PO.ProjectObjectId
+                       Join ES In db.PI_Establishments On PO.EstablishmentID Equals ES.ID
+                       Where CE.ID = ExecutionId
+                       Select CE.Result, CE.InspectionDate, CE.EndDate, AG.AgendamentorId, AG.ProjectId, AG.ScheduleDate, AG.Code, AG.TechnicoId,
+                              ScheduleDistributor = AG.ID_PI_Entity_Distributor, ObjectDistributor = PO.ID_PI_Entity_Distributor, ES).FirstOrDefault()
+            If row Is Nothing Then
+                Return Nothing
+            End If
+            Dim owner = (From EN In db.PI_Entities Where EN.ID = row.ES.ID_PI_Entity Select EN.Name, EN.Address).FirstOrDefault()
+            Dim technicianName As String = (From EB In db.DormeVelEmployeeBasics Where EB.EmployeeId = row.TechnicoId Select EB.EmployeeName).FirstOrDefault()
+            Return New BLDistributorNotification With {
+                .AgendamentorID = row.AgendamentorId,
+                .ProjectID = row.ProjectId.GetValueOrDefault(0),
+                .EstablishmentID = row.ES.ID,
+                .EstablishmentName = row.ES.NameofEstablishment,
+                .EstablishmentAddress = row.ES.Addresses,
+                .EstablishmentDoor = row.ES.DoorNo,
+                .EstablishmentFloor = row.ES.Floor,
+                .EstablishmentBlock = row.ES.Block,
+                .CodigoPostal = row.ES.PostalCode,
+                .Localide = row.ES.Location,
+                .AssetNumber = row.ES.AssetNumber,
+                .ScheduleDate = row.ScheduleDate,
+                .ScheduleCode = row.Code,
+                .InspectionDate = If(row.InspectionDate, row.EndDate),
+                .InspectionResult = GetInspectionResult(row.Result),
+                .SendDate = GetCurrentDateTime(Date.MinValue, 0),
+                .Techniconame = technicianName,
+                .ClientName = If(owner Is Nothing, Nothing, owner.Name),
+                .ClientAddress = If(owner Is Nothing, Nothing, owner.Address),
+                .Distributor_ID = If(row.ScheduleDistributor, row.ObjectDistributor)}
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The distributor entity of a checklist execution (see GetDataSourceForSendDistributorEmail),
+    ''' or 0 when it has none.
+    ''' </summary>
+    Public Function GetDistributorId(ByVal ExecutionId As Long) As Long
+        Dim data As BLDistributorNotification = GetDataSourceForSendDistributorEmail(ExecutionId)
+        If data Is Nothing Then
+            Return 0
+        End If
+        Return data.Distributor_ID.GetValueOrDefault(0)
+    End Function
+
+    ''' <summary>
     ''' To Get the distriburor email id
     ''' </summary>
     ''' <param name="Id_Distributor"></param>

@@ -510,8 +510,8 @@ Public Class BLDocumentHeader
                     ' Payments registration is read only when invoicing is enabled. With invoicing
                     ' off, the header is passed over without an inspection log entry.
                     If (If(bInvoiceRegister = True, blConfigurationParameters.dbPaymentsRegistration, False)) Then
-                        If iInvoiceApplication_Type = BLCompleteInspection.InvoiceApplicationType.Internal Then
-                            If iInvoiceApplication_Type = BLCompleteInspection.InvoiceApplicationType.Internal Then
+                        If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
+                            If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
                                 ' Credit invoices are skipped on the internal path. SGS and BVR
                                 ' skip them the same way.
                                 If (blDocHeader.dbIsCreditInvoice = False) Then
@@ -520,7 +520,7 @@ Public Class BLDocumentHeader
                             End If
                         End If
 
-                        If iInvoiceApplication_Type = BLCompleteInspection.InvoiceApplicationType.External Then
+                        If iInvoiceApplication_Type = BLClientParameters.InvoiceType.CUSTOM_INVOICE Then
                             ' The configured code is upper-cased and trimmed before it is compared
                             ' with the enum name, so " sgs " matches SGS. A code that matches none
                             ' of the three names calls no generator and leaves bSuccess as it was.
@@ -649,15 +649,15 @@ Public Class BLDocumentHeader
                 End If
 
                 If (If(bInvoiceRegister = True, blConfigurationParameters.dbPaymentsRegistration, False)) Then
-                    If iInvoiceApplication_Type = BLCompleteInspection.InvoiceApplicationType.Internal Then
-                        If iInvoiceApplication_Type = BLCompleteInspection.InvoiceApplicationType.Internal Then
+                    If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
+                        If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
                             If (blDocHeader.dbIsCreditInvoice = False) Then
                                 bSuccess = blAccountsDocument.InvoiceGeneration_KeyInvoice(blDocHeader, blClientParameters, blConfigurationParameters)
                             End If
                         End If
                     End If
 
-                    If iInvoiceApplication_Type = BLCompleteInspection.InvoiceApplicationType.External Then
+                    If iInvoiceApplication_Type = BLClientParameters.InvoiceType.CUSTOM_INVOICE Then
                         If strInvoiceApplication_Code.ToUpper.Trim = BLCompleteInspection.CustomInvoice.SGS.ToString Then
                             If (blDocHeader.dbIsCreditInvoice = False) Then
                                 bSuccess = blAccountsDocument.InvoiceGeneration_SGS(blDocHeader, blClientParameters, blConfigurationParameters)

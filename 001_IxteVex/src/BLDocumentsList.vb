@@ -2,7 +2,7 @@ Imports System.ServiceModel
 Imports System.Runtime.Serialization
 Imports BralaVex
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <DataContract()> _
 Public Class BLDocumentsList

@@ -3,7 +3,7 @@ Imports BralaVex.DLEACReferenceValue
 
 Imports System.Runtime.Serialization
 Imports System.Data.Linq.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <DataContract()>
 Public Class BLEACReferenceValue

@@ -1,5 +1,5 @@
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports TaskManager.DataContext.Entities.CH
 Imports TaskManager
 Imports TaskManager.TechnicalInput

@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports System.ServiceModel.Web
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports SHLOK.Utilities
 Imports PI.Utilities
 
@@ -575,6 +575,13 @@ Partial Public Class BLEmployeeBasics
     Public Function GetAllEmployeeDetails(Optional enterpriseId As Integer = 0) As List(Of BLEmployeeBasics)
         Dim CBLEmployeeBasics = GetData(GetQuery(enterpriseId))
         Return CBLEmployeeBasics.ToList()
+    End Function
+
+    ''' <summary>
+    ''' The employee with this id, as a list of at most one.
+    ''' </summary>
+    Public Function GetEmployeeDetails(ByVal employeeId As Integer) As List(Of BLEmployeeBasics)
+        Return GetData(GetQuery().Where(Function(a) a.EmployeeId = employeeId)).ToList()
     End Function
 
     ''' <summary>

@@ -1,6 +1,6 @@
 Imports System.Data
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports SHLOK.Utilities
 Imports BralaVex
 

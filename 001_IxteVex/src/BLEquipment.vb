@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports WELMERIA.Utilities
 Imports PI.Logging
 Imports PI.TranslationLayer

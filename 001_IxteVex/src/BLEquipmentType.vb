@@ -1,6 +1,6 @@
 Imports System.Runtime.Serialization
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports WELMERIA.Utilities
 <DataContract()> _
 Public Class BLEquipmentType

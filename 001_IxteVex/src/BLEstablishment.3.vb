@@ -31,6 +31,12 @@ Partial Public Class BLEstablishment
     Public Function GetAllEstablishmentProjects(ByVal pProjectId As Int64) As List(Of BLEstablishment)
         Return GetData(DLEstablishment.GetEstablishmentProjects(pProjectId)).ToList()
     End Function
+    ''' <summary>
+    ''' The establishment with this ID, as a list of at most one (the same as GetPIEstablishmentbyId).
+    ''' </summary>
+    Public Function GetEstablishment(ByVal pEstablishmentId As Long) As List(Of BLEstablishment)
+        Return GetPIEstablishmentbyId(pEstablishmentId)
+    End Function
     Public Function GetPIEstablishmentbyId(ByVal pEstablishment As Long) As List(Of BLEstablishment)
         Return GetData(DLEstablishment.GetData().Where(Function(a) a.ID = pEstablishment).[Select](Of BralaVex.PI_Establishment)(Function(a) a)).ToList()
     End Function

@@ -2,7 +2,7 @@ Imports Microsoft.VisualBasic
 Imports System
 Imports System.Collections.Generic
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Web
 Imports BralaVex
 Imports System.Data.Linq.SqlClient
@@ -117,7 +117,7 @@ Partial Public Class BLEstablishment
 
         Dim dlEstablishment As New DLEstablishment
         Dim lstEstablishment As New List(Of BLEstablishment)
-        lstEstablishment = GetAllEstablishment().Where(Function(x) x.dbisInvoiceAddress = True And x.dbID_PI_Entity = pEntityId And x.dbID <> Id).ToList
+        lstEstablishment = GetAllEstablishment().Where(Function(x) x.dbInvoiceAddress = True And x.dbID_PI_Entity = pEntityId And x.dbID <> Id).ToList
         If Not lstEstablishment Is Nothing AndAlso lstEstablishment.Count > 0 Then
             Return True
         Else
@@ -129,7 +129,7 @@ Partial Public Class BLEstablishment
         Dim dlEstablishment As New DLEstablishment
         Dim lstEstablishment As New List(Of BLEstablishment)
         If IsExistingActiveUpdate Then
-            lstEstablishment = GetAllEstablishment().Where(Function(x) x.dbisInvoiceAddress = True And x.dbID_PI_Entity = pEntityId And x.dbID <> Id).ToList
+            lstEstablishment = GetAllEstablishment().Where(Function(x) x.dbInvoiceAddress = True And x.dbID_PI_Entity = pEntityId And x.dbID <> Id).ToList
             If Not lstEstablishment Is Nothing AndAlso lstEstablishment.Count > 0 Then
                 dlEstablishment.UpdateActiveInvoiceAddress(pEntityId)
             End If

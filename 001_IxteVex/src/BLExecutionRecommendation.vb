@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports DL = BralaVex
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 
 ''' <summary>

@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports BralaVex.ExtensionMethods
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Partial Public Class BLExternalUser
     Inherits BaseBusiness
 

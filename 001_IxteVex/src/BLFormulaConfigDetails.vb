@@ -1,5 +1,5 @@
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <System.Runtime.Serialization.DataContract()> _
 Partial Public Class BLFormulaConfigDetails

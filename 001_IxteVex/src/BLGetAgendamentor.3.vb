@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports IxteVex.Utility
 Imports System.Data.Linq.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Partial Public Class BLGetAgendamentor
     Inherits BLAgendamentor

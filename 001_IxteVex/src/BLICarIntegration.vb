@@ -10,7 +10,7 @@ Imports BralaVex
 Imports PI.Connector.Customer.MELTENEX
 Imports System.IO
 Imports PI.Logging
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Data.SqlClient
 Imports System.Web.Script.Serialization
 Imports PI.TranslationLayer

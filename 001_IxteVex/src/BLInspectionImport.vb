@@ -1,5 +1,5 @@
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 Imports BralaVex
 Imports WELMERIA.Utilities
@@ -803,7 +803,7 @@ JumpNext1:
                                                                 BLStatusMaintenance.UpdateStatus(objInspectionData.dbScheduleID, BLStatusInformation.StatusInformation.ProjectError)
                                                             Else
                                                                 Dim objStatusMaintenance As New BLStatusMaintenance
-                                                                objStatusMaintenance.UpdateStatusInformation(objInspectionData.dbProjectObjectId, BLStatusInformation.BLState.ListofStateStrings.Object_Available, 2)
+                                                                objStatusMaintenance.UpdateStatusInformation(objInspectionData.dbProjectObjectId, BLStatusInformation.StatusInformation.ObjectCreated, 2)
                                                             End If
                                                         End If
                                                     Else

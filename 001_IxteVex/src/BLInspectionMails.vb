@@ -4,7 +4,7 @@ Imports System.Data.Linq.SqlClient
 Imports SHLOK.Utilities
 Imports PI.Connector
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 
 <DataContract()>

@@ -9,7 +9,7 @@ Imports PI.Notifications
 Imports System.ServiceModel.Web
 Imports BralaVex
 Imports System.Web.Hosting
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 ''' <summary>
 ''' Reference object to Project and ProjectObject
 ''' </summary>

@@ -5,7 +5,7 @@ Imports System.Data
 Imports System.Data.Linq.SqlClient
 Imports System.Data.Linq
 Imports System.Data.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 <Serializable()>
 <System.Runtime.Serialization.DataContract()>
 Public Class BLInspectionReports

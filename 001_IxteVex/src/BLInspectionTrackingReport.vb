@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 
 <Serializable()> _

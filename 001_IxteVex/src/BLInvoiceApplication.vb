@@ -2,7 +2,7 @@ Imports BralaVex
 Imports PI.Logging
 Imports System.Runtime.Serialization
 Imports WELMERIA.Web.Libraries
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports WELMERIA.Utilities
 
 ''' <summary>

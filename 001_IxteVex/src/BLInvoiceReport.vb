@@ -1,5 +1,5 @@
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports PI.Utilities
 Imports System.Data.SqlClient
 Imports PI.TranslationLayer

@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 ''' <summary>
 ''' Data contract for one finished report job. Rows read through GetData carry display labels in
 ''' dbCommunicationType, dbJobType and dbJobStatus rather than the stored single-letter codes, so

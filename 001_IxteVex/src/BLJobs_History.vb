@@ -3,7 +3,7 @@ Imports PI.TranslationLayer
 Imports System.Data.Linq
 Imports System.Data.Linq.SqlClient
 Imports System.Data.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 Imports System.ServiceModel.Web
 Imports System.Web

@@ -3,7 +3,7 @@ Imports System.Runtime.Serialization
 Imports WELMERIA.MSWord
 Imports WELMERIA.Utilities.String
 Imports System.IO
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports PI.WordReport.Utilities
 Partial Public Class BLLetterMailing
     Inherits BaseBusiness

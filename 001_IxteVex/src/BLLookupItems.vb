@@ -207,6 +207,31 @@ Public Class BLLookupItems
 
 
     ''' <summary>
+    ''' Lookup items of a type under a parent. For the product entity types
+    ''' (ProductEntityType, LetterMailReceiver) the parent is the product (PI service type): each
+    ''' item is one of its product entities, Value the product entity id and SubDescription the
+    ''' entity type code. Any other type is its GetData list under IDParent (all when parentId
+    ''' is 0 or less).
+    ''' </summary>
+    Public Function GetLookUpDataItems(ByVal lookupType As Integer, ByVal parentId As Long) As List(Of BLLookupItems)
+        If lookupType = LookupTypes.ProductEntityType OrElse lookupType = LookupTypes.LetterMailReceiver Then
+            Using db As New BrareVio
+                Return (From PE In db.PI_ProductEntities Join ET In db.PI_EntityTypes On PE.ID_PI_EntityType Equals ET.ID
+                        Where PE.PIServiceTypeId_PI_tblMasterServiceType = parentId
+                        Select New BLLookupItems() With {.Value = PE.ID, .Description = ET.Description, .SubDescription = ET.EntityType, .IDParent = PE.PIServiceTypeId_PI_tblMasterServiceType}).ToList()
+            End Using
+        End If
+        Dim lt As IQueryable(Of BLLookupItems) = GetLookUpData(CType(lookupType, LookupTypes))
+        If lt Is Nothing Then
+            Return New List(Of BLLookupItems)
+        End If
+        If parentId > 0 Then
+            lt = lt.Where(Function(a) a.IDParent = parentId)
+        End If
+        Return lt.ToList()
+    End Function
+
+    ''' <summary>
     ''' pageIndex goes straight into Skip, so it is a row offset, not a page number. For
     ''' example, with pageSize 20 the third page needs pageIndex 40. recordCount is the filtered
     ''' total before paging. A lookupType with no case returns Nothing and leaves recordCount as
@@ -368,13 +393,13 @@ Public Class BLLookupItems
             result = (From acLevels In db.WELMERIA_UI_AccessLevels
                       Where uiIds.Contains(acLevels.ID_WELMERIA_UI) AndAlso acLevels.GroupID_DormeVelAccessLevel = accessLevelId
                       Select New BL_WELMERIA_UI_AccessLevels() With {.dbID = acLevels.ID,
-                                                                  .dbID_WELMERIA_UI = acLevels.ID_WELMERIA_UI,
+                                                                  .dbID_SHLOK_UI = acLevels.ID_WELMERIA_UI,
                                                                   .dbPermissionAdd = acLevels.PermissionAdd,
                                                                   .dbPermissionDelete = acLevels.PermissionDelete,
                                                                   .dbPermissionView = acLevels.PermissionView,
                                                                   .dbPermissionEdit = acLevels.PermissionEdit,
                                                                   .dbUI_Name = acLevels.WELMERIA_UI.UI_Name,
-                                                                  .dbParentID_WELMERIA_UI = acLevels.WELMERIA_UI.ParentId_WELMERIA_UI,
+                                                                  .dbParentID_SHLOK_UI = acLevels.WELMERIA_UI.ParentId_WELMERIA_UI,
                                                                   .dbGroupID_DormeVelAccessLevel = acLevels.GroupID_DormeVelAccessLevel}).ToList()
         End If
 

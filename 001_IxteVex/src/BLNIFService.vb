@@ -27,6 +27,9 @@ Public Class BLNIFService
     '''<remarks/>
     Public Sub New()
         MyBase.New()
+        ' The service address comes from appSettings NIFServiceUrl; a client parameter set later overrides it.
+        Dim settingUrl As String = System.Configuration.ConfigurationManager.AppSettings("NIFServiceUrl")
+        If Not String.IsNullOrEmpty(settingUrl) Then Me.Url = settingUrl
     End Sub
 
     '''<remarks/>

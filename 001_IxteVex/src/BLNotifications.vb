@@ -1,6 +1,6 @@
 Imports System.Data.Linq.SqlClient
 Imports System.Data.SqlClient
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 Imports BralaVex
 Imports WELMERIA.Utilities

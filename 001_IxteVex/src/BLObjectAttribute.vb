@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <Serializable(), DataContract()> _
 Public Class BLObjectAttribute

@@ -1,5 +1,5 @@
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Collections.Generic
 Imports BralaVex
 Imports PI.TranslationLayer

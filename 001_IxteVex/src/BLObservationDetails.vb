@@ -1,7 +1,7 @@
 Imports System.ServiceModel
 Imports BralaVex
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 ''' <summary>
 ''' Only the DataMember properties travel over WCF; the data-access methods below do not serialize.
 ''' </summary>

@@ -1,4 +1,4 @@
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Data.Linq.SqlClient
 Imports BralaVex
 Imports System.Runtime.Serialization

@@ -1,5 +1,5 @@
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Imports BralaVex
 Imports System.ServiceModel

@@ -1,6 +1,6 @@
 Imports System.ServiceModel
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports BralaVex
 Imports System.Data.Linq.SqlClient
 Imports WELMERIA.Utilities

@@ -2,7 +2,7 @@ Imports BralaVex
 Imports System.Runtime.Serialization
 Imports System.Collections.Generic
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Public Class BLParseText
     Inherits BaseBusiness

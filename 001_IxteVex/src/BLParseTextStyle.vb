@@ -4,7 +4,7 @@ Imports System.Collections.Generic
 Imports System.Linq
 Imports System.Runtime.Serialization
 Imports System.ServiceModel
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 
 Public Class BLParseTextStyle

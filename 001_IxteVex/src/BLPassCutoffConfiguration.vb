@@ -3,7 +3,7 @@ Imports BralaVex
 Imports PI.Utilities
 Imports System.Dynamic
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Collections.Generic
 ''' <summary>
 ''' One type carries both master rules and their detail rows. Detail listings fill only dbID,

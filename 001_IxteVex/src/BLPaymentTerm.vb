@@ -1,5 +1,5 @@
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 ''' <summary>
 ''' Instances act both as the service and as the record it returns, and the db-prefixed

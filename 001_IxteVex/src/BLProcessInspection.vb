@@ -457,7 +457,7 @@ Imports System.Runtime.Serialization
     ''' Maps detail rows to report rows. The two count fields call methods that open their own
     ''' data context, so each row adds two count queries.
     ''' </summary>
-    Private Shared Function Getdata(ByVal pQryExecutiondata As IQueryable(Of PI_ChecklistExecutionDetail)) As List(Of BLCheckListExecutionDetails)
+    Friend Shared Function Getdata(ByVal pQryExecutiondata As IQueryable(Of PI_ChecklistExecutionDetail)) As List(Of BLCheckListExecutionDetails)
         Return (From a In pQryExecutiondata Select New BLCheckListExecutionDetails With _
                                      {.dbProjectID_DormeVelProjectBasics = a.ProjectID_DormeVelProjectBasics, _
                                       .dbProjectServiceID_DormeVelProjectServices = a.ProjectServiceID_DormeVelProjectServices, _

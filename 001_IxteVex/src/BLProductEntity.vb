@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <DataContract()>
 Public Class BLProductEntity

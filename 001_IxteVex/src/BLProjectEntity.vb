@@ -5,7 +5,7 @@ Imports WELMERIA.Utilities
 Imports System.Data
 Imports System.ServiceModel.Web
 Imports PI.Utilities
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports PI.TranslationLayer
 Imports PI.Connector
 Imports IxteVex.CommonBusiness

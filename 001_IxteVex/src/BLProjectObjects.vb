@@ -892,6 +892,13 @@ Public Class BLProjectObjects
         lstProjectObjectAttributes = DLProjectObjectAttributes.InsertProjectObjectAttributeValue(lstProjectObjectAttributes)
 
     End Function
+    ''' <summary>
+    ''' The project object with the fields an edit reads and writes back (see
+    ''' UpdateProjectObject(data)), as a list of at most one.
+    ''' </summary>
+    Public Shared Function GetProjectObjectForEdit(ByVal ProjectObjectId As Integer) As List(Of BLProjectObjects)
+        Return DLProjectObjects.GetProjectObjectDetails(ProjectObjectId).Select(Function(a) New BLProjectObjects With {.dbProjectObjectId = a.ProjectObjectId, .dbProjectId = a.ProjectId, .dbParentId = a.ParentId, .dbObjectName = a.ObjectName, .dbEstablishmentId = a.EstablishmentID, .dbID_PI_Contacts = a.ID_PI_Contacts, .dbObservations = a.Observations, .dbAddress = a.Address, .dbCodigoPostal = a.CodigoPostal, .dbLocalidade = a.Localidade, .dbConselho = a.Conselho, .dbDistrito = a.Distrito, .dbCountryId = a.CountryId, .dbLattitude = a.Lattitude, .dbLongitude = a.Longitude, .dbEmailId = a.EmailId, .dbPhone = a.Phone, .dbStartDate = a.StartDate, .dbEndDate = a.EndDate, .dbNaturezaId = a.NaturezaId, .dbID_Establishment_InvoiceAddress = a.ID_Establishment_InvoiceAddress, .dbStatusID_PI_StatusInformation = a.StatusID_PI_StatusInformation}).ToList()
+    End Function
     Public Shared Function GetProjectObjectForBulkcreate(ByVal ProjectObjectId As Long) As List(Of BLProjectObjects)
         Return DLProjectObjects.GetProjectObjectDetails(ProjectObjectId).Select(Function(a) New BLProjectObjects With {.dbAddress = a.Address, .dbLocalidade = a.Localidade, .dbConselho = a.Conselho, .dbDistrito = a.Distrito, .dbCodigoPostal = a.CodigoPostal, .dbCountryId = a.CountryId, .dbLongitude = a.Longitude, .dbLattitude = a.Lattitude, .dbEmailId = a.EmailId, .dbPhone = a.Phone, .dbStatusID_PI_StatusInformation = a.StatusID_PI_StatusInformation}).ToList()
     End Function

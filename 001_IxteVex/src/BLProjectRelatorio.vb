@@ -1,5 +1,5 @@
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Data.Objects.SqlClient
 Imports System.Runtime.Serialization
 Imports System.Web

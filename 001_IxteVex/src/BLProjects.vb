@@ -3,7 +3,7 @@ Imports SHLOK.Utilities
 Imports PI.Utilities
 Imports Microsoft.VisualBasic.CompilerServices
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 
 <DataContract()> Public Class BLProjects

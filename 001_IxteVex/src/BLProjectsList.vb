@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports System.Runtime.Serialization
 
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Partial Public Class BLProjectsList
     Inherits BLProjects
 

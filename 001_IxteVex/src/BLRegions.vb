@@ -1,6 +1,6 @@
 Imports System.Runtime.Serialization
 Imports System.ComponentModel
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <System.Runtime.Serialization.DataContract()> _
 Public Class BLRegions

@@ -2,7 +2,7 @@ Imports BralaVex
 Imports PI.Utilities
 Imports CH.Utils
 Imports System.ServiceModel.Web
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports SHLOK.Utilities
 
 <System.Runtime.Serialization.DataContractAttribute()> _

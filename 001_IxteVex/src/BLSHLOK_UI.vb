@@ -44,6 +44,8 @@ Public Class BLSHLOK_UI
     ''' member changes which rows match.
     ''' </summary>
     Public Enum UI_Type
+        ' The first back office; its access levels are read with no UI type filter.
+        BOV = 0
         BOV2 = 1
         BOV3 = 2
         CLPO = 3

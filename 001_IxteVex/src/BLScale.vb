@@ -1,4 +1,4 @@
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 Imports BralaVex
 

@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports System.IO
 Imports System.IO.Compression
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports SHLOK.Utilities
 Imports System.Runtime.Serialization
 Imports PI.WordReport.Utilities

@@ -4,7 +4,7 @@ Imports System.Configuration.ConfigurationManager
 Imports System.Runtime.Serialization
 Imports PI.Logging.Logger
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <DataContract()> _
 Public Class BLScheduleInspector

@@ -7,7 +7,7 @@ Imports TaskManager.Bundle
 Imports Ionic.Zip
 Imports System.Runtime.Caching
 Imports System.Linq
-Imports Data.System.Linq
+Imports System.Linq.Dynamic.Core
 Imports System.Linq.Expressions
 Imports SHLOK.Utilities
 

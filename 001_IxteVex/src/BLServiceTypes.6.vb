@@ -6,7 +6,7 @@ Imports BralaVex
 Imports WELMERIA.Utilities 
 Imports WELMERIA.Utilities.Utilities 
 
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports PI.Logging
 Imports PI.Utilities 
 
@@ -19,7 +19,7 @@ Partial Public Class BLServiceTypes
     ''' </summary>
     Shared Function GetUnsechduleService(ProjectObjectId As Integer, pPIServiceTypeID As Integer) As List(Of BLServiceTypes)
         Dim lstSchedulService = BLProjectServices.GetProjectServices(ProjectObjectId).Select(Function(a) a.dbServiceId).ToList()
-        Return GetAllServiceTypes().Where(Function(a) Not lstSchedulService.Contains(a.PIServiceTypeID) AndAlso a.PIServiceTypeID <> pPIServiceTypeID).ToList()
+        Return GetAllServiceTypes().Where(Function(a) Not lstSchedulService.Contains(a.dbPIServiceTypeId) AndAlso a.dbPIServiceTypeId <> pPIServiceTypeID).ToList()
     End Function
 
     Shared Function GetPagingServiceTypes(pageIndex As Integer, pageSize As Integer, ByRef recordCount As Integer, filterCondition As String, ID_Product As Long) As List(Of BLServiceTypes)

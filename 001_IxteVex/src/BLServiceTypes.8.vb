@@ -16,7 +16,7 @@ Imports PI.Logging
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Packaging
 Imports PI.Connector.Document
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports TaskManager
 Imports SHLOK.Notifications
 Imports SHLOK.Web.Libraries

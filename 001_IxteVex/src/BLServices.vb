@@ -2,7 +2,7 @@ Imports BralaVex
 Imports PITL = PI.TranslationLayer
 Imports PI.TranslationLayer
 Imports PI.Utilities
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Data.Linq.SqlClient
 
 Partial Public Class BLServiceTypes

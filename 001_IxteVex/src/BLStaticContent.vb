@@ -1,7 +1,7 @@
 Imports System.Runtime.Serialization
 Imports BralaVex
 Imports System.ServiceModel
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports SHLOK.Utilities
 Imports PI.TranslationLayer
 

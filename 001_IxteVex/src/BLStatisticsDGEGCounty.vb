@@ -1,6 +1,6 @@
 Imports System.Data
 Imports BralaVex
-Imports Data.System.Linq
+Imports System.Linq.Dynamic.Core
 Imports OfficeOpenXml.Style
 Imports System.IO
 Imports System.Runtime.Serialization

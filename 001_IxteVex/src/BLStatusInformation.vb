@@ -13,6 +13,8 @@ Public Class BLStatusInformation
     ''' value.
     ''' </summary>
     Public Enum StatusInformation
+        ' No status recorded yet (a schedule whose status ID is empty reads as 0).
+        None = 0
         ProjectCreated = 1
         ProjectDeleted = 2
         ObjectCreated = 3

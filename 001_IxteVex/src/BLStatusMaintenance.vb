@@ -152,6 +152,28 @@ Public Class BLStatusMaintenance
 
 #Region "Agendamentor Scheduling"
     ' Starting date 6th May '2013
+    ''' <summary>
+    ''' Closes the inspection when it reaches the step of its life cycle at which the client's
+    ''' configuration for the product closes inspections (dbCloseInspectionLifecycle). A
+    ''' configuration without that step closes at any step. Closing stamps the schedule's closed
+    ''' date and writes the "Inspection Closed" history. Returns True when the inspection was
+    ''' closed.
+    ''' </summary>
+    Public Function UpdateInspectionClosedStatus(ByVal userId As Integer, ByVal scheduleId As Integer, ByVal lifecycle As BLClients.ClosedInspectionLifecycle) As Boolean
+        Dim project = (From AG In New BrareVio().DormeVelAgendamentors Where AG.AgendamentorId = scheduleId
+                       Select AG.DormeVelProjectBasic.ClientId, AG.DormeVelProjectBasic.PIServiceTypeID).FirstOrDefault()
+        If project Is Nothing Then
+            Return False
+        End If
+        Dim configuration As BLConfigurationParameters = New BLConfigurationParameters().GetConfigurationParameters(project.ClientId.GetValueOrDefault(0), 0, project.PIServiceTypeID.GetValueOrDefault(0), 0)
+        If configuration IsNot Nothing AndAlso configuration.dbCloseInspectionLifecycle > 0 AndAlso configuration.dbCloseInspectionLifecycle <> lifecycle Then
+            Return False
+        End If
+        DLAgendamentor.InspectionClosed(scheduleId, userId)
+        BLObjectInspectionHistory.InsertObjectInspectionHistory(scheduleId, GetDBString("lbl_InspectionClosed", "Inspection Closed"), userId, False)
+        Return True
+    End Function
+
     Public Function UpdateScheduleStatus(ByVal pAgendamentorID As Integer, ByVal pStatusId As Integer) As Boolean
         Dim dbContext As New BrareVio
         Dim ret = (From AG In dbContext.DormeVelAgendamentors Where AG.AgendamentorId = pAgendamentorID _

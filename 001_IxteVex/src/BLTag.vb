@@ -1,5 +1,5 @@
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 ''' <summary>
 ''' Instances serve both as the tag data carrier and as the service that reads and writes tags.

@@ -3,7 +3,7 @@ Imports System.Collections.Generic
 Imports BralaVex
 Imports System.Linq
 Imports System.Linq.Expressions
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 ''' <summary>
 ''' Business object for a tax rate. The same class is the input to the data-layer calls and the item

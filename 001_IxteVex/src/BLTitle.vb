@@ -1,6 +1,6 @@
 Imports LORLARIA.Business
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Public Class BLTitle
     Inherits BaseBusiness

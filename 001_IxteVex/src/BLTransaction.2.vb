@@ -18,7 +18,7 @@ Imports PI.Logging
 Imports SHLOK.Notifications
 Imports System.Web
 Imports System.ServiceModel.Activation
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Partial Public Class BLTransaction
     Inherits BaseBusiness
     Public Function SaveOrUpdateTransacrions(ByVal pTransaction As BLTransaction, ByRef messageKey As String) As Long

@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports System.Reflection
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Web.HttpContext
 Imports PI.Utilities
 Imports PI.TranslationLayer
@@ -284,7 +284,7 @@ Partial Public Class BLTransaction
 
     Public Function GetTransaction(ByVal employeeId As Long, ByVal tranactionTypeId As Long, ByVal TransactionFromDate As Date, ByVal TransactionToDate As Date, ByRef employeeBalanceValue As Decimal) As List(Of BLTransaction)
 
-        Dim balanceobj As BLEmployeeBalance = GetEmployeeBalanceValue(employeeId, "")
+        Dim balanceobj As BLCurrentAccountAmounts = GetEmployeeBalanceValue(employeeId, "")
         employeeBalanceValue = balanceobj.BalanceTotalAmount.GetValueOrDefault()
 
         BLTransaction.RunningTotal = 0

@@ -1,6 +1,6 @@
 Imports PI.Connector
 Imports BralaVex
-Imports Data.System.Linq
+Imports System.Linq.Dynamic.Core
 Imports System.Data.Linq.SqlClient
 Imports SHLOK.Utilities.Logger
 Imports PI.Utilities.Enums

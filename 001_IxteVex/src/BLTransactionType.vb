@@ -1,6 +1,6 @@
 Imports BralaVex
 Imports BralaVex.BrareVio
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 
 Public Class BLTransactionType

@@ -1,7 +1,7 @@
 Imports System
 Imports System.Collections.Generic
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 Imports BralaVex
 Imports System.Data.Linq

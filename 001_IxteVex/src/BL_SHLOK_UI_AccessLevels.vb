@@ -273,19 +273,19 @@ Partial Public Class BL_SHLOK_UI_AccessLevels
     End Property
 #End Region
     ''' <summary>
-    ''' Projects rows in SHLOK_UI.OrderNo order. The result stays an IQueryable, so the database
+    ''' Projects rows in WELMERIA_UI.OrderNo order. The result stays an IQueryable, so the database
     ''' runs it only when the caller calls ToList or FirstOrDefault. dbMenuCode, dbMenuIconUrl,
     ''' dbPIServiceTypeId_PI_TblMasterServiceType and dbID_AttributesFamily are not mapped, so they
     ''' keep their field defaults.
     ''' </summary>
-    Private Shared Function GetData(ByVal query As IQueryable(Of BralaVex.SHLOK_UI_AccessLevel)) As IQueryable(Of BL_SHLOK_UI_AccessLevels)
+    Private Shared Function GetData(ByVal query As IQueryable(Of BralaVex.WELMERIA_UI_AccessLevel)) As IQueryable(Of BL_SHLOK_UI_AccessLevels)
 
-        Dim data = From a In query.OrderBy(Function(p) p.SHLOK_UI.OrderNo)
+        Dim data = From a In query.OrderBy(Function(p) p.WELMERIA_UI.OrderNo)
                    Select New BL_SHLOK_UI_AccessLevels With {
                    .dbID = a.ID,
-                       .dbID_SHLOK_UI = a.ID_SHLOK_UI,
+                       .dbID_SHLOK_UI = a.ID_WELMERIA_UI,
                        .dbGroupID_DormeVelAccessLevel = a.GroupID_DormeVelAccessLevel,
-                       .dbParentID_SHLOK_UI = a.SHLOK_UI.ParentId_SHLOK_UI,
+                       .dbParentID_SHLOK_UI = a.WELMERIA_UI.ParentId_WELMERIA_UI,
                        .dbPermissionView = a.PermissionView,
                        .dbPermissionAdd = a.PermissionAdd,
                        .dbPermissionEdit = a.PermissionEdit,
@@ -294,12 +294,12 @@ Partial Public Class BL_SHLOK_UI_AccessLevels
                        .dbCreationDate = a.CreationDate,
                        .dbModifiedUserId = a.ModifiedUserId,
                        .dbModifiedDate = a.ModifiedDate,
-                       .dbOrderNo = a.SHLOK_UI.OrderNo, ' Do not remove improves performence data Order By.
-                   .dbDisplayName = a.SHLOK_UI.DisplayName,
-                   .dbUI_Name = a.SHLOK_UI.UI_Name,
-                   .dbIsActive = a.SHLOK_UI.IsActive,
-                    .dbUI_Link = a.SHLOK_UI.UI_Link,
-                    .dbIsMenu = a.SHLOK_UI.isMenu
+                       .dbOrderNo = a.WELMERIA_UI.OrderNo, ' Do not remove improves performence data Order By.
+                   .dbDisplayName = a.WELMERIA_UI.DisplayName,
+                   .dbUI_Name = a.WELMERIA_UI.UI_Name,
+                   .dbIsActive = a.WELMERIA_UI.IsActive,
+                    .dbUI_Link = a.WELMERIA_UI.UI_Link,
+                    .dbIsMenu = a.WELMERIA_UI.isMenu
                    }
 
 
@@ -308,7 +308,7 @@ Partial Public Class BL_SHLOK_UI_AccessLevels
     End Function
 
     Public Function GetSHLOK_UI_AccessLevelData(employeeID As Integer, externalUserID As Integer, uiType As BLSHLOK_UI.UI_Type, enterpriseId As Integer, businessverticalsId As Long) As List(Of BL_SHLOK_UI_AccessLevels)
-        Dim query As IQueryable(Of BralaVex.SHLOK_UI_AccessLevel)
+        Dim query As IQueryable(Of BralaVex.WELMERIA_UI_AccessLevel)
         Dim Uitype1 As String = String.Empty
         ' Each case stores the enum's own name. BOV and any value not listed leave Uitype1 as
         ' String.Empty.
@@ -376,7 +376,7 @@ Partial Public Class BL_SHLOK_UI_AccessLevels
     End Sub
 
     Public Function InsertSHLOK_UI_AccessLevels(ByVal pEntity As BL_SHLOK_UI_AccessLevels, ByRef messageKey As String) As Long
-        Dim Response As New SHLOK_UI_AccessLevel
+        Dim Response As New WELMERIA_UI_AccessLevel
         MapToLinqEntity(pEntity, Response)
         ' messageKey is assigned before the insert runs, so it reads "Added" even if the
         ' data-layer call throws.
@@ -389,7 +389,7 @@ Partial Public Class BL_SHLOK_UI_AccessLevels
     ''' mapping copies takes pEntity's value, defaults included.
     ''' </summary>
     Public Function UpdateSHLOK_UI_AccessLevels(ByVal pEntity As BL_SHLOK_UI_AccessLevels, ByRef messageKey As String) As Long
-        Dim Response As New SHLOK_UI_AccessLevel
+        Dim Response As New WELMERIA_UI_AccessLevel
         MapToLinqEntity(pEntity, Response)
         messageKey = "Updated"
         Return DLSHLOK_UI_AccessLevels.UpdateSHLOK_UI_AccessLevel(Response)

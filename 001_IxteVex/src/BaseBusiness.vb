@@ -19,6 +19,7 @@ Public MustInherit Class BaseBusiness
         ASIQ
         BVR
         SGS
+        GALLARIX
     End Enum
 
 #Region "Enums"

@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports System.Data.Linq
 Imports WELMERIA.Utilities
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 <System.Runtime.Serialization.DataContractAttribute()>
 Partial Public Class CHLiteProjects

@@ -1,5 +1,5 @@
 Imports WELMERIA.Utilities
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 
 Public Class Device

@@ -242,7 +242,7 @@ Partial Public Class EmailBusiness
             ClientID = New BLClients().GetClientID()
             If ClientID > 0 Then
 
-                SupportEmailId = _BLClients.GetAllClients.Where(Function(a) a.ClientID = ClientID).Select(Function(a) a.dbEmailId).FirstOrDefault
+                SupportEmailId = _BLClients.GetAllClients.Where(Function(a) a.dbClientId = ClientID).Select(Function(a) a.dbEmailId).FirstOrDefault
             Else
                 SupportEmailId = CONFIG_MAIL_FROM
             End If

@@ -96,7 +96,7 @@ Partial Public Class EmailBusiness
             ' A positive client id takes the sender from that client's dbEmailId, which is Nothing
             ' if no client matches. Otherwise the MAIL_FROM app setting is used.
             If clientId > 0 Then
-                mailFromAddress = objClients.GetAllClients().Where(Function(a) a.ClientID = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
+                mailFromAddress = objClients.GetAllClients().Where(Function(a) a.dbClientId = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
             Else
                 mailFromAddress = System.Configuration.ConfigurationManager.AppSettings("MAIL_FROM")
             End If
@@ -156,7 +156,7 @@ Partial Public Class EmailBusiness
             Dim mailTemplate = GetMailTemplate(SubString, _contractDetailEmailTemplateCode, 0, clientId, 0, "EML")
             Dim mailFromAddress As String
             If clientId > 0 Then
-                mailFromAddress = objClients.GetAllClients().Where(Function(a) a.ClientID = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
+                mailFromAddress = objClients.GetAllClients().Where(Function(a) a.dbClientId = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
             Else
                 mailFromAddress = System.Configuration.ConfigurationManager.AppSettings("MAIL_FROM")
             End If
@@ -207,7 +207,7 @@ Partial Public Class EmailBusiness
             Dim mailTemplate = GetMailTemplate(SubString, _activationLinkForEntity, 0, clientId, 0, "EML")
             Dim mailFromAddress As String
             If clientId > 0 Then
-                mailFromAddress = objClients.GetAllClients().Where(Function(a) a.ClientID = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
+                mailFromAddress = objClients.GetAllClients().Where(Function(a) a.dbClientId = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
             Else
                 mailFromAddress = System.Configuration.ConfigurationManager.AppSettings("MAIL_FROM")
             End If

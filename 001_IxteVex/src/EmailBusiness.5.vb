@@ -4,7 +4,7 @@ Imports System.Web.Hosting
 
 
 Imports BralaVex
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Imports PI.Connector
 Imports PI.DataAccess

@@ -54,7 +54,7 @@ Partial Public Class EmailBusiness
                 Dim mailClientID As Integer? = New BLClients().GetClientID()
                 templateData = GetMailTemplate(cultureSetting, _passwordEmailTemplateCode, 0, mailClientID, 0, "EML")
                 If mailClientID > 0 Then
-                    fromEMail = (From c In objClientBusiness.GetAllClients() Where c.ClientID = mailClientID Select c.dbEmailId).FirstOrDefault
+                    fromEMail = (From c In objClientBusiness.GetAllClients() Where c.dbClientId = mailClientID Select c.dbEmailId).FirstOrDefault
                 Else
                     fromEMail = ConfigurationManager.AppSettings("MAIL_FROM")
                 End If
@@ -114,7 +114,7 @@ Partial Public Class EmailBusiness
                 Dim mailClientID As Integer? = New BLClients().GetClientID()
                 templateData = GetMailTemplate(cultureSetting, _VerificationEmailTemplateCode, 0, mailClientID, 0, "EML")
                 If mailClientID > 0 Then
-                    fromEMail = (From c In objClientBusiness.GetAllClients() Where c.ClientID = mailClientID Select c.dbEmailId).FirstOrDefault
+                    fromEMail = (From c In objClientBusiness.GetAllClients() Where c.dbClientId = mailClientID Select c.dbEmailId).FirstOrDefault
                 Else
                     fromEMail = ConfigurationManager.AppSettings("MAIL_FROM")
                 End If
@@ -168,7 +168,7 @@ Partial Public Class EmailBusiness
             Dim mailClientID As Integer? = New BLClients().GetClientID()
             templateData = GetMailTemplate(cultureSetting, _VerificationSuccessEmailTemplateCode, 0, mailClientID, 0, "EML")
             If mailClientID > 0 Then
-                fromEMail = (From c In objClientBusiness.GetAllClients() Where c.ClientID = mailClientID Select c.dbEmailId).FirstOrDefault
+                fromEMail = (From c In objClientBusiness.GetAllClients() Where c.dbClientId = mailClientID Select c.dbEmailId).FirstOrDefault
             Else
                 fromEMail = ConfigurationManager.AppSettings("MAIL_FROM")
             End If
@@ -265,7 +265,7 @@ Partial Public Class EmailBusiness
             End If
 
             If ClientId > 0 Then
-                fromEMail = (From c In objClientBusiness.GetAllClients() Where c.ClientID = ClientId Select c.dbEmailId).FirstOrDefault
+                fromEMail = (From c In objClientBusiness.GetAllClients() Where c.dbClientId = ClientId Select c.dbEmailId).FirstOrDefault
             Else
                 fromEMail = ConfigurationManager.AppSettings("MAIL_FROM")
             End If

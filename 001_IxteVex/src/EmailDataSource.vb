@@ -593,7 +593,7 @@ Partial Public Class EmailDataSource
         Dim results As Boolean = False
         ' An empty sender falls back to the MAIL_FROM appSetting.
         If String.IsNullOrEmpty(mailFrom) Then
-            mailFrom = Configuration.ConfigurationManager.AppSettings.Item("MAIL_FROM")
+            mailFrom = Global.System.Configuration.ConfigurationManager.AppSettings.Item("MAIL_FROM")
         End If
 
         ' A positive SendMailWithLog result counts as success. errorCode receives "0" only
@@ -661,7 +661,7 @@ Partial Public Class EmailDataSource
         ' rowStatus stays 0 when anything in the Try throws, so 0 means no mail was sent.
         Dim rowStatus As Long
 
-        Dim culture = Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
+        Dim culture = Global.System.Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
         Try
             Dim bizClient As New IxteVex.BLClients
             Dim clientId = bizClient.GetClientID()
@@ -750,7 +750,7 @@ Partial Public Class EmailDataSource
         Dim sns As New SANS
         Dim rowStatus As Long
 
-        Dim culture = Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
+        Dim culture = Global.System.Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
         Try
 
             ' The template is resolved through the product fallback chain in
@@ -820,7 +820,7 @@ Partial Public Class EmailDataSource
         Dim sns As New SANS
         Dim rowStatus As Long
 
-        Dim culture = Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
+        Dim culture = Global.System.Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
         Dim objNotificationTemplate = New BralaVex.PI_EmailTemplate
         Try
             Using objDataContext As BralaVex.BrareVio = New BralaVex.BrareVio
@@ -1034,7 +1034,7 @@ Partial Public Class EmailDataSource
         Dim emailTemplateList As List(Of EmailDataSource)
         Try
             Dim dc As New BrareVio
-            Dim culture = Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
+            Dim culture = Global.System.Configuration.ConfigurationManager.AppSettings.Item("culturesetting")
             ' This returns every "RPEM" template of every language and product. Each projected
             ' row builds a new EmailDataSource and so resets the shared lists.
             emailTemplateList = (From Tmp In dc.PI_EmailTemplates Join b In dc.PI_MailTypes On Tmp.ID_PI_MailType Equals b.ID Where
@@ -1064,10 +1064,10 @@ Partial Public Class EmailDataSource
             objNotification.AttachmentFiles = Nothing
 
 
-            Dim strDataBaseName As String = Configuration.ConfigurationManager.AppSettings.Get("SQLDATABASENAME")
-            Dim strDataUser As String = Configuration.ConfigurationManager.AppSettings.Get("SQLUSERNAME")
-            Dim strDataUserPasswrd As String = Configuration.ConfigurationManager.AppSettings.Get("SQLPASSWORD")
-            Dim strMachineName As String = Configuration.ConfigurationManager.AppSettings.Get("SQLMACHINENAME")
+            Dim strDataBaseName As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLDATABASENAME")
+            Dim strDataUser As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLUSERNAME")
+            Dim strDataUserPasswrd As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLPASSWORD")
+            Dim strMachineName As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLMACHINENAME")
 
             ' Database connection settings come from appSettings and are handed to the
             ' dispatcher with the message.
@@ -1106,10 +1106,10 @@ Partial Public Class EmailDataSource
             objNotification.AttachmentFiles = Nothing
 
 
-            Dim strDataBaseName As String = Configuration.ConfigurationManager.AppSettings.Get("SQLDATABASENAME")
-            Dim strDataUser As String = Configuration.ConfigurationManager.AppSettings.Get("SQLUSERNAME")
-            Dim strDataUserPasswrd As String = Configuration.ConfigurationManager.AppSettings.Get("SQLPASSWORD")
-            Dim strMachineName As String = Configuration.ConfigurationManager.AppSettings.Get("SQLMACHINENAME")
+            Dim strDataBaseName As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLDATABASENAME")
+            Dim strDataUser As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLUSERNAME")
+            Dim strDataUserPasswrd As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLPASSWORD")
+            Dim strMachineName As String = Global.System.Configuration.ConfigurationManager.AppSettings.Get("SQLMACHINENAME")
 
             If notifyDispatch.SendPUSH(strMachineName, strDataBaseName, strDataUser, strDataUserPasswrd, objNotification) Then
                 Return True

@@ -17,11 +17,12 @@ Partial Public MustInherit Class InspectionPRIVATE
     Inherits BaseBusiness
 
     ''' <summary>
-    ''' All is 0, the default for an unassigned variable of this type, so an unset choice means
-    ''' All.
+    ''' Selects which postal codes ValidatePostalCode checks. All (also named AllPostalCode) is 0,
+    ''' the default for an unassigned variable of this type, so an unset choice means All.
     ''' </summary>
     Public Enum PostalCodeValidation
         All = 0
+        AllPostalCode = All
         ObjectPostalCode = 1
         InvoicePostalCode = 2
     End Enum

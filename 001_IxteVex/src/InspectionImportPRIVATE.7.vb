@@ -284,7 +284,7 @@ Partial Public Class InspectionImportPRIVATE
             ' Saves the entity when the NIF was new or no existing entity was matched.
             If (blEntityNIFExsisting = True) Or (pData.dbEntityID = 0) Then
                 ' Save  Entity
-                Inspection.SaveInspectionDetail(pData, messageKey, fieldKey, BLInspectionTypes.Entity, False)
+                Inspection.SaveInspectionDetail(pData, messageKey, fieldKey, Business.Inspection.QuickUpdationType.Entity, False)
             End If
 
             ' An unknown title only sets a message. It does not stop the import.
@@ -300,7 +300,7 @@ GoToNext:
                 pData.dbEntityName = row("Name").ToString.Trim
                 ' Saves when the site is new or was flagged above.
                 If blEstablishmentNoExsisting = True OrElse pData.dbObjectID = 0 Then
-                    Inspection.SaveInspectionDetail(pData, messageKey, fieldKey, BLInspectionTypes.Establishment, False)
+                    Inspection.SaveInspectionDetail(pData, messageKey, fieldKey, Business.Inspection.QuickUpdationType.Establishmento, False)
                     Logger.TraceLog("Establishment Created Sucessfully")
                 End If
             End If

@@ -110,7 +110,7 @@ Partial Public Class InspectionImportPRIVATE
             ' String.Empty. Skipped when the invoice address is the inspected object itself.
             If (strImportType = String.Empty OrElse strImportType.Contains("ENT")) AndAlso pData.dbObjectID <> pData.dbID_Establishment_InvoiceAddress Then
                 If pData.dbID_Establishment_InvoiceAddress = 0 Then
-                    objSaveInspection.SaveInspectionDetail(pData, messageKey, fieldKey, BLInspectionData.UpdateTypes.Invoice, False)
+                    objSaveInspection.SaveInspectionDetail(pData, messageKey, fieldKey, Inspection.QuickUpdationType.InvoiceInspection, False)
                     Logger.TraceLog("Invoice Address Created Sucessfully", "")
                 End If
             End If
@@ -203,7 +203,7 @@ Partial Public Class InspectionImportPRIVATE
             ' Throws when Price is empty, DBNull or not numeric, which ends the call through
             ' the rethrow below.
             pData.dbPrice = Convert.ToDouble(row("Price"))
-            objSaveInspection.SaveInspectionDetail(pData, messageKey, fieldKey, BLInspectionData.UpdateTypes.Project, False)
+            objSaveInspection.SaveInspectionDetail(pData, messageKey, fieldKey, Inspection.QuickUpdationType.Project, False)
 
             Logger.TraceLog("Project Created Sucessfully", "")
             bRV = True
@@ -222,7 +222,7 @@ Partial Public Class InspectionImportPRIVATE
         Try
             objSaveInspection = New Inspection
             pData.dbScheduleID = 0
-            objSaveInspection.SaveInspectionDetail(pData, messageKey, fieldKey, BLInspectionData.UpdateTypes.InspectionSchedule, False)
+            objSaveInspection.SaveInspectionDetail(pData, messageKey, fieldKey, Inspection.QuickUpdationType.Agendamento, False)
 
             Logger.TraceLog("Schedule Created Sucessfully", "")
             bRV = True
@@ -320,6 +320,13 @@ Partial Public Class InspectionImportPRIVATE
 
 
         Return bRV
+    End Function
+
+    ''' <summary>
+    ''' The same for a table whose sheet columns come first and end before its UploadStatus column.
+    ''' </summary>
+    Protected Function WriteXLDate(ByVal strfilepath As String, ByVal dtData As DataTable) As Boolean
+        Return WriteXLDate(strfilepath, dtData, dtData.Columns.IndexOf("UploadStatus"))
     End Function
 #End Region
 End Class

@@ -2,7 +2,7 @@ Imports System.ServiceModel
 Imports System.ServiceModel.Web
 Imports System.Data
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports BralaVex
 
 Partial Public Class InspectionLogging

@@ -10,7 +10,7 @@ Imports System.Transactions
 Imports IxteVex.Utilities
 Imports WELMERIA.Notifications
 Imports PI.TranslationLayer
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports PI.Logging
 
 Partial Public MustInherit Class InspectionPRIVATE

@@ -189,15 +189,6 @@ Partial Public MustInherit Class InspectionPRIVATE
     End Function
 
     ''' <summary>
-    ''' Selects which postal codes ValidatePostalCode checks.
-    ''' </summary>
-    Friend Enum PostalCodeValidation
-        AllPostalCode
-        ObjectPostalCode
-        InvoicePostalCode
-    End Enum
-
-    ''' <summary>
     ''' Signals invalid input by throwing a PIException. It returns True only when the selected
     ''' codes pass.
     ''' </summary>

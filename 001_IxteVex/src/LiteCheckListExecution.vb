@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports PI.Logging
 Imports System.Data.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 
 Public Class LiteCheckListExecution
     Inherits BaseBusiness

@@ -9,7 +9,7 @@ Imports System.Runtime.Serialization
 Imports DocumentFormat.OpenXml
 Imports DocumentFormat.OpenXml.Packaging
 Imports taskmanager
-Imports Data.System.Linq
+Imports System.Linq.Dynamic.Core
 <DataContract()> _
 Public Class LiteSchedule
     Inherits BaseBusiness

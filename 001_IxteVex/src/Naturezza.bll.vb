@@ -6,7 +6,7 @@ Imports System.Web.UI.WebControls
 Imports BralaVex
 Imports PI.WordReport
 
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Runtime.Serialization
 Imports System.ServiceModel
 Imports System.ServiceModel.Web

@@ -674,7 +674,7 @@ Public Class QuickProcess
         Dim _bLEstablishment = New BLEstablishment
         Dim BLProjectObject As BLProjectObjects
         Dim dc As New BrareVio
-        Dim _AllChecklist As List(Of BLChecklist)
+        Dim _AllChecklist As List(Of BLServiceTypes)
         Dim ProjectObjectId1 As Integer = 0
 
         Try

@@ -192,8 +192,8 @@ Public Class SPFTReportGeneration
                                                                                                                                                                          .Modelo = user.DormeVelEquipmentSerialNumber.Modelo,
                                                                                                                                                                          .SerialNumber = user.DormeVelEquipmentSerialNumber.SerialNumber,
                                                                                                                                                                          .Code = user.DormeVelEquipmentSerialNumber.Code,
-                                                                                                                                                                         .ValidFrom = Format(user.DormeVelEquipmentSerialNumber.ValidFrom, "dd-MM-yyyy"),
-                                                                                                                                                                         .ValidTo = Format(user.DormeVelEquipmentSerialNumber.ValidThru, "dd-MM-yyyy")
+                                                                                                                                                                         .ValidFrom = Strings.Format(user.DormeVelEquipmentSerialNumber.ValidFrom, "dd-MM-yyyy"),
+                                                                                                                                                                         .ValidTo = Strings.Format(user.DormeVelEquipmentSerialNumber.ValidThru, "dd-MM-yyyy")
                                                                                                                                                                      }).ToList()
     End Function
 
@@ -238,6 +238,143 @@ Public Class SPFTReportGeneration
             WELMERIA.Utilities.Logger.ErrorLog(ex)
         End Try
         Return tblflags
+    End Function
+
+    ''' <summary>
+    ''' The ticket of a checklist execution as the mobile app prints it: the schedule and its
+    ''' project, the owner entity and address of the inspected installation, distributor,
+    ''' supplier and consumer numbers, request type, installation nature and gas type, the
+    ''' inspection dates, the technician, the answered questions (critical and non-critical
+    ''' apart), the result and observations, and the recommendations chosen for its critical
+    ''' combinations grouped by corrective action group. Fields without data stay empty; an
+    ''' unknown execution gives an empty ticket.
+    ''' </summary>
+    Public Function GenerateSPFTReprot(ByVal executionId As Long) As SPFTReportGeneration
+        Dim ticket As New SPFTReportGeneration
+        Using dc As New BrareVio
+            Dim row = (From CE In dc.PI_ChecklistExecutions
+                       Join AG In dc.DormeVelAgendamentors On CE.AgendamentorId_DormeVelAgendamentor Equals AG.AgendamentorId
+                       Join PB In dc.DormeVelProjectBasics On AG.ProjectId Equals PB.ProjectId
+                       Join PO In dc.DormeVelProjectObjects On AG.ProjectObjectId Equals PO.ProjectObjectId
+                       Where CE.ID = executionId
+                       Select CE, AG, PB, PO).FirstOrDefault()
+            If row Is Nothing Then
+                Return ticket
+            End If
+            Dim owner = (From ES In dc.PI_Establishments Join EN In dc.PI_Entities On ES.ID_PI_Entity Equals EN.ID
+                         Where ES.ID = row.PO.EstablishmentID Select EN).FirstOrDefault()
+            If owner IsNot Nothing Then
+                ticket.dbEntityId = owner.ID
+                ticket.dbEntityName = owner.Name
+                ticket.dbEntityAddresses = owner.Address
+                ticket.dbEntityDoorNo = owner.DoorNo
+                ticket.dbEntityFloor = owner.Floor
+                ticket.dbEntityBlock = owner.Block
+                ticket.dbEntityPostalCode = owner.PostalCode
+                ticket.dbEntityLocation = owner.Location
+            End If
+            ticket.dbScheduleId = row.AG.AgendamentorId
+            ticket.dbScheduleCode = row.AG.Code
+            ticket.dbPlanningName = row.PB.ProjectName
+            ticket.dbProjectCode = row.PB.ProjectCode
+            ticket.dbProjectObjectCode = row.PO.Code
+            ticket.dbClientID = row.PB.ClientId
+            ticket.dbSupplierNumber = row.AG.SupplierNo
+            ticket.dbConsumerNumber = row.AG.ConsumerNo
+            ticket.dbDistributor = (From EN In dc.PI_Entities Where EN.ID = If(row.AG.ID_PI_Entity_Distributor, row.PO.ID_PI_Entity_Distributor) Select EN.Name).FirstOrDefault()
+            ticket.dbRequestType = (From RT In dc.PI_RequestTypes Where RT.ID = row.AG.ID_PI_RequestType Select RT.Description).FirstOrDefault()
+            ticket.dbInspectionType = If(row.AG.InspectionType.HasValue, row.AG.InspectionType.Value.ToString(), Nothing)
+            ticket.dbNaturaza = (From NA In dc.DormeVelMastNaturezas Where NA.NaturezaId = row.PO.NaturezaId Select NA.Description).FirstOrDefault()
+            ticket.dbGasType = (From GT In dc.PI_GasTypes Where GT.ID = row.PB.ID_PI_GasType Select GT.Description).FirstOrDefault()
+            ticket.dbInspectionDate = If(row.CE.InspectionDate, row.CE.EndDate)
+            ticket.dbInspectionTime = row.CE.StartDate
+            ticket.dbResult = row.CE.Result
+            ticket.dbObservation = row.CE.Observations
+            ticket.dbTechnicoId = row.AG.TechnicoId.GetValueOrDefault(0)
+            Dim technician = (From EB In dc.DormeVelEmployeeBasics Where EB.EmployeeId = ticket.dbTechnicoId Select EB.EmployeeName, EB.Sign_Image_Url).FirstOrDefault()
+            If technician IsNot Nothing Then
+                ticket.dbTechnicoName = technician.EmployeeName
+                ticket.dbInspectorStaticSignature = technician.Sign_Image_Url
+            End If
+
+            ' Each answer given, under its question; a question counts as critical when it or the answer is marked so.
+            Dim answers = (From CED In dc.PI_ChecklistExecutionDetails
+                           Join AN In dc.PI_ChecklistConfigurations On CED.ID_PI_ChecklistConfiguration Equals AN.ID
+                           Join QU In dc.PI_ChecklistConfigurations On AN.ParentId Equals QU.ID
+                           Where CED.ID_PI_ChecklistExecution = executionId AndAlso AN.Type = "A"c
+                           Order By QU.ID
+                           Select IsCritical = (QU.Is_Critical = True OrElse AN.Is_Critical = True),
+                                  Details = New QuestionAnswerDetails With {
+                                      .QuestionId = QU.ID,
+                                      .QuestionDescription = QU.Description,
+                                      .Responce = If(CED.FreeTexts, AN.Description),
+                                      .FormulaHeader = CED.FormulaDescription,
+                                      .FormulaValue = CED.FormulaResultValue,
+                                      .IsMultipleAnswer = QU.MultipleAnswers,
+                                      .IsDynamicAnswer = QU.Is_DynamicAnswer}).ToList()
+            ticket.dbCriticalQuestions = answers.Where(Function(a) a.IsCritical).Select(Function(a) a.Details).ToList()
+            ticket.dbNonCriticalQuestions = answers.Where(Function(a) Not a.IsCritical).Select(Function(a) a.Details).ToList()
+        End Using
+
+        ticket.dbRecommendations = (From a In New BLCED_CriticalCombination().GetCriticalCombinationRecomandations(0, executionId)
+                                    Group a By a.Group Into grouped = Group
+                                    Select New Recommendations With {
+                                        .GroupName = Group,
+                                        .RecommendationName = grouped.Select(Function(r) r.Category).Distinct().ToList()}).ToList()
+        Return ticket
+    End Function
+
+    ''' <summary>
+    ''' Data of the gas inspection PDF report of an execution: its checklist name as title and
+    ''' the ticket's fields (GenerateSPFTReprot) as placeholders named after them without the
+    ''' "db" prefix, for example "EntityName".
+    ''' </summary>
+    Public Function GeneratePDFGASDataSource(ByVal executionId As Long) As PI.WordReport.DataSourceforGasReport
+        Dim ticket As SPFTReportGeneration = GenerateSPFTReprot(executionId)
+        Dim dataSource As New PI.WordReport.DataSourceforGasReport
+        Using dc As New BrareVio
+            dataSource.Title = (From CE In dc.PI_ChecklistExecutions Where CE.ID = executionId Select CE.DormeVelMastserviceType.ServiceType).FirstOrDefault()
+        End Using
+        For Each field As System.Reflection.PropertyInfo In GetType(SPFTReportGeneration).GetProperties()
+            If field.Name.StartsWith("db") AndAlso (field.PropertyType Is GetType(String) OrElse field.PropertyType Is GetType(Long) OrElse field.PropertyType Is GetType(Nullable(Of DateTime))) Then
+                Dim value As Object = field.GetValue(ticket, Nothing)
+                dataSource.Fields.Add(New WELMERIA.MSWord.PlaceholdersParam With {.Name = field.Name.Substring(2), .Text = If(value Is Nothing, String.Empty, value.ToString())})
+            End If
+        Next
+        Return dataSource
+    End Function
+
+    ''' <summary>
+    ''' Finishes a generated report document: fills its placeholders (dataSource, may be
+    ''' Nothing, plus the template's conditional bookmarks) and, for a "PDF" output type, writes
+    ''' the PDF beside it and removes the .docx. Placeholders left unfilled take the template's
+    ''' default bookmark value. Returns the path of the finished file, or the document's path
+    ''' unchanged when it does not exist.
+    ''' </summary>
+    Public Function GenerateTicket(ByVal executionId As Long, ByVal reportGenerationId As Long, ByVal reportFile As String, ByVal templateId As Integer,
+                                   ByVal dataSource As List(Of WELMERIA.MSWord.PlaceholdersParam), ByVal reportOutputType As String,
+                                   ByVal verticalId As Integer, ByVal languageId As Integer) As String
+        Dim placeholders As List(Of WELMERIA.MSWord.PlaceholdersParam) = If(dataSource, New List(Of WELMERIA.MSWord.PlaceholdersParam))
+        Dim templateDefaultValue As String = Nothing
+        Using dc As New BrareVio
+            If templateId > 0 Then
+                placeholders = PrpeareConditionalBookmarkValues(dc, templateId, placeholders)
+                templateDefaultValue = (From RT In dc.DormeVelRelatorioTemplates Where RT.RelatorioTemplateId = templateId Select RT.DefaultBookMarkValue).FirstOrDefault()
+            End If
+        End Using
+
+        Dim isPDF As Boolean = String.Equals(reportOutputType, SPFTReportGeneration.ReportOutputType.PDF.ToString(), StringComparison.OrdinalIgnoreCase)
+        Dim report As New PI.WordReport.SPFT.Report(placeholders) With {.ReportFilePath = reportFile, .PDF = isPDF}
+        If Not report.Generate(templateDefaultValue) Then
+            WELMERIA.Utilities.Logger.TraceLog("GenerateTicket: report not generated " & reportFile, "")
+            Return reportFile
+        End If
+        If isPDF Then
+            Dim pdfFile As String = Path.ChangeExtension(reportFile, ".pdf")
+            If File.Exists(reportFile) Then File.Delete(reportFile)
+            Return pdfFile
+        End If
+        Return reportFile
     End Function
 
     Public Function CertificatePrintingDownload(ByVal strFiles As String(), ByVal printWithDuplicate As Boolean) As String

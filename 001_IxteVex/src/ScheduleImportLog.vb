@@ -1,6 +1,6 @@
 Imports System
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports System.Collections.Generic
 Imports System.Runtime.Serialization
 Imports BralaVex

@@ -1,5 +1,5 @@
 Imports System.Runtime.Serialization
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports WELMERIA.Utilities
 ''' <summary>
 ''' Only members marked DataMember cross the WCF boundary; the backing fields and the data-layer

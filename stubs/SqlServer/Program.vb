@@ -116,7 +116,8 @@ Namespace SqlServerStandIn
             End Using
         End Sub
 
-        ''' <summary>Remembers a table's columns (names as written, declared types) after its CREATE TABLE ran.</summary>
+        ''' <summary>Remembers a table's columns (names as written, declared types) after its CREATE TABLE ran; gives
+        ''' its datetime columns their precision.</summary>
         Public Sub RecordTable(pg As NpgsqlConnection, tx As NpgsqlTransaction, st As Statement)
             Using cmd As New NpgsqlCommand("INSERT INTO public.standin_columns VALUES (@t, @c, @s) ON CONFLICT DO NOTHING;" &
                                            "INSERT INTO public.standin_names VALUES (@c, @n) ON CONFLICT DO NOTHING", pg, tx)
@@ -131,6 +132,14 @@ Namespace SqlServerStandIn
                     cmd.ExecuteNonQuery()
                     Names.TryAdd(Translator.PgName(col.Key), col.Key)
                 Next
+            End Using
+            ' datetime / smalldatetime columns keep SQL Server's precision whatever writes them (tsql_compat.sql)
+            Dim dates = st.Columns.Where(Function(c) c.Value = "DATETIME" OrElse c.Value = "SMALLDATETIME").
+                Select(Function(c) "'" & If(c.Value = "SMALLDATETIME", "~", "") & Translator.PgName(c.Key).Replace("'", "''") & "'").ToList()
+            If dates.Count = 0 Then Return
+            Using cmd As New NpgsqlCommand("CREATE TRIGGER standin_datetime BEFORE INSERT OR UPDATE ON " & Translator.Ident(st.Table) &
+                                           " FOR EACH ROW EXECUTE FUNCTION public.tsql_round_datetimes(" & String.Join(", ", dates) & ")", pg, tx)
+                cmd.ExecuteNonQuery()
             End Using
         End Sub
 

@@ -9,6 +9,9 @@
 '  - a PROCEDURE: its INOUT parameters come back as the OUTPUT parameters of the same name, INOUT refcursor
 '    parameters are result sets (in order), an INOUT parameter return_value is the return status.
 ' Arguments are cast to the routine's declared parameter types; parameters the caller doesn't send need DEFAULTs.
+' datetime / smalldatetime: DATETIME parameters come at 1/300 s, each tick at its nearest microsecond; the tables the
+' stand-in creates round their datetime / smalldatetime columns so on every write (a trigger, tsql_compat.sql), and
+' GETDATE() is tsql_getdate(), so stored values equal the values LINQ to SQL compares them with.
 Imports System.IO
 Imports System.Net.Sockets
 Imports System.Reflection

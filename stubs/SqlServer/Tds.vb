@@ -390,7 +390,8 @@ Namespace SqlServerStandIn
                         Case &H6E : p.Value = If(l = 4, BitConverter.ToInt32(b, 0), (CLng(BitConverter.ToInt32(b, 0)) << 32) Or BitConverter.ToUInt32(b, 4)) / 10000D
                         Case &H6F
                             If l = 8 Then
-                                p.Value = Base1900.AddDays(BitConverter.ToInt32(b, 0)).AddTicks(CLng(Math.Round(BitConverter.ToUInt32(b, 4) * (TimeSpan.TicksPerSecond / 300.0))))
+                                ' each 1/300 s at its nearest microsecond, as PostgreSQL keeps it (tsql_datetime)
+                                p.Value = Base1900.AddDays(BitConverter.ToInt32(b, 0)).AddTicks(CLng(Math.Round(BitConverter.ToUInt32(b, 4) * (1000000.0 / 300))) * 10)
                             Else
                                 p.Value = Base1900.AddDays(BitConverter.ToUInt16(b, 0)).AddMinutes(BitConverter.ToUInt16(b, 2))
                             End If

@@ -34,10 +34,28 @@ CREATE OR REPLACE FUNCTION public.tsql_isnull(boolean, integer) RETURNS boolean 
 CREATE OR REPLACE FUNCTION public.tsql_scope_identity() RETURNS numeric LANGUAGE plpgsql VOLATILE AS
 $$ BEGIN RETURN lastval(); EXCEPTION WHEN object_not_in_prerequisite_state THEN RETURN NULL; END $$;
 
--- GETDATE(): local time at datetime's precision (1/300 s), so that later comparisons with DATETIME parameters match
-CREATE OR REPLACE FUNCTION public.tsql_getdate() RETURNS timestamp LANGUAGE sql STABLE AS
-$$ SELECT date_trunc('second', localtimestamp)
-          + make_interval(secs => round(extract(microseconds FROM localtimestamp)::numeric % 1000000 * 300 / 1000000) / 300) $$;
+-- datetime's precision (1/300 s, each tick at its nearest microsecond, as the stand-in reads DATETIME parameters)
+-- and smalldatetime's (whole minutes, rounded), so that stored values equal the DATETIME parameters LINQ to SQL
+-- compares them with (optimistic concurrency: every original value in the WHERE)
+CREATE OR REPLACE FUNCTION public.tsql_datetime(d timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS
+$$ SELECT date_trunc('second', d)
+          + round(round(extract(microseconds FROM d) % 1000000 * 3 / 10000) * 10000 / 3.0) * interval '1 microsecond' $$;
+CREATE OR REPLACE FUNCTION public.tsql_smalldatetime(d timestamp) RETURNS timestamp LANGUAGE sql IMMUTABLE AS
+$$ SELECT date_trunc('minute', public.tsql_datetime(d) + interval '30 seconds') $$;
+-- the row trigger the stand-in gives each table it creates with datetime / smalldatetime columns, so that they hold
+-- SQL Server's precision whatever writes them; its arguments: the columns ('~' before a smalldatetime one)
+CREATE OR REPLACE FUNCTION public.tsql_round_datetimes() RETURNS trigger LANGUAGE plpgsql AS $$
+DECLARE row jsonb := to_jsonb(NEW); r jsonb := '{}'; c text; v timestamp;
+BEGIN
+  FOREACH c IN ARRAY TG_ARGV LOOP
+    v := (row ->> ltrim(c, '~'))::timestamp;
+    r := r || jsonb_build_object(ltrim(c, '~'), CASE WHEN c LIKE '~%' THEN public.tsql_smalldatetime(v) ELSE public.tsql_datetime(v) END);
+  END LOOP;
+  RETURN jsonb_populate_record(NEW, r);
+END $$;
+
+-- GETDATE(): local time at datetime's precision
+CREATE OR REPLACE FUNCTION public.tsql_getdate() RETURNS timestamp LANGUAGE sql STABLE AS 'SELECT public.tsql_datetime(localtimestamp)';
 
 -- LEN ignores trailing blanks; CHARINDEX is case-insensitive like the collation
 CREATE OR REPLACE FUNCTION public.tsql_len(text) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT length(rtrim($1, ' ')) $$;

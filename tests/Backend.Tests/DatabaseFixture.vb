@@ -75,7 +75,16 @@ Public Module TestDatabase
         File.Delete(log)
         Dim psi As New ProcessStartInfo("mono", String.Format("stubs/SqlServer/bin/SqlServerStandIn.exe Port={0} ""PostgreSql=Host=127.0.0.1;Port={1};Username=postgres;Database=bralavex_test"" ""Log={2}""", port, pgPort, log)) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True, .WorkingDirectory = root}
+        ' A stand-in an earlier run left behind (its pid file) would keep the port.
+        Dim pidFile = Path.Combine(root, ".run", "standin-tests.pid")
+        If File.Exists(pidFile) Then
+            Try
+                Process.GetProcessById(CInt(File.ReadAllText(pidFile))).Kill()
+            Catch ex As ArgumentException
+            End Try
+        End If
         standIn = Process.Start(psi)
+        File.WriteAllText(pidFile, standIn.Id.ToString())
         Dim [stop] = Sub() If Not standIn.HasExited Then standIn.Kill()
         AddHandler AppDomain.CurrentDomain.DomainUnload, Sub() [stop]()
         AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() [stop]()

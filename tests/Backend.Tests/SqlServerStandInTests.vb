@@ -164,4 +164,51 @@ Public Class SqlServerStandInTests
         Assert.Equal(3, ds.Tables(1).Rows.Count)
         Assert.Equal(4.5D, ds.Tables(1).Rows(2).Field(Of Decimal)("Amount"))
     End Sub
+
+    <Fact>
+    Public Sub DatetimeWrittenInSqlIsFoundAgainByLinq()
+        ' LINQ to SQL finds the row it updates or deletes by all its original values, a datetime sent at 1/300 s and a
+        ' smalldatetime in minutes: what T-SQL writes is stored at those precisions, as on SQL Server
+        Dim name = Unique("Contact")
+        Using con As New SqlConnection(cs), cmd As New SqlCommand("INSERT INTO PI_Contacts (ContactName, Role, ParentID, CreationDate) VALUES (@n, 'r', 1, '2024-05-02T10:30:00.007'); " &
+                                                                  "INSERT INTO LiteLog (ProjectName, [Date]) VALUES (@n, '2024-05-02T10:30:40')", con)
+            cmd.Parameters.AddWithValue("@n", name)
+            con.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+        Using db As New BrareVio(cs)
+            Dim id = db.PI_Contacts.Single(Function(c) c.ContactName = name).ID
+            Assert.Equal(id, DLContacts.DeleteContact(id))
+            Dim log = db.LiteLogs.Single(Function(l) l.ProjectName = name)
+            Assert.Equal(New DateTime(2024, 5, 2, 10, 31, 0), log.Date.Value)
+            db.LiteLogs.DeleteOnSubmit(log)
+            db.SubmitChanges()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ProcedureParametersInTheCallersSpelling()
+        ' BLDynamicList sends only the parameters INFORMATION_SCHEMA.PARAMETERS lists, compared case-sensitively
+        TestDatabase.ExecutePostgres(
+            "CREATE OR REPLACE PROCEDURE dbo.standin_test_list(""clientId"" int DEFAULT 0, ""strWhere"" varchar DEFAULT NULL, INOUT ""recordCount"" bigint DEFAULT NULL)
+             LANGUAGE plpgsql AS $$ BEGIN ""recordCount"" := ""clientId"" + length(""strWhere""); END $$;")
+        Using con As New SqlConnection(cs), names As New SqlCommand("SELECT parameter_name FROM INFORMATION_SCHEMA.parameters WHERE SPECIFIC_NAME = @spName", con)
+            names.Parameters.AddWithValue("@spName", "standin_test_list")
+            con.Open()
+            Dim listed As New List(Of String)
+            Using rd = names.ExecuteReader()
+                While rd.Read()
+                    listed.Add(rd.GetString(0))
+                End While
+            End Using
+            Assert.Equal({"@clientId", "@recordCount", "@strWhere"}, listed.OrderBy(Function(x) x, StringComparer.Ordinal))
+            Dim cmd As New SqlCommand("[standin_test_list]", con) With {.CommandType = CommandType.StoredProcedure}
+            cmd.Parameters.Add("@clientId", SqlDbType.Int).Value = 40
+            cmd.Parameters.Add("@strWhere", SqlDbType.NVarChar).Value = " AND"
+            Dim count = cmd.Parameters.Add("@recordCount", SqlDbType.BigInt)
+            count.Direction = ParameterDirection.Output
+            cmd.ExecuteNonQuery()
+            Assert.Equal(44L, count.Value)
+        End Using
+    End Sub
 End Class

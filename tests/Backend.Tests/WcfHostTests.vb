@@ -99,8 +99,7 @@ Namespace WcfTest
             BaseAddress = New Uri("http://" & IPAddress.Loopback.ToString() & ":" & CType(l.LocalEndpoint, IPEndPoint).Port & "/")
             l.Stop()
             For Each t In CH.Program.ServiceTypes(GetType(Hosts).Assembly).Where(Function(x) x.Namespace = GetType(Hosts).Namespace)
-                Dim h = CH.Program.CreateHost(t, BaseAddress)
-                h.Open()
+                Dim h = CH.Program.OpenHost(t, BaseAddress)
                 _hosts.Add(h)
             Next
         End Sub
@@ -116,6 +115,9 @@ End Namespace
 ''' <summary>
 ''' WCF on Mono (stubs/MonoWcf and the start in 003_CH): wrapped JSON and SOAP answer as .NET would.
 ''' </summary>
+' In the Database collection so that its fixture reads the configuration first: Mono's configuration, first
+' read on two threads at once (a test and an HttpListener's), can come up empty.
+<Collection("Database")>
 Public Class WcfHostTests
     Implements IClassFixture(Of WcfTest.Hosts)
 

@@ -8,7 +8,7 @@ Imports Ionic.Zip
 Imports WELMERIA.Utilities
 Imports WELMERIA.Notifications
 Imports System.ServiceModel.Web
-Imports Data.System.Linq
+Imports System.Linq.Dynamic.Core
 Imports LORLARIA.Utilities
 Imports LORLARIA.WordReport
 

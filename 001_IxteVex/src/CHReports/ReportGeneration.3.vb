@@ -138,7 +138,7 @@ Namespace CHReports
 							FileID = pdfPropertyAuditResult(0).InspectionCode
 						End If
 						If pdfPropertyAuditResult.Count > 0 Then
-							IsMivomexIntegartionAccess = objBL.GetMivoMexIntegrationAccess(BLICarIntegration.CarIntegartionSettings.mivoMexIntegration_Document_Page_Available_Default, pdfPropertyAuditResult(0).ClientId)
+							IsMivomexIntegartionAccess = objBL.GetMivoMexIntegrationAccess(BLICarIntegration.CarIntegartionSettings.CarIntegartion, pdfPropertyAuditResult(0).ClientId, String.Empty)
 						End If
 						If pFormatType = REPORT_FORMAT_PDF_CLIENTDETAILS OrElse pFormatType = REPORT_FORMAT_QUALI_PDF Then
 							If pdfPropertyAuditResult.Count > 0 Then

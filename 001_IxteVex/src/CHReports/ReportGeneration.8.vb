@@ -32,7 +32,7 @@ Namespace CHReports
         Public Function GeneratePDFGASReport(executionID As Integer, dsgasReport As DataSourceforGasReport) As String
             Try
                 Dim dbContext As New BrareVio
-                Dim lstReportData As New List(Of Business.CHReports.ReportDatasource)
+                Dim lstReportData As New List(Of Business.ReportDatasource)
                 ' With no matching execution, serviceTypeID becomes 0.
                 Dim serviceTypeID As Integer = (From a In dbContext.PI_ChecklistExecutions Where a.ID = executionID Select a.ServiceTypeID_DormeVelMastServiceType).FirstOrDefault
                 Dim lstSortedParent As List(Of PI_ChecklistConfiguration) = (From a In dbContext.PI_ChecklistConfigurations
@@ -105,11 +105,11 @@ Namespace CHReports
             End Set
         End Property
 
-        Private Property ReportDatasourceList As List(Of Business.CHReports.ReportDatasource)
+        Private Property ReportDatasourceList As List(Of Business.ReportDatasource)
             Get
                 Return _ReportDatasourceList
             End Get
-            Set(value As List(Of Business.CHReports.ReportDatasource))
+            Set(value As List(Of Business.ReportDatasource))
                 _ReportDatasourceList = value
             End Set
         End Property

@@ -53,6 +53,17 @@ Partial Public Class ReportGeneration
     Public Const REPORT_FORMAT_GARTETO As Integer = 12
     Public Const REPORT_FORMAT_WITHSCORE As Integer = 13
     Public Const REPORT_FORMAT_LT As Integer = 15
+    ' The Word generators of PI.WordReport (RptGeneration*) and the client-details PDFs; the codes
+    ' are ReportFormat.ReportFormatCode values, distinct from the ones above.
+    Public Const REPORT_FORMAT_WORD As Integer = 14
+    Public Const REPORT_FORMAT_CENTRAL_MED As Integer = 16
+    Public Const REPORT_FORMAT_WORD_DEAFULT As Integer = 17
+    Public Const REPORT_FORMAT_EAPS_WORD As Integer = 18
+    Public Const REPORT_FORMAT_QUALI As Integer = 19
+    Public Const REPORT_FORMAT_QUALI_PDF As Integer = 20
+    Public Const REPORT_FORMAT_ELE As Integer = 21
+    Public Const REPORT_FORMAT_DEAFULT_WORD As Integer = 22
+    Public Const REPORT_FORMAT_PDF_CLIENTDETAILS As Integer = 23
 
 
 #End Region

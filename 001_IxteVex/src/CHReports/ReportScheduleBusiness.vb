@@ -1,7 +1,7 @@
 Imports BralaVex
 Imports System.Runtime.Serialization
 Imports System.Linq
-Imports System.Linq.Dynamic
+Imports System.Linq.Dynamic.Core
 Imports PI.Utilities.FileUtility
 Imports IxteVex.CH
 Imports System.Linq.Expressions

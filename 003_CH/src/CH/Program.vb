@@ -26,8 +26,7 @@ Namespace CH
             Dim baseAddress As New Uri(ConfigurationManager.AppSettings("ServiceBaseAddress"))
             Dim hosts As New List(Of ServiceHost)
             For Each t In ServiceTypes(GetType(Program).Assembly)
-                Dim host = CreateHost(t, baseAddress)
-                host.Open()
+                Dim host = OpenHost(t, baseAddress)
                 hosts.Add(host)
                 Console.WriteLine("{0} listens at {1}", t.FullName, String.Join(", ", host.Description.Endpoints.Select(Function(ep) ep.Address.Uri.ToString() & " (" & ep.Binding.Name & ")")))
             Next
@@ -46,6 +45,15 @@ Namespace CH
 
         Private Function Contracts(ByVal serviceType As Type) As IEnumerable(Of Type)
             Return serviceType.GetInterfaces().Where(Function(i) i.IsDefined(GetType(ServiceContractAttribute), False))
+        End Function
+
+        ''' <summary>Creates and opens a service's host. Mono's ServiceHost.Open leaves an ambient transaction on
+        ''' the calling thread, in which every later SqlClient connection of that thread would enlist: cleared.</summary>
+        Public Function OpenHost(ByVal serviceType As Type, ByVal baseAddress As Uri) As ServiceHost
+            Dim host = CreateHost(serviceType, baseAddress)
+            host.Open()
+            System.Transactions.Transaction.Current = Nothing
+            Return host
         End Function
 
         ''' <summary>A service's host at baseAddress + its namespace/name.svc, one endpoint per contract.</summary>
