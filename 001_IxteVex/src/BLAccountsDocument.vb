@@ -599,8 +599,7 @@ Partial Public Class BLAccountsDocument
 
     ''' <summary>
     ''' The parameter order differs from GetCreditInvoiceData_RENRORO: here transactionCode comes
-    ''' before productDescription and DocumentNumber. These parameters all have the same type, so a
-    ''' caller that switches between the two methods compiles but sends the wrong texts.
+    ''' before productDescription and DocumentNumber, as in the BVR and test builders.
     ''' </summary>
     Public Function GetCreditInvoiceData_PELSARA(technicianID As Integer, companyId As Integer, isCompanyInvoice As Boolean, idEstablishment_InvoiceAddress As Int64, transactionCode As String, productDescription As String, DocumentNumber As String, documentType As String, price As Decimal, vatPercent As Decimal, description As String, ByRef errorCode As String, loClientParam As BLClientParameters, loConfig As BLConfigurationParameters) As BLAccountsDocument
         Try

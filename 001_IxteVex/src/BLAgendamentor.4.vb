@@ -123,7 +123,7 @@ Partial Public Class BLAgendamentor : Inherits BaseBusiness
                 ' Status 7 history for this schedule is replaced by a status 8 entry. This is
                 ' skipped when no schedule matched the object and date.
                 BLStatusHistory.DeleteInStatusHistoryForObjects(objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, 7, AgendamentorId) 'deleting the status history for schedule
-                BLStatusHistory.InsertStatusHistory(objAg.AgendamentorId, objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, 8)
+                BLStatusHistory.InsertStatusHistory(objAg.AgendamentorId, objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, 8, Nothing, Nothing)
             End If
             Return True
         Catch ex As Exception

@@ -363,6 +363,17 @@ Partial Public Class BLClientAddress
     End Function
 
     ''' <summary>
+    ''' The client's addresses (delegations); for an employee, only those he is a branch user of.
+    ''' The caller filters and pages the result.
+    ''' </summary>
+    Private Function PrepareDelegationAdress(ByVal ClientId As Integer, ByVal employeeId As Integer, ByVal pageIndex As Integer, ByVal pageSize As Integer,
+                                             ByRef recordCount As Integer, ByVal filterContition As String) As IQueryable(Of BLClientAddress)
+        Dim clientAddress = DLClientAddress.GetAllClientAddress(ClientId)
+        If employeeId > 0 Then clientAddress = clientAddress.Where(Function(a) a.CompanyBranchUsers.Any(Function(b) b.EmployeeId_DormeVelEmployeeBasics = employeeId))
+        Return GetData(clientAddress)
+    End Function
+
+    ''' <summary>
     ''' Always calls the data layer with 0. Callers narrow the query with their own Where before
     ''' it runs.
     ''' </summary>

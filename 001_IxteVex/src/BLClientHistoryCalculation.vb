@@ -267,7 +267,7 @@ Public Property dbIsSelected() As Boolean
             lb.dbRiskLevel = scalesum / scalecount
             ' Ties round away from zero. For example, scales 2 and 3 give 2.5, which becomes
             ' 3. A zero sum leaves the risk level at 0.
-            lb.dbRiskLevel = Math.Round(lb.dbRiskLevel, 0, MidpointRounding.AwayFromZero)
+            lb.dbRiskLevel = Math.Round(lb.dbRiskLevel.Value, 0, MidpointRounding.AwayFromZero)
         Else : lb.dbRiskLevel = 0
         End If
 

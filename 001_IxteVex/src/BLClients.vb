@@ -267,7 +267,7 @@ Public Class BLClients
         clients = BLClients.GetData(query).ToList()
 
         tempClients = clients.Where(Function(client) client.dbClientName.ToUpper().StartsWith(searchText.ToUpper())).OrderBy(Function(client) client.dbClientName).ToList()
-        clients = clients.Where(Function(a) tempClients.Count(Function(b) b.dbClientId = a.dbClientId) = 0).OrderBy(Function(a) a.dbClientName).ToList()
+        clients = clients.Where(Function(a) Enumerable.Count(tempClients, Function(b) b.dbClientId = a.dbClientId) = 0).OrderBy(Function(a) a.dbClientName).ToList()
         tempClients.AddRange(clients)
         Return tempClients.Select(Function(client) New LookupData With {.ID = client.dbClientId, .Description = client.dbClientName}).ToList()
 

@@ -80,7 +80,7 @@ Public Class BLCompleteInspection
             End Using
             objBLClientParameters = objBLClientParameters.GetClientParameters()
             Dim objBLConfiguationParameter As New BLConfigurationParameters
-            objBLConfiguationParameter = objBLConfiguationParameter.GetConfigurationParameters(companyId, Nothing, productId)
+            objBLConfiguationParameter = objBLConfiguationParameter.GetConfigurationParameters(companyId, Nothing, productId, 0)
 
             ' Nullable flags left unset count as False, and an unset application type counts
             ' as 0. If no configuration is found, payments registration stays False and
@@ -121,16 +121,16 @@ Public Class BLCompleteInspection
 
                     ElseIf appCode.ToUpper.Trim = CustomInvoice.BVR.ToString AndAlso transactionCode = "IC" Then
                         BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_BVR(technicianId, companyId, isCompanyInvoice,
-                                                                                         idEstablishment_InvoiceAddress, productDescription, documentNumber,
-                                                                                         transactionCode, documentType, price, vatPercent, transactionDesc, contractRef, errorCode, objBLClientParameters, objBLConfiguationParameter)
+                                                                                         idEstablishment_InvoiceAddress, transactionCode, productDescription,
+                                                                                         documentNumber, documentType, price, vatPercent, transactionDesc, contractRef, errorCode, objBLClientParameters, objBLConfiguationParameter)
 
                     End If
 
                 End If
                 If enableCustomInvoice = True AndAlso invoiceApplicationId = 3 AndAlso transactionCode = "IC" Then
                     BLAccountsDocument = BLAccountsDocument.GetTestCreditInvoiceData(technicianId, companyId, isCompanyInvoice,
-                                                                                     idEstablishment_InvoiceAddress, productDescription, documentNumber,
-                                                                                     transactionCode, documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)
+                                                                                     idEstablishment_InvoiceAddress, transactionCode, productDescription,
+                                                                                     documentNumber, documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)
 
                 End If
             End If
@@ -245,7 +245,7 @@ Public Class BLCompleteInspection
             ' The report is generated once and the same PDF URL is used by both the report
             ' mail and the distributor mail. An errorCode set here is passed on to
             ' PDFReportMailSend.
-            strPDFURL = objBLReportGeneration.GenerateReport(scheduleId, , , , errorCode, ID_ReportGeneration)
+            strPDFURL = objBLReportGeneration.GenerateReport(scheduleId, 0, 0, 0, errorCode, ID_ReportGeneration, "", "", 0, 0)
         End If
 
         If isPDFReportEmail <> 0 Then
@@ -282,6 +282,26 @@ Public Class BLCompleteInspection
         Catch ex As Exception
             Throw ex
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The address printed for the company on the ticket: the delegation (client address) of the
+    ''' schedule's project, else the company's main address. With isPrintingAddress its printing
+    ''' address is taken when it has one; otherwise street, postal code and locality are joined.
+    ''' </summary>
+    Private Function GetDelegationCompanyAddress(ByVal dataContext As BrareVio, ByVal scheduleId As Long, ByVal isPrintingAddress As Boolean) As String
+        Dim project = (From AG In dataContext.DormeVelAgendamentors Where AG.AgendamentorId = scheduleId
+                       Select AG.DormeVelProjectBasic.ClientId, AG.DormeVelProjectBasic.ClientAddressId_DormeVelClientAddress).FirstOrDefault()
+        If project Is Nothing Then Return String.Empty
+        Dim address As DormeVelClientAddress
+        If project.ClientAddressId_DormeVelClientAddress.HasValue Then
+            address = dataContext.DormeVelClientAddresses.FirstOrDefault(Function(CA) CA.ClientAddressId = project.ClientAddressId_DormeVelClientAddress.Value)
+        Else
+            address = dataContext.DormeVelClientAddresses.FirstOrDefault(Function(CA) CA.ClientId = project.ClientId AndAlso CA.IsMainAddress = True)
+        End If
+        If address Is Nothing Then Return String.Empty
+        If isPrintingAddress AndAlso Not String.IsNullOrEmpty(address.PrintingAddress) Then Return address.PrintingAddress
+        Return String.Join(", ", New String() {address.Address, (address.CodigpoPostal & " " & address.Localidade).Trim()}.Where(Function(a) Not String.IsNullOrEmpty(a)))
     End Function
 
     ''' <summary>

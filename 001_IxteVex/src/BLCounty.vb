@@ -104,7 +104,7 @@ Public Property dbDistrictID() As Int32
     Public Function GetAllCounties(ByVal DistrictID As Int64) As List(Of BLCounty)
         ' Only the ID, description and creation fields are filled. dbDistrictID and the
         ' modified fields stay at 0 or default here.
-        Dim lst = (From a In (New DLCounty).GetAllCounties()(DistrictID) Select New BLCounty With {.dbCountyID = a.ID, _
+        Dim lst = (From a In (New DLCounty).GetAllCounties().Where(Function(c) c.ID_District = DistrictID) Select New BLCounty With {.dbCountyID = a.ID, _
                                       .dbDescription = a.Description, _
                                       .dbCreationDate = a.CreationDate, _
                                       .dbCreatorUserID = a.CreatorUserID}).ToList()
@@ -112,7 +112,7 @@ Public Property dbDistrictID() As Int32
         Return lst
     End Function
     Public Function GetAllSearchCounties(ByVal DistrictID As Int64, ByVal Description As String) As List(Of BLCounty)
-        Dim lst = (From a In (New DLCounty).GetAllCounties()(DistrictID) _
+        Dim lst = (From a In (New DLCounty).GetAllCounties().Where(Function(c) c.ID_District = DistrictID) _
                    Where a.Description.Contains(Description) _
                    Select New BLCounty With {.dbCountyID = a.ID, _
                                       .dbDescription = a.Description, _

@@ -1077,7 +1077,7 @@ Partial Public Class BLEmployeeBasics
     End Function
 
     Public Function GetERPUserNameAndPassword(userId As Integer) As BLEmployeeBasics
-        Return (From a In DLEmployeeBasics.GetMivoMexERPUserNamePassword(userId)
+        Return (From a In CType(DLEmployeeBasics.GetMivoMexERPUserNamePassword(userId), IQueryable(Of DormeVelEmployeeBasic))
                 Select New BLEmployeeBasics With {.dbEmployeeId = a.EmployeeId, .dbERPUserName = a.ERP_UserName, .dbERPPassword = a.ERP_Password}).FirstOrDefault()
     End Function
     Public Function GetEmployeeNamebyId(employeeId As Integer?) As String

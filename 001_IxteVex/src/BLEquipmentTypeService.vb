@@ -25,7 +25,7 @@ Public Class BLEquipmentTypeService
 	Public Function GetAllEquipmentTypeServices(Optional ByVal lequipmenttypeid As Integer = 0) As List(Of BLEquipmentTypeService)
 		' Every returned link is marked checked with page number -1. The id, including the default
 		' 0, is passed to the data layer unchanged.
-		Dim obj As List(Of BLEquipmentTypeService) = DLEquipmentService.GetAllEquipmentTypeServices(lequipmenttypeid).Select(Function(a) New BLEquipmentTypeService() With {.dbEquipmentServiceId = a.EquipmentServiceId, .dbEquipmentTypeId = a.EquipmentTypeId, .dbServiceTypeId = a.ServiceTypeId, .dbIsChecked = True, .dbPageNumber = -1}).ToList()
+		Dim obj As List(Of BLEquipmentTypeService) = DLEquipmentService.GetAllEquipmentTypeServices(lequipmenttypeid).Cast(Of DormeVelEquipmentService)().Select(Function(a) New BLEquipmentTypeService() With {.dbEquipmentServiceId = a.EquipmentServiceId, .dbEquipmentTypeId = a.EquipmentTypeId, .dbServiceTypeId = a.ServiceTypeId, .dbIsChecked = True, .dbPageNumber = -1}).ToList()
 		Return obj
 	End Function
 

@@ -149,7 +149,7 @@ Public Class BLFormulaConfigHeader
         Dim dbFormulaConfigHeader As New PI_FormulaHeader()
         Dim dbLayerFormulaConfigHeader As New DLFormulaConfigHeader
         Dim result As Int64 = 0
-        If (CheckDuplicationForFormulaConfigHeader(pformulaConfigHeader.dbDescription, pformulaConfigHeader.dbID) = 0) Then
+        If (CheckDuplicationForFormulaConfigHeader(pformulaConfigHeader.dbClientID_DormeVelClientBasic, pformulaConfigHeader.dbID_BusinessVerticals, pformulaConfigHeader.dbDescription, pformulaConfigHeader.dbID) = 0) Then
             MapToLinqEntity(pformulaConfigHeader, dbFormulaConfigHeader)
             result = dbLayerFormulaConfigHeader.InsertFormulaConfigHeader(dbFormulaConfigHeader)
             messageKey = "Added"
@@ -163,7 +163,7 @@ Public Class BLFormulaConfigHeader
         Dim dbFormulaConfigHeader As New PI_FormulaHeader()
         Dim dbLayerFormulaConfigHeader As New DLFormulaConfigHeader
         Dim result As Int64 = 0
-        If (CheckDuplicationForFormulaConfigHeader(entity.dbDescription, entity.dbID) = 0) Then
+        If (CheckDuplicationForFormulaConfigHeader(entity.dbClientID_DormeVelClientBasic, entity.dbID_BusinessVerticals, entity.dbDescription, entity.dbID) = 0) Then
             MapToLinqEntity(entity, dbFormulaConfigHeader)
             messageKey = "Updated"
             result = dbLayerFormulaConfigHeader.UpdateFormulaConfigHeader(dbFormulaConfigHeader)
@@ -182,9 +182,9 @@ Public Class BLFormulaConfigHeader
         Return dbLayerFormulaConfigHeader.DeleteFormulaConfigHeader(formulaHeaderId)
     End Function
 
-    Private Function CheckDuplicationForFormulaConfigHeader(ByVal description As String, ByVal FormulaHeaderId As Int32) As Int32
+    Private Function CheckDuplicationForFormulaConfigHeader(ByVal ClientId As Int32, ByVal BusinessverticalsId As Int64, ByVal description As String, ByVal FormulaHeaderId As Int32) As Int32
         Dim dbLayerFormulaConfigHeader As New DLFormulaConfigHeader
-        Return dbLayerFormulaConfigHeader.CheckDuplicationFormulaConfigHeader(description, FormulaHeaderId)
+        Return dbLayerFormulaConfigHeader.CheckDuplicationFormulaConfigHeader(ClientId, BusinessverticalsId, description, FormulaHeaderId)
     End Function
 
     Public Function GetFormulaConfigHeader(ByVal FormulaHeaderId As Int64) As List(Of BLFormulaConfigHeader)

@@ -12,6 +12,7 @@ Public Class BLGroupInspectionResult
 Inherits BaseBusiness
 #Region " Private Members "
 Dim dlGroupInspeResult As New DLGroupInspectionResult
+Dim dbContext As New BrareVio
 #End Region
 #Region " Properties "
 <DataMember()> _

@@ -52,7 +52,7 @@ Public Class BLImportCheckList
             CurrentId = checklistValue
             ' Seeds the question counter from whichever question ID the query returns first for
             ' this service type, with no ordering. When there are none the counter starts at 0.
-            Dim Qid = From s In dccontext.DormeVelQuestions Where s.ServiceTypeID = checklistValue Select sQuestionID = s.QuestionID
+            Dim Qid = From s In dccontext.PI_ChecklistConfigurations Where s.ServiceTypeID_DormeVelMastServiceType = checklistValue AndAlso s.Type = "Q"c Select sQuestionID = s.ID
             If Qid.ToList.Count > 0 Then
                 QuestionId = Qid.FirstOrDefault
             End If

@@ -32,4 +32,16 @@ Partial Public Class BLInspectionsScoreCalculation
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Highest score an AVERAGE checklist can reach: for each question of the checklist, the
+    ''' largest scale among its active answers, summed. Answers without a scale count nothing.
+    ''' </summary>
+    Public Function GetScalevalueFromCheckListConfiguration(ByVal dc As BrareVio, ByVal checklistId As Integer) As Double
+        Dim maxScales = (From CC In dc.PI_ChecklistConfigurations
+                         Where CC.ServiceTypeID_DormeVelMastServiceType = checklistId AndAlso CC.IsActive AndAlso CC.Type = "A"c AndAlso CC.ScaleID_PI_tblMastScale IsNot Nothing
+                         Group CC By CC.ParentId Into Group
+                         Select Group.Max(Function(a) a.PI_TblMastScale.Scale)).ToList()
+        Return maxScales.Sum(Function(s) CDbl(s.GetValueOrDefault(0)))
+    End Function
+
 End Class

@@ -106,12 +106,12 @@ Partial Public Class BLManagementReport_3 : Inherits BaseBusiness
             dr2("ID") = iLevel
             dr2("Title") = strTitle
 
-            For Each _Workshop In lstWorkShop
+            For Each _Workshop As BLManagementReport_3 In lstWorkShop
                 intWorkShopId = _Workshop.WorkShopId
                 ' ToList evaluates the filter now, while intWorkShopId still holds this
                 ' workshop's id.
                 Dim lstInspectors As List(Of BLManagementReport_3) = lstWorkShopInspectors.Where(Function(e) e.WorkShopId = intWorkShopId).Select(Function(e) e).ToList()
-                For Each _inspector In lstInspectors
+                For Each _inspector As BLManagementReport_3 In lstInspectors
                     Dim idx As Long = _inspector.InspectorId
                     ' A repeated workshop id, or a repeated inspector within one workshop,
                     ' makes Columns.Add throw DuplicateNameException.
@@ -270,10 +270,10 @@ Partial Public Class BLManagementReport_3 : Inherits BaseBusiness
             dr2("ID") = iLevel
             dr2("Title") = strTitle
 
-            For Each _Workshop In lstWorkShop
+            For Each _Workshop As BLManagementReport_3 In lstWorkShop
                 intWorkShopId = _Workshop.WorkShopId
                 Dim lstInspectors As List(Of BLManagementReport_3) = lstWorkShopInspectors.Where(Function(e) e.WorkShopId = intWorkShopId).Select(Function(e) e).ToList()
-                For Each _inspector In lstInspectors
+                For Each _inspector As BLManagementReport_3 In lstInspectors
                     Dim idx As Long = _inspector.InspectorId
                     lstData.Columns.Add(intWorkShopId.ToString() & "_" & _inspector.InspectorId.ToString())
                     dr(intWorkShopId.ToString() & "_" & _inspector.InspectorId.ToString()) = _Workshop.WorkShop

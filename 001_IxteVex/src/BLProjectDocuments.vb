@@ -522,7 +522,7 @@ Public Property dbID_PI_lookupvalues() As Long?
     ''' returned path carries the "id_" prefix, matching the file name on disk.
     ''' </summary>
     Public Shared Function GetProjectObjectDocumentsForReport(ByVal pProjectObjectId As Integer) As List(Of BLProjectDocuments)
-        Dim Query = From a In DLprojectDocuments.GetProjectObjectDocumentsForReport(pProjectObjectId)
+        Dim Query = From a In CType(DLprojectDocuments.GetProjectObjectDocumentsForReport(pProjectObjectId), IQueryable(Of DormeVelProjectObjectDocument))
                     Where a.DormeVelProjectDocument.UsedforReport = True _
                     Or a.DormeVelProjectDocument.Diversos = True
         Return Query.Select(Function(a) New BLProjectDocuments With {.dbDocumentPath = String.Concat(a.ProjectDocumentId.ToString, "_", a.DormeVelProjectDocument.DocumentPath), .dbProjectObjectId = a.ProjectObjectId, .dbBookmarkName = a.DormeVelProjectDocument.BookmarkName, .dbUsedforReport = a.DormeVelProjectDocument.UsedforReport, .dbDiversos = a.DormeVelProjectDocument.Diversos}).ToList()

@@ -122,7 +122,7 @@ End Property
 ''' example, dbProjectId stays Int32.MaxValue.
 ''' </summary>
 Public Shared Function GetGOAttributesAndValues() As List(Of BLProjectObjectAttributes)
-   Return DLProjectObjectAttributes.GetGOAttributesandValues() _
+   Return DLProjectObjectAttributes.GetGOAttributesandValues().Cast(Of DormeVelMastGoAttribute)() _
    .Select(Function(a) New BLProjectObjectAttributes() With _
             {
                .dbGoAttributeId = a.GoAttributeId _

@@ -179,7 +179,7 @@ Public Class BLProjectServices
     End Function
     Public Shared Function GetProjectServices(ByVal ProjectObjectId As Integer) As List(Of BLProjectServices)
         Dim res As List(Of BLProjectServices) = ( _
-            From a In BralaVex.DLProjectServices.GetProjectServices(ProjectObjectId) _
+            From a As CH_dvProjectService In BralaVex.DLProjectServices.GetProjectServices(ProjectObjectId) _
             Select New BLProjectServices With {.dbProjectServiceId = a.ProjectServiceId, _
                                                .dbDescription = a.ServiceType, _
                                                .dbCarga = a.Carga, _
@@ -190,7 +190,7 @@ Public Class BLProjectServices
     End Function
     Public Shared Function GetPIProjectService(ByVal ProjectObjectId As Integer) As List(Of BLProjectServices)
         Dim res As List(Of BLProjectServices) = ( _
-            From a In BralaVex.DLProjectServices.GetPIProjectService(ProjectObjectId) _
+            From a As CH_dvPIProjectService In BralaVex.DLProjectServices.GetPIProjectService(ProjectObjectId) _
             Select New BLProjectServices With {.dbProjectServiceId = a.ProjectServiceId, _
                                                .dbDescription = a.ServiceType, _
                                                .dbCarga = a.Carga, _
@@ -202,7 +202,7 @@ Public Class BLProjectServices
     End Function
     Public Shared Function GetProjectServicesTypePI(ByVal ProjectObjectId As Integer) As List(Of BLProjectServices)
         Dim res As List(Of BLProjectServices) = ( _
-            From a In BralaVex.DLProjectServices.GetProjectServicesTypePI(ProjectObjectId) _
+            From a As PI_dvProjectServiceTypePI In BralaVex.DLProjectServices.GetProjectServicesTypePI() _
             Select New BLProjectServices With {.dbProjectServiceId = a.PIServiceTypeId, _
                                                .dbDescription = a.ServiceType, _
                                                .dbCarga = a.Carga, _

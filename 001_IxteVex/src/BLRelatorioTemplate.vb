@@ -392,7 +392,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
     Public Shared Function DeleteRelatorioTemplateByID(ByVal pRelatorioTemplateId As Long) As Boolean
 
         If DLRelatorioTemplate.DeleteRelatorioTemplateWithDependency(pRelatorioTemplateId) = False Then
-            Dim ex As ExceptionContainer = ExceptionContainer.PIException(BaseBusiness.GetDBString("msg_DependencyRecords", "Existem registos dependentes, eliminação impossível."), "SaveOrUpdateUserGroup")
+            Dim ex As WebFaultException = ExceptionContainer.PIException(BaseBusiness.GetDBString("msg_DependencyRecords", "Existem registos dependentes, eliminação impossível."), "SaveOrUpdateUserGroup")
             Throw ex
         End If
 

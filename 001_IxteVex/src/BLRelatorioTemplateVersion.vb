@@ -197,7 +197,7 @@ Public Class BLRelatorioTemplateVersion
             ' A missing project also yields Nothing here, so it is handled like a project with
             ' no ClosedDate.
             Dim projectSubmittedDate As Nullable(Of DateTime) = (From PB In dataContext.DormeVelProjectBasics
-                                                               Where (PB.ID = projectId)
+                                                               Where (PB.ProjectId = projectId)
                                                                Select PB.ClosedDate).FirstOrDefault()
 
             'If empty then only update MailSentDate 

@@ -207,7 +207,7 @@ Public Class BLStatusMaintenance
                 ' update Project Status
                 projectId = pId
                 Dim statusMaintenance = New BralaVex.DLStatusMaintenance()
-                statusMaintenance.UpdateProjectStatus(projectId, pStatusId)
+                statusMaintenance.UpdateProjectStatus(projectId, pStatusId, (From PB In _DBContext.DormeVelProjectBasics Where PB.ProjectId = projectId Select PB.ClientId).FirstOrDefault())
                 ' get project details
                 Dim projectList = (From a In agendamentors_Project Where a.PB.ProjectId = projectId).ToList
                 For Each aProject In projectList
@@ -342,7 +342,7 @@ Public Class BLStatusMaintenance
                 BralaVex.DLStatusMaintenance.UpdateProjectObjectStatus(projectObjectId, statusID)
                 ' Status Updated project level
                 Dim statusMaintenance = New BralaVex.DLStatusMaintenance()
-                statusMaintenance.UpdateProjectStatus(idProject, statusID)
+                statusMaintenance.UpdateProjectStatus(idProject, statusID, (From PB In _DBContext.DormeVelProjectBasics Where PB.ProjectId = idProject Select PB.ClientId).FirstOrDefault())
 
                 ' for history in each objects
                 BLObjectInspectionHistory.InsertObjectInspectionHistory(agendamentorId, GetDBString("lbl_Re_open", "Re-Opened"), loginUserId, Nothing)

@@ -42,7 +42,7 @@ Public Class BLTemplateMappingGrid
 
     Public Function PIGetCertificateMappingViews() As List(Of BLTemplateMappingGrid)
         Dim lobjDataTable As DataTable
-        Dim lobjDLShlokReport = New BralaVex.DLShlokReportService()
+        Dim lobjDLShlokReport = New BralaVex.DLWelmeriaReportService()
         Dim db As New BrareVio
         Dim data = db.VW_CertificateDatas
         ' The condition can never hold, so the query matches no rows and only its column set
@@ -129,7 +129,7 @@ Public Class BLQuantityRelease
     ''' </summary>
     Public Shared Function GetProject() As List(Of BLQuantityRelease)
 
-        Return (From a In DataQuantityRealese.GetProject()
+        Return (From a In DLProjects.GetAllProjects()
                 Select New BLQuantityRelease With
                         {
                             .dbProjectId = a.ProjectId,

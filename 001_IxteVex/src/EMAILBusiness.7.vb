@@ -128,7 +128,7 @@ Partial Public Class EmailBusiness
             Dim objBLClient As New BLClients
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
 
 
@@ -198,9 +198,9 @@ Partial Public Class EmailBusiness
             ReDim ToEmails(0)
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
-            Dim objDocument As PI_ProjectDocument
+            Dim objDocument As DormeVelProjectDocument
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")
 
@@ -265,7 +265,7 @@ Partial Public Class EmailBusiness
             Dim objBLClient As New BLClients
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")
@@ -327,7 +327,7 @@ Partial Public Class EmailBusiness
             Dim objBLClient As New BLClients
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")
@@ -397,9 +397,9 @@ Partial Public Class EmailBusiness
             ReDim ToEmails(0)
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
-            Dim objDocument As PI_ProjectDocument
+            Dim objDocument As DormeVelProjectDocument
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")
 
@@ -532,7 +532,7 @@ Partial Public Class EmailBusiness
             Dim objBLClient As New BLClients
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")
@@ -604,9 +604,9 @@ Partial Public Class EmailBusiness
             ReDim ToEmails(0)
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
-            Dim objDocument As PI_ProjectDocument
+            Dim objDocument As DormeVelProjectDocument
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")
 
@@ -671,7 +671,7 @@ Partial Public Class EmailBusiness
             Dim objBLClient As New BLClients
 
             Dim objSans As New SANS
-            Dim objUsers As PI_User = Nothing
+            Dim objUsers As DormeVelEmployeeBasic = Nothing
 
 
             Dim _siteURL As String = ConfigurationManager.AppSettings.Item("SiteURL")

@@ -59,7 +59,7 @@ Partial Public Class EmailBusiness
             lstParameters.Add(New KeyValuePair(Of String, String)("$UserName$", ProjectStatus))
             Dim body As String = ReplaceTextValue(lstParameters, Message).ToString()
 
-            Return objsans.SendMailWithLog(MailFrom, MailTo, MailCC, "", Subject, body)
+            Return objsans.SendMailWithLog(MailFrom, MailTo, MailCC, "", Subject, body, 0)
 
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
@@ -117,7 +117,7 @@ Partial Public Class EmailBusiness
 
             EmailData(0) = body
             EmailData(1) = EmailSubject
-            Return objsans.SendMailWithLog(MailFrom, MailTo_, MailCC_, "", EmailSubject, body, , AttachmentFiles)
+            Return objsans.SendMailWithLog(MailFrom, MailTo_, MailCC_, "", EmailSubject, body, 0, AttachmentFiles)
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
 
@@ -243,7 +243,7 @@ Partial Public Class EmailBusiness
             ' The attachment path is derived from the same PDFUrl placed in the body, so the link
             ' and the attached file point at one report.
             AttachmentFiles(0) = obj.GetFilePath(PDFUrl)
-            Return objsans.SendMailWithLog(MailFrom, MailTo_, MailCC_, "", EmailSubject, body, , AttachmentFiles)
+            Return objsans.SendMailWithLog(MailFrom, MailTo_, MailCC_, "", EmailSubject, body, 0, AttachmentFiles)
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
 
@@ -296,7 +296,7 @@ Partial Public Class EmailBusiness
             ' up.
             AttachmentFiles(0) = attachmentFile
             AttachmentFileNames(0) = attachmentFileName
-            Return objsans.SendMailWithLog(MailFrom, MailTo, MailCC, "", Subject, body.ToString(), , AttachmentFiles, , , , AttachmentFileNames)
+            Return objsans.SendMailWithLog(MailFrom, MailTo, MailCC, "", Subject, body.ToString(), 0, AttachmentFiles, , , , AttachmentFileNames)
 
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
@@ -363,7 +363,7 @@ Partial Public Class EmailBusiness
             ' pairs, so any placeholder still left, such as $TaskDetails$ or $CreatedDate$, is
             ' also filled.
             Subject = ReplaceTextValue(lstParameters, Subject)
-            Return objsans.SendMailWithLog(MailFrom, MailTo, MailCC, "", Subject, body.ToString())
+            Return objsans.SendMailWithLog(MailFrom, MailTo, MailCC, "", Subject, body.ToString(), 0)
 
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex

@@ -318,18 +318,18 @@ Partial Public MustInherit Class InspectionPRIVATE
             End If
             ' ID 0 means no billing address has been stored yet, so one is inserted. Otherwise
             ' the existing one is updated. The returned ID replaces the stored one, and the
-            ' save status is set only when that ID is positive.
+            ' save status (slot 5, the invoice address) is set only when that ID is positive.
             If pData.dbID_Establishment_InvoiceAddress = 0 Then
                 est.dbCreatedUserId = pData.dbCreatorUserId
                 pData.dbID_Establishment_InvoiceAddress = est.InsertEstablishment(est)
                 If pData.dbID_Establishment_InvoiceAddress > 0 Then
-                    pData.SaveStatus(BLInspectionData.SaveType.InvoiceDetails_EstablishmentClient) = 1
+                    pData.SaveStatus(5) = 1
                 End If
             Else
                 est.dbModifiedUserId = pData.dbModifierUserId
                 pData.dbID_Establishment_InvoiceAddress = est.UpdateEstablishment(est)
                 If pData.dbID_Establishment_InvoiceAddress > 0 Then
-                    pData.SaveStatus(BLInspectionData.SaveType.InvoiceDetails_EstablishmentClient) = 1
+                    pData.SaveStatus(5) = 1
                 End If
             End If
 

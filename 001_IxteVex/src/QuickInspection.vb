@@ -188,9 +188,9 @@ Partial Public Class QuickInspection
     End Function
 
     Private Shared Function InsertEmployeeAddress(ByVal entityEmployee As BLEmployeeAddress) As Long
-        Dim dlEmployeeAddress As New DormeVelEmployeeAddress()
-        MapToLinqEntity(entityEmployee, dlEmployeeAddress)
-        Return DLEmployeeAddress.InsertEmployeeAddress(dlEmployeeAddress)
+        Dim linqEmployeeAddress As New DormeVelEmployeeAddress()
+        MapToLinqEntity(entityEmployee, linqEmployeeAddress)
+        Return DLEmployeeAddress.InsertEmployeeAddress(linqEmployeeAddress)
     End Function
 
     Private Shared Function InsertEmployeeRegion(ByVal EmployeeRegions As List(Of BLEmployeeRegions)) As Integer
@@ -415,6 +415,19 @@ Partial Public Class QuickInspection
             Dim projectObjectId = processHandler.CreateProjectObject(CInt(pProjectId), CInt(pObjectId))
             Return projectObjectId
         End If
+    End Function
+
+    ''' <summary>
+    ''' The checklist an ad hoc inspection of the project uses: the first active checklist of the
+    ''' project's product (template checklists left out), or 0 when there is none.
+    ''' </summary>
+    Private Shared Function GetChecklistId(ByVal pProjectId As Long) As Long
+        Using dc As New BrareVio
+            Return (From PB In dc.DormeVelProjectBasics Join ST In dc.DormeVelMastserviceTypes On PB.PIServiceTypeID Equals ST.PIServiceTypeId
+                    Where PB.ProjectId = pProjectId AndAlso ST.Active.GetValueOrDefault(True) AndAlso Not ST.IsTemplate.GetValueOrDefault(False)
+                    Order By ST.ServiceTypeId
+                    Select ST.ServiceTypeId).FirstOrDefault()
+        End Using
     End Function
 
     Public Function CheckCommonIdsForDeviceUser(ByVal pDeviceId As String, ByVal pUserId As Integer) As QuickInspection

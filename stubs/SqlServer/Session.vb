@@ -551,6 +551,9 @@ Namespace SqlServerStandIn
                 Case &H29 : np.NpgsqlDbType = NpgsqlDbType.Time
                 Case &H24 : np.NpgsqlDbType = NpgsqlDbType.Uuid
                 Case &HA5, &HAD, &H22 : np.NpgsqlDbType = NpgsqlDbType.Bytea
+                ' CHAR/NCHAR as bpchar: compared without trailing blanks, as SQL Server compares them (a char(2) 'C '
+                ' read back from a row matches the row in LINQ to SQL's update check).
+                Case &HAF, &HEF : np.NpgsqlDbType = NpgsqlDbType.Char
                 Case Else : np.NpgsqlDbType = NpgsqlDbType.Text
             End Select
             Return np

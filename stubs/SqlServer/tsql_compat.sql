@@ -26,9 +26,10 @@ CREATE OPERATOR public.= (LEFTARG = integer, RIGHTARG = boolean, FUNCTION = publ
 UPDATE pg_cast SET castcontext = 'a' WHERE castsource = 'integer'::regtype AND casttarget = 'boolean'::regtype;
 
 -- ISNULL / two-argument COALESCE: as COALESCE, and a bit column with an integer default (LINQ's GetValueOrDefault
--- sends COALESCE([IsX], @p0) with an Int parameter) stays boolean
+-- sends COALESCE([IsX], @p0) with an Int parameter) gives an integer, as SQL Server's COALESCE does by type
+-- precedence: LINQ to SQL reads that column with GetInt32
 CREATE OR REPLACE FUNCTION public.tsql_isnull(anycompatible, anycompatible) RETURNS anycompatible LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2)';
-CREATE OR REPLACE FUNCTION public.tsql_isnull(boolean, integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, $2 <> 0)';
+CREATE OR REPLACE FUNCTION public.tsql_isnull(boolean, integer) RETURNS integer LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1::int, $2)';
 
 -- SCOPE_IDENTITY(): NULL before any insert in the session, like SQL Server
 CREATE OR REPLACE FUNCTION public.tsql_scope_identity() RETURNS numeric LANGUAGE plpgsql VOLATILE AS
