@@ -10,17 +10,6 @@ Imports Xunit
 Namespace WcfTest
     ' Contracts and services of the same shapes as 003_CH's, found and hosted by the start (CH.Program).
 
-    ' Same shape as IxteVex.ExceptionContainer (until the business layer builds).
-    <DataContract()>
-    Public Class ExceptionContainer
-        <DataMember> Public Property ErrorCode As Long
-        <DataMember> Public Property Message As String
-        <DataMember> Public Property Description As String
-        <DataMember> Public Property IsCustomException As Boolean
-        <DataMember> Public Property ReferenceValue1 As Long
-        <DataMember> Public Property ReferenceValue2 As Long
-    End Class
-
     <DataContract()>
     Public Class Establishment
         <DataMember> Public Property Id As Long
@@ -52,10 +41,10 @@ Namespace WcfTest
     End Interface
 
     Public Module Business
-        ' What ExceptionContainer.PIException(Message, FunctionName) throws.
+        ' A business error as the business layer raises it.
         Public Function Save(name As String) As Long
             If String.IsNullOrEmpty(name) Then
-                Throw New WebFaultException(Of ExceptionContainer)(New ExceptionContainer With {.Message = "name is required", .Description = "Validation Save", .IsCustomException = True}, HttpStatusCode.Accepted)
+                IxteVex.ExceptionContainer.PIException("name is required", "Save")
             End If
             If name = "crash" Then Throw New InvalidOperationException("secret detail")
             Return name.Length
