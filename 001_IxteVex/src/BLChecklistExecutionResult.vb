@@ -574,7 +574,7 @@ Public Property dbID_PI_PassCutoffConfiguration() As Long
                 oDLClientHistory.Result = ChecklistExecutionResult.dbResult
                 oDLClientHistory.ActualNegativeAnswersCount = If(ChecklistExecutionResult.dbActualNegativeAnswersCount = 0, 0, ChecklistExecutionResult.dbActualNegativeAnswersCount)
                 oDLClientHistory.AllowedNegativeAnswersCount = If(ChecklistExecutionResult.dbAllowedNegativeAnswersCount = 0, 0, ChecklistExecutionResult.dbAllowedNegativeAnswersCount)
-                oDLClientHistory.ID_PI_PassCutoffConfiguration = If(ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration = 0, Nothing, ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration)
+                oDLClientHistory.ID_PI_PassCutoffConfiguration = If(ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration = 0, CType(Nothing, Long?), ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration)
 
                 lngCheckListExecutionID = DLChecklistExecutionResult.InsertChecklistExecutionResult(oDLClientHistory)
             End If
@@ -649,7 +649,7 @@ Public Property dbID_PI_PassCutoffConfiguration() As Long
             oDLClientHistory.Result = ChecklistExecutionResult.dbResult
             oDLClientHistory.ActualNegativeAnswersCount = If(ChecklistExecutionResult.dbActualNegativeAnswersCount = 0, 0, ChecklistExecutionResult.dbActualNegativeAnswersCount)
             oDLClientHistory.AllowedNegativeAnswersCount = If(ChecklistExecutionResult.dbAllowedNegativeAnswersCount = 0, 0, ChecklistExecutionResult.dbAllowedNegativeAnswersCount)
-            oDLClientHistory.ID_PI_PassCutoffConfiguration = If(ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration = 0, Nothing, ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration)
+            oDLClientHistory.ID_PI_PassCutoffConfiguration = If(ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration = 0, CType(Nothing, Long?), ChecklistExecutionResult.dbID_PI_PassCutoffConfiguration)
             ' The other types are written through the Id-based update, so dbID must identify the
             ' existing row.
             lngCheckListExecutionID = DLChecklistExecutionResult.UpdateChecklistExecutionResultBasedOnId(oDLClientHistory)
