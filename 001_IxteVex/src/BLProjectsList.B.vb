@@ -50,6 +50,7 @@ Partial Public Class BLProjectsList
                    .VatPercentage = a.VATPercent,
                    .ParentAgnedamentorId = a.Parent_ScheduleId,
                    .ParentAgendmentorCode = (From pa In Context.DormeVelAgendamentors Where pa.AgendamentorId = a.Parent_ScheduleId Select pa.Code).FirstOrDefault(),
+                   .IsCloneInspection = a.ParentAgendamentorId IsNot Nothing,
                    .ProjectServiceID = If(a.ProjectServiceId, 0),
                    .ChecklistId = a.DormeVelProjectService.ServiceId,
                    .dbID_Establishment_InvoiceAddress = If(a.ID_Establishment_InvoiceAddress, PO.ID_Establishment_InvoiceAddress),

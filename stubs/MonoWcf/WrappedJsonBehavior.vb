@@ -45,7 +45,8 @@ Namespace MonoWcf
             For Each d As DispatchOperation In endpointDispatcher.DispatchRuntime.Operations
                 Dim od = endpoint.Contract.Operations.Find(d.Name)
                 Dim wi = od.Behaviors.Find(Of WebInvokeAttribute)()
-                Dim verb As String = If(wi IsNot Nothing, If(wi.Method, "POST"), "GET")
+                ' as on .NET: an operation with neither WebInvoke nor WebGet is a POST
+                Dim verb As String = If(wi IsNot Nothing, If(wi.Method, "POST"), If(od.Behaviors.Find(Of WebGetAttribute)() IsNot Nothing, "GET", "POST"))
                 Dim outMsg = od.Messages.FirstOrDefault(Function(m) m.Direction = MessageDirection.Output)
                 d.Invoker = New GuardInvoker(d.Invoker, verb, If(outMsg Is Nothing, 0, outMsg.Body.Parts.Count))
             Next
