@@ -12,15 +12,15 @@ SET search_path = dbo, public;
 -- may use PB (DormeVelProjectBasics), PO (DormeVelProjectObjects), AG (DormeVelAgendamentor), EN (PI_Entity),
 -- ES (PI_Establishment), EMP (inspector); @strSort names result columns; @commonFilter is searched in the codes,
 -- entity, object and inspector. Latest schedule first. Pages as bv_open_page (0 based; pageSize 0: all rows).
-CREATE OR REPLACE PROCEDURE dbo.usp_projectgrouplist(clientid int DEFAULT 0, userid int DEFAULT 0, commonfilter varchar DEFAULT NULL,
-    strwhere varchar DEFAULT NULL, strsort varchar DEFAULT NULL, strgroupby varchar DEFAULT NULL, pagesize int DEFAULT 0, pageindex int DEFAULT 0,
-    INOUT recordcount bigint DEFAULT NULL, INOUT result refcursor DEFAULT NULL)
+CREATE OR REPLACE PROCEDURE dbo.usp_projectgrouplist("clientId" int DEFAULT 0, "userId" int DEFAULT 0, "commonFilter" varchar DEFAULT NULL,
+    "strWhere" varchar DEFAULT NULL, "strSort" varchar DEFAULT NULL, "strGroupBy" varchar DEFAULT NULL, "pageSize" int DEFAULT 0, "pageIndex" int DEFAULT 0,
+    INOUT "recordCount" bigint DEFAULT NULL, INOUT result refcursor DEFAULT NULL)
 LANGUAGE plpgsql AS $$
 DECLARE
   cols text[] := ARRAY['hdn_ProjectId', 'hdn_ScheduleId', 'ProjectCode', 'InspectionCode', 'Entity', 'Object', 'Address', 'Product',
                        'ScheduleDate', 'Inspector', 'Status', 'Result'];
 BEGIN
-  SELECT p.result, p.recordcount INTO result, recordcount
+  SELECT p.result, p.recordcount INTO result, "recordCount"
     FROM public.bv_open_page(
       'SELECT PB.projectid AS "hdn_ProjectId", AG.agendamentorid AS "hdn_ScheduleId", CAST(PB.projectcode AS varchar) AS "ProjectCode", '
       || 'CAST(AG.code AS varchar) AS "InspectionCode", CAST(EN.name AS varchar) AS "Entity", '

@@ -42,14 +42,33 @@ Namespace TaskManager
         <DataMember()> Public Property ModifiedDate As Date?
     End Class
 
-    ''' <summary>The header of the tasks of an execution detail (GetTaskManagerHeader); no caller in the repository reads a member.</summary>
+    ''' <summary>The header of the tasks of an execution detail (GetTaskManagerHeader): the answer they were raised on and where.</summary>
     <DataContract()>
     Public Class TaskHeader
+        <DataMember()> Public Property ID_PI_ChecklistExecutionDetails As Long
+        <DataMember()> Public Property ScheduleId As Integer?
+        <DataMember()> Public Property ScheduleCode As String
+        <DataMember()> Public Property ProjectCode As String
+        <DataMember()> Public Property ChecklistName As String
+        <DataMember()> Public Property Question As String
+        <DataMember()> Public Property Answer As String
+        <DataMember()> Public Property Observations As String
+        <DataMember()> Public Property TaskCount As Integer
     End Class
 
-    ''' <summary>The task details of a project (GetProjectTaskDetailsById); no caller in the repository reads a member.</summary>
+    ''' <summary>A task of a project with the schedule and answer it was raised on (GetProjectTaskDetailsById).</summary>
     <DataContract()>
     Public Class ProjectTaskDetails
+        <DataMember()> Public Property TaskId As Long
+        <DataMember()> Public Property TaskTitle As String
+        <DataMember()> Public Property ID_TM_Status As Long?
+        <DataMember()> Public Property Status As String
+        <DataMember()> Public Property DueDate As Date?
+        <DataMember()> Public Property ScheduleId As Integer?
+        <DataMember()> Public Property ScheduleCode As String
+        <DataMember()> Public Property Question As String
+        <DataMember()> Public Property Answer As String
+        <DataMember()> Public Property DetailsCount As Integer
     End Class
 
 End Namespace

@@ -1,0 +1,186 @@
+' The JSON services of 003_CH (issue 12): the mobile app's V1 service (CH.ProInspectorJsonV1), the task manager
+' (CH.TaskManagerService), customer feedback (CH.Feedback) and the integration service (CH.Transactions), over the
+' business and data layers and the SQL Server stand-in.
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports Xunit
+
+<Collection("Database")>
+Public Class JsonServicesTests
+    Private ReadOnly cs As String
+
+    Public Sub New(db As DatabaseFixture)
+        cs = db.ConnectionString
+    End Sub
+
+    Private Function Insert(sql As String, ParamArray values As Object()) As Integer
+        Return CInt(Scalar(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", values))
+    End Function
+
+    Private Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql, con)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>The ids of a seeded inspection: client, inspector, entity, project, checklist, schedule.</summary>
+    Private Class Seed
+        Public Client, Inspector, Entity, Project, Checklist, Schedule As Integer
+        Public Code As String
+    End Class
+
+    ''' <summary>A client's project of one object with a schedule of a checklist, coded code, for an inspector.</summary>
+    Private Function NewSchedule(code As String) As Seed
+        Dim s As New Seed With {.Code = code}
+        If CInt(Scalar("SELECT COUNT(*) FROM DormeVelMastAgendamentorStatus WHERE AgendamentorStatusId = 4")) = 0 Then
+            Scalar("INSERT INTO DormeVelMastAgendamentorStatus (AgendamentorStatusId, Description) VALUES (4, 'Agendado')")
+        End If
+        s.Client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", "Client " & code)
+        s.Inspector = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, UserName, EmailId, RelgestAccess, IsTecnico, IsActive) VALUES (@p0, @p0, @p1, 0, 1, 1)", "Insp" & code, code & "@example.org")
+        Dim entityType = Insert("INSERT INTO PI_EntityType (Description, EntityType, CreatorUserId, CreationDate) VALUES ('Cliente', 'C', 1, GETDATE())")
+        s.Entity = Insert("INSERT INTO PI_Entity (Code, Name, NIF, ID_PI_EntityType, IsDeleted) VALUES (@p0, @p1, '500100200', @p2, 0)", code, "Entity " & code, entityType)
+        Dim establishment = Insert("INSERT INTO PI_Establishment (ID_PI_Entity, NameofEstablishment, Addresses, DoorNo, PostalCode, Location, InvoiceAddress, IsDeleted) " &
+                                   "VALUES (@p0, @p1, 'Rua Augusta', '12', '1100-053', 'Lisboa', 0, 0)", s.Entity, "Loja " & code)
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'PRD')", code)
+        s.Project = Insert("INSERT INTO DormeVelProjectBasics (ProjectShortName, ProjectCode, ClientId, EntityId_PI_Entity, PIServiceTypeID, IsTaxadeUrgencia, IsTraducao, IsRelatorioProjectLevel, IsDeleted, CreationDate) " &
+                           "VALUES (@p0, @p0, @p1, @p2, @p3, 0, 0, 0, 0, GETDATE())", code, s.Client, s.Entity, product)
+        Dim obj = Insert("INSERT INTO DormeVelProjectObjects (ProjectId, ObjectName, EstablishmentID, IsAddressInherited, IsRelatorioapplicable, RowNo, INS_DIS_COUNT, INS_NO_DISP_COUNT, REINS_DIS_COUNT, REINS_NO_DISP_COUNT, TOTAL_COUNT, IsDeleted) " &
+                         "VALUES (@p0, @p1, @p2, 0, 0, 1, 0, 0, 0, 0, 0, 0)", s.Project, "Object " & code, establishment)
+        s.Checklist = Insert("INSERT INTO DormeVelMastserviceType (ServiceType, Carga, IsAdminAccess, Is_SystemResponse, IS_Public, PIServiceTypeId) VALUES (@p0, 0, 0, 0, 0, @p1)", "Checklist " & code, product)
+        Dim service = Insert("INSERT INTO DormeVelProjectServices (ProjectObjectId, ServiceId, IsRelatorio, PracticeSchedule) VALUES (@p0, @p1, 0, 0)", obj, s.Checklist)
+        s.Schedule = Insert("INSERT INTO DormeVelAgendamentor (ProjectObjectId, ProjectId, ProjectServiceId, AgendamentorStatusId, Code, ScheduleDate, TechnicoId, Is_AdHoc, RowNo, IsDeleted) " &
+                            "VALUES (@p0, @p1, @p2, 4, @p3, @p4, @p5, 0, 1, 0)", obj, s.Project, service, code, Date.Today.AddHours(10), s.Inspector)
+        Return s
+    End Function
+
+    ''' <summary>A question of the checklist with one answer; the answer's id.</summary>
+    Private Function NewAnswer(s As Seed, question As String, answer As String) As Tuple(Of Long, Long)
+        Dim q = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Description, Type, IsActive, IsMultiLineObservation, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation) VALUES (@p0, @p1, 'Q', 1, 0, 0, 0, 0, 0)", s.Checklist, question)
+        Dim a = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Description, ParentId, Type, IsActive, IsMultiLineObservation, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation) VALUES (@p0, @p1, @p2, 'A', 1, 0, 0, 0, 0, 0)", s.Checklist, answer, q)
+        Return Tuple.Create(CLng(q), CLng(a))
+    End Function
+
+    Private Shared Function Code(prefix As String) As String
+        Return prefix & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    <Fact>
+    Public Sub V1_GetInspections_AnswersAJsonPostWithThePageAndTheRecordCount()
+        Dim s = NewSchedule(Code("V"))
+        NewSchedule(Code("V"))
+        Dim listener As New TcpListener(IPAddress.Loopback, 0)
+        listener.Start()
+        Dim baseAddress As New Uri("http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/")
+        listener.Stop()
+        Dim host = CH.Program.OpenHost(GetType(CH.ProInspectorJsonV1), baseAddress)
+        Try
+            Dim req = CType(WebRequest.Create(New Uri(baseAddress, "CH/ProInspectorJsonV1.svc/GetInspections")), HttpWebRequest)
+            req.Method = "POST"
+            req.ContentType = "application/json"
+            Dim body = Encoding.UTF8.GetBytes("{""clientId"":" & s.Client & ",""languageId"":1,""verticalId"":0,""userID"":" & s.Inspector & ",""inspectorID"":" & s.Inspector &
+                                              ",""entityID"":0,""establishmentID"":0,""pageSize"":20,""pageIndex"":0,""recordCount"":0,""inspectionFilters"":{""CommonFilter"":""Entity""}}")
+            Using st = req.GetRequestStream()
+                st.Write(body, 0, body.Length)
+            End Using
+            Dim reply As String
+            Using resp = CType(req.GetResponse(), HttpWebResponse), r As New StreamReader(resp.GetResponseStream())
+                Assert.Equal(HttpStatusCode.OK, resp.StatusCode)
+                reply = r.ReadToEnd()
+            End Using
+            ' The client's inspection of the inspector, and only it: its row (a JSON text in the result) and the count beside it.
+            Assert.EndsWith(",""recordCount"":1}", reply)
+            Dim rows = reply.Replace("\""", """")
+            Assert.Contains("""InspectionCode"":""" & s.Code & """", rows)
+            Assert.Contains("""Inspector"":""Insp" & s.Code & """", rows)
+        Finally
+            host.Abort()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Tasks_ATaskSavedWithAnEntryAndImage_IsReadBackOnItsSchedule()
+        Dim s = NewSchedule(Code("T"))
+        Dim answer = NewAnswer(s, "Extintor acessível?", "Não")
+        Dim execution = Insert("INSERT INTO PI_ChecklistExecution (ProjectServiceID_DormeVelProjectServices, ProjectID_DormeVelProjectBasics, ServiceTypeID_DormeVelMastServiceType, AgendamentorId_DormeVelAgendamentor, IsArchive) " &
+                               "SELECT ProjectServiceId, ProjectId, @p1, AgendamentorId, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", s.Schedule, s.Checklist)
+        Dim detail = Insert("INSERT INTO PI_ChecklistExecutionDetails (ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID_PI_ChecklistConfiguration, ID_PI_ChecklistExecution) " &
+                            "SELECT ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, @p1, ID FROM PI_ChecklistExecution WHERE ID = @p0", execution, answer.Item2)
+        Dim service As New CH.TaskManagerService
+        Dim image = Convert.ToBase64String({1, 2, 3, 4})
+        Dim saved = service.SaveTaskManager(s.Inspector, New TaskManager.Task With {.TaskTitle = "Repor extintor", .ID_PI_ChecklistExecutionDetails = detail, .Priority = "H", .DueDate = Date.Today.AddDays(7)},
+                                            New TaskManager.TaskDetails With {.Description = "Extintor em falta", .ImageName = "foto.jpg"}, image)
+        Assert.True(saved.ID > 0)
+        Assert.Equal(CLng(s.Inspector), saved.CreateUserId)
+
+        Dim count As Integer
+        Dim tasks = service.GetTaskListByScheduleId(s.Client, 1, 0, s.Schedule, 0, "extintor", 10, 0, count)
+        Assert.Equal(1, count)
+        Dim task = tasks.Single()
+        Assert.Equal(saved.ID, task.ID)
+        Assert.Equal("H", task.Priority)
+        Assert.Equal(CLng(s.Entity), task.EntityId)
+        Dim entry = task.TaskDetails.Single()
+        Assert.Equal("Extintor em falta", entry.Description)
+        Assert.Equal(entry.ID & "_foto.jpg", entry.ImageID)
+        Assert.Equal(New Byte() {1, 2, 3, 4}, File.ReadAllBytes(IxteVex.BLFile.GetFilePath(entry.ImageID, IxteVex.BLFile.FileType.TaskManagerImages)))
+        ' The answer counts its task, and no longer once the task is deleted.
+        Assert.Equal(1, CInt(Scalar("SELECT TaskCount FROM PI_ChecklistExecutionDetails WHERE ID = @p0", detail)))
+        Assert.True(service.DeleteTaskById(saved.ID))
+        Assert.Equal(0, CInt(Scalar("SELECT TaskCount FROM PI_ChecklistExecutionDetails WHERE ID = @p0", detail)))
+        Assert.Empty(service.GetTaskListByScheduleId(s.Client, 1, 0, s.Schedule, 0, Nothing, 10, 0, count))
+    End Sub
+
+    <Fact>
+    Public Sub Feedback_CreatedForAScheduleCode_TakesAnswersThroughItsLink()
+        Dim s = NewSchedule(Code("F"))
+        Dim answer = NewAnswer(s, "Como avalia o serviço?", "Bom")
+        Dim service As New CH.Feedback
+        Dim guid As String = Nothing, url As String = Nothing, checklistName As String = Nothing
+        Dim checklistId As Integer
+        Assert.False(service.CreateFeedback("NOSUCH" & s.Code, s.Inspector, s.Client, guid, checklistId, checklistName, url))
+        Assert.True(service.CreateFeedback(s.Code, s.Inspector, s.Client, guid, checklistId, checklistName, url))
+        Assert.Equal(s.Checklist, checklistId)
+        Assert.Equal("Checklist " & s.Code, checklistName)
+        Assert.EndsWith("Feedback?guid=" & guid, url)
+        ' The same schedule keeps its link.
+        Dim again As String = Nothing
+        service.CreateFeedback(s.Code, s.Inspector, s.Client, again, checklistId, checklistName, url)
+        Assert.Equal(guid, again)
+
+        Dim id = service.SaveFeedback(guid, answer.Item1, answer.Item2, s.Inspector, checklistId, "Muito atencioso")
+        Assert.True(id.HasValue AndAlso id.Value > 0)
+        Assert.Null(service.SaveFeedback(System.Guid.NewGuid().ToString(), answer.Item1, answer.Item2, s.Inspector, checklistId, "x"))
+        Dim details = service.FeedbackDetails(s.Code)
+        Assert.Contains("""AgendamentorGuid"":""" & guid & """", details)
+        Assert.Contains("""Question"":""Como avalia o serviço?""", details)
+        Assert.Contains("""Answer"":""Bom""", details)
+        Assert.Contains("""FreeText"":""Muito atencioso""", details)
+    End Sub
+
+    <Fact>
+    Public Sub Transactions_ReadsTheClientsScheduleAndSavesAnEntityItReadsBack()
+        Dim s = NewSchedule(Code("R"))
+        Dim service As New CH.Transactions
+        Dim schedule = service.GetScheduleDetailsById(s.Schedule, s.Client)
+        Assert.Equal(s.Code, schedule.Code)
+        Assert.Equal(s.Checklist, schedule.ChecklistId)
+        Assert.Equal(s.Inspector, schedule.TechnicoId)
+        Assert.Null(service.GetScheduleDetailsById(s.Schedule, s.Client + 1))
+
+        ' An outside system's new customer goes through the inspection save and reads back under its id.
+        Dim typeId = service.GetEntityDetailsById(s.Entity).EntityTypeId
+        Dim saved = service.SaveEntity(s.Inspector, s.Client, 0, 1, New PI.Entity.Transactions.Entity With {.Name = "Nova " & s.Code, .NIF = "501964843", .EntityTypeId = typeId, .Location = "Porto"})
+        Assert.True(saved.IsSuccess, saved.Message)
+        Dim entity = service.GetEntityDetailsById(saved.ID)
+        Assert.Equal("Nova " & s.Code, entity.Name)
+        Assert.Equal("501964843", entity.NIF)
+        Assert.Equal("Porto", entity.Location)
+    End Sub
+End Class
