@@ -471,11 +471,7 @@ Namespace CH
         End Function
 
         Public Function GetNIFValid(ByVal NIF As String) As Boolean Implements CH.ServiceContract.IChecklistBasicBinding.GetNIFValid
-            ' BLNIFService is a SOAP client (SoapHttpClientProtocol). ValidNIF reads none of its state, so it runs on
-            ' an instance made without the client's constructor, which on Mono swaps the process's configuration for
-            ' System.Web's (appSettings then read empty); made by name, App needs no System.Web.Services reference.
-            Dim nifService As Object = System.Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(BLEstablishment).Assembly.GetType("IxteVex.BLNIFService"))
-            Return nifService.ValidNIF(NIF)
+            Return New BLNIFService().ValidNIF(NIF)
         End Function
 
         Public Function GetAllPIServiceTypes(ByVal enterpriseId As Integer) As List(Of BLPIServiceTypes) Implements CH.ServiceContract.IChecklistBasicBinding.GetAllPIServiceTypes

@@ -14,8 +14,9 @@ Namespace CH
     ''' minute; runs until SIGTERM or Ctrl-C.
     ''' A service class is any class here that implements a [ServiceContract] interface; it listens at
     ''' its namespace and name: CH.Configuration at /CH/Configuration.svc, TELTATRA.ChecklistProcess at
-    ''' /TELTATRA/ChecklistProcess.svc. A contract whose every operation carries WebInvoke or WebGet is
-    ''' served as wrapped JSON on webHttpBinding, any other as SOAP on basicHttpBinding with metadata (?wsdl).
+    ''' /TELTATRA/ChecklistProcess.svc. A contract most of whose operations carry WebInvoke or WebGet is
+    ''' served as wrapped JSON on webHttpBinding (IProInspectorJson has two without), any other as SOAP on
+    ''' basicHttpBinding with metadata (?wsdl).
     ''' </summary>
     Public Module Program
 
@@ -61,7 +62,7 @@ Namespace CH
             Dim host As New ServiceHost(serviceType, New Uri(baseAddress, serviceType.FullName.Replace(".", "/") & ".svc"))
             For Each contract In Contracts(serviceType)
                 Dim operations = contract.GetMethods().Where(Function(m) m.IsDefined(GetType(OperationContractAttribute), False))
-                If operations.All(Function(m) m.IsDefined(GetType(WebInvokeAttribute), False) OrElse m.IsDefined(GetType(WebGetAttribute), False)) Then
+                If operations.Count(Function(m) m.IsDefined(GetType(WebInvokeAttribute), False) OrElse m.IsDefined(GetType(WebGetAttribute), False)) * 2 > operations.Count() Then
                     Dim ep = host.AddServiceEndpoint(contract, MonoWcf.ContentTypeGuard.Apply(New WebHttpBinding() With {.MaxReceivedMessageSize = Integer.MaxValue, .ReaderQuotas = XmlDictionaryReaderQuotas.Max}), "")
                     ep.Behaviors.Add(New MonoWcf.WrappedJsonBehavior())
                 Else

@@ -1,0 +1,243 @@
+' The mobile app's JSON service (003_CH CH.ProInspectorJson), the operations of ProInspectorJson.2.vb, over the
+' business layer and the SQL Server stand-in: entities, objects and attribute families, projects and schedules,
+' contacts, task workflow, assets, lookups and internal tables, notifications, and an invoice address through a
+' JSON POST as App.exe serves it.
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports IxteVex
+Imports PI.Entity
+Imports Xunit
+
+<Collection("Database")>
+Public Class ProInspectorJson2ServiceTests
+    Private ReadOnly cs As String
+    Private ReadOnly service As New CH.ProInspectorJson()
+
+    Public Sub New(db As DatabaseFixture)
+        cs = db.ConnectionString
+    End Sub
+
+    Private Function Insert(sql As String, ParamArray values As Object()) As Integer
+        Return CInt(Scalar(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", values))
+    End Function
+
+    Private Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql, con)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function Code() As String
+        Return "K" & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    Private Shared Function Values(ParamArray pairs As String()) As List(Of CustomDictionary)
+        Return Enumerable.Range(0, pairs.Length \ 2).Select(Function(i) New CustomDictionary With {.Key = pairs(2 * i), .Value = pairs(2 * i + 1)}).ToList()
+    End Function
+
+    Private Function NewEntity(name As String) As Long
+        Dim entityType = Insert("INSERT INTO PI_EntityType (Description, EntityType, CreatorUserId, CreationDate) VALUES ('Cliente', 'C', 1, GETDATE())")
+        Return Insert("INSERT INTO PI_Entity (Code, Name, NIF, ID_PI_EntityType, IsDeleted) VALUES (@p0, @p1, '500100200', @p2, 0)", Code(), name, entityType)
+    End Function
+
+    Private Function NewObject(entityId As Long, name As String) As Long
+        Return Insert("INSERT INTO PI_Establishment (ID_PI_Entity, NameofEstablishment, Addresses, PostalCode, Location, InvoiceAddress, IsDeleted, CreationDate) VALUES (@p0, @p1, 'Rua 1', '4000-001', 'Porto', 0, 0, GETDATE())", entityId, name)
+    End Function
+
+    ''' <summary>A project of a new entity and object with a checklist ordered, and a schedule of it for the technician today.</summary>
+    Private Function NewSchedule(technicianId As Integer, ByRef objectId As Long, ByRef entityId As Long) As Integer
+        Dim c = Code()
+        entityId = NewEntity("Entity " & c)
+        objectId = NewObject(entityId, "Object " & c)
+        Dim checklist = Insert("INSERT INTO DormeVelMastserviceType (ServiceType, Carga, IsAdminAccess, Is_SystemResponse, IS_Public) VALUES (@p0, 0, 0, 0, 0)", c)
+        Dim project = Insert("INSERT INTO DormeVelProjectBasics (ProjectName, ProjectShortName, ProjectCode, EntityId_PI_Entity, IsTaxadeUrgencia, IsTraducao, IsRelatorioProjectLevel, IsDeleted) VALUES (@p0, @p0, @p0, @p1, 0, 0, 0, 0)", "Project " & c, entityId)
+        Dim projectObject = Insert("INSERT INTO DormeVelProjectObjects (ProjectId, ObjectName, EstablishmentID, Code, IsAddressInherited, IsRelatorioapplicable, RowNo, INS_DIS_COUNT, INS_NO_DISP_COUNT, REINS_DIS_COUNT, REINS_NO_DISP_COUNT, TOTAL_COUNT, IsDeleted) " &
+                                   "VALUES (@p0, @p1, @p2, @p3, 0, 0, 1, 0, 0, 0, 0, 0, 0)", project, "Object " & c, objectId, c)
+        Dim projectService = Insert("INSERT INTO DormeVelProjectServices (ProjectObjectId, ServiceId, IsRelatorio, PracticeSchedule) VALUES (@p0, @p1, 0, 0)", projectObject, checklist)
+        For Each status In {1, 4}
+            Scalar("INSERT INTO DormeVelMastAgendamentorStatus (AgendamentorStatusId, Description) SELECT @p0, 'Estado' WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastAgendamentorStatus WHERE AgendamentorStatusId = @p0)", status)
+        Next
+        Return Insert("INSERT INTO DormeVelAgendamentor (ProjectObjectId, ProjectId, ProjectServiceId, AgendamentorStatusId, Code, ReferenceNumber, ScheduleDate, TechnicoId, Price, Is_AdHoc, RowNo, IsDeleted) " &
+                      "VALUES (@p0, @p1, @p2, 4, @p3, @p3, @p4, @p5, 40, 0, 1, 0)", projectObject, project, projectService, c, Date.Today, technicianId)
+    End Function
+
+    Private Function NewTechnician() As Integer
+        Return Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, UserName, EmailId, RelGestAccess, IsTecnico, IsActive, MaximumCarga) VALUES (@p0, @p0, 'tecnico@localhost', 0, 1, 1, 0)", Code())
+    End Function
+
+    ''' <summary>A POST of a JSON body to the service as App.exe's start opens it on a free port; answers the status and body.</summary>
+    Private Shared Function Post(path As String, json As String) As Tuple(Of HttpStatusCode, String)
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim baseAddress As New Uri("http://127.0.0.1:" & CType(l.LocalEndpoint, IPEndPoint).Port & "/")
+        l.Stop()
+        Dim host = CH.Program.OpenHost(GetType(CH.ProInspectorJson), baseAddress)
+        Try
+            Dim req = CType(WebRequest.Create(New Uri(baseAddress, "CH/ProInspectorJson.svc/" & path)), HttpWebRequest)
+            req.Method = "POST"
+            req.ContentType = "application/json"
+            Dim bytes = Encoding.UTF8.GetBytes(json)
+            Using s = req.GetRequestStream()
+                s.Write(bytes, 0, bytes.Length)
+            End Using
+            Try
+                Using resp = CType(req.GetResponse(), HttpWebResponse), r As New StreamReader(resp.GetResponseStream())
+                    Return Tuple.Create(resp.StatusCode, r.ReadToEnd())
+                End Using
+            Catch ex As WebException When ex.Response IsNot Nothing
+                Using resp = CType(ex.Response, HttpWebResponse), r As New StreamReader(resp.GetResponseStream())
+                    Return Tuple.Create(resp.StatusCode, r.ReadToEnd())
+                End Using
+            End Try
+        Finally
+            host.Abort()
+        End Try
+    End Function
+
+    <Fact>
+    Public Sub EntitiesAndObjects_AreSavedFromTheAppsValues_ReadBack_Listed_AndDeleted()
+        Dim c = Code()
+        Dim entityType = Insert("INSERT INTO PI_EntityType (Description, EntityType, CreatorUserId, CreationDate) VALUES ('Cliente', 'C', 1, GETDATE())")
+        Dim entityId = service.SaveEntity(0, 0, 0, 1, BLLookupItems.LookupTypes.Entity, Values("Code", c, "Name", "Entity " & c, "NIF", "501234567", "ID_PI_EntityType", entityType.ToString()))
+        Assert.True(entityId > 0)
+        Assert.Equal("Entity " & c, service.GetEntitybyId(0, 0, 0, BLLookupItems.LookupTypes.Entity, entityId)("Name"))
+        ' An update changes only the values sent.
+        service.SaveEntity(0, 0, 0, 1, BLLookupItems.LookupTypes.Entity, Values("ID", entityId.ToString(), "Telephone", "220000000"))
+        Dim entity = service.GetEntitybyId(0, 0, 0, BLLookupItems.LookupTypes.Entity, entityId)
+        Assert.Equal("220000000", entity("Telephone"))
+        Assert.Equal("501234567", entity("NIF"))
+
+        Dim objectId = service.SaveObject(0, 0, 0, 1, Values("ID_PI_Entity", entityId.ToString(), "NameofEstablishment", "Object " & c, "Addresses", "Rua 2"), BLLookupItems.LookupTypes.Objects)
+        Assert.Equal("Rua 2", service.GetObjectbyId(0, 0, 0, 0, objectId, 0)("Addresses"))
+        Dim count As Long
+        Dim page = service.GetAllObjectNew(0, 0, 0, 0, entityId, 0, "", "", Nothing, 10, 0, count)
+        Assert.Equal(1, count)
+        Assert.Contains("Object " & c, page)
+        Assert.Contains("Entity " & c, service.GetAllEntity(0, 0, 0, 0, "dbCode == """ & c & """", 10, 0, count))
+        Assert.Equal(1, count)
+        Assert.Contains(service.GetAttributeFamily(0, 0, 0, BLLookupItems.LookupTypes.Objects).Attributes, Function(a) a.ColumnName = "NameofEstablishment")
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsAndSchedules_SaveWithTheirCodes_AndTheInspectionListsFilter()
+        Dim technician = NewTechnician()
+        Dim objectId, entityId As Long
+        Dim scheduleId = NewSchedule(technician, objectId, entityId)
+        Dim scheduleCode = service.GetSchedulebyId(scheduleId, 0).Code
+
+        Dim count As Long
+        Dim list = service.GetAllInspectionsList(0, 0, 0, Nothing, 0, 10, 0, objectId, count)
+        Assert.Equal(1, count)
+        Assert.Contains(scheduleCode, list)
+        ' Closed inspections are listed only when asked.
+        Scalar("UPDATE DormeVelAgendamentor SET ClosedDate = GETDATE() WHERE AgendamentorId = @p0", scheduleId)
+        service.GetAllInspectionsList(0, 0, 0, Nothing, 0, 10, 0, objectId, count)
+        Assert.Equal(0, count)
+        service.GetAllInspectionsList(0, 0, 0, Nothing, 1, 10, 0, objectId, count)
+        Assert.Equal(1, count)
+
+        ' A new schedule of the same project object gets the next code of the object.
+        Dim first = service.GetSchedulebyId(scheduleId, 0)
+        Dim newCode As String = Nothing
+        Dim newId = service.SaveSchedule(0, 0, 0, New Schedule With {.ProjectId = first.ProjectId, .ProjectObjectId = first.ProjectObjectId, .ChecklistId = first.ChecklistId,
+                                                                     .TechnicoId = technician, .ScheduleDate = Date.Today.AddDays(7)}, newCode)
+        Assert.True(newId > scheduleId)
+        Assert.EndsWith("-02", newCode)
+        Assert.Equal(first.ProjectServiceId, service.GetSchedulebyId(newId, 0).ProjectServiceId)
+        Assert.Equal(first.ProjectId, service.GetProjectbyId(first.ProjectId.Value, 0).ProjectId)
+    End Sub
+
+    <Fact>
+    Public Sub Contacts_TheNewMainContactIsTheOneAnInspectionGets()
+        Dim entityId = NewEntity("Entity " & Code())
+        Dim objectId = NewObject(entityId, "Object")
+        Dim first = service.SaveContacts(New Contacts With {.ContactName = "Ana", .Role = "Gerente", .ParentID = objectId, .Type = "E", .IsMainContact = True})
+        Dim second = service.SaveContacts(New Contacts With {.ContactName = "Rui", .Role = "Tecnico", .ParentID = objectId, .Type = "E", .IsMainContact = True})
+        Assert.Equal(second, service.GetContactbyParentId(objectId, "E").ID)
+        Assert.False(service.GetContactListByParentId(objectId, "E").Single(Function(a) a.ID = first).IsMainContact.GetValueOrDefault())
+        Assert.Equal("Rui", service.GetContactForInspection(0, objectId, entityId, 0).dbContactName)
+    End Sub
+
+    <Fact>
+    Public Sub TaskWorkflow_StepsThroughTheStatusesInOrder_FromTheTasksOwn()
+        Dim first = Insert("INSERT INTO TM_Status (Description) VALUES (@p0)", Code())
+        Dim second = Insert("INSERT INTO TM_Status (Description) VALUES (@p0)", Code())
+        Dim owner = NewTechnician()
+        Dim task = Insert("INSERT INTO TM_Task (TaskTitle, ID_TM_Status, ID_User_Internal_Owner) VALUES ('Extintor', @p0, @p1)", second, owner)
+        Dim steps = service.GetTaskWorflowExecutionByUserId(task, owner)
+        Dim own = steps.Single(Function(a) a.IsCurrent)
+        Assert.Equal(second, own.StatusId)
+        Assert.Equal(CType(second, Long?), steps.Single(Function(a) a.StatusId = first).NextStatusId)
+        Assert.True(own.IsAllowed)
+        Assert.False(service.GetTaskWorflowExecutionByUserId(task, NewTechnician()).First().IsAllowed)
+    End Sub
+
+    <Fact>
+    Public Sub Assets_AreAddedUnderTheScheduledObject_AndMove()
+        Dim objectId, entityId As Long
+        Dim scheduleId = NewSchedule(NewTechnician(), objectId, entityId)
+        Dim assetId = service.SaveInspectionAsset(0, 0, 0, 1, New InspectionAssets With {.ScheduleId = scheduleId, .AssetCode = "EXT-1", .AssetDescription = "Extintor"})
+        Dim asset = service.GetInspectionAssets(0, 0, 0, 1, scheduleId).Single()
+        Assert.Equal(assetId, asset.AssetId)
+        Assert.Equal("P", asset.Status)
+        Assert.Equal(objectId, service.GetCurrentLocation(CInt(assetId)).ToParentId)
+
+        Dim other = NewObject(entityId, "Armazem")
+        service.SaveTransfer(New Transfers With {.EstablishmentId = assetId, .ToParentId = other, .UserId = 1})
+        Assert.Equal("Armazem", service.GetCurrentLocation(CInt(assetId)).ToParentName)
+        Assert.Empty(service.GetInspectionAssets(0, 0, 0, 1, scheduleId))
+    End Sub
+
+    <Fact>
+    Public Sub LookupsAndInternalTables_PageTheValuesOfAMaster()
+        Dim master = CInt(Scalar("SELECT COALESCE(MAX(ID), 0) + 1 FROM PI_LookupMaster"))
+        Scalar("INSERT INTO PI_LookupMaster (ID, Description) VALUES (@p0, @p1)", master, Code())
+        For Each v In {"Azul", "Verde", "Amarelo"}
+            Insert("INSERT INTO PI_LookupValues (ID_PI_LookupMaster, Description) VALUES (@p0, @p1)", master, v)
+        Next
+        Assert.Equal({"Amarelo", "Azul", "Verde"}, service.GetLookUpDataItem(master).Select(Function(a) a.Description).OrderBy(Function(a) a).ToArray())
+        Dim count As Long
+        Dim page = service.GetAllInternalTablesByMasterID(0, 0, 0, "az", 1, 0, master, count)
+        Assert.Equal(1, count)
+        Assert.Equal("Azul", page.Single().Description)
+        Assert.Equal(2, service.GetAllInternalTablesByMasterID(0, 0, 0, Nothing, 2, 1, master, count).Count)
+        Assert.Equal(3, count)
+        Dim values = service.GetAllDynamicInternalTableValues(0, 0, 0, 0, master, 0, "ver", 10, 0, count)
+        Assert.Equal("Verde", values.Single().Description)
+        Assert.Equal("Verde", service.GetInternalTableValuebyId(values.Single().Value).Description)
+    End Sub
+
+    <Fact>
+    Public Sub Notifications_AreListed_WithTheUnreadCount()
+        Dim user = NewTechnician()
+        Dim read = Insert("INSERT INTO PI_Notifications (EmployeeId, Message, Status, CreatorUserId, CreationDate, IsSystemNotification) VALUES (@p0, 'Nova inspeccao', 'N', 1, GETDATE(), 0)", user)
+        Insert("INSERT INTO PI_Notifications (EmployeeId, Message, Status, CreatorUserId, CreationDate, IsSystemNotification) VALUES (@p0, 'Relatorio', 'N', 1, GETDATE(), 0)", user)
+        Dim count, unread As Integer
+        Assert.Equal(2, service.GetAllNotificationListV3(0, 0, user, "", "", Nothing, 0, 10, count, unread).Count)
+        Assert.Equal(2, unread)
+        service.UpdateNotification(read)
+        service.GetAllNotificationListV3(0, 0, user, "", "", Nothing, 0, 10, count, unread)
+        Assert.Equal(1, unread)
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceAddress_ThroughAJsonPost_IsSavedAndTheScheduleInvoicedToIt()
+        Dim objectId, entityId As Long
+        Dim scheduleId = NewSchedule(NewTechnician(), objectId, entityId)
+        Dim body = "{""clientId"":0,""verticalId"":0,""languageId"":0,""userId"":1,""scheduleId"":" & scheduleId & ",""objectId"":" & objectId & ",""changeInvoiceAddress"":1," &
+                   """lstInvoiceEntity"":[],""lstInvoiceObject"":[{""Key"":""ID_PI_Entity"",""Value"":""" & entityId & """},{""Key"":""NameofEstablishment"",""Value"":""Faturacao""}],""invoiceObjectId"":0}"
+        Dim r = Post("SaveInvoiceObjectAddress", body)
+        Assert.Equal(HttpStatusCode.OK, r.Item1)
+        Dim invoiceObjectId = CLng(Scalar("SELECT ID_Establishment_InvoiceAddress FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", scheduleId))
+        Assert.Equal("{""SaveInvoiceObjectAddressResult"":true,""invoiceObjectId"":" & invoiceObjectId & "}", r.Item2)
+        Assert.Equal("Faturacao", Scalar("SELECT NameofEstablishment FROM PI_Establishment WHERE ID = @p0 AND InvoiceAddress = 1", invoiceObjectId))
+    End Sub
+
+End Class
