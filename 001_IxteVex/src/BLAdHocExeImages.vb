@@ -47,12 +47,12 @@ Public Class BLAdHocExeImages
         strFileName = String.Format("{0}_{1}.png", InsertedID, pImageDetails.dbID_PI_AdHocExecution)
         ' Bytes are cleared before the follow-up update, so that update saves the row without
         ' uploading the file a second time.
-        If objFile.UploadFile(pImageDetails.dbFileBytes, strFileName, 3) = 0 Then
+        If objFile.UploadFile(pImageDetails.dbFileBytes, strFileName, 3) <> 0 Then
             pImageDetails.dbID = InsertedID
             pImageDetails.dbFileBytes = Nothing
             UpdateAdHocExecutionImage(pImageDetails)
         End If
-        ' The inserted ID is returned whether or not the upload returned 0.
+        ' The inserted ID is returned whether or not the upload succeeded.
         Return InsertedID
     End Function
     ''' <summary>

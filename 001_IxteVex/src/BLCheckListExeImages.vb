@@ -42,7 +42,7 @@ Public Class BLCheckListExeImages
     Public Property dbDocumentName As String = String.Empty
 
     <Runtime.Serialization.DataMember()>
-    Public Property dbUploadDocumentTo As String = String.Empty
+    Public Property dbUploadDocumentTo As String
 
     <Runtime.Serialization.DataMember()>
     Public Property dbIsResponseImage As Boolean? = False

@@ -237,7 +237,7 @@ Public Class BLClients
     Private _dbURL As String
     Private _dbID_PI_Currency As Nullable(Of Long)
     Private _dbEnableSSO As Nullable(Of Boolean)
-    Private _dbAPIIntegrationRequired As Boolean
+    Private _dbAPIIntegrationRequired As Nullable(Of Boolean)
 
 #End Region
 

@@ -37,7 +37,7 @@ Partial Public Class BLTransaction
             End If
             If pTransaction.dbAgendamentorId_DormeVelAgendamentor > 0 Then
                 If pTransaction.dbID_PI_ChecklistExecution Is Nothing Then
-                    transactionTypeId = (From CE In context.PI_ChecklistExecutions Where CE.AgendamentorId_DormeVelAgendamentor = pTransaction.dbAgendamentorId_DormeVelAgendamentor Select CE.ID).FirstOrDefault
+                    transactionTypeId = (From CE In context.PI_ChecklistExecutions Where CE.AgendamentorId_DormeVelAgendamentor = pTransaction.dbAgendamentorId_DormeVelAgendamentor Select CType(CE.ID, Long?)).FirstOrDefault
                     pTransaction.dbID_PI_ChecklistExecution = transactionTypeId
                 End If
             End If

@@ -79,8 +79,8 @@ Partial Public Class BLTransaction
                     q = q.Where(Function(a) a.Code = tranactionCode)
                 End If
 
-                objBLCurrentAccountAmounts.InspectionTotalAmount = q.Select(Function(a) a.TransactionValue).Sum()
-                objBLCurrentAccountAmounts.PaidTotalAmount = q.Select(Function(a) a.PaidValue).Sum()
+                objBLCurrentAccountAmounts.InspectionTotalAmount = q.Select(Function(a) CType(a.TransactionValue, Decimal?)).Sum()
+                objBLCurrentAccountAmounts.PaidTotalAmount = q.Select(Function(a) CType(a.PaidValue, Decimal?)).Sum()
                 ' A null sum (no matching rows) counts as 0 here.
                 objBLCurrentAccountAmounts.BalanceTotalAmount = (objBLCurrentAccountAmounts.InspectionTotalAmount.GetValueOrDefault(0) - objBLCurrentAccountAmounts.PaidTotalAmount.GetValueOrDefault(0))
                 ' Overpayment is never shown as a negative balance. For example, inspection 500

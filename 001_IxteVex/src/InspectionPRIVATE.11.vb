@@ -42,7 +42,8 @@ Partial Public MustInherit Class InspectionPRIVATE
             .dbSupplierNo = pData.dbProjectSupplierNo,
             .dbServiceNo = pData.dbProjectServiceNo,
             .dbERP_Code = pData.dbERP_Code,
-            .dbSource = pData.dbSource}
+            .dbSource = pData.dbSource,
+            .dbAgendamentorStatusId = 4}
 
         If pData.dbScheduleID = 0 Then
             ' InsertAgendamentorNew finds the project service by the checklist (service type).
