@@ -44,6 +44,31 @@ Public Module TestDatabase
         End Get
     End Property
 
+    ''' <summary>Runs T-SQL through the stand-in with the values as @p0, @p1 ... (Nothing as NULL); its first value.</summary>
+    Public Function Scalar(sql As String, ParamArray values As Object()) As Object
+        Using con As New SqlConnection(ConnectionString), cmd As New SqlCommand(sql, con)
+            For i = 0 To values.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    ''' <summary>Inserts a row (as Scalar) and returns its identity.</summary>
+    Public Function Insert(sql As String, ParamArray values As Object()) As Integer
+        Return CInt(Scalar(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", values))
+    End Function
+
+    ''' <summary>A TCP port on 127.0.0.1 that is free now.</summary>
+    Public Function FreePort() As Integer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Return port
+    End Function
+
     ''' <summary>Runs SQL (PostgreSQL's dialect) on the test database directly, e.g. to define a procedure.</summary>
     Public Sub ExecutePostgres(sql As String)
         Dim unused = ConnectionString

@@ -10,25 +10,6 @@ Imports Xunit
 
 <Collection("Database")>
 Public Class JsonServicesTests
-    Private ReadOnly cs As String
-
-    Public Sub New(db As DatabaseFixture)
-        cs = db.ConnectionString
-    End Sub
-
-    Private Function Insert(sql As String, ParamArray values As Object()) As Integer
-        Return CInt(Scalar(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", values))
-    End Function
-
-    Private Function Scalar(sql As String, ParamArray values As Object()) As Object
-        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>The ids of a seeded inspection: client, inspector, entity, project, checklist, schedule.</summary>
     Private Class Seed

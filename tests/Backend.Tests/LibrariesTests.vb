@@ -196,14 +196,6 @@ Public Class LibrariesTests
         End Using
     End Sub
 
-    Private Shared Function FreePort() As Integer
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port As Integer = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Return port
-    End Function
-
     ''' <summary>
     ''' Starts stubs/Notifications on the address of the SMSGatewayURL setting, writing to outbox;
     ''' disposing it stops the process. The repository is found above the test assembly, or from

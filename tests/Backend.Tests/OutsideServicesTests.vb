@@ -71,12 +71,4 @@ Public Class OutsideServicesTests
         Return number
     End Function
 
-    Private Shared Function FreePort() As Integer
-        Dim probe As New TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Return port
-    End Function
-
 End Class

@@ -12,26 +12,7 @@ Imports Xunit
 
 <Collection("Database")>
 Public Class ProInspectorJsonServiceTests
-    Private ReadOnly cs As String
     Private ReadOnly service As New CH.ProInspectorJson()
-
-    Public Sub New(db As DatabaseFixture)
-        cs = db.ConnectionString
-    End Sub
-
-    Private Function Insert(sql As String, ParamArray values As Object()) As Integer
-        Return CInt(Scalar(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", values))
-    End Function
-
-    Private Function Scalar(sql As String, ParamArray values As Object()) As Object
-        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     Private Shared Function Code() As String
         Return "J" & Guid.NewGuid().ToString("N").Substring(0, 8)

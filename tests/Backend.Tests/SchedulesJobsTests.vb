@@ -16,19 +16,6 @@ Public Class SchedulesJobsTests
     End Sub
 
     ''' <summary>Runs an INSERT (T-SQL) and returns the new row's identity.</summary>
-    Private Function Insert(sql As String, ParamArray values As Object()) As Integer
-        Return CInt(Scalar(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", values))
-    End Function
-
-    Private Function Scalar(sql As String, ParamArray values As Object()) As Object
-        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>A customer establishment of product productId with a schedule (no execution yet) on scheduleDate.</summary>
     Private Function NewSchedule(code As String, productId As Integer, technicianId As Integer?, scheduleDate As Date) As Integer

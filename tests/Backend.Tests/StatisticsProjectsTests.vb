@@ -13,15 +13,6 @@ Public Class StatisticsProjectsTests
     End Sub
 
     ''' <summary>Runs an INSERT (T-SQL) and returns the new row's identity.</summary>
-    Private Function Insert(sql As String, ParamArray values As Object()) As Integer
-        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql & "; SELECT CONVERT(Int, SCOPE_IDENTITY())", con)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, If(values(i), DBNull.Value))
-            Next
-            con.Open()
-            Return CInt(cmd.ExecuteScalar())
-        End Using
-    End Function
 
     ''' <summary>
     ''' A product with one project whose object is a gas installation (nature of DGEG installation type "Gás"), and
