@@ -11,7 +11,7 @@ Partial Public Class BLManagementReport_2
     ''' </summary>
     Private Function PrepareInspectionData(ByVal db As BrareVio, ByVal technicianId As Integer, ByVal workshopId As Long, ByVal isScheduleDate As Boolean, ByVal fromDate As DateTime,
                                            ByVal toDate As DateTime, ByVal productId As Integer, ByVal delegationAddressId As Long, ByRef iWorkingDays As Integer) As DataTable
-        iWorkingDays = BLManagementReport_3.CountWorkingDays(fromDate, toDate)
+        iWorkingDays = NumberofWorkingDays(fromDate.Date, toDate.Date)
         Dim inspections = BLManagementReport_3.GetManagementInspections(db, workshopId, isScheduleDate, fromDate, toDate, productId, delegationAddressId)
         Dim lstWorkShop As List(Of BLManagementReport_2) = (From i In inspections Group By WsId = i.WorkShopId, WsName = i.WorkShop Into Group Order By WsId
                                                             Select New BLManagementReport_2 With {.WorkShopId = WsId, .WorkShop = WsName}).ToList()

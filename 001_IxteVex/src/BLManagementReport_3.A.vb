@@ -47,17 +47,6 @@ Partial Public Class BLManagementReport_3
                     .Paid = If((From TD In db.PI_TransactionDetails Where TD.ID_PI_ChecklistExecution = a.CE.ID Select TD.PaidValue).Sum(), 0D)}).ToList()
     End Function
 
-    ''' <summary>Working days (Monday to Friday) from fromDate to toDate, both included.</summary>
-    Friend Shared Function CountWorkingDays(ByVal fromDate As DateTime, ByVal toDate As DateTime) As Integer
-        Dim days As Integer = 0
-        Dim day As Date = fromDate.Date
-        While day <= toDate.Date
-            If day.DayOfWeek <> DayOfWeek.Saturday AndAlso day.DayOfWeek <> DayOfWeek.Sunday Then days += 1
-            day = day.AddDays(1)
-        End While
-        Return days
-    End Function
-
     ''' <summary>
     ''' The monthly management report: per workshop and inspector, the number of inspections
     ''' (level 1), the value paid (level 2) and the commercial performance, paid over ordered value
@@ -65,7 +54,7 @@ Partial Public Class BLManagementReport_3
     ''' </summary>
     Private Function PrepareInspectionData(ByVal db As BrareVio, ByVal technicianId As Integer, ByVal workshopId As Long, ByVal isScheduleDate As Boolean, ByVal fromDate As DateTime,
                                            ByVal toDate As DateTime, ByVal productId As Integer, ByVal delegationAddressId As Long, ByRef iWorkingDays As Integer) As DataTable
-        iWorkingDays = CountWorkingDays(fromDate, toDate)
+        iWorkingDays = NumberofWorkingDays(fromDate.Date, toDate.Date)
         Dim inspections As List(Of ManagementInspection) = GetManagementInspections(db, workshopId, isScheduleDate, fromDate, toDate, productId, delegationAddressId)
         Dim lstWorkShop As List(Of BLManagementReport_3) = (From i In inspections Group By WsId = i.WorkShopId, WsName = i.WorkShop Into Group Order By WsId
                                                             Select New BLManagementReport_3 With {.WorkShopId = WsId, .WorkShop = WsName}).ToList()
