@@ -29,25 +29,6 @@ Partial Public Class BLInvoiceReceipt
     End Function
 
     ''' <summary>
-    ''' The template and its latest version, as GenerateInvoiceReceipt fills it. Nothing when the
-    ''' template does not exist.
-    ''' </summary>
-    Private Function GetTemplatebyTemplateId(ByVal context As BrareVio, ByVal templateId As Integer) As BLReportGenerateParameters
-        Dim template = (From RT In context.DormeVelRelatorioTemplates Where RT.RelatorioTemplateId = templateId).FirstOrDefault()
-        If template Is Nothing Then Return Nothing
-        Dim result As New BLReportGenerateParameters With {.TemplateId = template.RelatorioTemplateId, .TemplateName = template.RelatorioTemplate,
-                                                           .TemplateType = template.TemplateType, .ReportOutputType = template.OutputType,
-                                                           .AttachReport = template.AttachReport.GetValueOrDefault(False)}
-        Dim version = (From TV In context.DormeVelRelatorioTemplateVersions Where TV.RelatorioTemplateId = templateId
-                       Order By TV.RelatorioTemplateVersionId Descending).FirstOrDefault()
-        If version IsNot Nothing Then
-            result.TemplateVersionId = version.RelatorioTemplateVersionId
-            If Not String.IsNullOrEmpty(version.DocumentTemplatePath) Then result.TemplateName = version.DocumentTemplatePath
-        End If
-        Return result
-    End Function
-
-    ''' <summary>
     ''' Hands the invoice receipts waiting to be sent to the job process: the latest receipt
     ''' communications (mail type InvoiceReceipt) in status P (generated, in the temp folder) or,
     ''' with isPending False, in status E (failed before) go into a new immediate job per entity

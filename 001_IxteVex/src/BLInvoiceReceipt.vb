@@ -30,7 +30,7 @@ Partial Public Class BLInvoiceReceipt
             templateId = GetInvoiceTemplateId(scheduleId, errorCode)
             If (templateId > 0) Then
                 Try
-                    Dim templateParameters As BLReportGenerateParameters = GetTemplatebyTemplateId(context, templateId)
+                    Dim templateParameters As BLReportGenerateParameters = ReportGeneration.GetTemplateParameters(context, templateId)
                     If (templateParameters IsNot Nothing) Then
                         Return GenerateInvoiceReceipt(scheduleId, templateParameters)
                     Else

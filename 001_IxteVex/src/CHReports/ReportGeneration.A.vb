@@ -67,7 +67,8 @@ Namespace CHReports
 
         ''' <summary>
         ''' The template file and latest version of a report template (TemplateId, TemplateName,
-        ''' TemplateVersionId, TemplateType), or Nothing when the template does not exist.
+        ''' TemplateVersionId, TemplateType, ReportOutputType, AttachReport), or Nothing when the
+        ''' template does not exist.
         ''' </summary>
         Friend Shared Function GetTemplateParameters(ByVal dc As BrareVio, ByVal templateId As Integer) As BLReportGenerateParameters
             Dim template = (From RT In dc.DormeVelRelatorioTemplates Where RT.RelatorioTemplateId = templateId).FirstOrDefault()
@@ -75,7 +76,8 @@ Namespace CHReports
                 Return Nothing
             End If
             Dim result As New BLReportGenerateParameters With {.TemplateId = template.RelatorioTemplateId, .TemplateName = template.RelatorioTemplate,
-                                                                .TemplateType = template.TemplateType, .AttachReport = template.AttachReport.GetValueOrDefault(False)}
+                                                                .TemplateType = template.TemplateType, .ReportOutputType = template.OutputType,
+                                                                .AttachReport = template.AttachReport.GetValueOrDefault(False)}
             Dim version = (From RTV In dc.DormeVelRelatorioTemplateVersions Where RTV.RelatorioTemplateId = templateId
                            Order By RTV.RelatorioTemplateVersionId Descending).FirstOrDefault()
             If version IsNot Nothing Then
