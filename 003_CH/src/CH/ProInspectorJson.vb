@@ -794,9 +794,7 @@ Namespace CH
 
         Public Function GetOfflineEntities() As List(Of LookupWindow) Implements CH.ServiceContract.IProInspectorJson.GetOfflineEntities
             ' The entities the app keeps for offline work (those marked for offline access).
-            Return (From EN In New BralaVex.BrareVio().PI_Entities Where EN.OfflineAccess = True AndAlso Not EN.IsDeleted Order By EN.Name
-                    Select New LookupWindow With {.ID = EN.ID, .Code = EN.Code, .Description = EN.Name, .NIF = EN.NIF, .Address = EN.Address, .PostalCode = EN.PostalCode,
-                                                  .Location = EN.Location, .AllowCredit = EN.AllowCredit}).ToList()
+            Return New ChecklistBasicBinding().GetOfflineEntities()
         End Function
 
         Public Function DeleteExecutionDetailsList(ByVal userID As Integer, ByVal lstEXEDList As List(Of ExecutionDetailsList)) As List(Of ExecutionDetailsList) Implements CH.ServiceContract.IProInspectorJson.DeleteExecutionDetailsList
