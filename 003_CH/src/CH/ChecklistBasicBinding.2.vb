@@ -407,7 +407,7 @@ Namespace CH
             Return statistics
         End Function
 
-        Private Shared Function Minutes(ByVal startTime As Date?, ByVal endTime As Date?) As Integer
+        Friend Shared Function Minutes(ByVal startTime As Date?, ByVal endTime As Date?) As Integer
             If Not startTime.HasValue OrElse Not endTime.HasValue Then Return 0
             Return CInt((endTime.Value - startTime.Value).TotalMinutes)
         End Function

@@ -2143,13 +2143,13 @@ Namespace CH
                 Dim earlier = InspectionRows(db).Where(Function(a) a.ObjectId = row.ObjectId AndAlso a.ScheduleId <> row.ScheduleId AndAlso a.ScheduleDate < row.ScheduleDate).ToList()
                 Dim statistics As New InspectionStatistics With {.ProjectName = row.ProjectCode, .ObjectName = row.ObjectName, .ChecklistName = row.Checklist,
                                                                  .PlannedStartDate = If(row.StartTime, If(row.ScheduleDate, Date.MinValue)),
-                                                                 .PlannedDuration = If(row.StartTime.HasValue AndAlso row.EndTime.HasValue, CInt((row.EndTime.Value - row.StartTime.Value).TotalMinutes), 0),
+                                                                 .PlannedDuration = ChecklistBasicBinding.Minutes(row.StartTime, row.EndTime),
                                                                  .TotalPreviousInspections = earlier.Count,
                                                                  .LastInspectionDate = earlier.Select(Function(a) a.ScheduleDate).Max()}
                 If execution IsNot Nothing Then
                     statistics.ActualStartDate = If(execution.StartDate, Date.MinValue)
                     statistics.ActualCompletedDate = execution.EndDate
-                    If execution.StartDate.HasValue AndAlso execution.EndDate.HasValue Then statistics.ActualDuration = CInt((execution.EndDate.Value - execution.StartDate.Value).TotalMinutes)
+                    statistics.ActualDuration = ChecklistBasicBinding.Minutes(execution.StartDate, execution.EndDate)
                 End If
                 statistics.CurrentInspectionStatistics = AnswerStatistics(db, row)
                 Dim last = earlier.OrderByDescending(Function(a) a.ScheduleDate).FirstOrDefault()
