@@ -40,7 +40,7 @@ Namespace CH
         End Function
 
         Public Function GetConfiqurationParentSetWithExecutionSet(ByVal pParentID As Long, ByVal pChecklistID As Long, ByVal pAgendaMendorId As Integer) As List(Of IxteVex.BLCheckListConfig) Implements CH.ServiceContract.IChecklistBasicBinding.GetConfiqurationParentSetWithExecutionSet
-            Return New BLCheckListConfig().GetConfiqurationParentSetWithExecutionSet(pParentID, pChecklistID, pAgendaMendorId)
+            Return New BLCheckListConfig().GetConfiqurationParentSetWithExecutionSet(pChecklistID, pParentID, pAgendaMendorId)
         End Function
 
         Public Function GetExecutionData(ByVal p_intCheckListConfiqId As Long, ByVal m_intCheckListID As Long, ByVal p_intExecutionId As Long, ByVal p_intProjectID As Integer, ByVal p_intProjectServiceID As Integer, ByVal p_intAgendamentorId As Integer) As List(Of IxteVex.BLCheckListExecution) Implements CH.ServiceContract.IChecklistBasicBinding.GetExecutionData

@@ -827,7 +827,7 @@ Namespace CH
         End Function
 
         Public Function GetConfiqurationParentSetWithExecutionSet(ByVal pParentID As Int64, ByVal pChecklistID As Int64, ByVal pAgendaMendorId As Integer) As List(Of BLCheckListConfig) Implements CH.ServiceContract.IProInspectorJson.GetConfiqurationParentSetWithExecutionSet
-            Return New BLCheckListConfig().GetConfiqurationParentSetWithExecutionSet(pParentID, pChecklistID, pAgendaMendorId)
+            Return New BLCheckListConfig().GetConfiqurationParentSetWithExecutionSet(pChecklistID, pParentID, pAgendaMendorId)
         End Function
 
         Public Function InspectionCompleteSettings(ByVal scheduleId As Integer) As List(Of BLInspectionCompleteSettings) Implements CH.ServiceContract.IProInspectorJson.InspectionCompleteSettings
