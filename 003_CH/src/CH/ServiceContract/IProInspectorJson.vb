@@ -533,6 +533,7 @@ BodyStyle:=WebMessageBodyStyle.Wrapped)>
         Function GetDynamicAnswer(ByVal formulaParameters As List(Of BLFormulaParameters), ByVal formulaParameterValues As List(Of FormulaParameterValues), ByVal Save As Boolean, ByVal userId As Integer, ByRef formulaResultValue As Decimal, ByRef checklistExecutionId As Int64?) As BLCheckListConfig
 
 
+        <OperationContract>
         <WebInvoke(UriTemplate:="GetUserLicenseInfo?UserId={UserId}",
                               Method:="GET",
                               ResponseFormat:=WebMessageFormat.Json,
@@ -1432,6 +1433,7 @@ BodyStyle:=WebMessageBodyStyle.Wrapped)>
                                     BodyStyle:=WebMessageBodyStyle.Wrapped)>
         Function GetInternalTableValuebyId(ByVal ID As Int64) As InternalTables
 
+        <OperationContract>
         <WebInvoke(UriTemplate:="GetAllDynamicInternalTableValues?clientId={clientId}&languageId={languageId}&verticalId={verticalId}&UserId={UserId}&parentId={parentId}&ID={ID}&filterCondition={filterCondition}&pageSize={pageSize}&pageIndex={pageIndex}&recordCount={recordCount}",
                                        Method:="GET",
                                        ResponseFormat:=WebMessageFormat.Json,
