@@ -187,13 +187,17 @@ Namespace MonoWcf
         End Sub
 
         Private Sub ReadQuery(ByVal message As Message, ByVal parameters() As Object)
-            Dim match = _template.Match(_base, message.Headers.To)
+            ' Mono's UriTemplate unescapes the query before it splits it at & and =, cutting a value such as
+            ' dbModelo == "M2" at its first =: it gets each % escaped once more, and each value is unescaped here.
+            Dim target = message.Headers.To
+            Dim match = _template.Match(_base, New Uri(target.GetLeftPart(UriPartial.Path) & target.Query.Replace("%", "%25")))
             If match Is Nothing Then Return
             For i = 0 To _inParts.Count - 1
                 Dim s = match.BoundVariables(_inParts(i).Name)
                 If s IsNot Nothing Then
+                    s = Uri.UnescapeDataString(s)
                     Try
-                        parameters(i) = _conv.ConvertStringToValue(s, _inParts(i).Type)
+                        parameters(i) = If(_inParts(i).Type Is GetType(Object), s, _conv.ConvertStringToValue(s, _inParts(i).Type))
                     Catch ex As Exception
                         Throw New HttpStatusException(HttpStatusCode.BadRequest, "bad value for " & _inParts(i).Name & ": " & ex.Message, ex)
                     End Try
