@@ -231,4 +231,41 @@ Public Class ProInspectorJsonServiceTests
         Assert.True(service.UpdateNotificationStatus(user, id))
         Assert.Equal(0L, service.GetNotificationCount(user, "device"))
     End Sub
+
+    <Fact>
+    Public Sub UntypedQueryParameter_TakesTheStringAsItIs_OverHttp()
+        Dim user = NewTechnician()
+        Dim name = Code()
+        Insert("INSERT INTO EnterpriseUsers (EnterpriseId, EmployeeId) VALUES (@p0, @p1)", Insert("INSERT INTO Enterprise (EnterpriseName) VALUES (@p0)", name), user)
+        Dim r = Send("GET", "GetEnterprise?pUserId=" & user, Nothing)
+        Assert.Equal(HttpStatusCode.OK, r.Item1)
+        Assert.Contains("""Description"":""" & name & """", r.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub LicenceAndDynamicInternalTables_AreServedOverHttp()
+        Dim user = NewTechnician()
+        Dim number = Code()
+        Insert("INSERT INTO PI_LicenseInfo (EmployeeId_DormeVelEmployeeBasics, LicenseNumber, ValidFrom, CreateUserId) VALUES (@p0, @p1, GETDATE(), 1)", user, number)
+        Assert.Contains("""dbLicenseNumber"":""" & number & """", Send("GET", "GetUserLicenseInfo?UserId=" & user, Nothing).Item2)
+        Dim master = CInt(Scalar("SELECT COALESCE(MAX(ID), 0) + 1 FROM PI_LookupMaster"))
+        Scalar("INSERT INTO PI_LookupMaster (ID, Description) VALUES (@p0, @p1)", master, Code())
+        Dim value = Insert("INSERT INTO PI_LookupValues (ID_PI_LookupMaster, Description) VALUES (@p0, 'Verde')", master)
+        Dim r = Send("GET", "GetAllDynamicInternalTableValues?clientId=0&languageId=0&verticalId=0&UserId=0&parentId=" & master & "&ID=0&filterCondition=&pageSize=10&pageIndex=0&recordCount=0", Nothing)
+        Assert.Contains("""Value"":" & value & "}],""recordCount"":1}", r.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub UserEquipmentsList_FiltersOnAStringComparison_OverHttp()
+        Dim user = NewTechnician()
+        Dim type = Insert("INSERT INTO DormeVelEquipmentType (EquipmentTypeCode, EquipmentDescription) VALUES ('MAN', 'Manometro')")
+        For Each model In {"M1", "M2"}
+            Dim serial = Insert("INSERT INTO DormeVelEquipmentSerialNumbers (EquipmentTypeId, SerialNumber, Modelo, ValidFrom) VALUES (@p0, @p1, @p1, GETDATE())", type, model)
+            Insert("INSERT INTO PI_UserEquipments (EmployeeId_DormeVelEmployeeBasics, ID_DormeVelEquipmentSerialNumbers, CreateUserId, CreationDate) VALUES (@p0, @p1, 1, GETDATE())", user, serial)
+        Next
+        Dim r = Send("GET", "GetUserEquipmentsList?clientId=0&languageId=0&verticalId=0&userId=" & user & "&commonFilter=" & Uri.EscapeDataString("dbModelo == ""M2""") & "&pageSize=10&pageIndex=0&recordCount=0", Nothing)
+        Assert.Equal(HttpStatusCode.OK, r.Item1)
+        Assert.Contains("\""dbModelo\"":\""M2\""", r.Item2)
+        Assert.EndsWith(",""recordCount"":1}", r.Item2)
+    End Sub
 End Class
