@@ -692,7 +692,8 @@ Public Class BLClients
             .dbID_Languages = a.ID_Languages,
             .dbID_PI_Currency = a.ID_PI_Currency,
             .dbAPIIntegrationRequired = a.APIIntegrationRequired,
-            .dbEnableSSO = a.EnableSSO
+            .dbEnableSSO = a.EnableSSO,
+            .dbIsEnableERPTransactionProcess = a.IsEnableERPTransactionProcess
     }).FirstOrDefault
 
     End Function

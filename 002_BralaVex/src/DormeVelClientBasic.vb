@@ -155,6 +155,8 @@ Public Class DormeVelClientBasic
 	
 	Private _EnableSSO As System.Nullable(Of Boolean)
 	
+	Private _IsEnableERPTransactionProcess As System.Nullable(Of Boolean)
+	
 	Private _DormeVelTranInternalMessages As EntitySet(Of DormeVelTranInternalMessage)
 	
 	Private _PI_LicenseInfos As EntitySet(Of PI_LicenseInfo)
@@ -1282,6 +1284,20 @@ Public Class DormeVelClientBasic
                 Me.SendPropertyChanging
                 Me._EnableSSO = value
                 Me.SendPropertyChanged("EnableSSO")
+            End If
+        End Set
+    End Property
+    
+    <Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_IsEnableERPTransactionProcess", DbType:="Bit")>  _
+    Public Property IsEnableERPTransactionProcess() As System.Nullable(Of Boolean)
+        Get
+            Return Me._IsEnableERPTransactionProcess
+        End Get
+        Set
+            If (Me._IsEnableERPTransactionProcess.Equals(value) = false) Then
+                Me.SendPropertyChanging
+                Me._IsEnableERPTransactionProcess = value
+                Me.SendPropertyChanged("IsEnableERPTransactionProcess")
             End If
         End Set
     End Property

@@ -1,5 +1,6 @@
 ' Schedules and the job runner (001_IxteVex, group C) over the data layer and the SQL Server stand-in: the
-' communication job App.exe starts once a minute (BLJobProcess.GetJobSchedule) and the app's schedule list.
+' jobs App.exe starts once a minute (BLJobProcess.GetJobSchedule, BLBackupHistory.ExecuteBackup,
+' BLCurrentAccountSynch.ERPCurrentAccountSynch) and the app's schedule list.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports DocumentFormat.OpenXml.Packaging
@@ -123,6 +124,50 @@ Public Class SchedulesJobsTests
         Dim withClosed = New BLAgendamentor().GetScheduledProjectsWithPaging(technician, String.Empty, New Date(2031, 3, 1), New Date(2031, 3, 31), 0, 10, count, String.Empty, True, 0, product, 0, 0)
         Assert.Equal(2, count)
         Assert.Equal({mine, closed}, withClosed.Select(Function(s) s.ScheduleID.Value).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub Backup_ARequestBecomesItsZip_AndIsDone()
+        Dim type = Insert("INSERT INTO PI_BackupTypes (Description, IsActive) VALUES ('Completa', 1)")
+        Dim request = Insert("INSERT INTO PI_BackupHistory (ID_PI_BackupTypes, DateString, ProductId, BackupDocuments, BackupStatus, CreatedUserId, CreatedDate, EmailId) " &
+                             "VALUES (@p0, '', 1, 0, 'N', 1, GETDATE(), 'admin@localhost')", type)
+        Call New BLBackupHistory().ExecuteBackup()
+        Dim done = New BLBackupHistory().GetBackupHistoryById(request)
+        Assert.Equal("C", done.dbBackupStatus)
+        Assert.True(File.Exists(done.dbFilePath), done.dbFilePath)
+    End Sub
+
+    <Fact>
+    Public Sub CurrentAccountSync_PaysTheInspectorsCharge_WithTheInvoiceTheERPLedgerHoldsSettled()
+        EnsureStatusAndMailType()
+        Dim code = "R" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'PRD')", code)
+        Dim technician = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, RelgestAccess, IsTecnico, IsActive, EmailId, PackageCode) VALUES (@p0, 0, 1, 1, 'r@localhost', @p0)", code)
+        Dim schedule = NewSchedule(code, product, technician, Date.Today)
+        ' The installation's client runs the ERP transaction process; the product's current account is the JDE ledger; the technician serves it.
+        Scalar("INSERT INTO DormeVelMastSetup (ClientID_DormeVelClientBasic) SELECT MIN(ClientID) FROM DormeVelClientBasic WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastSetup WHERE ClientID_DormeVelClientBasic IS NOT NULL)")
+        Dim client = New BLClients().GetClientID()
+        Scalar("UPDATE DormeVelClientBasic SET APIIntegrationRequired = ISNULL(APIIntegrationRequired, 0), IsEnableERPTransactionProcess = 1 WHERE ClientID = @p0", client)
+        Scalar("INSERT INTO PI_ProductSettings (ClientID_DormeVelClientBasic, PIServiceTypeId_PI_tblMasterserviceType, ID_InvoiceApplicationType, Invoice_AppCode, ERP_CurrentAccount_URL, ERP_BusinessUnit, ERP_CompanyCode, CreatorUserId, CreationDate) " &
+               "VALUES (@p0, @p1, 2, 'JDE', 'http://127.0.0.1/bvrjde', '322', '00001', 1, GETDATE())", client, product)
+        Scalar("INSERT INTO DormeVelEmployeeServices (EmployeeId, ID_PI_TblMasterServiceType) VALUES (@p0, @p1)", technician, product)
+        Scalar("INSERT INTO PI_TransactionType (Code, Description, AccountSign, CreatedUserId, INTCode) SELECT 'PR', 'Pagamento ERP', 1, 1, 'R' WHERE NOT EXISTS (SELECT 1 FROM PI_TransactionType WHERE INTCode = 'R')")
+        ' The schedule's charge of 123, invoiced by the ERP on the technician's cash box and settled there.
+        Dim bvr As New PI.Connector.Customer.BVR.BVRInvoice("http://127.0.0.1/bvr", "", "")
+        Dim customer = bvr.AddOrGetClient("500100200", "Cliente", "", "", "", "", "", "", "", "Rua Augusta", "1100-053", "Lisboa", "", "", "", "", "", "")
+        Dim invoice = bvr.AddInvoice(New PI.Connector.Customer.BVR.Invoice With {.Serie = code, .CodigoCaixa = code, .ClientCode = customer.ClientCode, .BaseValue = 100D, .Vat = 23D})
+        Dim chargeType = Insert("INSERT INTO PI_TransactionType (Code, Description, AccountSign, CreatedUserId) VALUES ('IP', 'Inspecao', -1, 1)")
+        Dim charge = Insert("INSERT INTO PI_Transaction (ID_PI_TransactionType, EmployeeId_ch_tblemployeebasics, Description, AccountSign, Code, TransactionValue, PaidValue, DocumentNumber, AgendamentorId_DormeVelAgendamentor) " &
+                            "VALUES (@p0, @p1, 'Inspecao', -1, 'IP', 123, 0, @p2, @p3)", chargeType, technician, code, schedule)
+        Insert("INSERT INTO PI_DocumentHeader (AgendamentorId_DormeVelAgendamentor, InspectionCode, Removed, CreatedUserId, CreatedDate, PrintCount, IsCreditInvoice, PostingStatus, ERP_Invoice_Number) " &
+               "VALUES (@p0, @p1, 0, 1, GETDATE(), 0, 0, 'C', @p2)", schedule, code, code & "/" & invoice.InvoiceNumber)
+
+        Call New BLCurrentAccountSynch().ERPCurrentAccountSynch(0, 0)
+        Assert.Equal(123D, CDec(Scalar("SELECT PaidValue FROM PI_Transaction WHERE ID = @p0", charge)))
+        Assert.Equal(123D, CDec(Scalar("SELECT TransactionValue FROM PI_Transaction WHERE Code = 'PR' AND EmployeeId_ch_tblemployeebasics = @p0", technician)))
+        ' Confirmed to the ledger: a second pass pays nothing more.
+        Call New BLCurrentAccountSynch().ERPCurrentAccountSynch(technician, 0)
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM PI_Transaction WHERE Code = 'PR' AND EmployeeId_ch_tblemployeebasics = @p0", technician)))
     End Sub
 
 End Class
