@@ -1,6 +1,6 @@
 ' The mobile app's JSON service (003_CH CH.ProInspectorJson, /CH/ProInspectorJson.svc), the operations of
 ' ProInspectorJson.vb, over the business layer and the SQL Server stand-in: login and passwords, the technician's
-' schedule lists, answers through a JSON POST as App.exe serves it, completing and publishing an inspection, mails,
+' schedule lists, answers through a JSON POST as App.exe serves it, completing, publishing and invoicing an inspection, mails,
 ' settings and lookups, notifications.
 Imports System.Data.SqlClient
 Imports System.IO
@@ -191,6 +191,34 @@ Public Class ProInspectorJsonServiceTests
         Assert.Equal("Inspecao", charge.dbDescription)
         Assert.Equal("cliente@localhost", mailTo)
         Assert.Equal("0", errorCode)
+    End Sub
+
+    <Fact>
+    Public Sub GenerateInvoice_IssuesThePublishedSchedulesInvoice_ThroughKeyInvoice()
+        Dim yes, no As Long
+        Dim technician = NewTechnician()
+        Dim schedule = NewSchedule(technician, Date.Today, yes, no)
+        Dim invoiceAddress = CInt(Scalar("SELECT PO.EstablishmentID FROM DormeVelProjectObjects PO JOIN DormeVelAgendamentor AG ON AG.ProjectObjectId = PO.ProjectObjectId WHERE AG.AgendamentorId = @p0", schedule))
+        ' The project's client invoices its product through KeyInvoice (the technician's series is his key), from its main address; 23% VAT.
+        Scalar("INSERT INTO DormeVelMastSetup (ClientID_DormeVelClientBasic) SELECT MIN(ClientID) FROM DormeVelClientBasic WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastSetup WHERE ClientID_DormeVelClientBasic IS NOT NULL)")
+        Scalar("UPDATE DormeVelClientBasic SET APIIntegrationRequired = 0 WHERE APIIntegrationRequired IS NULL AND ClientID IN (SELECT ClientID_DormeVelClientBasic FROM DormeVelMastSetup)")
+        Scalar("INSERT INTO DormeVelMastCountry (CountryId, Description) SELECT 351, 'Portugal' WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastCountry WHERE CountryId = 351)")
+        Scalar("INSERT INTO PI_ProductSettings (ClientID_DormeVelClientBasic, PIServiceTypeId_PI_tblMasterserviceType, PaymentsRegistration, EnableInvoice, ID_InvoiceApplicationType, InvoiceAPI_URL, CreatorUserId, CreationDate) " &
+               "SELECT PB.ClientId, PB.PIServiceTypeID, 1, 1, 1, 'http://127.0.0.1/keyinvoice', 1, GETDATE() FROM DormeVelProjectBasics PB JOIN DormeVelAgendamentor AG ON AG.ProjectId = PB.ProjectId WHERE AG.AgendamentorId = @p0", schedule)
+        Scalar("INSERT INTO DormeVelClientAddress (ClientId, IsMainAddress, Address, CodigpoPostal, Localidade, CountryId) " &
+               "SELECT PB.ClientId, 1, 'Av. da Republica 1', '1050-185', 'Lisboa', 351 FROM DormeVelProjectBasics PB JOIN DormeVelAgendamentor AG ON AG.ProjectId = PB.ProjectId WHERE AG.AgendamentorId = @p0", schedule)
+        Scalar("UPDATE DormeVelEmployeeBasics SET InvoiceSeries = @p1 WHERE EmployeeId = @p0", technician, Code())
+        Scalar("UPDATE PI_Establishment SET CountryId_DormeVelMastCountry = 351, NIF = '500100200' WHERE ID = @p0", invoiceAddress)
+        Scalar("UPDATE DormeVelAgendamentor SET VATPercent = 23 WHERE AgendamentorId = @p0", schedule)
+        Insert("INSERT INTO PI_TransactionType (Code, Description, AccountSign, CreatedUserId, DocumentType) VALUES ('GI', 'Inspecao', -1, 1, 'FT')")
+        Dim messageKey As String = String.Empty, errorCode As String = String.Empty
+
+        Assert.False(service.PublishInspection(technician, schedule, 0, 0, invoiceAddress, "GI", "", 40D, 0, "", "UDID", 0, 0, 0, 0, "", "", "", messageKey, errorCode).IsInvoiced)
+        Assert.Equal("F", CStr(Scalar("SELECT PostingStatus FROM PI_DocumentHeader WHERE AgendamentorId_DormeVelAgendamentor = @p0", schedule)))
+        Assert.True(service.GenerateInvoice(technician, schedule, 0, 0, invoiceAddress, "", "", 40D, 0, "", "UDID", 0, 1, messageKey, errorCode).IsInvoiced)
+        Dim header = New BLDocumentHeader().GetDocumentHeaderByInspectionId(schedule)
+        Assert.Equal({"C", "FT", "49.20"}, {header.dbPostingStatus, header.dbDocType, header.dbTotalValue.Value.ToString("0.00", Globalization.CultureInfo.InvariantCulture)})
+        Assert.False(String.IsNullOrEmpty(header.dbDocumentId))
     End Sub
 
     <Fact>

@@ -1200,7 +1200,7 @@ Namespace CH
 
         ''' <summary>
         ''' Books (or updates) the charge of a schedule's inspection on the technician's current account, when a transaction code
-        ''' is given, and keeps the invoice address chosen for the schedule.
+        ''' is given, and keeps the invoice address chosen for the schedule, with its pending invoice header.
         ''' </summary>
         Private Shared Sub BookInspectionTransaction(ByVal technicianId As Integer, ByVal scheduleId As Long, ByVal transactionId As Long, ByVal idEntity As Long, ByVal idInvoiceAddress As Long,
                                                      ByVal transactionCode As String, ByVal transactionDesc As String, ByVal price As Decimal, ByVal idPaymentMethod As Long,
@@ -1211,6 +1211,11 @@ Namespace CH
                     If schedule IsNot Nothing Then
                         schedule.ID_Establishment_InvoiceAddress = idInvoiceAddress
                         dc.SubmitChanges()
+                        ' Its pending invoice header (posting status F, issued by GeneratePendingInvoiceList), made once.
+                        If New BLDocumentHeader().GetDocumentHeaderByInspectionId(scheduleId) Is Nothing Then
+                            Call New BLAccountsDocument().SaveDocumentHeader(New BLDocumentHeader With {.dbAgendamentorId_DormeVelAgendamentor = scheduleId, .dbInspectionCode = schedule.Code,
+                                .dbPostingStatus = BLAccountsDocument.enmGenerateInvoiceStatus.F.ToString(), .dbIsCreditInvoice = transactionCode = "IC", .dbCreatedUserId = technicianId}, idInvoiceAddress, False, Nothing, Nothing)
+                        End If
                     End If
                 End Using
             End If
