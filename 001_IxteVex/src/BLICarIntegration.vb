@@ -455,7 +455,6 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
             Dim service As MELTENEXIntegration = New MELTENEXIntegration(GetUserHeader(objMivoMexIntegration, userId), objMivoMexIntegration.dbWebServiceUrl)
             Dim client As New Cliente
             Dim result As List(Of BLEntity) = New List(Of BLEntity)
-            Dim item As BLEntity
 
             Dim entityIds = service.ClientSearch(searchText, searchType)
 
@@ -466,39 +465,7 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
                 Dim message As String = String.Empty
                 client = service.GetCliente(entityIds(i), message)
 
-                If Not client Is Nothing Then
-
-                    item = New BLEntity
-                    ' Search results are not local rows, so the id stays 0. The ERP customer
-                    ' number travels in dbErp_ClientCode instead.
-                    item.dbID = 0
-                    item.dbNIF = client.Contribuinte
-                    item.dbName = client.NomeCliente
-                    item.dbLocation = client.LocalidadePostal
-                    item.dbPostalCode = client.CodigoPostal
-                    item.dbTelephone = client.Telefone1
-                    ' A customer without country data makes this line throw. The exception is
-                    ' caught below and the whole search fails.
-                    item.dbCountry = client.pais.DescricaoPais
-                    ' The local country id is looked up by the service's description text. It
-                    ' therefore depends on both systems spelling the country the same way.
-                    item.dbCountryId_DormeVelMastCountry = (New BLCountry).GetCountryByDescription(client.pais.DescricaoPais)
-                    item.dbErp_ClientCode = client.NumeroCliente.ToString()
-
-                    ' Every address line is prefixed with a space, starting from an empty
-                    ' address. For example, lines {"Rua A", "5"} become " Rua A 5", with a
-                    ' leading space.
-                    For addressIndex = 0 To client.Morada.Length - 1
-                        item.dbAddress = item.dbAddress & " " & client.Morada(addressIndex)
-                    Next
-
-                    ' These are built results, not stored records, so both dates are simply
-                    ' the current time.
-                    item.dbCreationDate = GetCurrentDateTime()
-                    item.dbModifiedDate = GetCurrentDateTime()
-
-                    result.Add(item)
-                End If
+                If Not client Is Nothing Then result.Add(ClientEntity(client))
 
                 'Restricting number of pages returned to 20 because fething list from MivoMex is slow
                 If i = 20 Then
@@ -513,6 +480,39 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
             Logger.ErrorLog("GetEntitiesDetails: " & ex.Message)
             Throw ExceptionContainer.PIException(ex, "GetEntitiesDetails")
         End Try
+    End Function
+
+    ''' <summary>A mivoMex client as an entity: not a local row (id 0), its ERP customer number in dbErp_ClientCode.</summary>
+    Private Function ClientEntity(ByVal client As Cliente) As BLEntity
+        Dim item As New BLEntity
+        ' Search results are not local rows, so the id stays 0. The ERP customer
+        ' number travels in dbErp_ClientCode instead.
+        item.dbID = 0
+        item.dbNIF = client.Contribuinte
+        item.dbName = client.NomeCliente
+        item.dbLocation = client.LocalidadePostal
+        item.dbPostalCode = client.CodigoPostal
+        item.dbTelephone = client.Telefone1
+        ' A customer without country data makes this line throw. The caller catches the
+        ' exception and the whole search fails.
+        item.dbCountry = client.pais.DescricaoPais
+        ' The local country id is looked up by the service's description text. It
+        ' therefore depends on both systems spelling the country the same way.
+        item.dbCountryId_DormeVelMastCountry = (New BLCountry).GetCountryByDescription(client.pais.DescricaoPais)
+        item.dbErp_ClientCode = client.NumeroCliente.ToString()
+
+        ' Every address line is prefixed with a space, starting from an empty
+        ' address. For example, lines {"Rua A", "5"} become " Rua A 5", with a
+        ' leading space.
+        For addressIndex = 0 To client.Morada.Length - 1
+            item.dbAddress = item.dbAddress & " " & client.Morada(addressIndex)
+        Next
+
+        ' These are built results, not stored records, so both dates are simply
+        ' the current time.
+        item.dbCreationDate = GetCurrentDateTime()
+        item.dbModifiedDate = GetCurrentDateTime()
+        Return item
     End Function
 
     Public Function GetEntity(ByVal clientId As Integer) As BLEntity
@@ -601,11 +601,13 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
             Dim config As New ConfGetMarcacao
             Dim workOrderIds = service.InspectionSearch(searchText, searchType)
             Dim details As DetalheMarcacaoMivoMex
-            Dim result As List(Of BLEntity)
+            Dim result As List(Of BLEntity) = New List(Of BLEntity)
+            ' The client of each work order found, as GetEntitiesDetails gives a client.
             For i As Integer = 0 To workOrderIds.Count - 1
                 details = service.GetInspection(workOrderIds(i).IdEmpresa, workOrderIds(i).NumInterno)
-
+                If Not details.marcacao.cliente Is Nothing Then result.Add(ClientEntity(details.marcacao.cliente))
             Next
+            Return result
         Catch ex As WebFaultException(Of ExceptionContainer)
             Throw ex
         Catch ex As Exception

@@ -70,6 +70,7 @@ Namespace PI.Connector.Customer.MELTENEX
 
     Public Class Marcacao
         Public Property detalheMarcacao As DetalheMarcacao
+        Public Property cliente As Cliente
     End Class
 
     Public Class DetalheMarcacaoMivoMex
@@ -140,11 +141,8 @@ Namespace PI.Connector.Customer.MELTENEX
         Public Function GetCliente(numeroCliente As Integer, ByRef message As String) As Cliente
             Dim found = Serve(Function(ds) ConnectorStore.Find(ds.Tables("MxClients"), "NumeroCliente", numeroCliente))
             If found.Count = 0 Then message = "Client " & numeroCliente & " not found." : Return Nothing
-            Dim r = found(0)
             message = String.Empty
-            Return New Cliente With {.NumeroCliente = CInt(r("NumeroCliente")), .Contribuinte = r("Contribuinte").ToString(), .NomeCliente = r("NomeCliente").ToString(),
-                                     .Morada = r("Morada").ToString().Replace(vbCr, "").Split(CChar(vbLf)), .CodigoPostal = r("CodigoPostal").ToString(),
-                                     .LocalidadePostal = r("LocalidadePostal").ToString(), .Telefone1 = r("Telefone1").ToString(), .pais = New Pais With {.DescricaoPais = r("DescricaoPais").ToString()}}
+            Return Client(found(0))
         End Function
 
         ''' <summary>
@@ -165,13 +163,15 @@ Namespace PI.Connector.Customer.MELTENEX
                           End Function)
         End Function
 
-        ''' <summary>The appointment with its workshop section, or Nothing when there is none.</summary>
+        ''' <summary>The appointment with its workshop section and its client (Nothing when not known), or Nothing when there is none.</summary>
         Public Function GetInspection(idEmpresa As String, numInterno As Integer) As DetalheMarcacaoMivoMex
             Return Serve(Function(ds)
                               For Each a In ConnectorStore.Find(ds.Tables("MxAppointments"), "IdEmpresa", idEmpresa, "NumInterno", numInterno)
                                   Dim sections = ConnectorStore.Find(ds.Tables("MxSections"), "CodigoSeccao", a("CodigoSeccao"))
                                   Dim seccao = If(sections.Count > 0, Section(sections(0)), New SeccaoOficina With {.CodigoSeccao = a("CodigoSeccao").ToString()})
-                                  Return New DetalheMarcacaoMivoMex With {.marcacao = New Marcacao With {.detalheMarcacao = New DetalheMarcacao With {.seccao = seccao}}}
+                                  Dim clients = ConnectorStore.Find(ds.Tables("MxClients"), "NumeroCliente", a("NumeroCliente"))
+                                  Return New DetalheMarcacaoMivoMex With {.marcacao = New Marcacao With {.detalheMarcacao = New DetalheMarcacao With {.seccao = seccao},
+                                                                                                           .cliente = If(clients.Count > 0, Client(clients(0)), Nothing)}}
                               Next
                               Return Nothing
                           End Function)
@@ -247,6 +247,12 @@ Namespace PI.Connector.Customer.MELTENEX
 
         Private Shared Function Section(r As DataRow) As SeccaoOficina
             Return New SeccaoOficina With {.CodigoSeccao = r("CodigoSeccao").ToString(), .DescricaoSeccao = r("DescricaoSeccao").ToString()}
+        End Function
+
+        Private Shared Function Client(r As DataRow) As Cliente
+            Return New Cliente With {.NumeroCliente = CInt(r("NumeroCliente")), .Contribuinte = r("Contribuinte").ToString(), .NomeCliente = r("NomeCliente").ToString(),
+                                     .Morada = r("Morada").ToString().Replace(vbCr, "").Split(CChar(vbLf)), .CodigoPostal = r("CodigoPostal").ToString(),
+                                     .LocalidadePostal = r("LocalidadePostal").ToString(), .Telefone1 = r("Telefone1").ToString(), .pais = New Pais With {.DescricaoPais = r("DescricaoPais").ToString()}}
         End Function
 
         Private Shared Function Brand(r As DataRow) As Marca

@@ -1,7 +1,7 @@
 ' The mobile app's JSON service (003_CH CH.ProInspectorJson), the operations of ProInspectorJson.2.vb, over the
 ' business layer and the SQL Server stand-in: entities, objects and attribute families, projects and schedules,
-' contacts, task workflow, assets, lookups and internal tables, notifications, and an invoice address through a
-' JSON POST as App.exe serves it.
+' contacts, task workflow, assets, lookups and internal tables, notifications, an invoice address through a
+' JSON POST as App.exe serves it, and the clients of mivoMex work orders.
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Net
@@ -219,6 +219,17 @@ Public Class ProInspectorJson2ServiceTests
         Dim invoiceObjectId = CLng(Scalar("SELECT ID_Establishment_InvoiceAddress FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", scheduleId))
         Assert.Equal("{""SaveInvoiceObjectAddressResult"":true,""invoiceObjectId"":" & invoiceObjectId & "}", r.Item2)
         Assert.Equal("Faturacao", Scalar("SELECT NameofEstablishment FROM PI_Establishment WHERE ID = @p0 AND InvoiceAddress = 1", invoiceObjectId))
+    End Sub
+
+    <Fact>
+    Public Sub MSCARClients_AreTheClientsOfTheWorkOrdersFoundInMivoMex()
+        ' The workshop system's users, clients and work orders are those of connector/PI.Connector.xml (PIConnectorDataFolder).
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES ('Oficina')")
+        Insert("INSERT INTO PI_MivoMexIntegration (ClientID_DormeVelClientBasic, IsMivoMexIntegration, WebServiceUrl, UserName, Password, CreatedDate, CreatedUser) " &
+               "VALUES (@p0, 1, 'http://127.0.0.1/meltenex', 'oficina', 'segredo', GETDATE(), 1)", client)
+        Dim found = service.GetMSCARClients(1, "Costa", BLICarIntegration.InspectionSearchType.CustomerName, client)
+        Assert.Equal({"Joao Costa|500100300|502| Avenida da Liberdade 5"}, found.Select(Function(e) String.Join("|", e.dbName, e.dbNIF, e.dbErp_ClientCode, e.dbAddress)))
+        Assert.Equal(2, service.GetMSCARClients(1, "a", BLICarIntegration.InspectionSearchType.CustomerName, client).Count)
     End Sub
 
 End Class
