@@ -151,7 +151,7 @@ Partial Public Class BLAgendamentor
     Public Function GetProjectSchedulesMaxRowNoByProjectObjectID(ByVal pObjectID As Long) As Long
         Dim CH As New BrareVio
         ' Max over no rows yields Nothing, so an object without schedules returns 0.
-        Dim rowNo As Long? = (From a In CH.DormeVelAgendamentors Where a.ProjectObjectId = pObjectID Select r = a.RowNo).Max()
+        Dim rowNo As Long? = (From a In CH.DormeVelAgendamentors Where a.ProjectObjectId = pObjectID Select r = CType(a.RowNo, Nullable(Of Long))).Max()
         If rowNo Is Nothing Then
             rowNo = 0
         End If

@@ -473,7 +473,7 @@ Public Class BLAgendamentorSchedule
         ' the status history.
         Dim l_iqProjectIdAgendamentor As DormeVelAgendamentor = DLAgendamentor.GetProjectIdAgendamentor(pAgendamentorId)
         Dim l_SendEmailSwitchGlobalFormat As String = ConfigurationManager.AppSettings("Format")
-        If DLAgendamentor.DeleteAgendamentorNew(pAgendamentorId) Then
+        If DLAgendamentor.DeleteAgendamentorTimingsNew(pAgendamentorId) AndAlso DLAgendamentor.DeleteAgendamentorNew(pAgendamentorId) Then
 
             If Not String.IsNullOrEmpty(l_SendEmailSwitchGlobalFormat) AndAlso l_SendEmailSwitchGlobalFormat.ToUpper = "FORMAT2" Then
                 If BLAgendamentor.SendEmail(pAgendamentorId, "SCRM") Then

@@ -124,10 +124,10 @@ Public Class PI_ObjectInspectionHistory
 	
 	''' <summary>
 	''' Length limits in DbType are not checked in this class. A value longer than the column, for
-	''' example 21 characters for VarChar(20), is only rejected by the database when changes are
+	''' example 51 characters for VarChar(50), is only rejected by the database when changes are
 	''' submitted.
 	''' </summary>
-	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_Action", DbType:="VarChar(20)")>  _
+	<Global.System.Data.Linq.Mapping.ColumnAttribute(Storage:="_Action", DbType:="VarChar(50)")>  _
 	Public Property Action() As String
 		Get
 			Return Me._Action

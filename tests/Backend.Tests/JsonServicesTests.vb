@@ -146,6 +146,41 @@ Public Class JsonServicesTests
     End Sub
 
     <Fact>
+    Public Sub TheFirstScheduleOfAnObject_IsSaved_Retimed_AndDeletedByTheTechnicianWhoBookedIt()
+        Dim s = NewSchedule(Code("S"))
+        Dim service As New CH.ProInspectorJson
+        Dim first = service.GetSchedulebyId(s.Schedule, 0)
+        Scalar("DELETE FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", s.Schedule)
+        Scalar("INSERT INTO DormeVelMastAgendamentorStatus (AgendamentorStatusId, Description) SELECT 1, 'Novo' WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastAgendamentorStatus WHERE AgendamentorStatusId = 1)")
+        Scalar("INSERT INTO PI_StatusInformation (ID, Description) SELECT 8, 'Apagado' WHERE NOT EXISTS (SELECT 1 FROM PI_StatusInformation WHERE ID = 8)")
+        Dim scheduleCode As String = Nothing
+        Dim id = service.SaveSchedule(0, 0, 0, New PI.Entity.Schedule With {.ProjectId = s.Project, .ProjectObjectId = first.ProjectObjectId, .ChecklistId = s.Checklist,
+                                                                            .TechnicoId = s.Inspector, .ScheduleDate = Date.Today}, scheduleCode)
+        Assert.EndsWith("-01", scheduleCode)
+        Scalar("INSERT INTO DormeVelAgendamentorTimings (AgendamentorId, ScheduleDate, StartTime, EndTime) VALUES (@p0, @p1, @p2, @p3)", id, Date.Today, Date.Today.AddHours(9), Date.Today.AddHours(11))
+        Assert.True(service.UpdateScheduleTime(id, Date.Today.AddHours(14), Date.Today.AddHours(16), s.Inspector, s.Inspector))
+        Assert.Equal("Inspection re-scheduled", Scalar("SELECT Action FROM PI_ObjectInspectionHistory WHERE AgendamentorId_DormeVelAgendamentor = @p0", id))
+        Dim errorCode As String = Nothing
+        Assert.True(service.DeleteAgendamentorBasedOnCreatedId(id, s.Inspector, errorCode))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", id)))
+    End Sub
+
+    <Fact>
+    Public Sub Feedback_GeneratedFromAPublicLink_IsANewScheduleOfItsChecklist()
+        Dim s = NewSchedule(Code("G"))
+        Dim service As New CH.Feedback
+        Dim publicGuid As String = Nothing, privateGuid As String = Nothing, url As String = Nothing, checklistName As String = Nothing, token As String = Nothing, image As String = Nothing
+        Dim checklistId As Integer
+        service.CreateFeedback(s.Code, s.Inspector, s.Client, publicGuid, checklistId, checklistName, url)
+        ' The schedule's project service id must differ from its checklist id (the two were taken for each other).
+        Dim other = Insert("INSERT INTO DormeVelProjectServices (ProjectObjectId, ServiceId, IsRelatorio, PracticeSchedule) SELECT p.ProjectObjectId, p.ServiceId, 0, 0 FROM DormeVelAgendamentor a JOIN DormeVelProjectServices p ON p.ProjectServiceId = a.ProjectServiceId WHERE a.AgendamentorId = @p0", s.Schedule)
+        If other <> s.Checklist Then Scalar("UPDATE DormeVelAgendamentor SET ProjectServiceId = @p1 WHERE AgendamentorId = @p0", s.Schedule, other)
+        service.GenerateFeedback(publicGuid, s.Inspector, privateGuid, checklistId, token, checklistName, image)
+        Assert.Equal(s.Checklist, checklistId)
+        Assert.Equal(s.Schedule, CInt(Scalar("SELECT ParentAgendamentorId FROM DormeVelAgendamentor WHERE AgendamentorGuid = @p0", privateGuid)))
+    End Sub
+
+    <Fact>
     Public Sub Transactions_ReadsTheClientsScheduleAndSavesAnEntityItReadsBack()
         Dim s = NewSchedule(Code("R"))
         Dim service As New CH.Transactions

@@ -85,7 +85,7 @@ Namespace CH
                 Dim scheduleId As Long = 0
                 Dim quick As New QuickProcess With {.dbScheduleDate = BaseBusiness.GetCurrentDateTime(Date.MinValue, 0), .dbEmployeeId = [public].TechnicoId,
                     .dbProjectId = [public].ProjectId.GetValueOrDefault(), .dbProjectObjectId = [public].ProjectObjectId,
-                    .dbServiceTypeId = [public].ProjectServiceId.GetValueOrDefault(), .dbProjectServiceId = [public].ProjectServiceId.GetValueOrDefault(),
+                    .dbServiceTypeId = [public].DormeVelProjectService.ServiceId, .dbProjectServiceId = [public].ProjectServiceId.GetValueOrDefault(),
                     .dbCreatedUserId = userId, .dbReferenceNumber = [public].Code}
                 If Not quick.CreateQuickScheduleForFeedback(quick, message, scheduleId) OrElse scheduleId <= 0 Then Throw ExceptionContainer.PIException(message, "GenerateFeedback")
                 Dim [private] = db.DormeVelAgendamentors.Single(Function(a) a.AgendamentorId = scheduleId)

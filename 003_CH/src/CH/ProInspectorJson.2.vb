@@ -427,7 +427,7 @@ Namespace CH
         Public Overloads Function SaveSchedule(ByVal clientId As Int32, ByVal languageId As Int32, ByVal verticalId As Int32, ByVal loData As Schedule, ByRef code As String) As Int32 Implements CH.ServiceContract.IProInspectorJson.SaveSchedule
             ' A new schedule of the project object, or the stored one updated; code gets its code.
             Dim schedule = New BLAgendamentor With {.dbAgendamentorId = loData.AgendamentorId, .dbProjectId = loData.ProjectId.GetValueOrDefault(), .dbProjectObjectId = loData.ProjectObjectId,
-                                                    .dbProjectServiceId = loData.ChecklistId, .dbTechnicoId = loData.TechnicoId, .dbScheduleDate = loData.ScheduleDate,
+                                                    .dbProjectServiceId = loData.ChecklistId, .dbTechnicoId = loData.TechnicoId, .dbCreatedUserId = loData.TechnicoId, .dbScheduleDate = loData.ScheduleDate,
                                                     .dbStartTime = loData.StartTime, .dbEndTime = loData.EndTime, .dbReferenceNumber = loData.ReferenceNumber,
                                                     .dbAgendamentorStatusId = If(loData.AgendamentorStatusId > 0, loData.AgendamentorStatusId, 1),
                                                     .dbStatusID_PI_StatusInformation = loData.StatusId, .dbID_PI_RequestType = loData.RequestTypeId, .dbPrice = loData.Price,
