@@ -816,6 +816,8 @@ Public Class BLProjectObjects
             entityProject(intProject).dbCode = oBLProjects.GetProjectCodebyProjectID(entityProject(intProject).dbProjectId) & "-" & String.Format("{0:00}", entityProject(intProject).dbRowNo)
 
             MapToLinqEntity(entityProject(intProject), oProjectObject)
+            ' MapToLinqEntity misses EstablishmentID (its name and type differ), so it is copied here unless unset.
+            If entityProject(intProject).dbEstablishmentId <> Integer.MaxValue Then oProjectObject.EstablishmentID = entityProject(intProject).dbEstablishmentId
 
             ' "GO" and "P" rows keep no NaturezaId, TypologiaId, Idade, Area, StartDate or
             ' EndDate. Every other type takes its dates from the project.
@@ -842,7 +844,7 @@ Public Class BLProjectObjects
                     ' EndDate is the start plus the report type's day count minus the setup
                     ' tolerance. For example, 365 days and a tolerance of 15 end the object
                     ' 350 days after its start.
-                    oProjectObject.EndDate = StartDate.AddDays(DLProjectObjects.GetNoOfDays(oProjectObject.RelatorioTypeId)).AddDays(-Setup.dbReportTollerance)
+                    oProjectObject.EndDate = StartDate.AddDays(DLProjectObjects.GetNoOfDays(oProjectObject.RelatorioTypeId.GetValueOrDefault())).AddDays(-Setup.dbReportTollerance)
                 End If
 
             End If
@@ -859,7 +861,7 @@ Public Class BLProjectObjects
         ' for history and attributes come from it.
         lstProjectObjects = DLProjectObjects.InsertObjects(lstProjectObjects)
         For intProject = 0 To lstProjectObjects.Count - 1
-            BLStatusHistory.InsertStatusHistory(lstProjectObjects(intProject).ProjectId, lstProjectObjects(intProject).ProjectObjectId, 0, 3, 0, Nothing, Nothing, Date.MinValue, 0)
+            BLStatusHistory.InsertStatusHistory(Nothing, lstProjectObjects(intProject).ProjectId, lstProjectObjects(intProject).ProjectObjectId, 0, 3, Nothing, Nothing, Date.MinValue, 0)
         Next
 
         ' Every attribute is copied onto every inserted object, so 3 objects and 4 attributes

@@ -136,6 +136,29 @@ Public Class ProInspectorJson2ServiceTests
     End Sub
 
     <Fact>
+    Public Sub NewProjects_TakeTheCallersClientAndADate_AndAnObjectWithItsEstablishment()
+        Dim c = Code()
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", c)
+        Dim country = Insert("INSERT INTO DormeVelMastCountry (Description) VALUES ('Portugal')")
+        Scalar("INSERT INTO DormeVelClientAddress (ClientId, IsMainAddress, Address, CodigpoPostal, CountryId) VALUES (@p0, 1, 'Rua 1', '4000-001', @p1)", client, country)
+        Scalar("INSERT INTO DormeVelMastSetup (ReportTollerance) SELECT 15 WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastSetup)")
+        Scalar("UPDATE DormeVelMastSetup SET ReportTollerance = 15 WHERE ReportTollerance IS NULL")
+        Scalar("INSERT INTO PI_StatusInformation (ID, Description) SELECT 3, 'ObjectCreated' WHERE NOT EXISTS (SELECT 1 FROM PI_StatusInformation WHERE ID = 3)")
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'PRD')", c)
+        Dim entityId = NewEntity("Entity " & c)
+        Dim projectCode As String = Nothing
+        Dim first = service.SaveProjectNew(client, 0, 0, 1, Values("ProjectCode", c & "A", "ProjectShortName", c, "PIServiceTypeID", product.ToString()), projectCode)
+        Dim second = service.SaveProject(client, 0, 0, 1, New ProjectBasics With {.ProjectCode = c & "B", .ProjectShortName = c, .EntityId = entityId, .ProductId = product, .StartDate = Date.Today}, projectCode)
+        Assert.Equal(client, CInt(Scalar("SELECT ClientId FROM DormeVelProjectBasics WHERE ProjectId = @p0", first)))
+        Assert.Equal(2, CInt(Scalar("SELECT COUNT(CreationDate) FROM DormeVelProjectBasics WHERE ProjectId IN (@p0, @p1)", first, second)))
+        ' The project has no report type; its new object keeps its establishment and is recorded as created.
+        Dim objectId = NewObject(entityId, "Object " & c)
+        Dim projectObject = service.SaveProjectObject(client, 0, 0, New ProjectObjects With {.ProjectId = second, .ObjectName = c, .EstablishmentID = objectId})
+        Assert.Equal(objectId, CLng(Scalar("SELECT EstablishmentID FROM DormeVelProjectObjects WHERE ProjectObjectId = @p0", projectObject)))
+        Assert.Equal(3, CInt(Scalar("SELECT StatusID FROM PI_StatusHistory WHERE ProjectObjectId_DormeVelProjectObjects = @p0", projectObject)))
+    End Sub
+
+    <Fact>
     Public Sub Contacts_TheNewMainContactIsTheOneAnInspectionGets()
         Dim entityId = NewEntity("Entity " & Code())
         Dim objectId = NewObject(entityId, "Object")

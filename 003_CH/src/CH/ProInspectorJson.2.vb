@@ -310,6 +310,7 @@ Namespace CH
                 savedId = BLProjects.UpdateProjectData(project, messageKey)
             Else
                 project.dbCreatorUserId = UserId
+                project.dbCreationDate = BaseBusiness.GetCurrentDateTime(Date.MinValue, 0)
                 savedId = BLProjects.InsertProjectsData(project, messageKey)
             End If
             If messageKey = "Duplication" Then Throw ExceptionContainer.PIException(BaseBusiness.GetDBString("msg_Duplication", "A record with these values already exists."), "SaveProject")
@@ -1774,7 +1775,8 @@ Namespace CH
                         savedId = BLProjects.UpdateProjectData(project, messageKey)
                     Else
                         project.dbCreatorUserId = userId
-                        If project.dbClientId = 0 Then project.dbClientId = clientId
+                        project.dbCreationDate = BaseBusiness.GetCurrentDateTime(Date.MinValue, 0)
+                        If project.dbClientId = Integer.MaxValue Then project.dbClientId = clientId
                         savedId = BLProjects.InsertProjectsData(project, messageKey)
                     End If
                     code = BLProjects.GetProjects(savedId).Select(Function(a) a.dbProjectCode).FirstOrDefault()
