@@ -310,6 +310,7 @@ Namespace CH
                 savedId = BLProjects.UpdateProjectData(project, messageKey)
             Else
                 project.dbCreatorUserId = UserId
+                project.dbCreationDate = BaseBusiness.GetCurrentDateTime(Date.MinValue, 0)
                 savedId = BLProjects.InsertProjectsData(project, messageKey)
             End If
             If messageKey = "Duplication" Then Throw ExceptionContainer.PIException(BaseBusiness.GetDBString("msg_Duplication", "A record with these values already exists."), "SaveProject")
@@ -427,7 +428,7 @@ Namespace CH
         Public Overloads Function SaveSchedule(ByVal clientId As Int32, ByVal languageId As Int32, ByVal verticalId As Int32, ByVal loData As Schedule, ByRef code As String) As Int32 Implements CH.ServiceContract.IProInspectorJson.SaveSchedule
             ' A new schedule of the project object, or the stored one updated; code gets its code.
             Dim schedule = New BLAgendamentor With {.dbAgendamentorId = loData.AgendamentorId, .dbProjectId = loData.ProjectId.GetValueOrDefault(), .dbProjectObjectId = loData.ProjectObjectId,
-                                                    .dbProjectServiceId = loData.ChecklistId, .dbTechnicoId = loData.TechnicoId, .dbScheduleDate = loData.ScheduleDate,
+                                                    .dbProjectServiceId = loData.ChecklistId, .dbTechnicoId = loData.TechnicoId, .dbCreatedUserId = loData.TechnicoId, .dbScheduleDate = loData.ScheduleDate,
                                                     .dbStartTime = loData.StartTime, .dbEndTime = loData.EndTime, .dbReferenceNumber = loData.ReferenceNumber,
                                                     .dbAgendamentorStatusId = If(loData.AgendamentorStatusId > 0, loData.AgendamentorStatusId, 1),
                                                     .dbStatusID_PI_StatusInformation = loData.StatusId, .dbID_PI_RequestType = loData.RequestTypeId, .dbPrice = loData.Price,
@@ -1774,7 +1775,8 @@ Namespace CH
                         savedId = BLProjects.UpdateProjectData(project, messageKey)
                     Else
                         project.dbCreatorUserId = userId
-                        If project.dbClientId = 0 Then project.dbClientId = clientId
+                        project.dbCreationDate = BaseBusiness.GetCurrentDateTime(Date.MinValue, 0)
+                        If project.dbClientId = Integer.MaxValue Then project.dbClientId = clientId
                         savedId = BLProjects.InsertProjectsData(project, messageKey)
                     End If
                     code = BLProjects.GetProjects(savedId).Select(Function(a) a.dbProjectCode).FirstOrDefault()
