@@ -90,7 +90,7 @@ Public Class BLCED_Signatures
                                                       .ModifiedDate = a.dbModifiedDate}
                                           End Function).ToList
             Dim dl As New DLCED_Signatures
-            dl.SaveAllSignatures(lstSigs)
+            Return dl.SaveAllSignatures(lstSigs)
         Catch ex As Exception
             Throw ex
         End Try

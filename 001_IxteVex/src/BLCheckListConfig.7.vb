@@ -139,6 +139,7 @@ Partial Public Class BLCheckListConfig
             ApplyDefaultAnswers(pServiceSourceCheckListId, pServiceNewCheckListId, Nothing)
             ApplyCriticalCombination(pServiceSourceCheckListId, pServiceNewCheckListId, Nothing)
         End If
+        blnResult = True
         Return blnResult
     End Function
 

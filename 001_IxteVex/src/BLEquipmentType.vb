@@ -69,7 +69,7 @@ Public Class BLEquipmentType
             objEquipment.ModifierUserId = data.dbModifierUserId
         End If
         Try
-            objDataDLEquipmentType.SaveOrUpdate(objEquipment)
+            Return objDataDLEquipmentType.SaveOrUpdate(objEquipment)
         Catch ex As Exception
             Logger.ErrorLog(ex)
             Throw ex

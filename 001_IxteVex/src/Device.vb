@@ -85,12 +85,13 @@ Public Class Device
             Dim loEventHandler As New dlcSaveTrackDevice(AddressOf SaveTrackDevice)
 
             loEventHandler.BeginInvoke(UDID, UserId, Longitude, Lattitude, "App Varsion: " & appVersion & "-" & LogText, appVersion, inspectionCode, errorCode, Nothing, Nothing)
+            blTrack = True
 
 
         Catch ex As Exception
             Utilities.Logger.ErrorLog(ex)
         End Try
-
+        Return blTrack
     End Function
 
 

@@ -145,6 +145,7 @@ Public Class DLNotifications
                 ' employee.
                 dbGNotification.ModifierUserId = dbGNotification.EmployeeId
                 _BrareVio.SubmitChanges()
+                retVal = True
             End If
 
             Return retVal
