@@ -267,7 +267,7 @@ Public Class BLCheckListExeImages
                         blImages.dbLattitude = document.dbLattitude
                         blImages.dbObserId_PI_TblMastObservation = document.dbObserId_PI_TblMastObservation
                         blImages.dbRowNumber = document.dbRowNumber
-                        blImages.dbType = document.dbType
+                        blImages.dbType = If(document.dbType, "")
                         blImages.dbImageReferenceNo = document.dbImageReferenceNo
                         'Insert record in databse
                         Dim imageID As Long = blImages.InsertChecklistImages(blImages)

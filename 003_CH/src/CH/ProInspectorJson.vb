@@ -1257,7 +1257,7 @@ Namespace CH
             Dim image As New BLCheckListExeImages With {
                 .dbID = 0, .dbID_PI_ChecklistExecutionDetails = executionDetailsId, .dbImageName = imageName, .dbObservationText = observationText, .dbLongitude = longitude,
                 .dbLattitude = lattitude, .dbObserId_PI_TblMastObservation = observationId, .dbRowNumber = rowNumber, .dbImageReferenceNo = imageReferenceNo,
-                .dbType = If(String.IsNullOrEmpty(documentName), Nothing, "D"), .dbDocumentName = documentName, .dbUploadDocumentTo = uploadDocumentTo, .dbIsResponseImage = isResponseImage}
+                .dbType = If(String.IsNullOrEmpty(documentName), "", "D"), .dbDocumentName = documentName, .dbUploadDocumentTo = uploadDocumentTo, .dbIsResponseImage = isResponseImage}
             Dim imageId As Long = image.InsertChecklistImages(image)
             If imageId > 0 Then
                 Call New BLFile().UploadFile(Convert.FromBase64String(base64), imageId & "_" & imageName,
