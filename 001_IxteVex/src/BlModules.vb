@@ -114,6 +114,7 @@ Public Class BLModules
             Using db As New BrareVio
                 TechnicianClientID = (From CU In db.CompanyUsers
                                      Join EB In db.DormeVelEmployeeBasics On CU.EmployeeId_DormeVelEmployeeBasics Equals EB.EmployeeId
+                                     Where EB.EmployeeId = technicianId
                                      Select CU.ClientID_DormeVelClientBasic).FirstOrDefault
                 ' A missing or zero client from the company-user lookup falls back to the client
                 ' in the Mast Setup table.
