@@ -417,7 +417,7 @@ Namespace CH
             Dim positive, negative, general As Integer
             BLCheckListExecution.GetPositiveNegativeCount(scheduleId, positive, negative, general)
             Return New InspectionStatisticsInformation With {
-                .Technician = (From AG In dc.DormeVelAgendamentors Where AG.AgendamentorId = scheduleId Select AG.DormeVelEmployeeBasic.EmployeeName).FirstOrDefault(),
+                .Technician = (From AG In dc.DormeVelAgendamentors Where AG.AgendamentorId = scheduleId Select AG.DormeVelEmployeeBasic2.EmployeeName).FirstOrDefault(),
                 .PositiveResultsCount = positive,
                 .NegativeResultsCount = negative,
                 .NeutralResultsCount = general,
