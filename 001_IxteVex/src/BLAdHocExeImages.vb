@@ -91,14 +91,13 @@ Public Class BLAdHocExeImages
         Dim objFile As New BLFile
         Dim lstAdHocExecutionImage As New List(Of BLAdHocExeImages)(), bDeleted As Boolean
 
+        lstAdHocExecutionImage = GetData(DLAdHocExeImage.GetImageData(imageId))
         bDeleted = DLAdHocExeImage.DeleteAdHocExecutionImage(imageId, adHocExecutionId)
 
         If bDeleted Then
 
-            lstAdHocExecutionImage = GetData(DLAdHocExeImage.GetImageData(imageId))
-
             For Each objImage As BLAdHocExeImages In lstAdHocExecutionImage
-                Call objFile.DeleteFile(String.Format("{0}_{1}", objImage.dbID, objImage.dbID_PI_AdHocExecution), 0, 3)
+                Call objFile.DeleteFile(String.Format("{0}_{1}.png", objImage.dbID, objImage.dbID_PI_AdHocExecution), 0, 3)
             Next
         End If
 

@@ -82,14 +82,14 @@ Public Class BLAdHocExecution
         Dim AdHocImages As New List(Of BLAdHocExeImages)
         ' The run is deleted before its image files are touched; when the delete reports failure,
         ' no files are removed.
+        AdHocImages = BLAdHocExeImages.GetAllImageData(iD)
         Dim bDealeted As Boolean = DLAdHocExecution.DeleteAdHocExecution(iD)
 
         If bDealeted Then
-            AdHocImages = BLAdHocExeImages.GetAllImageData(iD)
             For Each objAdHocImages As BLAdHocExeImages In AdHocImages
-                ' File names follow the image naming rule "{imageID}_{executionID}", so image 12
-                ' of run 5 is "12_5".
-                Call objFile.DeleteFile(String.Format("{0}_{1}", objAdHocImages.dbID, objAdHocImages.dbID_PI_AdHocExecution), 0, 3)
+                ' File names follow the image naming rule "{imageID}_{executionID}.png", so image 12
+                ' of run 5 is "12_5.png".
+                Call objFile.DeleteFile(String.Format("{0}_{1}.png", objAdHocImages.dbID, objAdHocImages.dbID_PI_AdHocExecution), 0, 3)
             Next
         End If
         Return bDealeted

@@ -60,6 +60,7 @@ Public Class DLAdHocExecution
         DLAdHocExeImage.DeleteAdHocExecutionImage(0, p_AdHocExecutionId)
         m_dataContext.PI_AdHocExecutions.DeleteOnSubmit(objAdHocProperty)
         m_dataContext.SubmitChanges()
+        Return True
     End Function
     'delete all the executions with AgendamentorId
     Public Shared Function DeleteAgendamentor(ByVal pAgendamentorId As Long) As Boolean
