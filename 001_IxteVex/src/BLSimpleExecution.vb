@@ -50,7 +50,7 @@ Public Class BLSimpleExecution
                                                                                                               .dbID = a.ID,
                                                                                                               .dbDescription = a.Description,
                                                                                                               .dbParentId = a.ParentId,
-                                                                                                              .dbParentDesc = Data.DLCheckListConfig.GetParentDescription(CType(a.ParentId, Long)),
+                                                                                                              .dbParentDesc = Data.DLCheckListConfig.GetParentDescription(a.ParentId.GetValueOrDefault()),
                                                                                                               .dbAlert = a.Alert,
                                                                                                               .dbIsActive = a.IsActive,
                                                                                                               .dbIsMultiLineObservation = a.IsMultiLineObservation,
