@@ -5,7 +5,7 @@
 ' accepted message as one JSON line {"id","channel","received",fields...} to the outbox file,
 ' where tests read what was sent.
 ' Usage: mono NotificationsStandIn.exe [prefix] [outbox file]; defaults come from App.config
-' (ListenPrefix http://127.0.0.1:8087/, OutboxFile notifications-outbox.jsonl).
+' (ListenPrefix http://127.0.0.1:8087/, OutboxFile .run/notifications-outbox.jsonl).
 Imports System.Collections.Specialized
 Imports System.Configuration
 Imports System.IO
@@ -21,7 +21,7 @@ Module Program
 
     Sub Main(ByVal args As String())
         Dim prefix As String = If(args.Length > 0, args(0), If(ConfigurationManager.AppSettings("ListenPrefix"), "http://127.0.0.1:8087/"))
-        Dim outbox As String = If(args.Length > 1, args(1), If(ConfigurationManager.AppSettings("OutboxFile"), "notifications-outbox.jsonl"))
+        Dim outbox As String = If(args.Length > 1, args(1), If(ConfigurationManager.AppSettings("OutboxFile"), ".run/notifications-outbox.jsonl"))
         If Not prefix.EndsWith("/") Then prefix &= "/"
         Dim host As String = New Uri(prefix).Host
         If host <> "127.0.0.1" AndAlso host <> "localhost" Then
