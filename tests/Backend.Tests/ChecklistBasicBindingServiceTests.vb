@@ -211,7 +211,22 @@ Public Class ChecklistBasicBindingServiceTests
         Assert.Equal(1, statistics.CurrentInspectionStatistics.NegativeResultsCount)
         Assert.Equal(0, statistics.CurrentInspectionStatistics.PositiveResultsCount)
         Assert.Equal(1, statistics.CurrentInspectionStatistics.TotalPhotosCount)
+        Assert.Equal(CStr(Scalar("SELECT EmployeeName FROM DormeVelEmployeeBasics WHERE EmployeeId = @p0", technician)), statistics.CurrentInspectionStatistics.Technician)
         Assert.Equal(0, statistics.TotalPreviousInspections)
+    End Sub
+
+    <Fact>
+    Public Sub AdHocImages_DeletingAnImageOrItsRunDeletesTheFiles()
+        Dim ids As Dictionary(Of String, Integer) = Nothing
+        Dim schedule = NewSchedule(NewTechnician(), ids)
+        Dim status = Insert("INSERT INTO PI_AdHocStatus (Description) VALUES ('Aberto')")
+        Dim run = service.Insert_AdHocExecution(New BLAdHocExecution With {.dbAgendamentorId_DormeVelAgendamentor = schedule, .dbCreatedUserId = 1, .dbStatusID = status})
+        Dim first = service.InsertAdHocExecutionImages(run, 1, {1, 2})
+        Dim second = BLFile.GetFilePath(service.InsertAdHocExecutionImages(run, 1, {3}) & "_" & run & ".png", BLFile.FileType.ExecutionImages)
+        Assert.True(service.DeleteAdHocExecutionImage(first))
+        Assert.False(File.Exists(BLFile.GetFilePath(first & "_" & run & ".png", BLFile.FileType.ExecutionImages)))
+        Assert.True(service.DeleteAdHocExecution(run))
+        Assert.False(File.Exists(second))
     End Sub
 
     <Fact>

@@ -75,6 +75,9 @@ Public Class ChecklistProcessServiceTests
         node.dbDescription = "Extintores sinalizados?"
         Assert.True(service.UpdateConfiqurationList(node))
         Assert.Equal({"Extintores", "Extintores sinalizados?", "Sim", "Nao"}, service.GetConfiqurationListForExcelExport(checklist).Select(Function(c) c.dbDescription))
+        Dim copy = NewChecklist(Code())
+        Assert.True(service.InsertNewServiceCheckListNodes(checklist, copy, True, New List(Of BLCheckListConfig)))
+        Assert.Equal({"Extintores", "Extintores sinalizados?", "Sim", "Nao"}, service.GetConfiqurationListForExcelExport(copy).Select(Function(c) c.dbDescription))
     End Sub
 
     <Fact>

@@ -152,6 +152,15 @@ Public Class ConfigurationServiceTests
     End Sub
 
     <Fact>
+    Public Sub EquipmentTypes_SaveAnswersTheIdOfTheInsertedAndTheUpdatedType()
+        Dim c = Code().Substring(0, 6)
+        Dim id = service.SaveORUpdateEquipmentType(New BLEquipmentType With {.dbEquipmentTypeCode = c, .dbEquipmentDescription = "Extintor CO2", .dbCreatorUserId = 1})
+        Assert.True(id > 0)
+        Assert.Equal(id, service.SaveORUpdateEquipmentType(New BLEquipmentType With {.dbEquipmentTypeId = id, .dbEquipmentTypeCode = c, .dbEquipmentDescription = "Extintor CO2 5 kg", .dbModifierUserId = 1}))
+        Assert.Equal("Extintor CO2 5 kg", service.GetEquipmentTypeById(id).dbEquipmentDescription)
+    End Sub
+
+    <Fact>
     Public Sub Popups_EntitiesOfATypeAndProduct_AndTheObjectsOfAnEntity()
         Dim c = Code()
         Dim typeCode = "0123456789"(New Random().Next(0, 10))

@@ -230,5 +230,49 @@ Public Class ProInspectorJsonServiceTests
         Assert.Equal(1L, service.GetNotificationCount(user, "device"))
         Assert.True(service.UpdateNotificationStatus(user, id))
         Assert.Equal(0L, service.GetNotificationCount(user, "device"))
+        Assert.True(service.DeleteNotification(id))
+    End Sub
+
+    <Fact>
+    Public Sub SignaturesAndTracking_AnswerTrueWhenStored()
+        Dim yes, no As Long
+        Dim technician = NewTechnician()
+        Dim executionId, saveError As Long
+        service.SaveExecution(NewSchedule(technician, Date.Today, yes, no), technician, yes, "", 0, "", 0, "", "", 1, executionId, saveError)
+        Assert.True(service.SaveAllChecklistExecutionSignatures(technician, New List(Of BLCED_Signatures) From {New BLCED_Signatures With {.dbID_PI_ChecklistExecution = executionId, .dbImageType = "CUS", .dbName = "Cliente"}}))
+        Assert.True(service.TrackDevice(Code(), technician, "-8.6", "41.1", "", "3.1", "", Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub ImageData_ListsThePhotosUploaded_AndTheAttachmentsSentWithoutAType()
+        Dim yes, no As Long
+        Dim technician = NewTechnician()
+        Dim executionId, saveError As Long
+        Dim detail = service.SaveExecution(NewSchedule(technician, Date.Today, yes, no), technician, no, "", 0, "", 0, "", "", 1, executionId, saveError)
+        Dim photo = CLng(service.UploadInspectionImages(detail, "foto.jpg", "", "AQID", "", "", Nothing))
+        Dim errorCode As String = Nothing
+        Dim attachment = service.UploadExecutionAttachments(New List(Of BLCheckListExeImages) From {New BLCheckListExeImages With {.dbID_PI_ChecklistExecutionDetails = detail, .dbImageName = "anexo.jpg", .Base64String = "AQID", .dbType = Nothing}}, errorCode).Single().dbID
+        Assert.Equal({photo, attachment}, service.GetImageData(detail).Select(Function(a) a.dbID).OrderBy(Function(a) a))
+    End Sub
+
+    <Fact>
+    Public Sub Modules_AreThoseOfTheTechniciansClient()
+        Dim technicians = {NewTechnician(), NewTechnician()}
+        For Each technician In technicians
+            Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", Code())
+            Insert("INSERT INTO CompanyUsers (EmployeeId_DormeVelEmployeeBasics, ClientID_DormeVelClientBasic) VALUES (@p0, @p1)", technician, client)
+            Insert("INSERT INTO Modules (Code, Description, ClientID_DormeVelClientBasic) VALUES ('M', @p0, @p1)", "Module " & technician, client)
+        Next
+        Assert.Equal("Module " & technicians(1), service.GetAllModules(technicians(1)).Single().dbDescription)
+    End Sub
+
+    <Fact>
+    Public Sub QuestionAnswers_PageAChecklistWhoseQuestionsSitAtTheRoot()
+        Dim yes, no As Long
+        Dim schedule = NewSchedule(NewTechnician(), Date.Today, yes, no)
+        Dim checklist = CLng(Scalar("SELECT ServiceTypeID_DormeVelMastServiceType FROM PI_ChecklistConfiguration WHERE ID = @p0", yes))
+        Scalar("UPDATE PI_ChecklistConfiguration SET ParentId = NULL WHERE Type = 'Q' AND ServiceTypeID_DormeVelMastServiceType = @p0", checklist)
+        Dim question = service.GetQuestionAnswers_Paging(checklist, schedule, 10, 0).Single()
+        Assert.Equal({"Sim", "Nao"}, question.AnswersList.Select(Function(a) a.dbDescription))
     End Sub
 End Class
