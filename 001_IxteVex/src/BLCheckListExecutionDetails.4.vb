@@ -238,7 +238,7 @@ Partial Public Class BLCheckListExecutionDetails
                 m_FistLevel.dbOrderId = m_intMainCount
                 m_FistLevel.dbSortOrder = itm.dbSortOrder
                 m_FistLevel.dbID = itm.dbID
-                m_FistLevel.dbHideInReportGen = itm.dbHideInReportGen.Value
+                m_FistLevel.dbHideInReportGen = itm.dbHideInReportGen.GetValueOrDefault()
                 m_FistLevel.dbParentId = itm.dbParentId
                 m_FistLevel.dbParentIDs = itm.dbParentIDs
                 m_FistLevel.dbAltDescription = itm.dbAlternateText
@@ -270,14 +270,14 @@ Partial Public Class BLCheckListExecutionDetails
             m_lngTmpCount = 0
             m_lngItemId = m_iteminterm.dbID
             If m_iteminterm.dbParentId Is Nothing Then
-                For Each item In LstReportGenDataFirstLevel.Where(Function(a) a.dbParentId = m_lngItemId).OrderBy(Function(a) a.dbSortOrder).ToList
+                For Each item In LstReportGenDataFirstLevel.Where(Function(a) a.dbParentId.GetValueOrDefault() = m_lngItemId).OrderBy(Function(a) a.dbSortOrder).ToList
                     item.dbIsParent = True
                 Next
             End If
             ' Children are marked as the initial base first level. In sort order the first child
             ' gets dbIsParent False and the rest True. For example, children sorted 10, 20, 30 get
             ' False, True, True.
-            For Each m_FormFirstLevel In LstReportGenDataFirstLevel.Where(Function(a) a.dbParentId = m_lngItemId).OrderBy(Function(a) a.dbSortOrder).ToList
+            For Each m_FormFirstLevel In LstReportGenDataFirstLevel.Where(Function(a) a.dbParentId.GetValueOrDefault() = m_lngItemId).OrderBy(Function(a) a.dbSortOrder).ToList
                 m_FormFirstLevel.dbIsInitalBaseFirstLevel = True
                 If m_lngTmpCount = 0 Then
                     m_FormFirstLevel.dbIsParent = False

@@ -9,8 +9,8 @@ Partial Public Class BLReportGeneration
     ''' <summary>
     ''' Generates (or, for a closed inspection whose report file exists, reuses) the report of a
     ''' schedule and returns its URL. A Null format takes the schedule's report type, and a chosen
-    ''' template turns the PDF and Excel template formats into the Word template format, as in
-    ''' GenerateEncryptedReport. ID_ReportGeneration gets the report generation's ID. errorCode
+    ''' template turns the PDF and Excel template formats into the generator's Word template format
+    ''' (REPORT_FORMAT_WORD). ID_ReportGeneration gets the report generation's ID. errorCode
     ''' gets -10007 when no format can be resolved and -10013 on any other failure.
     ''' </summary>
     Public Function GenerateReport(ByVal scheduleId As Long?, ByVal reportTemplateId As Integer, ByVal templateVersionId As Integer, ByVal formatType As Integer,
@@ -26,7 +26,7 @@ Partial Public Class BLReportGeneration
             End If
             If reportTemplateId > 0 Then
                 If formatType = ReportFormatType.InspRptPDFTemplate OrElse formatType = ReportFormatType.InspRptExcelTemplate OrElse formatType = ReportFormatType.NonviatRptPDFTemplate OrElse formatType = ReportFormatType.NonviatRptExcelTemplate Then
-                    formatType = ReportFormatType.InspRptWordTemplate
+                    formatType = CHReports.ReportGeneration.REPORT_FORMAT_WORD
                 End If
             End If
             If formatType <= 0 Then
@@ -57,10 +57,11 @@ Partial Public Class BLReportGeneration
     ''' Records the report in progress of a schedule's checklist execution for a template and
     ''' format and returns its report generation ID (BLGerarRelatorio.InsertTblReportGeneration).
     ''' Without a template the product's default report template ("R") is used when there is one;
-    ''' without a version, the template's latest. The report is named after the schedule code.
-    ''' errorCode gets -10005 and 0 is returned when the schedule has no execution.
+    ''' without a version, the template's latest, given back in templateVersionId. The report is
+    ''' named after the schedule code. errorCode gets -10005 and 0 is returned when the schedule
+    ''' has no execution.
     ''' </summary>
-    Private Function GetTemplateReportData(ByVal scheduleId As Integer, ByVal reportTemplateId As Integer, ByVal templateVersionId As Integer, ByVal formatType As Integer, ByRef errorCode As String) As Integer
+    Private Function GetTemplateReportData(ByVal scheduleId As Integer, ByVal reportTemplateId As Integer, ByRef templateVersionId As Integer, ByVal formatType As Integer, ByRef errorCode As String) As Integer
         Dim technicianId As Integer = 0
         Dim reportName As String = scheduleId.ToString()
         Using dc As New BrareVio

@@ -104,10 +104,9 @@ Public Class DLGerarRelatorio
                 Return _Report.ID
             Else
                 Dim _ReportToAttacch As New PI_ReportGeneration
-                ' _Report comes from GetData, which has its own context and returns only rows with
-                ' a VersionNumber whose project is not cancelled. The copies below need it to be
-                ' found there.
-                Dim _Report As PI_ReportGeneration = GetData.Where(Function(a) a.ID = ReportGenerationId).FirstOrDefault
+                ' _Report is the stored row, read in its own context (the insert above sets no
+                ' VersionNumber, so GetData would not find it), for the copies below.
+                Dim _Report As PI_ReportGeneration = New BrareVio().PI_ReportGenerations.Where(Function(a) a.ID = ReportGenerationId).FirstOrDefault
 
                 _ReportToAttacch.ID = ReportGenerationId
                 _ReportToAttacch.ID_PI_ChecklistExecution = checkListExecId

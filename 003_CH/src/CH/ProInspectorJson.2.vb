@@ -727,7 +727,7 @@ Namespace CH
             If reportGenerationId <= 0 Then Throw ExceptionContainer.PIException(If(String.IsNullOrEmpty(errorCode), BaseBusiness.GetDBString("lblReportGenerationIdError", "Error in ReportGeneration"), errorCode), "V3GenerateProjectReport")
             Dim filePath As String = String.Empty
             If Not business.GetProjectReportFile(reportGenerationId, projectId, filePath) Then
-                filePath = IxteVex.CHReports.ReportGeneration.GenerateDocumentFileForTemplateCheckListExecution(reportGenerationId, True, "G2", False, versionId.ToString(), True, PI.WordReport.ReportFormatType.InspRptWordTemplate,
+                filePath = IxteVex.CHReports.ReportGeneration.GenerateDocumentFileForTemplateCheckListExecution(reportGenerationId, True, "G2", False, versionId.ToString(), True, IxteVex.CHReports.ReportGeneration.REPORT_FORMAT_WORD,
                                                                                                              "", "", If(String.IsNullOrEmpty(reportOutputFormat), "PDF", reportOutputFormat), scheduleId, Domain, verticalId, languageId)
             End If
             Return business.GetFileURL(filePath)
