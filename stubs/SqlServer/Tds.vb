@@ -15,6 +15,9 @@ Namespace SqlServerStandIn
         ' SQL_Latin1_General_CP1_CI_AS
         Public ReadOnly Collation As Byte() = {&H9, &H4, &HD0, &H0, &H34}
         Public ReadOnly Latin1 As Encoding = Encoding.GetEncoding(1252)
+        ' SQL Server keeps a NUL character in a string (e.g. a char(1) set from ""); PostgreSQL can't, so it is stored as
+        ' U+FFFF (a noncharacter) and given back as NUL.
+        Public Const NulStored As Char = ChrW(&HFFFF)
     End Module
 
     ''' <summary>Reads whole client messages; Status is the first packet's status byte (RESETCONNECTION bits).</summary>
@@ -286,7 +289,7 @@ Namespace SqlServerStandIn
             Dim isNull = v Is Nothing OrElse TypeOf v Is DBNull
             If Type = &HE7 OrElse Type = &HA5 Then
                 Dim b As Byte() = Nothing
-                If Not isNull Then b = If(Type = &HA5, DirectCast(v, Byte()), Encoding.Unicode.GetBytes(Convert.ToString(v, Globalization.CultureInfo.InvariantCulture)))
+                If Not isNull Then b = If(Type = &HA5, DirectCast(v, Byte()), Encoding.Unicode.GetBytes(Convert.ToString(v, Globalization.CultureInfo.InvariantCulture).Replace(NulStored, ChrW(0))))
                 If MaxLen = &HFFFF Then ' PLP
                     If isNull Then w.I64(-1) : Return
                     w.I64(b.Length)
@@ -431,7 +434,7 @@ Namespace SqlServerStandIn
                         Dim l = r.U16()
                         raw = If(l = &HFFFF, Nothing, r.Bytes(l))
                     End If
-                    If raw IsNot Nothing Then p.Value = If(p.Type = &HE7 OrElse p.Type = &HEF, Encoding.Unicode, Latin1).GetString(raw)
+                    If raw IsNot Nothing Then p.Value = If(p.Type = &HE7 OrElse p.Type = &HEF, Encoding.Unicode, Latin1).GetString(raw).Replace(ChrW(0), NulStored)
                 Case &HA5, &HAD ' VARBINARY BINARY
                     p.MaxLen = r.U16()
                     If p.MaxLen = &HFFFF Then
