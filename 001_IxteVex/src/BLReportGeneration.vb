@@ -174,8 +174,8 @@ Partial Public Class BLReportGeneration
     End Function
 
     ''' <summary>
-    ''' Reverses GetFileURL: the site path is stripped, slashes become backslashes and the document
-    ''' root is prefixed. The whole result is upper-cased.
+    ''' Reverses GetFileURL: the site path is stripped, slashes become this system's separator and
+    ''' the (lower-cased) document root is prefixed.
     ''' </summary>
     Public Function GetFilePath(filePath As String) As String
         Dim FileURL As String = String.Empty
@@ -184,8 +184,8 @@ Partial Public Class BLReportGeneration
         Dim sitePath As String = CONFIG_SITE_PATH.ToString.ToLower
 
         path = (filePath.ToLower.Replace(sitePath.ToLower, ""))
-        FileURL = path.Replace("/", "\")
-        fullPath = (fullPath & FileURL).ToUpper()
+        FileURL = path.Replace("/"c, IO.Path.DirectorySeparatorChar)
+        fullPath = (fullPath & FileURL)
         Logger.TraceLog(fullPath, String.Empty)
 
         Return fullPath

@@ -53,7 +53,7 @@ Namespace WELMERIA.Notifications
         End Function
 
         ''' <summary>Sets the status of a stored row after a send, with the service's answer.</summary>
-        Friend Sub UpdateStatus(ByVal server As String, ByVal database As String, ByVal userName As String, ByVal password As String, ByVal mailId As Long, ByVal mailStatus As Integer, ByVal apiStatus As String)
+        Public Sub UpdateStatus(ByVal server As String, ByVal database As String, ByVal userName As String, ByVal password As String, ByVal mailId As Long, ByVal mailStatus As Integer, ByVal apiStatus As String)
             Try
                 Using connection As New SqlConnection(ConnectionString(server, database, userName, password))
                     Using command As New SqlCommand("UPDATE [dbo].[tblMail] SET [MAIL_STATUS] = @p0, [API_Status] = @p1, [MAIL_UPDATE_DATE] = @p2, [LastProcessedDate] = @p2 WHERE [MAIL_ID] = @p3", connection)
