@@ -346,12 +346,11 @@ Public Class BLProcessosInspection
             If IdApprovedBy Is Nothing Then
                 IdApprovedBy = 0
             End If
-            ' An approver and a stored file name are both needed to reuse the file. Only the
-            ' configured folder is lowercased: "D:\Files" gives
-            ' "d:\files\Documents\Reports\MainReport\Docx\" followed by the title as stored. The
-            ' DocumentFileLocation setting must exist, or ToString throws.
+            ' An approver and a stored file name are both needed to reuse the file. The title is
+            ' stored relative to the (lowercased) DocumentFileLocation folder, as the certificate
+            ' generator writes it. The DocumentFileLocation setting must exist, or ToString throws.
             If (IdApprovedBy > 0 AndAlso String.IsNullOrEmpty(title) = False) Then
-                strurl = System.Configuration.ConfigurationManager.AppSettings("DocumentFileLocation").ToString.ToLower + "\Documents\Reports\MainReport\Docx\" + title
+                strurl = System.Configuration.ConfigurationManager.AppSettings("DocumentFileLocation").ToString.ToLower + title
                 Return True
             ElseIf (pExecution > 0) Then
                 ' strurl and the return value come from the generator, using the execution found
