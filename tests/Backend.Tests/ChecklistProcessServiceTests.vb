@@ -6,6 +6,8 @@ Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Text
+Imports DocumentFormat.OpenXml.Packaging
+Imports DocumentFormat.OpenXml.Wordprocessing
 Imports IxteVex
 Imports Xunit
 
@@ -202,6 +204,47 @@ Public Class ChecklistProcessServiceTests
         Assert.Equal("Fissura na parede", service.GetDefectsPagingData(projectId, objectId).Single().dbDescription)
         service.DeleteDefects(defect.dbID)
         Assert.Empty(service.GetDefectsPagingData(projectId, objectId))
+    End Sub
+
+    <Fact>
+    Public Sub Report_OfAnExecutedChecklist_IsFilledOnEachCall_AndMailedWithItsFile()
+        Dim c = Code()
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'G2')", c)
+        Dim checklist = NewChecklist(c, product)
+        Dim answer = AddNode(checklist, AddNode(checklist, AddNode(checklist, 0, "L"c, "Extintores"), "Q"c, "Sinalizados?"), "A"c, "Sim")
+        Dim technician = NewTechnician()
+        Dim schedule = NewSchedule(c, product, checklist, technician)
+        Dim errorCode As Long
+        service.SaveExecution(schedule, technician, answer, 0, "", 0, "", 0, errorCode)
+        ' As a deployment holds them: the client's default format (Word template, 14), the product's report template with its file and mapping.
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", c)
+        Dim project = CInt(Scalar("UPDATE DormeVelProjectBasics SET ClientId = @p0 WHERE ProjectCode = @p1; SELECT ProjectId FROM DormeVelProjectBasics WHERE ProjectCode = @p1", client, "Project " & c))
+        Insert("INSERT INTO PI_ClientReportsConfig (ClientID, ID_ReportFormats, IsDefault, CreatorUserId, CreationDate, PIServiceTypeId_PI_TblMasterServiceType) VALUES (@p0, @p1, 1, 1, GETDATE(), @p2)",
+               client, Insert("INSERT INTO ReportFormats (ReportFormatCode, Description, Visible) VALUES (14, 'Word', 1)"), product)
+        Dim template = Insert("INSERT INTO DormeVelRelatorioTemplate (RelatorioTemplate, Description, IsDefault, TemplateType, PIServiceTypeId) VALUES ('Relatorio.dotx', @p0, 1, 'R', @p1)", c, product)
+        Dim version = Insert("INSERT INTO DormeVelRelatorioTemplateVersion (RelatorioTemplateId, VersionId) VALUES (@p0, '1')", template)
+        Insert("INSERT INTO DormeVelTemplateMapingItem (RelatorioTemplateId, ControlName, FieldName) VALUES (@p0, '[#Checklist#]', 'CheckListName')", template)
+        Using doc = WordprocessingDocument.Create(PI.WordReport.Utilities.GetTemplate(template, version.ToString(), "Relatorio.dotx"), DocumentFormat.OpenXml.WordprocessingDocumentType.Template)
+            doc.AddMainDocumentPart().Document = New Document(New Body(New Paragraph(New Run(New Text("Checklist: [#Checklist#]")))))
+            doc.MainDocumentPart.Document.Save()
+        End Using
+
+        Dim json As New CH.ProInspectorJson()
+        Dim files As New BLReportGeneration()
+        For i = 1 To 2 ' the same schedule's report again
+            Using doc = WordprocessingDocument.Open(files.GetFilePath(json.V3GenerateReport(0, 0, 0, schedule, template, Nothing, "DOCX")), False)
+                Assert.Equal("Checklist: Checklist " & c & "ExtintoresSinalizados?Sim", doc.MainDocumentPart.Document.Body.InnerText)
+            End Using
+        Next
+        Assert.True(File.Exists(files.GetFilePath(json.V3GenerateProjectReport(0, 0, 0, technician, project, schedule, template, Nothing, "DOCX"))))
+
+        ' The report mail (template RPEM with the file attached) attaches the report's PDF.
+        Insert("INSERT INTO PI_EmailTemplates (LanguageCode, Description, MAIL_MESSAGE, MAIL_SUBJECT, FileAttachment, ID_PI_MailType) VALUES ('pt-PT', @p0, '<p>$PdfURL$</p>', @p0, 1, @p1)",
+               c, Insert("INSERT INTO PI_MailType (Description, EmailTemplateCode) VALUES (@p0, 'RPEM')", c))
+        Dim executionId = CLng(Scalar("SELECT ID FROM PI_ChecklistExecution WHERE AgendamentorId_DormeVelAgendamentor = @p0", schedule))
+        Assert.True(json.SendMailReport(technician, "", executionId, "", "cliente@localhost", "", c, json.V3GenerateReport(0, 0, 0, schedule, template, Nothing), Nothing))
+        Dim attachment = CStr(Scalar("SELECT AttachmentFiles FROM tblMail WHERE MAIL_SUBJECT = @p0", c))
+        Assert.Equal("%PDF", Encoding.ASCII.GetString(File.ReadAllBytes(attachment), 0, 4))
     End Sub
 
     <Fact>

@@ -202,6 +202,8 @@ Public Class ProInspectorJsonServiceTests
         Assert.True(service.SendEmail(CStr(schedule), "cliente@localhost", "", subject, "<p>Relatorio</p>", errorCode))
         Assert.Equal("0", errorCode)
         Assert.Equal("cliente@localhost", CStr(Scalar("SELECT MAIL_TO FROM tblMail WHERE MAIL_SUBJECT = @p0", subject)))
+        ' Linked to the schedule with no notification type: a NUL character, as SQL Server keeps it.
+        Assert.Equal(ChrW(0).ToString(), CStr(Scalar("SELECT NotificationType FROM PI_InspectionMails WHERE AgendamentorId_DormeVelAgendamentor = @p0", schedule)))
     End Sub
 
     <Fact>

@@ -104,6 +104,13 @@ Public Class ReportsAndLettersTests
             Assert.True(certificates(0).IsActive)
             Assert.True(filePath.EndsWith(certificates(0).CertificateFile))
         End Using
+
+        ' Approved, the certificate's path is that file.
+        Dim approver = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, EmailId, RelGestAccess, IsTecnico) VALUES ('Diretor', 'diretor@localhost', 0, 0)")
+        Scalar("UPDATE PI_Certificates SET EmployeeId_DormeVelEmployeeBasics_Approved = @p0 WHERE ID_PI_ChecklistExecution = @p1", approver, executionId)
+        Dim approvedPath As String = Nothing
+        Assert.True(New CH.ProInspectorJson().GenerateSPFTCertificate(approver, 0, CInt(executionId), approvedPath))
+        Assert.Equal(filePath, approvedPath)
     End Sub
 
     <Fact>
