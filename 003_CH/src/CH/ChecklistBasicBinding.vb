@@ -535,7 +535,7 @@ Namespace CH
         End Function
 
         Public Function GenerateSPFTCertificate(ByVal technicoId As Integer, ByVal pScheduleID As Integer, ByVal pExecutionid As Integer, ByRef strurl As String) As Boolean Implements CH.ServiceContract.IChecklistBasicBinding.GenerateSPFTCertificate
-            Return New BLProcessosInspection().GenerateSPFTCertificate(technicoId, pScheduleID, pExecutionid, strurl)
+            Return New BLProcessosInspection().GenerateSPFTCertificate(pScheduleID, pExecutionid, technicoId, strurl)
         End Function
 
         Public Function GetPIServcieType(ByVal PIServiceTypeId As Long) As List(Of IxteVex.BLPIServiceTypes) Implements CH.ServiceContract.IChecklistBasicBinding.GetPIServcieType
