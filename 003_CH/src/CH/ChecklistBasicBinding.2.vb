@@ -360,7 +360,7 @@ Namespace CH
                                .Question = QU.Description,
                                .Answer = If(String.IsNullOrEmpty(CED.FreeTexts), AN.Description, CED.FreeTexts),
                                .PositiveAnswer = AN.PI_TblMastType.Type,
-                               .Technician = CE.DormeVelAgendamentor.DormeVelEmployeeBasic.EmployeeName}).FirstOrDefault()
+                               .Technician = CE.DormeVelAgendamentor.DormeVelEmployeeBasic2.EmployeeName}).FirstOrDefault()
                 If row Is Nothing Then Return Nothing
                 row.Information.InspectionDate = row.InspectionDate.GetValueOrDefault()
                 Return row.Information
@@ -637,7 +637,7 @@ Namespace CH
                             .dbReportGenerationId = r.RG.ID,
                             .dbRelatorioTemplateId = If(r.RG.RelatorioTemplateId_DormeVelRelatorioTemplate, 0),
                             .dbTemplateVersionId = If(r.RG.RelatorioTemplateVersionId_DormeVelRelatorioTemplateVersion, 0),
-                            .dbEmployeeName = r.AG.DormeVelEmployeeBasic.EmployeeName,
+                            .dbEmployeeName = r.AG.DormeVelEmployeeBasic2.EmployeeName,
                             .dbProjectId = r.CE.ProjectID_DormeVelProjectBasics,
                             .dbProjectName = r.AG.DormeVelProjectBasic.ProjectName,
                             .dbChecklistId = r.CE.ServiceTypeID_DormeVelMastServiceType,
@@ -676,7 +676,7 @@ Namespace CH
                                 .dbAnswerDescription = a.AN.Description,
                                 .dbObservation = a.CED.Observations,
                                 .dbImagePath = If(IM Is Nothing, Nothing, CStr(CType(IM.ID, Long?)) & "_" & IM.ImageName),
-                                .dbEmployeeName = a.AG.DormeVelEmployeeBasic.EmployeeName,
+                                .dbEmployeeName = a.AG.DormeVelEmployeeBasic2.EmployeeName,
                                 .dbProjectId = a.CE.ProjectID_DormeVelProjectBasics,
                                 .dbChecklistId = a.CE.ServiceTypeID_DormeVelMastServiceType,
                                 .dbChecklistExecutionId = a.CE.ID,

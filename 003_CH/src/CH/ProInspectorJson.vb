@@ -438,7 +438,7 @@ Namespace CH
                 Dim AG = dc.DormeVelAgendamentors.FirstOrDefault(Function(a) a.AgendamentorId = scheduleId)
                 If AG Is Nothing Then Return Nothing
                 Return New BLInspectionInfo With {
-                    .technicianId = AG.TechnicoId, .TechnicalName = AG.DormeVelEmployeeBasic?.EmployeeName, .Price = AG.Price, .VATPercent = AG.VATPercent,
+                    .technicianId = AG.TechnicoId, .TechnicalName = AG.DormeVelEmployeeBasic2?.EmployeeName, .Price = AG.Price, .VATPercent = AG.VATPercent,
                     .InspectionPriceWithVAT = AG.Price * (1 + AG.VATPercent.GetValueOrDefault(0) / 100),
                     .ProjectInspectionType = AG.InspectionType, .ProjectDistributorRequired = AG.DistributorRequired.GetValueOrDefault(False),
                     .ProjectConsumerNo = AG.ConsumerNo, .ProjectSupplierNo = AG.SupplierNo, .ProjectServiceNo = AG.ServiceNo,
@@ -465,7 +465,7 @@ Namespace CH
                     .Question = (From QU In dc.PI_ChecklistConfigurations Where QU.ID = questionId Select QU.Description).FirstOrDefault(),
                     .Answer = If(answer.CED.FreeTexts, answer.AN.Description), .PositiveAnswer = answer.AN.PI_TblMastType?.Type,
                     .InspectionDate = If(execution.InspectionDate, If(execution.StartDate, Date.MinValue)),
-                    .Technician = execution.DormeVelAgendamentor?.DormeVelEmployeeBasic?.EmployeeName}
+                    .Technician = execution.DormeVelAgendamentor?.DormeVelEmployeeBasic2?.EmployeeName}
             End Using
         End Function
 
