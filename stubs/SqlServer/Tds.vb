@@ -331,7 +331,7 @@ Namespace SqlServerStandIn
                     Dim m = Convert.ToDecimal(v)
                     Dim a = Math.Round(Math.Abs(m), Math.Min(CInt(Scale), 28))
                     Dim bits = Decimal.GetBits(a)
-                    Dim scaled = (New BigInteger(CUInt(bits(2))) << 64) + (New BigInteger(CUInt(bits(1))) << 32) + New BigInteger(CUInt(bits(0)))
+                    Dim scaled = (New BigInteger(CUInt(bits(2) And &HFFFFFFFFL)) << 64) + (New BigInteger(CUInt(bits(1) And &HFFFFFFFFL)) << 32) + New BigInteger(CUInt(bits(0) And &HFFFFFFFFL))
                     Dim sc = (bits(3) >> 16) And &HFF
                     If sc < Scale Then scaled *= BigInteger.Pow(10, Scale - sc) Else scaled /= BigInteger.Pow(10, sc - Scale)
                     w.U8(MaxLen) : w.U8(If(m >= 0, 1, 0))
