@@ -731,7 +731,7 @@ Public Class DocNoManagerMaster
                 outputIdParam.Direction = ParameterDirection.Output
                 outputIdParam.DbType = DbType.Int64
                 cmd.Parameters.Add(outputIdParam)
-                cmd.ExecuteNonQuery()
+                odl.ExecuteStoredProcedure(cmd)
                 docChildId = CType(cmd.Parameters("@DocumentChildId").Value, Long)
                 Return docChildId
             End If

@@ -233,6 +233,51 @@ Public Class ChecklistBasicBindingServiceTests
         Assert.IsType(Of DBNull)(Scalar("SELECT EmployeeId_DormeVelEmployeeBasics_Approved FROM PI_Certificates WHERE ID_PI_ChecklistExecution = @p0", execution))
     End Sub
 
+    Private Function NewProduct() As Integer
+        Return Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup, UnitPrice, Vat) VALUES (@p0, 'Produto', 'INS', 12.345, 23)", Code())
+    End Function
+
+    <Fact>
+    Public Sub GetAllPIServiceTypes_GivesThePriceWithVat()
+        Dim product = NewProduct()
+        Assert.Equal(15.18435D, service.GetAllPIServiceTypes(0).Single(Function(p) p.dbPIServiceTypeId = product).dbUnitPriceWithVat.Value)
+    End Sub
+
+    <Fact>
+    Public Sub SendCertificateEmail_QueuesTheMailOfTheActiveCertificate()
+        Dim technician = NewTechnician()
+        Dim ids As Dictionary(Of String, Integer) = Nothing
+        Dim schedule = NewSchedule(technician, ids)
+        Scalar("UPDATE DormeVelProjectBasics SET ClientId = @p0, PIServiceTypeID = @p1 WHERE ProjectId = @p2", Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", Code()), NewProduct(), ids("project"))
+        Dim errorCode As Long
+        service.SaveExecution(schedule, technician, ids("yes"), 0, "", 0, "", 0, errorCode)
+        Dim execution = CLng(Scalar("SELECT ID FROM PI_ChecklistExecution WHERE AgendamentorId_DormeVelAgendamentor = @p0", schedule))
+        Insert("INSERT INTO PI_Certificates (ID_PI_ChecklistExecution, DocNumber, VersionNumber, IsActive, CreatedUserId, CreatedDate, CertificateFile) VALUES (@p0, 'CERT-2', '1', 1, 1, GETDATE(), 'cert2.pdf')", execution)
+        Dim mailType = Insert("INSERT INTO PI_MailType (Description, EmailTemplateCode, IsStatic) VALUES ('Certificado', 'CERT', 0)")
+        Insert("INSERT INTO PI_EmailTemplates (LanguageCode, Description, MAIL_MESSAGE, MAIL_SUBJECT, ID_PI_MailType) VALUES ('pt-PT', 'Certificado', 'Certificado $CertificateNumber$', 'Certificado', @p0)", mailType)
+        Dim mailTo = Code() & "@example.com"
+
+        Assert.True(service.SendCertificateEmail(New List(Of BLCertificateGeneration) From {New BLCertificateGeneration With {.dbChecklistExecutionID = execution, .dbToEmailId = mailTo}}))
+        Assert.Equal("Certificado CERT-2", Scalar("SELECT MAIL_MESSAGE FROM tblMail WHERE MAIL_TO = @p0", mailTo))
+    End Sub
+
+    <Fact>
+    Public Sub CreateProject_TakesTheNextNumberOfTheClientsProjectScheme()
+        Dim c = Code()
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", c)
+        Dim country = Insert("INSERT INTO DormeVelMastCountry (Description) VALUES ('Portugal')")
+        Insert("INSERT INTO DormeVelClientAddress (ClientId, IsMainAddress, Address, CodigpoPostal, CountryId) VALUES (@p0, 1, 'Rua 1', '4000-001', @p1)", client, country)
+        Scalar("INSERT INTO DormeVelProjectSynchronizationStatus (SynchronizationStatusId, Description) SELECT 2, 'Committed' WHERE NOT EXISTS (SELECT 1 FROM DormeVelProjectSynchronizationStatus WHERE SynchronizationStatusId = 2)")
+        Dim scheme = Insert("INSERT INTO DocNoManager (DocumentType, ClientID_DormeVelClientBasic, ValidFrom, ValidTo, IsAutoRenewal, IsActive) VALUES ('PROJECT', @p0, @p1, @p2, 0, 1)", client, Date.Today.AddDays(-1), Date.Today.AddDays(1))
+        Scalar("INSERT INTO DocNoManagerDetails (Id_DocNoManagerMaster, ValueType, Value, StartNo, RunningNumber, SortOrder) VALUES (@p0, 'S', @p1, 0, 0, 1), (@p0, 'D', 'RunningNumber', 100, 0, 2)", scheme, c & "-")
+        Dim product = NewProduct()
+        For Each number In {"0101", "0102"}
+            Dim message As String = Nothing
+            Dim project = service.CreateProject("Projeto", client, 1, 0, product, message)
+            Assert.Equal(c & "-" & number, Scalar("SELECT ProjectName FROM DormeVelProjectBasics WHERE ProjectId = @p0", project))
+        Next
+    End Sub
+
     <Fact>
     Public Sub Payments_DeletingAPaymentReopensTheDocumentItPaid()
         Dim technician = NewTechnician()
