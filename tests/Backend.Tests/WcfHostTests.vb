@@ -38,6 +38,9 @@ Namespace WcfTest
 
         <OperationContract()>
         Function Save(name As String) As Long
+
+        <OperationContract()>
+        Function Wait() As Boolean
     End Interface
 
     Public Module Business
@@ -73,6 +76,12 @@ Namespace WcfTest
         End Function
         Public Function Save(name As String) As Long Implements ISoap.Save
             Return Business.Save(name)
+        End Function
+        ' A slow call: waits until the test lets it go.
+        Public Shared ReadOnly Entered As New Threading.ManualResetEvent(False), Release As New Threading.ManualResetEvent(False)
+        Public Function Wait() As Boolean Implements ISoap.Wait
+            Entered.Set()
+            Return Release.WaitOne(30000)
         End Function
     End Class
 
@@ -213,5 +222,19 @@ Public Class WcfHostTests
         Dim fault = r.Item2.Root.Element(S + "Body").Element(S + "Fault")
         Assert.EndsWith(":InternalServiceFault", fault.Element("faultcode").Value)
         Assert.False(r.Item2.ToString().Contains("secret detail"))
+    End Sub
+
+    <Fact>
+    Public Sub SoapCalls_RunSideBySide_SoASlowCallDelaysNoOther()
+        Dim slow = Threading.Tasks.Task.Run(Function() SoapCall("Wait", ""))
+        Try
+            Assert.True(WcfTest.Soap.Entered.WaitOne(10000))
+            Dim r = SoapCall("Save", "<name>ok</name>")
+            Assert.Equal("2", r.Item2.Root.Element(S + "Body").Element(T + "SaveResponse").Element(T + "SaveResult").Value)
+            Assert.False(slow.IsCompleted)
+        Finally
+            WcfTest.Soap.Release.Set()
+        End Try
+        Assert.Equal(HttpStatusCode.OK, slow.Result.Item1)
     End Sub
 End Class

@@ -57,9 +57,12 @@ Namespace CH
             Return host
         End Function
 
-        ''' <summary>A service's host at baseAddress + its namespace/name.svc, one endpoint per contract.</summary>
+        ''' <summary>A service's host at baseAddress + its namespace/name.svc, one endpoint per contract; its calls run side
+        ''' by side as under IIS (up to .NET 4's default throttle: 16 calls, 100 sessions per processor).</summary>
         Public Function CreateHost(ByVal serviceType As Type, ByVal baseAddress As Uri) As ServiceHost
             Dim host As New ServiceHost(serviceType, New Uri(baseAddress, serviceType.FullName.Replace(".", "/") & ".svc"))
+            host.Description.Behaviors.Add(New MonoWcf.ConcurrentDispatch())
+            host.Description.Behaviors.Add(New ServiceThrottlingBehavior() With {.MaxConcurrentCalls = 16 * Environment.ProcessorCount, .MaxConcurrentSessions = 100 * Environment.ProcessorCount})
             For Each contract In Contracts(serviceType)
                 Dim operations = contract.GetMethods().Where(Function(m) m.IsDefined(GetType(OperationContractAttribute), False))
                 If operations.Count(Function(m) m.IsDefined(GetType(WebInvokeAttribute), False) OrElse m.IsDefined(GetType(WebGetAttribute), False)) * 2 > operations.Count() Then
