@@ -554,7 +554,9 @@ Namespace SqlServerStandIn
                 ' CHAR/NCHAR as bpchar: compared without trailing blanks, as SQL Server compares them (a char(2) 'C '
                 ' read back from a row matches the row in LINQ to SQL's update check).
                 Case &HAF, &HEF : np.NpgsqlDbType = NpgsqlDbType.Char
-                Case Else : np.NpgsqlDbType = NpgsqlDbType.Text
+                ' NVARCHAR/VARCHAR as varchar, not text: against a char column PostgreSQL then compares as bpchar, without
+                ' trailing blanks as SQL Server does ('E ' read from a char(2) matches it again), not as text.
+                Case Else : np.NpgsqlDbType = NpgsqlDbType.Varchar
             End Select
             Return np
         End Function

@@ -224,6 +224,12 @@ Public Class ProInspectorJsonServiceTests
     End Sub
 
     <Fact>
+    Public Sub GetContact_GivesTheContactsOfEachType()
+        Dim contact = Insert("INSERT INTO PI_Contacts (ContactName, Role, ParentId, Type) VALUES (@p0, 'Gerente', 0, 'E')", Code())
+        Assert.Contains(CLng(contact), service.GetContact().Select(Function(a) a.dbID))
+    End Sub
+
+    <Fact>
     Public Sub Notifications_CountTheUnread_UntilRead()
         Dim user = NewTechnician()
         Dim id = Insert("INSERT INTO PI_Notifications (EmployeeId, NotificationID, Message, Status, CreatorUserId, CreationDate, IsSystemNotification) VALUES (@p0, 'device', 'Nova inspecao', 'N', 1, GETDATE(), 0)", user)
