@@ -2,7 +2,8 @@
 ' Mono makes in HttpReplyChannel): Mono 6.8 hands a POST without Content-Type to the encoder's
 ' IsContentTypeSupported(Nothing), which throws on a thread-pool thread and ends the whole process.
 ' ContentTypeGuard.Apply(binding) gives the same binding with its encoder wrapped so that a missing
-' Content-Type is merely unsupported: the client gets 415 Unsupported Media Type, as on .NET.
+' Content-Type is merely unsupported: the client gets 415 Unsupported Media Type, as on .NET. A POST with an
+' empty body, which Mono's encoders also throw on there, becomes a message without a body.
 Imports System.IO
 Imports System.ServiceModel.Channels
 
@@ -110,7 +111,11 @@ Namespace MonoWcf
             End Function
 
             Public Overrides Function ReadMessage(ByVal stream As Stream, ByVal maxSizeOfHeaders As Integer, ByVal contentType As String) As Message
-                Return _inner.ReadMessage(stream, maxSizeOfHeaders, contentType)
+                Dim body As New MemoryStream()
+                stream.CopyTo(body)
+                If body.Length = 0 Then Return Message.CreateMessage(MessageVersion, CStr(Nothing))
+                body.Position = 0
+                Return _inner.ReadMessage(body, maxSizeOfHeaders, contentType)
             End Function
 
             Public Overrides Sub WriteMessage(ByVal message As Message, ByVal stream As Stream)

@@ -193,6 +193,7 @@ Public Class WcfHostTests
         Assert.Equal(HttpStatusCode.UnsupportedMediaType, Send("POST", "Soap.svc", Nothing, "<x/>").Item1)
         Assert.Equal(HttpStatusCode.MethodNotAllowed, Send("GET", "Json.svc/Save", Nothing, Nothing).Item1)
         Assert.Equal(HttpStatusCode.NotFound, Send("GET", "Json.svc/Nowhere", Nothing, Nothing).Item1)
+        Assert.Equal("{""CreateFeedbackResult"":false,""checklistId"":0}", Send("POST", "Json.svc/CreateFeedback", "application/json", "").Item2)
         Assert.Equal("{""SaveResult"":2}", Send("POST", "Json.svc/Save", "application/json", "{""name"":""ok""}").Item2)
     End Sub
 
