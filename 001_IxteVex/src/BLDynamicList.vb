@@ -578,6 +578,8 @@ Public Class BLDynamicList
             ' Prepare Parameters
             objCommand.Parameters.Add("@headers", SqlDbType.NVarChar, -1).Direction = ParameterDirection.Output
             objCommand.Parameters.Add("@content", SqlDbType.NVarChar, -1).Direction = ParameterDirection.Output
+            ' ExecuteCommand closed the connection; ExecuteNonQuery needs it open
+            objConn.m_dbConnection.Open()
             objConn.ExecuteStoredProcedure(objCommand)
 
             Dim objhead As Object = objCommand.Parameters("@headers").Value

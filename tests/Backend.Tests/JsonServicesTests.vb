@@ -199,4 +199,85 @@ Public Class JsonServicesTests
         Assert.Equal("501964843", entity.NIF)
         Assert.Equal("Porto", entity.Location)
     End Sub
+
+    ''' <summary>A task raised on an answer of the schedule (its execution and detail made here), saved as the app saves it.</summary>
+    Private Function NewTask(s As Seed, schedule As Integer, answer As Long, title As String, status As Integer, statusType As String) As Long
+        Dim execution = Insert("INSERT INTO PI_ChecklistExecution (ProjectServiceID_DormeVelProjectServices, ProjectID_DormeVelProjectBasics, ServiceTypeID_DormeVelMastServiceType, AgendamentorId_DormeVelAgendamentor, IsArchive) " &
+                               "SELECT ProjectServiceId, ProjectId, @p1, AgendamentorId, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule, s.Checklist)
+        Dim detail = Insert("INSERT INTO PI_ChecklistExecutionDetails (ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID_PI_ChecklistConfiguration, ID_PI_ChecklistExecution) " &
+                            "SELECT ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, @p1, ID FROM PI_ChecklistExecution WHERE ID = @p0", execution, answer)
+        Return New CH.TaskManagerService().SaveTask(s.Inspector, New TaskManager.Task With {.TaskTitle = title, .ID_PI_ChecklistExecutionDetails = detail, .ID_TM_Status = status, .StatusType = statusType}).ID
+    End Function
+
+    ''' <summary>A project's two schedules, the seed's inspector's and another's, with a task each (open, closed); a back-office user, who inspects nothing.</summary>
+    Private Function TwoTasks(s As Seed, ByRef openStatus As Integer) As Integer
+        Dim other = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, UserName, EmailId, RelgestAccess, IsTecnico, IsActive) VALUES (@p0, @p0, @p1, 0, 1, 1)", "Other" & s.Code, "o" & s.Code & "@example.org")
+        Dim second = Insert("INSERT INTO DormeVelAgendamentor (ProjectObjectId, ProjectId, ProjectServiceId, AgendamentorStatusId, Code, ScheduleDate, TechnicoId, Is_AdHoc, RowNo, IsDeleted) " &
+                            "SELECT ProjectObjectId, ProjectId, ProjectServiceId, 4, @p1, ScheduleDate, @p2, 0, 2, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", s.Schedule, s.Code & "-2", other)
+        Dim answer = NewAnswer(s, "Extintor acessível?", "Não").Item2
+        openStatus = Insert("INSERT INTO TM_Status (Description) VALUES ('Aberta')")
+        NewTask(s, s.Schedule, answer, "Own " & s.Code, openStatus, "O")
+        NewTask(s, second, answer, "Other " & s.Code, Insert("INSERT INTO TM_Status (Description) VALUES ('Fechada')"), "C")
+        Return Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, UserName, EmailId, RelgestAccess, IsTecnico, IsActive) VALUES (@p0, @p0, @p1, 1, 0, 1)", "Office" & s.Code, "b" & s.Code & "@example.org")
+    End Function
+
+    <Fact>
+    Public Sub TaskList_TheTechniciansOwnTasks_TheBackOfficesAll_AProjectsTasks_NarrowedByStatusAndDate()
+        Dim s = NewSchedule(Code("L"))
+        Dim open As Integer
+        Dim office = TwoTasks(s, open)
+        Dim service As New CH.TaskManagerService
+        Dim count As Integer
+        ' the app's list (MyInspection = 1): the tasks of the technician's own schedules
+        Dim own = service.GetAllTaskManagerList(s.Client, 1, 0, s.Inspector, 0, 0, 0, Nothing, Nothing, Nothing, 10, 0, "", count)
+        Assert.Equal(1, count)
+        Assert.Contains("Own " & s.Code, own)
+        Assert.DoesNotContain("Other " & s.Code, own)
+        ' the back office, who inspects nothing (MyInspection = 0): both
+        Dim all = service.GetAllTaskManagerListBO(s.Client, 1, 0, office, 0, 0, 0, Nothing, Nothing, Nothing, 10, 0, "", count)
+        Assert.Equal(2, count)
+        Assert.Contains("Other " & s.Code, all)
+        service.GetTaskListbyProjectId(s.Client, 1, 0, office, s.Project, 10, 0, Nothing, count)
+        Assert.Equal(2, count)
+        Dim byStatus = service.GetAllTaskManagerLists(s.Client, 1, 0, office, 0, 0, 0, 10, 0, "", count, New PI.Business.BaseFilters With {.StatusType = CStr(open)})
+        Assert.Equal(1, count)
+        Assert.Contains("Own " & s.Code, byStatus)
+        service.GetAllTaskManagerLists(s.Client, 1, 0, office, 0, 0, 0, 10, 0, "", count, New PI.Business.BaseFilters With {.StartDate = Date.Today.AddDays(-9).ToString("yyyy-MM-dd"), .EndDate = Date.Today.AddDays(-1).ToString("yyyy-MM-dd")})
+        Assert.Equal(0, count)
+    End Sub
+
+    <Fact>
+    Public Sub OpenNCList_TheProductsTasks_NarrowedByStatusType()
+        Dim s = NewSchedule(Code("N"))
+        Dim open As Integer
+        Dim office = TwoTasks(s, open)
+        Dim product = CLng(Scalar("SELECT PIServiceTypeID FROM DormeVelProjectBasics WHERE ProjectId = @p0", s.Project))
+        Dim service As New CH.TaskManagerService
+        Dim count As Integer
+        service.GetAllOpenNCLists(s.Client, 1, 0, office, s.Checklist, 0, CInt(product), 10, 0, "", count, Nothing)
+        Assert.Equal(2, count)
+        Dim opened = service.GetAllOpenNCLists(s.Client, 1, 0, office, 0, 0, CInt(product), 10, 0, "", count, New PI.Business.BaseFilters With {.StatusType = "'O'"})
+        Assert.Equal(1, count)
+        Assert.Contains("Own " & s.Code, opened)
+        service.GetAllOpenNCLists(s.Client, 1, 0, office, 0, 0, CInt(product) + 1, 10, 0, "", count, Nothing)
+        Assert.Equal(0, count)
+    End Sub
+
+    <Fact>
+    Public Sub ListExportToPdf_GivesTheHeadersAndTheEntitysSchedulesInTheRange()
+        Dim s = NewSchedule(Code("X"))
+        Dim other = NewSchedule(Code("X"))
+        Scalar("UPDATE DormeVelProjectBasics SET ClientId = @p0 WHERE ProjectId = @p1", s.Client, other.Project)
+        Dim service As New CH.ProInspectorJsonV1
+        Dim today = Date.Today.ToString("yyyy-MM-dd")
+        Dim report = service.GetGenericReportExportToPDFFO(s.Client, 1, 0, 0, 0, CStr(s.Entity), 0, today, today)
+        Assert.Contains("ProjectCode", report)
+        Assert.Contains(s.Code, report)
+        Assert.DoesNotContain(other.Code, report)
+        ' a range without its schedule: the headers, no rows
+        Dim before = Date.Today.AddDays(-1).ToString("yyyy-MM-dd")
+        report = service.GetGenericReportExportToPDFFO(s.Client, 1, 0, 0, 0, CStr(s.Entity), 0, before, before)
+        Assert.Contains("ProjectCode", report)
+        Assert.DoesNotContain(s.Code, report)
+    End Sub
 End Class
