@@ -89,10 +89,7 @@ Public Class JsonServicesTests
     Public Sub Tasks_ATaskSavedWithAnEntryAndImage_IsReadBackOnItsSchedule()
         Dim s = NewSchedule(Code("T"))
         Dim answer = NewAnswer(s, "Extintor acessível?", "Não")
-        Dim execution = Insert("INSERT INTO PI_ChecklistExecution (ProjectServiceID_DormeVelProjectServices, ProjectID_DormeVelProjectBasics, ServiceTypeID_DormeVelMastServiceType, AgendamentorId_DormeVelAgendamentor, IsArchive) " &
-                               "SELECT ProjectServiceId, ProjectId, @p1, AgendamentorId, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", s.Schedule, s.Checklist)
-        Dim detail = Insert("INSERT INTO PI_ChecklistExecutionDetails (ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID_PI_ChecklistConfiguration, ID_PI_ChecklistExecution) " &
-                            "SELECT ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, @p1, ID FROM PI_ChecklistExecution WHERE ID = @p0", execution, answer.Item2)
+        Dim detail = NewDetail(s, s.Schedule, answer.Item2)
         Dim service As New CH.TaskManagerService
         Dim image = Convert.ToBase64String({1, 2, 3, 4})
         Dim saved = service.SaveTaskManager(s.Inspector, New TaskManager.Task With {.TaskTitle = "Repor extintor", .ID_PI_ChecklistExecutionDetails = detail, .Priority = "H", .DueDate = Date.Today.AddDays(7)},
@@ -200,12 +197,17 @@ Public Class JsonServicesTests
         Assert.Equal("Porto", entity.Location)
     End Sub
 
-    ''' <summary>A task raised on an answer of the schedule (its execution and detail made here), saved as the app saves it.</summary>
-    Private Function NewTask(s As Seed, schedule As Integer, answer As Long, title As String, status As Integer, statusType As String) As Long
+    ''' <summary>An execution of the checklist on the schedule with one detail, the answer; the detail's id.</summary>
+    Private Function NewDetail(s As Seed, schedule As Integer, answer As Long) As Integer
         Dim execution = Insert("INSERT INTO PI_ChecklistExecution (ProjectServiceID_DormeVelProjectServices, ProjectID_DormeVelProjectBasics, ServiceTypeID_DormeVelMastServiceType, AgendamentorId_DormeVelAgendamentor, IsArchive) " &
                                "SELECT ProjectServiceId, ProjectId, @p1, AgendamentorId, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule, s.Checklist)
-        Dim detail = Insert("INSERT INTO PI_ChecklistExecutionDetails (ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID_PI_ChecklistConfiguration, ID_PI_ChecklistExecution) " &
-                            "SELECT ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, @p1, ID FROM PI_ChecklistExecution WHERE ID = @p0", execution, answer)
+        Return Insert("INSERT INTO PI_ChecklistExecutionDetails (ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID_PI_ChecklistConfiguration, ID_PI_ChecklistExecution) " &
+                      "SELECT ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, @p1, ID FROM PI_ChecklistExecution WHERE ID = @p0", execution, answer)
+    End Function
+
+    ''' <summary>A task raised on an answer of the schedule (its execution and detail made here), saved as the app saves it.</summary>
+    Private Function NewTask(s As Seed, schedule As Integer, answer As Long, title As String, status As Integer, statusType As String) As Long
+        Dim detail = NewDetail(s, schedule, answer)
         Return New CH.TaskManagerService().SaveTask(s.Inspector, New TaskManager.Task With {.TaskTitle = title, .ID_PI_ChecklistExecutionDetails = detail, .ID_TM_Status = status, .StatusType = statusType}).ID
     End Function
 
