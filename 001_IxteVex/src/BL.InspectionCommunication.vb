@@ -125,7 +125,7 @@ Public Class BLInspectionCommunication
 
     Public Function UpdateInspectionCommunicationMailId(ByVal jobCompletedId As Long, ByVal mailID As Long, ByVal CommunicationType As String) As Boolean
         Dim dlBLInspectionCommunication = New DLInspectionCommunication()
-        dlBLInspectionCommunication.UpdateInspectionCommunicationMailId(jobCompletedId, mailID, CommunicationType)
+        Return dlBLInspectionCommunication.UpdateInspectionCommunicationMailId(jobCompletedId, mailID, CommunicationType)
 
     End Function
 
@@ -167,7 +167,7 @@ Public Class BLInspectionCommunication
                 item.ID = Me.GetReSchduleInspectionCommunicationId(item.AgendamentorId_CH_tblagendamentor, item.EntityType.Trim())
                 dlInspectionCommunication.SaveOrUpdate(item)
             Next
-
+            inspectionResult = True
         Else
             inspectionResult = dlInspectionCommunication.InsertInspectionCommunication(lstInspectionCommunication)
         End If
@@ -262,6 +262,7 @@ Public Class BLInspectionCommunication
         If communicationInfo.dbID_PI_ProductEntity.HasValue AndAlso communicationInfo.dbID_PI_ProductEntity <= 0 Then communicationInfo.dbID_PI_ProductEntity = Nothing
         communicationInfo.dbDisplayFileName = Nothing
         communicationInfo.dbID = SaveInspectionCommunication(communicationInfo)
+        result = communicationInfo.dbID > 0
 
         Return result
     End Function
