@@ -293,7 +293,7 @@ Partial Public Class BLStatisticsDGEG
                     For resultCount As Integer = 0 To InspResultList.Count - 1
                         Dim res = InspResultList(resultCount)
                         ' This is zero when the area has no row for the result.
-                        Dim resInspCount = lstDGEGData.Where(Function(w) w.DGEGInstallationDesc = pos AndAlso w.Result = res).OrderBy(Function(o) o.DGEGInstallationDesc).Select(Function(s) s.InspectionCount).FirstOrDefault()
+                        Dim resInspCount = lstDGEGData.Where(Function(w) w.DGEGInstallationDesc = pos AndAlso w.Result = res).OrderBy(Function(o) o.DGEGInstallationDesc).Sum(Function(s) s.InspectionCount)
 
                         Using mergeCell = wsMain.Cells(rowCount + 1, columnCount, rowCount + 1, columnCount + 1)
                             mergeCell.Merge = True
