@@ -472,13 +472,13 @@ Partial Public Class BLAccountsDocument
             Me.InvoiceCopy = BaseBusiness.GetDBString("lbl_InvoiceCopy_Original", "Original")
 
             'get Document Type
-            If String.IsNullOrEmpty(documentType.Trim) Then
+            If documentType Is Nothing OrElse String.IsNullOrEmpty(documentType.Trim) Then
                 InvoiceDocTypeAbrv = loConfig.dbKeyInvoice_DocumentType.Value
             Else
                 InvoiceDocTypeAbrv = documentType
             End If
 
-            If String.IsNullOrEmpty(loConfig.dbKeyInvoice_DocumentType.Value) Then Logger.TraceLog("Key Invoice Document Type not Found in Client Parameter")
+            If loConfig.dbKeyInvoice_DocumentType.HasValue = False Then Logger.TraceLog("Key Invoice Document Type not Found in Client Parameter")
 
             ' Requires a found client: a Nothing loClientInfo throws here, and the outer catch
             ' returns Nothing. AddressCode is always passed empty.
@@ -646,16 +646,15 @@ Partial Public Class BLAccountsDocument
             drow1 = dtInvoices.NewRow
 
             'get Document Type
-            If String.IsNullOrEmpty(documentType) Then
+            If String.IsNullOrEmpty(documentType) AndAlso loConfig.dbKeyInvoice_DocumentType.HasValue Then
                 InvoiceDocTypeAbrv = loConfig.dbKeyInvoice_DocumentType.Value
             Else
                 InvoiceDocTypeAbrv = documentType
             End If
 
-            ' The check is on the configured value, not on InvoiceDocTypeAbrv. So an unset
-            ' configuration replaces even a supplied documentType with 0, which this String
-            ' variable holds as the text "0".
-            If loConfig.dbKeyInvoice_DocumentType.HasValue = False Then
+            ' The check is on the resolved value. With no documentType supplied and an unset
+            ' configuration, it becomes 0, which this String variable holds as the text "0".
+            If String.IsNullOrEmpty(InvoiceDocTypeAbrv) Then
                 InvoiceDocTypeAbrv = 0
                 Logger.TraceLog("Invoice Document Type not Found in Client Parameter")
             End If
@@ -690,7 +689,7 @@ Partial Public Class BLAccountsDocument
                 End Try
 
                 ' Both codes must be non-empty for anything to be stored. Otherwise the codes stay
-                ' empty and the invoice is sent without them.
+                ' empty and no invoice is sent.
                 If objSGSMABITClient.BossClientCode IsNot Nothing AndAlso Not String.IsNullOrEmpty(objSGSMABITClient.BossClientCode) AndAlso objSGSMABITClient.BossClientAddressCode IsNot Nothing AndAlso Not String.IsNullOrEmpty(objSGSMABITClient.BossClientAddressCode) Then
                     Logger.TraceLog("Client InsertedOrpdate Successfully in MABIT")
                     strClientCode = objSGSMABITClient.BossClientCode
@@ -744,6 +743,8 @@ Partial Public Class BLAccountsDocument
             ' even, so 0.125 becomes 0.12.
             strVatValue = Math.Round((price * vatPercent) / 100, 2)
             price = Math.Round(price, 3)
+
+            If String.IsNullOrEmpty(strClientCode) OrElse String.IsNullOrEmpty(strClientAddressCode) Then Throw ExceptionContainer.PIException("Invoice Client Code and Address code returned by MABIT service is blank", "MABIT AddOrGetClient")
 
             'CREATE INVOICE
             objSGSMABITCreateInvoice = New PI.Connector.SGSMABIT_Service.ProInspectorCreateInvoice
@@ -1079,7 +1080,7 @@ Partial Public Class BLAccountsDocument
 
                 ' A blank code is tolerated only when the client's NIF equals the configured
                 ' default. Anything else throws after the log entry is saved.
-                If loConfig.dbNIFValidation AndAlso loConfig.dbDefaultNIF = loClient.dbNIF Then
+                If loConfig.dbNIFValidation AndAlso loConfig.dbDefaultNIF = loBVClient.NIFClient Then
                     'Client NIF is Default NIF so no need to show error
                     Logger.TraceLog("NIF is default, NIF : " + loClient.dbNIF)
                 Else
@@ -1157,7 +1158,7 @@ Partial Public Class BLAccountsDocument
 #Region "Update Erp_Client Code and Address Code"
 
             Dim objClient As New BLEstablishment
-            If String.IsNullOrEmpty(loConfig.dbInvoiceAPI_URL) Then Logger.TraceLog("Custom Invoice Url not Found in Client Parameter")
+            If String.IsNullOrEmpty(loConfig.dbERP_Customer_URL) Then Logger.TraceLog("Customer Url not Found in Client Parameter")
             Dim customerServices As New PI.Connector.Customer.BVRJDEClient.BizTalkServiceInstance(loConfig.dbERP_Customer_URL)
 
             objClient = GetClientInformationById(idEstablishment)
@@ -1566,7 +1567,7 @@ Partial Public Class BLAccountsDocument
 
             ' The document type always comes from configuration here. The documentType argument is
             ' only copied to InvoiceDocumentType at the end.
-            InvoiceDocTypeAbrv = loConfig.dbKeyInvoice_DocumentType.Value
+            If loConfig.dbKeyInvoice_DocumentType.HasValue Then InvoiceDocTypeAbrv = loConfig.dbKeyInvoice_DocumentType.Value
             If InvoiceDocTypeAbrv Is Nothing Then
                 InvoiceDocTypeAbrv = 0
                 Logger.TraceLog("Invoice Document Type not Found in Client Parameter. Set Default Doc type :" + InvoiceDocTypeAbrv.ToString())
@@ -1654,7 +1655,7 @@ Partial Public Class BLAccountsDocument
                     PIData.SubmitChanges()
                 End If
                 ' The row is added even when neither branch filled it. Every cell then stays
-                ' DBNull, and GetDocumentDetails throws on Name.
+                ' DBNull, and no invoice is sent.
                 dtClient.Rows.Add(drow)
             End If
 #End Region
@@ -1662,6 +1663,7 @@ Partial Public Class BLAccountsDocument
             Dim DocumentNo As String = String.Empty
 
             Dim loService As New PI.Connector.Customer.BVR.Invoice
+            If dtClient.Rows.Count = 0 OrElse IsDBNull(dtClient.Rows(0)("Erp_ClientCode")) Then Throw ExceptionContainer.PIException("Invoice Client Code returned by BVR Erp service is blank", "BVR Erp InserirAtualizarFichaCliente")
             Logger.TraceLog("New Document")
 
             ' Read back by GetDocumentDetails, which copies it onto the returned document.
@@ -1749,9 +1751,10 @@ Partial Public Class BLAccountsDocument
             objReturn = GetDocumentDetails(technicianID, companyId, dtInvoices, dtClient, errorCode)
 
             If objReturn IsNot Nothing Then
-                ' The placeholder NIF and the default printing title apply only when the printed
-                ' NIF equals the configured default. Every other invoice gets an empty title.
-                If loConfig.dbNIFValidation AndAlso loConfig.dbDefaultNIF = objReturn.ClientNIF Then
+                ' The placeholder NIF and the default printing title apply only when the NIF
+                ' reported by the ERP equals the configured default. Every other invoice gets an
+                ' empty title.
+                If loConfig.dbNIFValidation AndAlso loConfig.dbDefaultNIF = loBVClient.NIFClient Then
                     objReturn.ClientNIF = BaseBusiness.GetDBString("lbl_InvoiceDefaultNIF", "---------")
                     objReturn.DocumentTitle = BaseBusiness.GetDBString("lbl_InvoiceDefaultPrintingTitle", "Fatura Simplificada")
                 Else
@@ -1827,7 +1830,7 @@ Partial Public Class BLAccountsDocument
             If String.IsNullOrEmpty(documentType) Then
                 ' Unlike the BVR path, a supplied documentType takes precedence over the
                 ' configured one.
-                InvoiceDocTypeAbrv = loConfig.dbKeyInvoice_DocumentType.Value
+                If loConfig.dbKeyInvoice_DocumentType.HasValue Then InvoiceDocTypeAbrv = loConfig.dbKeyInvoice_DocumentType.Value
             Else
                 InvoiceDocTypeAbrv = documentType
             End If
