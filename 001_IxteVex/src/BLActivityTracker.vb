@@ -222,7 +222,7 @@ Public Class BLActivityTracker
               Select New BLActivityTracker With {.dbID = a.ID, .dbUserID = a.UserID, .dbScheduleID = a.ScheduleID, .dbStartDate = a.StartDate, .dbStartTime = a.StartTime.ToString, _
                                                  .dbEndTime = a.EndTime.ToString, .dbExecutionTime = a.ExecutionTime.ToString, .dbTravelTime = a.TravelTime.ToString, _
                                                  .dbBreakTime = a.BreakTime.ToString, .dbBreakDescription = a.BreakDecription, .dbTotalTime = a.TotalTime.ToString, .dbCreatedUserId = a.CreatedUserId, .dbCreatedDate = a.CreatedDate, _
-                                                 .dbLookupId = a.ID_PI_LookupValues, .dbLookupDesc = If(Not a.PI_LookupValue Is Nothing, a.PI_LookupValue.Description, ""), .dbInspectionCode = a.DormeVelAgendamentor.Code}).ToList
+                                                 .dbLookupId = a.ID_PI_LookupValues, .dbLookupDesc = If(Not a.PI_LookupValue Is Nothing, a.PI_LookupValue.Description, ""), .dbInspectionCode = If(Not a.DormeVelAgendamentor Is Nothing, a.DormeVelAgendamentor.Code, "")}).ToList
 
     End Function
 
@@ -230,7 +230,7 @@ Public Class BLActivityTracker
         Dim query As List(Of PI_ActivityTracker)
         If scheduleId = Nothing Then
             query = (From a In (New DLActivityTracker).GetAllActivityTracker
-                    Where a.StartDate = startDate
+                    Where a.StartDate = startDate And a.UserID = userId
                     Select a).ToList
         Else
             query = (From a In (New DLActivityTracker).GetAllActivityTracker
@@ -249,6 +249,10 @@ Public Class BLActivityTracker
 
         activityTrackerData = (From a In dlActivityTracker.GetAllActivityTracker
                 Where a.ScheduleID = scheduleId).FirstOrDefault
+
+        If activityTrackerData Is Nothing Then
+            Return New List(Of BLActivityTracker)
+        End If
 
         Dim ts As TimeSpan = TimeSpan.FromSeconds(Integer.Parse(breakTime))
 
