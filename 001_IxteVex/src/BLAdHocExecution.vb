@@ -279,6 +279,7 @@ Public Class AdHocExecution
         objAdHocExecution.dbCreatedUserId = objBLAdHocExecution.dbCreatedUserId
         objAdHocExecution.dbModifiedDate = objBLAdHocExecution.dbModifiedDate
         objAdHocExecution.dbModifiedUserId = objBLAdHocExecution.dbModifiedUserId
+        objAdHocExecution.dbReferenceNumber = objBLAdHocExecution.dbReferenceNumber
         ' The image list is looked up by the ID read back from the stored run.
         objAdHocExecution.dbImageList = BLAdHocExeImages.GetAllImageData(objBLAdHocExecution.dbID)
         Return objAdHocExecution
