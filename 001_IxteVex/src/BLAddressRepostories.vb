@@ -49,7 +49,7 @@ Public Class BLAddressRepostories
 
     Public Function GetAllAddressRepostories() As List(Of BLAddressRepostories)
         Dim iAddress As IQueryable(Of PI_AddressRepository) = DLPIAddressRepository.GetClassificationList()
-        Return (From a In iAddress
+        Return (From a In iAddress Where a.PI_PostalCode IsNot Nothing
         Select New BLAddressRepostories With {.dbId = a.ID, .dbAddress = a.Address, .dbId_Postalcode = a.PI_PostalCode}).ToList
     End Function
     Public Function GetPagingAddressRepostories(pageIndex As Integer, pageSize As Integer, ByRef recordCount As Integer, filterCondition As String) As List(Of BLAddressRepostories)
@@ -67,12 +67,12 @@ Public Class BLAddressRepostories
         Return lstResult
     End Function
     Private Shared Function GetReadOnlyData(iqCivilStatus As IQueryable(Of PI_AddressRepository)) As IQueryable(Of BLAddressRepostories)
-        Dim lstResult = From a In iqCivilStatus
+        Dim lstResult = From a In iqCivilStatus Where a.PI_PostalCode IsNot Nothing
                             Select New BLAddressRepostories With {.dbId = a.ID, .dbAddress = a.Address, .dbId_Postalcode = a.PI_PostalCode}
         Return lstResult
     End Function
     Public Function GetAllDDAddressRepository(searchText As String, existingRecordCount As Integer, pageSize As Integer, ByRef dataCount As Integer, postalDDCodeCountryID As Integer) As List(Of BLAddressRepostories)
-        Dim dtx As New BrareVio()
+        Using dtx As New BrareVio()
         Dim iQueryAddress = From Adre In dtx.PI_AddressRepositories
 
         If postalDDCodeCountryID > 0 Then
@@ -96,15 +96,16 @@ Public Class BLAddressRepostories
                          Select New BLAddressRepostories With {
                              .dbId = a.ID,
                             .dbAddress = a.Address,
-                            .dbAddressTostring = a.Address & "," & a.PI_PostalCode1.Locality & "," & IIf(a.PI_PostalCode1.ID_PI_County.HasValue, a.PI_PostalCode1.PI_County.Description, "") & "," & IIf(a.PI_PostalCode1.ID_PI_County.Value AndAlso a.PI_PostalCode1.PI_County.ID_District.HasValue, a.PI_PostalCode1.PI_County.PI_District.Description, "") & "," & a.PI_PostalCode,
+                            .dbAddressTostring = a.Address & "," & a.PI_PostalCode1.Locality & "," & IIf(a.PI_PostalCode1.ID_PI_County.HasValue, a.PI_PostalCode1.PI_County.Description, "") & "," & IIf(a.PI_PostalCode1.ID_PI_County.HasValue AndAlso a.PI_PostalCode1.PI_County.ID_District.HasValue, a.PI_PostalCode1.PI_County.PI_District.Description, "") & "," & a.PI_PostalCode,
                             .dbId_Postalcode = a.PI_PostalCode
         }).ToList()
         Return lstResult
+        End Using
     End Function
 
     Public Function GetAllAddressRepository(ByVal searchText As String, pageindex As Integer, pageSize As Integer, ByRef dataCount As Integer, postalDDCodeCountryID As Integer) As List(Of BLAddressRepostories)
 
-        Dim dtx As New BrareVio()
+        Using dtx As New BrareVio()
         Dim iQueryAddress = From Adre In dtx.PI_AddressRepositories
         iQueryAddress = From Adre In iQueryAddress Order By Adre.Address
         If postalDDCodeCountryID > 0 Then
@@ -123,10 +124,11 @@ Public Class BLAddressRepostories
                          Select New BLAddressRepostories With {
                              .dbId = a.ID,
                             .dbAddress = a.Address,
-                            .dbAddressTostring = a.Address & "," & a.PI_PostalCode1.Locality & "," & IIf(a.PI_PostalCode1.ID_PI_County.HasValue, a.PI_PostalCode1.PI_County.Description, "") & "," & IIf(a.PI_PostalCode1.ID_PI_County.Value AndAlso a.PI_PostalCode1.PI_County.ID_District.HasValue, a.PI_PostalCode1.PI_County.PI_District.Description, "") & "," & a.PI_PostalCode,
+                            .dbAddressTostring = a.Address & "," & a.PI_PostalCode1.Locality & "," & IIf(a.PI_PostalCode1.ID_PI_County.HasValue, a.PI_PostalCode1.PI_County.Description, "") & "," & IIf(a.PI_PostalCode1.ID_PI_County.HasValue AndAlso a.PI_PostalCode1.PI_County.ID_District.HasValue, a.PI_PostalCode1.PI_County.PI_District.Description, "") & "," & a.PI_PostalCode,
                             .dbId_Postalcode = a.PI_PostalCode
         }).ToList()
         Return lstResult
+        End Using
     End Function
 
 End Class
