@@ -233,8 +233,8 @@ Partial Public Class BLAgendamentor
                     For Each scheduleId In lstScheduleId
                         objDormeVelAgendamentor = (From a In .DormeVelAgendamentors _
                                                  Where a.AgendamentorId = scheduleId).FirstOrDefault()
-                        ' Sets the flag to True, stamping the user and the time.
-                        objDormeVelAgendamentor.ReInspection = True
+                        ' Sets the flag to False, stamping the user and the time.
+                        objDormeVelAgendamentor.ReInspection = False
                         objDormeVelAgendamentor.ModifiedUserId = userId
                         objDormeVelAgendamentor.ModifiedDate = GetCurrentDateTime()
                         .SubmitChanges()
