@@ -37,7 +37,7 @@ Partial Public Class BLAgendamentor
                     .dbModifiedDate = a.ModifiedDate,
                     .dbServiceComletedInLITE = a.ServiceComletedInLITE.GetValueOrDefault(False),
                     .dbReferenceNumber = a.ReferenceNumber,
-                    .dbAddress = a.ServiceCompletionDate,
+                    .dbAddress = a.DormeVelProjectObject.Address,
                     .dbStartTime = a.StartTime,
                     .dbEndTime = a.EndTime,
                     .dbCarga = a.Carga,
