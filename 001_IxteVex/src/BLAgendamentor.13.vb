@@ -266,7 +266,7 @@ Partial Public Class BLAgendamentor
 
                 Dim ToEmailDelegateValid As Boolean = True
                 For Each emailAddress As String In EntityEMail.Split(",")
-                    ToEmailDelegateValid = ToEmailDelegateValid And IsEmailAddressValid(emailAddress)
+                    ToEmailDelegateValid = ToEmailDelegateValid And IsEmailAddressValid(emailAddress.Trim())
                 Next
 
                 If (ToEmailDelegateValid) Then
