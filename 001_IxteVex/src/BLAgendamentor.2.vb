@@ -26,8 +26,8 @@ Partial Public Class BLAgendamentor
                                                                                 .dbAgendamentorScheduleDate = b.ScheduleDate,
                                                                                 .dbAgendamentorTimingId = b.AgendamentorTimingsId,
                                                                                 .dbEndTime = b.EndTime,
-                                                                                .dbStartTime = a.StartTime,
-                                                                                .dbScheduleDate = a.ScheduleDate
+                                                                                .dbStartTime = b.StartTime,
+                                                                                .dbScheduleDate = b.ScheduleDate
                                                                             }).ToList
                                         }).ToList()
 
