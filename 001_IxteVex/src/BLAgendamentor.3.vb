@@ -90,11 +90,13 @@ Partial Public Class BLAgendamentor
             ' Copied timings take the new date and times from the parameters, not the source
             ' timing values.
             For Each item In vListTimings
+                ot = New DormeVelAgendamentorTiming()
                 ot.AgendamentorTimingsId = 0
                 ot.AgendamentorId = vnewAgendamentorId
                 ot.ScheduleDate = pScheduleDate
                 ot.StartTime = pScheduleStartTime
                 ot.EndTime = pScheduleEndTime
+                otherTimingsList.Clear()
                 otherTimingsList.Add(ot)
                 DLAgendamentor.insertAgnedamentorTiming(otherTimingsList)
             Next
@@ -138,7 +140,7 @@ Partial Public Class BLAgendamentor
         ' An empty or whitespace-only ReferenceNo returns every ad hoc schedule.
         If ReferenceNo.ToString().Trim().Length > 0 Then
             ' Case-insensitive substring match, applied in memory after the database query.
-            AdHocList = AdHocList.Where(Function(m) m.dbReferenceNumber.ToUpper().Contains(ReferenceNo.ToUpper())).ToList()
+            AdHocList = AdHocList.Where(Function(m) m.dbReferenceNumber IsNot Nothing AndAlso m.dbReferenceNumber.ToUpper().Contains(ReferenceNo.ToUpper())).ToList()
 
         End If
         Return AdHocList
