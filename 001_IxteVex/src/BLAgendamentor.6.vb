@@ -11,7 +11,7 @@ Partial Public Class BLAgendamentor
     ''' its scheduled visits. Projects with no visits are left unchanged.
     ''' </summary>
     Public Shared Sub ProjectStartDateUpdation()
-        Dim context As BrareVio = New BrareVio()
+        Using context As BrareVio = New BrareVio()
         Dim empId As List(Of Integer)
         Dim empIds As New List(Of DormeVelProjectBasic)
         ' Only projects whose StartDate is still null are candidates. With none, the method does
@@ -98,6 +98,7 @@ Partial Public Class BLAgendamentor
         Catch ex As Exception
             Throw ex
         End Try
+        End Using
     End Sub
     ''' <summary>
     ''' The result is deferred, so callers can add filters before it runs against the database.
