@@ -106,8 +106,8 @@ Partial Public Class BLAgendamentor
             ' When nothing matches, client and service stay 0 and the configuration is looked up
             ' with those values.
             If queryObject IsNot Nothing Then
-                schedule_cliantId = queryObject.ClientId.Value
-                schedule_serviceId = queryObject.PIServiceTypeID.Value
+                schedule_cliantId = queryObject.ClientId.GetValueOrDefault
+                schedule_serviceId = queryObject.PIServiceTypeID.GetValueOrDefault
             End If
 
         End Using
@@ -121,11 +121,11 @@ Partial Public Class BLAgendamentor
                 result = True
 
                 If Templatecode = "SCNEW" Then ' Condition for schedule creation
-                    result = objConfigParam.dbScheduleCreateAlert.Value
+                    result = objConfigParam.dbScheduleCreateAlert.GetValueOrDefault
                 ElseIf Templatecode = "SCUD" Then
-                    result = objConfigParam.dbReScheduleAlert.Value
+                    result = objConfigParam.dbReScheduleAlert.GetValueOrDefault
                 ElseIf Templatecode = "SCRM" Then
-                    result = objConfigParam.dbScheduleCanceleAlert.Value
+                    result = objConfigParam.dbScheduleCanceleAlert.GetValueOrDefault
                 End If
 
             End If
