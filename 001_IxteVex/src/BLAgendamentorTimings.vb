@@ -145,11 +145,11 @@ Public Class BLAgendamentorTimings
                 ' or longer moves the search to the next day.
                 If SqlMethods.DateDiffHour(x.StartTime, x.EndTime) < _horasempresa Then
                     If x.StartTime.GetValueOrDefault.TimeOfDay > _startTime.TimeOfDay Then
-                        Dim _hora As Double = SqlMethods.DateDiffHour(_start, _startTime)
+                        Dim _hora As Double = SqlMethods.DateDiffHour(_startTime, _start)
                         _startDate = ScheduleDate.AddHours(_hora)
                         _lstDates.Add(_startDate)
                         _carga -= _hora
-                        If _carga = 0 Then
+                        If _carga <= 0 Then
                             Return _lstDates
                         End If
                     End If
@@ -158,7 +158,7 @@ Public Class BLAgendamentorTimings
                         _startDate = x.StartTime.GetValueOrDefault.Date.AddDays(_end.ToOADate)
                         _lstDates.Add(_startDate)
                         _carga -= _hora
-                        If _carga = 0 Then
+                        If _carga <= 0 Then
                             Return _lstDates
                         End If
 
@@ -169,15 +169,16 @@ Public Class BLAgendamentorTimings
                         Dim _lasttime As DateTime = _startDate
 
                         If _NumDays >= 1 Then
-                            For i As Integer = 0 To _NumDays
-                                _lstDates.Add(_lasttime)
+                            For i As Integer = 1 To CInt(Math.Floor(_NumDays))
                                 _lasttime = _lasttime.AddDays(1)
+                                _lstDates.Add(_lasttime)
                             Next
                         End If
                         If _restocarga <> 0 Then
                             _lasttime = _lasttime.Date.AddDays(1).AddDays(_start.ToOADate)
                             _lstDates.Add(_lasttime)
                         End If
+                        Return _lstDates
 
                     End If
                 Else
