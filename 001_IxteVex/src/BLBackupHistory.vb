@@ -164,6 +164,8 @@ Public Class BLBackupHistory
                 Me.iAsynCallCount(loHistory.dbID) = lstBackupContent.Where(Function(a) CBool(a.dbIsAsynchronous)).Count()
 
                 If Me.iAsynCallCount(loHistory.dbID) > 0 Then
+                    ' The background run over all contents is counted as one more call to wait for
+                    Me.iAsynCallCount(loHistory.dbID) = Me.iAsynCallCount(loHistory.dbID) + 1
 
                     Dim delProcSP As BLBackupHistory.dlcBackupContentAsynch = New dlcBackupContentAsynch(AddressOf ProcessBackupContentAsynch)
                     Dim asynch As IAsyncResult = delProcSP.BeginInvoke(lstBackupContent, loHistory, backupPath, databaseName, Nothing, Nothing)
@@ -294,7 +296,18 @@ Public Class BLBackupHistory
             Logger.TraceLog(ex.Message, "ProcessBackupContentAsynch")
         End Try
 
+        If IncrementAsynCallBackCount(loHistory.dbID) Then
+            FileOperations(loHistory.dbID, loHistory.dbProductId.Value, loHistory.dbEmailId, backupPath, databaseName)
+        End If
+
     End Sub
+
+    Private Function IncrementAsynCallBackCount(ByVal keyId As Long) As Boolean
+        SyncLock Me.iAsynCallBackCount
+            Me.iAsynCallBackCount(keyId) = Me.iAsynCallBackCount(keyId) + 1
+            Return Me.iAsynCallBackCount(keyId) = Me.iAsynCallCount(keyId)
+        End SyncLock
+    End Function
 
     Private Sub ProcessBackupContent(ByVal parentContent As BLBackupContent, ByVal lstContent As List(Of BLBackupContent), ByVal loHistory As BLBackupHistory, ByVal backupPath As String, ByVal databaseName As String)
         Try
@@ -417,14 +430,19 @@ Public Class BLBackupHistory
             If oResult IsNot Nothing Then
 
                 loSQLCommand = oResult.SQLCommand
-                loSQLCommand.EndExecuteNonQuery(result)
+                Dim endError As String = Nothing
+                Try
+                    loSQLCommand.EndExecuteNonQuery(result)
+                Catch exEnd As Exception
+                    endError = exEnd.Message
+                End Try
 
-                Me.iAsynCallBackCount(oResult.KeyId) = Me.iAsynCallBackCount(oResult.KeyId) + 1
+                Dim bLastCallBack As Boolean = IncrementAsynCallBackCount(oResult.KeyId)
 
                 If loSQLCommand.Parameters.Count > 0 Then
 
-                    Dim successResult As Int16 = Convert.ToInt16(loSQLCommand.Parameters("@success").Value)
-                    errMessage = Convert.ToString(loSQLCommand.Parameters("@strMessage").Value)
+                    Dim successResult As Int16 = If(endError Is Nothing, Convert.ToInt16(loSQLCommand.Parameters("@success").Value), CType(0, Int16))
+                    errMessage = If(endError Is Nothing, Convert.ToString(loSQLCommand.Parameters("@strMessage").Value), endError)
                     backupPath = Convert.ToString(loSQLCommand.Parameters("@backupPath").Value)
                     databaseName = Convert.ToString(loSQLCommand.Parameters("@databaseName").Value)
 
@@ -441,7 +459,7 @@ Public Class BLBackupHistory
                         End If
                     End If
 
-                    If Me.iAsynCallBackCount(oResult.KeyId) = Me.iAsynCallCount(oResult.KeyId) Then
+                    If bLastCallBack Then
                         FileOperations(oResult.KeyId, oResult.ProductId, oResult.EmailId, backupPath, databaseName)
                     End If
 
@@ -450,7 +468,7 @@ Public Class BLBackupHistory
             End If
 
         Catch ex As Exception
-
+            Logger.TraceLog(ex.Message, "HandleCallback")
         End Try
 
     End Sub
@@ -467,7 +485,7 @@ Public Class BLBackupHistory
             End If
 
         Catch ex As Exception
-
+            Logger.TraceLog(ex.Message, "DropDatabase")
         End Try
     End Sub
 
