@@ -113,9 +113,6 @@ Public Class BLBookMarkMaster
         ' Replaces the unfiltered total set above with the filtered count taken before paging,
         ' so the pager sees every matching row.
         recordCount = lstReturnStatus.Count()
-        ' pageIndex is a row offset, not a page number: pageIndex 20 with pageSize 10 returns
-        ' matching rows 21 to 30.
-        lstReturnStatus = lstReturnStatus.Skip(pageIndex).Take(pageSize).ToList()
         ' Only the exact string "dbDescription DESC" sorts descending; any other value,
         ' Nothing included, sorts ascending.
         Select Case Sorting
@@ -130,6 +127,9 @@ Public Class BLBookMarkMaster
                 lstReturnStatus = lstReturnStatus.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList()
                 Exit Select
         End Select
+        ' pageIndex is a row offset, not a page number: pageIndex 20 with pageSize 10 returns
+        ' matching rows 21 to 30.
+        lstReturnStatus = lstReturnStatus.Skip(pageIndex).Take(pageSize).ToList()
         Return lstReturnStatus
     End Function
     Private Shared Function QryGetData(ByVal iqImg As IQueryable(Of Data.PI_BookMarkMaster)) As IQueryable(Of BLBookMarkMaster)
