@@ -409,8 +409,7 @@ Public Class BLCertificateData
     ''' <summary>
     ''' Returns the stored ID of the saved row. If the existing active version is approved, it
     ''' is retired and a new row is inserted. If that version is unapproved, it is overwritten.
-    ''' Any exception is logged and not rethrown, and the function then returns 0, the default
-    ''' for Long.
+    ''' Any exception is logged and rethrown.
     ''' </summary>
     Public Function SaveOrUpdateCertificate(ByVal pCertificate As BLCertificateData) As Long
         Try
@@ -477,9 +476,8 @@ Public Class BLCertificateData
             pCertificate.dbID = objData.SaveOrUpdate(objCertificate)
             Return pCertificate.dbID
         Catch ex As Exception
-            ' The error is only logged, so callers cannot tell a failure from a successful
-            ' save except by the 0 returned.
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business BLCertificateData Class in SaveOrUpdateCertificate() " & ex.Message, "")
+            Throw
         End Try
 
     End Function
@@ -579,7 +577,7 @@ Public Class BLCertificateData
         Try
 
 
-            Dim objContext As New BrareVio
+            Using objContext As New BrareVio
 
             Dim objCertificate As New PI_CertificateData
 
@@ -595,7 +593,9 @@ Public Class BLCertificateData
                 objCertificate = convertBusinessToData(bl)
                 objCertificate.Active = False
                 objData.SaveOrUpdate(objCertificate)
+                Return True
             End If
+            End Using
         Catch ex As Exception
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business BLCertificateData Class in SetInActiveCertificateData() " & ex.Message, "")
         End Try
