@@ -983,6 +983,7 @@ Partial Public Class BLCertificateGeneration
                     If objReport.SPFTCertificateApprove(objCertificate.dbID_PI_ChecklistExecution, objCertificate.dbEmployeeId_DormeVelEmployeeBasics_Approved, messageKey, isEnabledSignature, objCertificate.dbModifiedUserId) = True Then
                         objCertificate.SaveOrUpdateCertificate(objCertificate)
                         signatureCount += 1
+                        signatureapprovecount = signatureCount
                     Else
                         ' Each failure adds ", " and the document number. For example, two
                         ' failures give ", 101, 102".
@@ -997,9 +998,8 @@ Partial Public Class BLCertificateGeneration
                 signatureFailedCertificates = Right(signatureFailed, Len(signatureFailed) - 1)
             End If
 
-            ' The count is copied only after the loop finishes. If an exception is thrown part
-            ' way through, the method returns 0 even though earlier certificates were already
-            ' saved.
+            ' The count is kept current inside the loop. If an exception is thrown part way
+            ' through, the method returns the number of certificates already saved.
             signatureapprovecount = signatureCount
         Catch ex As Exception
             Logger.ErrorLog("Error in Business BLCertificateGeneration Class in CertificateSignatureApprove() " & ex.Message)
@@ -1033,7 +1033,7 @@ Partial Public Class BLCertificateGeneration
     End Function
     Public Function GetDistributorInspectionApprovedListEXcel(InspectionFromDate As Date, InspectionToDate As Date, entityEmailid As String, EntityID As Long, userType As Integer, strSearchType As String, Result As String, Id_Status As Long, id_ExternalUser As Long) As List(Of BLCertificateGeneration)
         Dim distributorInspectionApprovedList As New List(Of BLCertificateGeneration)
-        Dim dcnew As New BralaVex.BrareVio
+        Using dcnew As New BralaVex.BrareVio
         ' userType 0 merges the distributor and customer lists; Union already removes rows
         ' present in both. userType 1 uses only the customer list, matched by e-mail. userType
         ' 2 uses only the distributor list, matched by EntityID. Any other value returns an
@@ -1048,6 +1048,7 @@ Partial Public Class BLCertificateGeneration
         ElseIf userType = 2 Then
             distributorInspectionApprovedList = (GetDistributorInspectionApprovedList(dcnew, InspectionFromDate, InspectionToDate, EntityID, userType, strSearchType, Result, Id_Status, id_ExternalUser)).Distinct().ToList
         End If
+        End Using
 
         Return distributorInspectionApprovedList
 
@@ -1082,12 +1083,12 @@ Partial Public Class BLCertificateGeneration
 
     End Function
     ''' <summary>
-    ''' Returns one page of approved inspections for a customer, a distributor or both, then
-    ''' sorts that page by the requested column.
+    ''' Sorts the approved inspections for a customer, a distributor or both by the requested
+    ''' column, then returns one page of them.
     ''' </summary>
     Public Function GetInspectionApprovedListSort(pageIndex As Integer, pageSize As Integer, ByRef recordCount As Integer, filterContition As String, InspectionFromDate As Date, InspectionToDate As Date, EmailID As String, Entity_Id As Long, userType As Integer, strSearchType As String, Sorting As String, Result As String, ID_Status As Long, id_ExternalUser As Long) As List(Of BLCertificateGeneration)
         Dim InspectionApprovedSortList As New List(Of BLCertificateGeneration)
-        Dim dc As New BralaVex.BrareVio
+        Using dc As New BralaVex.BrareVio
         Dim InpectionCustomerList As IQueryable(Of BLCertificateGeneration)
         Dim InspectionApprovedList As IQueryable(Of BLCertificateGeneration)
         ' Lists are fetched only when filterContition is empty. With any filter text, nothing
@@ -1102,22 +1103,18 @@ Partial Public Class BLCertificateGeneration
                 InspectionApprovedList = GetDistributorInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, Entity_Id, userType, strSearchType, Result, ID_Status, id_ExternalUser)
                 InspectionApprovedList = (InspectionApprovedList.Union(InpectionCustomerList)).Distinct
                 recordCount = (InspectionApprovedList).Count
-                ' pageIndex is a row offset, not a page number: Skip is not multiplied by
-                ' pageSize as in the other list methods. For example, pageIndex 40 with
-                ' pageSize 20 returns rows 41 to 60 of the union.
-                InspectionApprovedSortList = (InspectionApprovedList).Skip(pageIndex).Take(pageSize).ToList
+                InspectionApprovedSortList = (InspectionApprovedList).ToList
             ElseIf userType = 1 Then
                 recordCount = (GetCustomerInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, EmailID, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.Count
-                InspectionApprovedSortList = (GetCustomerInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, EmailID, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.Skip(pageIndex).Take(pageSize).ToList
+                InspectionApprovedSortList = (GetCustomerInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, EmailID, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.ToList
             ElseIf userType = 2 Then
                 recordCount = (GetDistributorInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, Entity_Id, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.Count
-                InspectionApprovedSortList = (GetDistributorInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, Entity_Id, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.Skip(pageIndex).Take(pageSize).ToList
+                InspectionApprovedSortList = (GetDistributorInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, Entity_Id, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.ToList
             End If
         End If
-        ' Sorting runs on the page already taken, so it orders only the rows on this page, not
-        ' the whole result. The keys are the strings "<name> ASC" or "<name> DESC", matched
-        ' exactly and case-sensitively. Any other value, including Nothing, falls to execution
-        ' ID descending.
+        End Using
+        ' The keys are the strings "<name> ASC" or "<name> DESC", matched exactly and
+        ' case-sensitively. Any other value, including Nothing, falls to execution ID descending.
         Select Case Sorting
             Case "dbEntityName DESC"
                 InspectionApprovedSortList = (From CH In InspectionApprovedSortList Select CH Order By CH.dbEntityName Descending).ToList()
@@ -1177,6 +1174,10 @@ Partial Public Class BLCertificateGeneration
             Case Else
                 InspectionApprovedSortList = (From BLCH In InspectionApprovedSortList Select BLCH Order By BLCH.dbChecklistExecutionID Descending).ToList()
         End Select
+        ' pageIndex is a row offset, not a page number: Skip is not multiplied by pageSize as
+        ' in the other list methods. For example, pageIndex 40 with pageSize 20 returns rows 41
+        ' to 60 of the sorted list.
+        InspectionApprovedSortList = InspectionApprovedSortList.Skip(pageIndex).Take(pageSize).ToList
         Return InspectionApprovedSortList
     End Function
     Private Function GetValidEmail(pEstablishment_Id As Long, pObjClientParameters As BLClientParameters, dc As Data.BrareVio) As Boolean
