@@ -79,6 +79,7 @@ Public Class BLCertificateParseData
             Return pParse.dbID
         Catch ex As Exception
             SHLOK.Utilities.Logger.ErrorLog("Error in Business BLCertificateParseData Class in SaveOrUpdateCertificate() " & ex.Message, "")
+            Throw
         End Try
     End Function
     ''' <summary>
@@ -111,6 +112,7 @@ Public Class BLCertificateParseData
             Next
         Catch ex As Exception
             SHLOK.Utilities.Logger.ErrorLog("Error in Business BLCertificateParseData Class in DeleteCertificateParseDataByCertificateDataId() " & ex.Message, "")
+            Throw
         End Try
     End Function
 
