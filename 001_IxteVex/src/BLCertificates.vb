@@ -152,6 +152,7 @@ Imports WELMERIA.Utilities
                 ' This save opens its own context, so it runs apart from dc.
                 certificate.SaveOrUpdateCertificate(certificate)
             End Using
+            Return True
         Catch ex As Exception
             Logger.ErrorLog(ex)
             ' Errors are logged and passed on to the caller.
