@@ -17,14 +17,14 @@ Partial Public Class BLCheckListConfig
             Using currentDataContext As New BrareVio
                 ' ToList must run here, because the loop below runs after the data context is
                 ' disposed.
-                lstFormulaDetails = (From a In currentDataContext.PI_FormulaDetails Where a.ID_PI_FormulaHeader = formulaHeaderId).ToList()
+                lstFormulaDetails = (From a In currentDataContext.PI_FormulaDetails Where a.ID_PI_FormulaHeader = formulaHeaderId Order By a.ID).ToList()
             End Using
 
             For Each formulaDetails In lstFormulaDetails
                 If formulaDetails.Expressions = "D" Then
                     ' A detail whose expression is "D" becomes a placeholder named after its own
                     ' ID. Details "D" (ID 5), "+", "D" (ID 7) give "KEY_5+KEY_7". Rows are joined
-                    ' in the order the query returns them, and no sort is applied.
+                    ' in ascending ID order.
                     resultExp = resultExp + "KEY_" + formulaDetails.ID.ToString()
                 Else
                     resultExp = resultExp + formulaDetails.Expressions
@@ -46,7 +46,7 @@ Partial Public Class BLCheckListConfig
         ' A header ID of zero or less gives an empty list without querying.
         If formulaHeaderId > 0 Then
             Using currentDataContext As New BrareVio
-                lstFormulaDetails = (From a In currentDataContext.PI_FormulaDetails Where a.ID_PI_FormulaHeader = formulaHeaderId).ToList()
+                lstFormulaDetails = (From a In currentDataContext.PI_FormulaDetails Where a.ID_PI_FormulaHeader = formulaHeaderId Order By a.ID).ToList()
             End Using
 
             lstBlFormula = (From formulaDetails In lstFormulaDetails Select New BLFormulaConfigDetails() With
@@ -269,7 +269,7 @@ Partial Public Class BLCheckListConfig
     Public Function GetChildConfiqurationList(pServiceConfiqid As Integer) As List(Of BLCheckListConfig)
         Dim lstDictionaryChecklistConfig As New List(Of PI_ChecklistConfiguration)
         Dim resultObj As New BLCheckListConfig()
-        Dim currentDataContext As New BrareVio
+        Using currentDataContext As New BrareVio
         lstDictionaryChecklistConfig = (From a In DLCheckListConfig.GetAllPIChildConfiqurationList(pServiceConfiqid) Select a).ToList()
         Dim checklistconfig As New List(Of BLCheckListConfig)
         For Each checklist As PI_ChecklistConfiguration In lstDictionaryChecklistConfig
@@ -283,6 +283,7 @@ Partial Public Class BLCheckListConfig
             End If
         Next
         Return checklistconfig
+        End Using
     End Function
 
     Public Function GetInitalParent(p_intChildId As Long) As Long
