@@ -153,6 +153,7 @@ Partial Public Class BLCheckListConfig
 
     Public Function ParentNodeReMappingForNewServiceConfiquraion(pNewserviceConfiqId As Int32) As Boolean
         DLCheckListConfig.ParentNodeReMappingForNewServiceConfiquraion(pNewserviceConfiqId)
+        Return True
     End Function
 
 End Class
