@@ -143,6 +143,7 @@ Partial Public Class BLCheckListConfig
                 System.IO.File.Delete(System.IO.Path.Combine(NewFilename))
             End If
             Call ImageProcess.SaveJpeg(NewFilename, bit, bit.Width, bit.Height, 75)
+            bit.Dispose()
 
             Dim reportObj As New BLReportGeneration
             ImagenewFileReference = reportObj.GetFileURL(NewFilename)
@@ -227,11 +228,10 @@ Partial Public Class BLCheckListConfig
                                              Where a.ServiceTypeId = _newLocal.dbParentId AndAlso a.IsTemplate = True
                                              Select a.ServiceType).FirstOrDefault
 
-                    ' Template questions with no TemplateUniqueCode count as 0. Checklist
-                    ' questions without one are left out. Example: template {5, 7, null}
-                    ' becomes {5, 7, 0}, checklist {5} gives Except {7, 0}, so an update is
-                    ' reported.
-                    QuestionTemplate = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = _newLocal.dbParentId).Select(Function(a) a.TemplateUniqueCode.GetValueOrDefault(0)).ToList
+                    ' Template and checklist questions with no TemplateUniqueCode are both
+                    ' left out. Example: template {5, 7, null} becomes {5, 7}, checklist {5}
+                    ' gives Except {7}, so an update is reported.
+                    QuestionTemplate = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = _newLocal.dbParentId AndAlso a.TemplateUniqueCode IsNot Nothing).Select(Function(a) a.TemplateUniqueCode.GetValueOrDefault(0)).ToList
                     QuestionChecklist = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = checklistId AndAlso a.TemplateUniqueCode IsNot Nothing).Select(Function(a) a.TemplateUniqueCode.GetValueOrDefault(0)).ToList
                     UpdateList = QuestionTemplate.Except(QuestionChecklist).ToList
                     _newLocal.IsUpdateTemplateAvailable = If(UpdateList.Count > 0, True, False)
