@@ -53,8 +53,9 @@ Partial Public Class BLCheckListConfig
                     ' found.
                     For Each mTemplateSubQues In lstNewlyAddedSubQuestions
                         objChecklistConfig = Getdata((From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = parentChecklistId AndAlso a.TemplateUniqueCode = mTemplateSubQues Select a).AsQueryable, Nothing).FirstOrDefault
+                        If objChecklistConfig Is Nothing Then Continue For
                         If objChecklistConfig.dbParentId.HasValue Then
-                            parentTemplateCode = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = parentChecklistId AndAlso a.ID = objChecklistConfig.dbParentId Select a.TemplateUniqueCode).FirstOrDefault.Value
+                            parentTemplateCode = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = parentChecklistId AndAlso a.ID = objChecklistConfig.dbParentId Select a.TemplateUniqueCode).FirstOrDefault.GetValueOrDefault(0)
                             ' If the parent's code is not in the checklist, FirstOrDefault gives
                             ' 0, so the node is inserted as a root node.
                             defaultParentID = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = checklistId AndAlso a.TemplateUniqueCode = parentTemplateCode Select a.ID).FirstOrDefault
