@@ -110,7 +110,7 @@ Partial Public Class BLCheckListConfig
     ''' </summary>
     Private Sub StoreMultipleObservationForNewServiceConfiquraionNode(ByVal pSoureServiceConfiqId As Long, ByVal pNewServiceConfiqId As Long)
         ' Only the delete call receives this context.
-        Dim _Ctx As New BralaVex.BrareVio()
+        Using _Ctx As New BralaVex.BrareVio()
         Dim objSourceServiceConfigurationDetails As New BLCheckListConfiqObser
         Dim obs As New List(Of BLCheckListConfiqObser)
         obs = objSourceServiceConfigurationDetails.GetObsColumns(CInt(pSoureServiceConfiqId))
@@ -126,6 +126,7 @@ Partial Public Class BLCheckListConfig
                                                                         .ServiceConfiqID = pNewServiceConfiqId
                                                             }).ToList())
         End If
+        End Using
     End Sub
 
 End Class
