@@ -71,7 +71,7 @@ Partial Public Class BLCheckListConfig
                         ' and no match gives 0, which stores the level without a parent.
                         Dim intParentLevel As Integer = (From CHK In ObjDC.PI_ChecklistConfigurations
                                                     Where CHK.DormeVelMastserviceType.ServiceTypeId = serviceTypeId AndAlso CHK.Description = ors.ParentLevel
-                                                    Order By CHK.CreatorUserId Descending
+                                                    Order By CHK.CreatorUserId Descending, CHK.ID Descending
                                                     Select CHK.ID).FirstOrDefault()
                         If intParentLevel > 0 Then
                             objChk.ParentId = intParentLevel
@@ -88,7 +88,7 @@ Partial Public Class BLCheckListConfig
                         ' matches, the question falls back to the last inserted level.
                         Dim intParentLevel As Integer = (From CHK In ObjDC.PI_ChecklistConfigurations
                                                     Where CHK.DormeVelMastserviceType.ServiceTypeId = serviceTypeId AndAlso CHK.Description = ors.ParentLevel AndAlso CHK.Type = "L"
-                                                    Order By CHK.CreatorUserId Descending
+                                                    Order By CHK.CreatorUserId Descending, CHK.ID Descending
                                                     Select CHK.ID).FirstOrDefault()
 
                         If intParentLevel > 0 Then
