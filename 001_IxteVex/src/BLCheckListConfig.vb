@@ -13,7 +13,7 @@ Partial Public Class BLCheckListConfig
     ''' property name is the name on the wire, and renaming a property changes the contract services
     ''' see.
     ''' </summary>
-    Dim _dbID As Long = Long.MaxValue
+    Dim _dbID As Long = Int32.MaxValue
     Dim _dbtmpExistingServConfiqId As Long? = Nothing
     Dim _dbtmpExistingParentId As Long? = Nothing
 
@@ -695,9 +695,19 @@ Partial Public Class BLCheckListConfig
     End Property
     ''' <summary>
     ''' The Url setter expects a bare file name from the PreAttachedImage folder, not a finished
-    ''' address. Any non-empty value is passed through GetFileURL before it is stored.
+    ''' address. Any non-empty value is passed through GetFileURL before it is stored, except while
+    ''' the record is being deserialized, when the stored address is taken as it is.
     ''' </summary>
     Dim _dbPre_AttachedImage_Url As String = String.Empty
+    Dim _isDeserializing As Boolean = False
+    <System.Runtime.Serialization.OnDeserializing()>
+    Private Sub OnDeserializingRecord(context As System.Runtime.Serialization.StreamingContext)
+        _isDeserializing = True
+    End Sub
+    <System.Runtime.Serialization.OnDeserialized()>
+    Private Sub OnDeserializedRecord(context As System.Runtime.Serialization.StreamingContext)
+        _isDeserializing = False
+    End Sub
     <System.Runtime.Serialization.DataMember()>
     Public Property dbPre_AttachedImage_Url As String
         Get
@@ -706,7 +716,7 @@ Partial Public Class BLCheckListConfig
         Set(value As String)
             ' Nothing or an empty string is stored unchanged, with no lookup, so clearing the
             ' image name also clears the URL.
-            If Not String.IsNullOrEmpty(value) Then
+            If Not _isDeserializing AndAlso Not String.IsNullOrEmpty(value) Then
                 ' A new BLReportGeneration is created on every non-empty assignment.
                 Dim _BLReportGeneration As New BLReportGeneration
                 ' Only the configured root is lowercased; the folder names and the file name keep
@@ -876,14 +886,14 @@ Partial Public Class BLCheckListConfig
     End Property
 
     ''' <summary>
-    ''' Backed by Boolean? but exposed as Boolean. After New the field holds False and the setter
-    ''' only stores a Boolean, so .Value has a value to return.
+    ''' Backed by Boolean? but exposed as Boolean. After New the field holds False; a record
+    ''' deserialized without this member holds Nothing, which reads as False.
     ''' </summary>
     Dim _dbIsForceTask As Boolean? = False
     <System.Runtime.Serialization.DataMember()>
     Public Property dbIsForceTask As Boolean
         Get
-            Return _dbIsForceTask.Value
+            Return _dbIsForceTask.GetValueOrDefault()
         End Get
         Set(value As Boolean)
             _dbIsForceTask = value
@@ -897,7 +907,7 @@ Partial Public Class BLCheckListConfig
     <System.Runtime.Serialization.DataMember()>
     Public Property dbIsForceAttachment As Boolean
         Get
-            Return _dbIsForceAttachment.Value
+            Return _dbIsForceAttachment.GetValueOrDefault()
         End Get
         Set(value As Boolean)
             _dbIsForceAttachment = value
