@@ -22,7 +22,7 @@ Public Class BLCheckListConfiqObser
             _dbID = p_dbID
         End Set
     End Property
-    Private _dbID As Long = Long.MaxValue
+    Private _dbID As Long = Integer.MaxValue
 
     <DataMember()> _
    Public Property dbObserID() As Integer
@@ -85,9 +85,10 @@ Public Class BLCheckListConfiqObser
     Private _dbIDObservationColumns As Integer = Integer.MaxValue
 
     ''' <summary>
-    ''' Shared by all instances and calls. GetObsColumns writes it and GetData reads it, so GetData
-    ''' depends on GetObsColumns having set it first.
+    ''' One value per thread, shared by the calls on that thread. GetObsColumns writes it and GetData
+    ''' reads it, so GetData depends on GetObsColumns having set it first.
     ''' </summary>
+    <System.ThreadStatic()> _
     Private Shared intCheckListId As Long
 
     ''' <summary>
@@ -153,13 +154,11 @@ Public Class BLCheckListConfiqObser
         intExistingId = (From a In plstServiceConfiqObsColumns
                                 Where (a.dbIdExistInCheckListExe = True) Select a.dbObserID).ToList()
         ' An empty input list calls the delete with Nothing. A non-empty list in which no row is
-        ' used makes no delete call at all.
+        ' used does the same.
         If intExistingId.Count > 0 Then
             Data.DLCheckListConfiqObser.DeleteServiceConfiqObsColumns(pServiceConfiqId, dcObjectContext, intExistingId)
         Else
-            If plstServiceConfiqObsColumns.Count = 0 Then
-                Data.DLCheckListConfiqObser.DeleteServiceConfiqObsColumns(pServiceConfiqId, dcObjectContext, Nothing)
-            End If
+            Data.DLCheckListConfiqObser.DeleteServiceConfiqObsColumns(pServiceConfiqId, dcObjectContext, Nothing)
 
         End If
 
