@@ -109,7 +109,7 @@ Public Class BLCheckListExeCmpHistory
     End Function
     Public Function InsertChecklistExecutionCompanyHistory(ComapanyHistory As List(Of BLCheckListExeCmpHistory)) As Boolean
         Dim lstCmpHistory = new List(Of PI_CheckListCompanyHistory)
-        Dim sharedDataContext = new BrareVio()
+        Using sharedDataContext = new BrareVio()
         Dim x = New BLCheckListExecutionResultView()
         Dim y = New BLCheckListExeResult()
         ' The list must hold at least one item, or this index throws. Only the first item's
@@ -141,6 +141,7 @@ Public Class BLCheckListExeCmpHistory
                 .TIM = BLClientHistoryCalculation.CalculateTim(a.dbDeaths, a.dbNoofworkers)
             }).ToList)
         End If
+        End Using
 
     End Function
     public Function GetCheckListExecutionDetailsPrimaryIdUsingCheckListId(p_intCheckListID as Long) as Long
