@@ -204,6 +204,7 @@ Public Class BLCheckListExeImages
     End Function
 
     Public Function DeleteChecklistExeImage(ImageId As Long, Optional p_ExecutionDetailId As Long = 0) As Long
+        If p_ExecutionDetailId > 0 AndAlso Not BralaVex.DLCheckListExeImage.GetImageData1(p_ExecutionDetailId).Any(Function(a) a.ID = ImageId) Then Return 0
         Return BralaVex.DLCheckListExeImage.DeleteChecklistExeImage(ImageId, 0)
     End Function
 
@@ -271,6 +272,7 @@ Public Class BLCheckListExeImages
                         blImages.dbImageReferenceNo = document.dbImageReferenceNo
                         'Insert record in databse
                         Dim imageID As Long = blImages.InsertChecklistImages(blImages)
+                        If imageID <= 0 Then Throw New Exception("Image not saved: " & document.dbImageName)
                         Dim binaryData As Byte() = Base64Decode(document.Base64String)
                         blFile.UploadFile(binaryData, imageID & "_" & document.dbImageName, BLFile.FileType.ExecutionDocuments)
                         blImages = New BLCheckListExeImages()
@@ -281,6 +283,8 @@ Public Class BLCheckListExeImages
                     End If
 
                 Catch ex As Exception
+                    errorCode = ex.Message
+                    Logger.ErrorLog(ex)
                 End Try
             Next
             Return lstReturnImages
