@@ -53,7 +53,7 @@ Partial Public Class BLCheckListExecution
                     And Not intStatus = 18 _
                     And Not intStatus = 24 _
                     And Not intStatus = 29 _
-                    And Not isAllowClone Then
+                    And isAllowClone Then
                     BLStatusMaintenance.UpdateStatus(p_intAgendamentorId, BLStatusInformation.StatusInformation.ExecutionCompleted)
                 End If
             End If
@@ -72,7 +72,7 @@ Partial Public Class BLCheckListExecution
     Public Function UpdateInspectionDate(ByVal technicianId As Integer, ByVal scheduleId As Integer, ByVal inspectionStartDate As DateTime, ByVal inspectionEndDate As DateTime) As Boolean
         Dim status = False
         Try
-            Dim trn As BrareVio = New BrareVio()
+            Using trn As BrareVio = New BrareVio()
             Dim objData As Data.PI_ChecklistExecution = (From a In trn.PI_ChecklistExecutions
                         Where a.AgendamentorId_DormeVelAgendamentor = scheduleId).FirstOrDefault
             ' If the schedule has no checklist execution, nothing is saved and the method
@@ -91,6 +91,7 @@ Partial Public Class BLCheckListExecution
                 trn.SubmitChanges()
                 status = True
             End If
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
