@@ -24,7 +24,7 @@ Partial Public Class BLCheckListExecution
 
         Try
 
-            Dim dbcontext As New BrareVio()
+            Using dbcontext As New BrareVio()
             Dim l_count As Integer
             Dim l_placeholdername As String = String.Empty
             Dim l_descriptionload As String = String.Empty
@@ -51,7 +51,7 @@ Partial Public Class BLCheckListExecution
                 End If
 
                 ' Sorting by SortNo sets the order in which the descriptions are joined.
-                Dim l_placedetails As Object = (From a In dbcontext.PI_ParseTables Where a.PlaceholderName = l_placeholderText(intcount).ToString Order By a.SortNo).ToList
+                Dim l_placedetails As Object = (From a In dbcontext.PI_ParseTables Where a.PlaceholderName = l_placeholderText(intcount).ToString AndAlso a.UsedIn = l_bookmark Order By a.SortNo).ToList
 
                 For l_count = 0 To l_placedetails.Count - 1
                     l_placeholdername = l_placedetails(l_count).PlaceholderName
@@ -82,6 +82,8 @@ Partial Public Class BLCheckListExecution
                 l_descriptionload = String.Empty
 
             Next
+
+            End Using
 
         Catch ex As Exception
             ' Each SubmitChanges commits separately, so deletes and inserts made before a
