@@ -15,7 +15,7 @@ Partial Public Class BLCheckListExecution
     Inherits BaseBusiness
     Private Sub UpdateCascadingDropdownBookmarkDetails(ByVal checklistExecutionId As Long, ByVal checklistExecutionDetailID As Long, ByVal cascadingDropdownValues As String)
         Try
-            Dim db As New BrareVio()
+            Using db As New BrareVio()
             Dim targetText As String = String.Empty
             Dim placeholderValue As String = String.Empty
             Dim excludeDetails As List(Of PI_CHEX_PLTEXT) = (From a In db.PI_CHEX_PLTEXTs Where a.ID_PI_ChecklistExecutionDetails = checklistExecutionDetailID).ToList()
@@ -47,6 +47,7 @@ Partial Public Class BLCheckListExecution
                     End If
                 Next
             End If
+            End Using
         Catch ex As Exception
             ' Errors are only logged. A bad value stops the loop, but the deletion and any
             ' rows already inserted stay committed.
