@@ -81,6 +81,7 @@ Partial Public Class BLCheckListExecution
     Public Function UpdateStatusInAgendamento(ByVal scheduleId As Integer, ByVal pStatus As Integer) As Boolean
         Dim result As Boolean
         DLAgendamentor.UpdateStatusInAgendamento(scheduleId, pStatus)
+        result = True
         Return result
     End Function
 
