@@ -235,6 +235,7 @@ Partial Public Class BLCheckListExecution
             ' one reopened is whichever row the database returns first. Every other match stays as
             ' it is.
             DLCheckListExecution.ReopenExecution(arrayExecutions.Select(Function(a) a.ID).FirstOrDefault())
+            Return True
 
         End If
        
@@ -242,6 +243,7 @@ Partial Public Class BLCheckListExecution
    
     Public Function UpdateReportGenerationDate(ByVal p_ChecklistExecutionId As Long, ByVal ReportGenerationDate As Date) As Boolean
         DLCheckListExecution.UpdateReportGenerationDate(p_ChecklistExecutionId, ReportGenerationDate)
+        Return True
        
     End Function
     Public Function UpdateCertificateGeneration(ByVal entityChecklist As BLCheckListExecution) As Long
@@ -319,6 +321,7 @@ Partial Public Class BLCheckListExecution
     End Function
     Public Function DeleteCheckListExecution(ByVal p_ChecklistExecutionId As Long) As Boolean
         DLCheckListExecution.DeleteCheckListExecution(p_ChecklistExecutionId)
+        Return True
     End Function
     ''' <summary>
     ''' TechnicoId and Serviceid default to 0 and are passed to the data layer as they are.
