@@ -72,6 +72,7 @@ Partial Public Class BLCheckListExecutionDetails
     End Function
     Public Function UpdateFormulaResult(ByVal p_ChecklistExecutionDetailId As Long, ByVal FormulaResultHeaderId As Long) As Boolean
         DLCheckListExecutionDetails.UpdateFormulaResult(p_ChecklistExecutionDetailId, FormulaResultHeaderId)
+        Return True
     End Function
     Public Shared Function GetExecutionDetailsByScheduleID(ByVal p_AgendamentorID As Long) As List(Of BLCheckListExecutionDetails)
 
@@ -190,12 +191,11 @@ Partial Public Class BLCheckListExecutionDetails
 
             objAnswerSet = New BLAnswerSet
             objAnswerSet = p_LstAnswers.Where(Function(a) a.dbAnswerID = p_AnswerId).FirstOrDefault()
-            ' The chosen answer is taken out and, if found, added back at the end. When the list
-            ' held only that answer, the count check below fails and an empty list is returned.
+            ' The chosen answer is taken out and, if found, added back at the end.
             p_LstAnswers = p_LstAnswers.Where(Function(a) a.dbAnswerID <> p_AnswerId).ToList()
 
 
-            If (p_LstAnswers.Count > 0 AndAlso objAnswerSet IsNot Nothing) Then
+            If (objAnswerSet IsNot Nothing) Then
                 objAnswerSet.dbIsexecuted = True
 
                 If p_BookMarkStatus IsNot Nothing AndAlso p_BookMarkStatus.ToString().Trim() = "Coberturas e capitais" Then
