@@ -185,12 +185,11 @@ Partial Public Class BLCheckListExecutionDetails
                                 If obj.dbbookmarkName.Trim().Length > 0 Then
                                     m_BookMarkText = getBookMarkStatus(obj.dbbookmarkName)
                                     If m_BookMarkText IsNot Nothing Then
-                                        ' Here the description is read through the execution
-                                        ' details of this configuration, not through the row's
-                                        ' project id.
+                                        ' Here the description is read through the row's
+                                        ' project id, as for a new entry.
                                         If m_BookMarkText.ToString().Trim() = "CAE Principal" Then
                                             ' FieldName="DormeVelProjectBasic.PI_Entity.PI_EconomicActivity.Description" 
-                                            m_bookMarkFieldName = (From a In objdatacontect.PI_ChecklistExecutionDetails Where a.ID_PI_ChecklistConfiguration = obj.dbID_PI_ChecklistConfiguration Select a.DormeVelProjectBasic.PI_Entity.PI_EconomicActivity.Description).FirstOrDefault()
+                                            m_bookMarkFieldName = (From a In objdatacontect.DormeVelProjectBasics Where a.ProjectId = obj.dbProjectID_DormeVelProjectBasics Select a.PI_Entity.PI_EconomicActivity.Description).FirstOrDefault()
                                         End If
 
                                     End If
