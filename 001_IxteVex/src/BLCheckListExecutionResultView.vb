@@ -222,6 +222,7 @@ Public Class BLCheckListExecutionResultView
     Private Shared LstReportGenDataSecondLevel As New List(Of BLCheckListExecutionResultView)()
     Private Shared LstCheckListExecutionReportResult As New List(Of BLCheckListExecutionResultView)()
     Private Shared LstResultView As New List(Of BLCheckListExecutionResultView)()
+    Private Shared ReadOnly ReportGenLock As New Object()
 
 
     ''' <summary>
@@ -237,6 +238,7 @@ Public Class BLCheckListExecutionResultView
     Public Function GetDQACheckListExecutionReportProcessData(ByVal m_intCheckListExeId As Long, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterContition As String) As List(Of BLCheckListExecutionResultView)
         Dim qryResult As IQueryable(Of BLCheckListExecutionResultView)
         Dim ObjBLCheckListExeResult As New BLCheckListExeResult
+        SyncLock ReportGenLock
         intChkResultID = GetExecutionResultId(m_intCheckListExeId)
         If (intChkResultID = 0) Then
             Dim objChkList As New PI_ChecklistExecutionResult
@@ -290,12 +292,14 @@ Public Class BLCheckListExecutionResultView
                 LstCheckListExecutionReportResult = qryResult.Where(filterContition).Skip(pageIndex).Take(pageSize).ToList()
                 recordCount = qryResult.Where(filterContition).Count()
             Else
+                If filterContition <> String.Empty Then qryResult = qryResult.Where(filterContition)
                 LstCheckListExecutionReportResult = qryResult.ToList()
                 recordCount = qryResult.Count()
             End If
         End If
 
         Return LstCheckListExecutionReportResult
+        End SyncLock
     End Function
 
 
@@ -343,6 +347,7 @@ Public Class BLCheckListExecutionResultView
         Dim objReportGen As New BLCheckListExecutionResultView
         For Each Listitem In lstCheckListChildDetails
             If LstReportGenDataFirstLevel.Where(Function(a) (a.dbID) = Listitem.dbID).Count = 0 Then
+                objReportGen = New BLCheckListExecutionResultView
                 m_intMainCount += 1
                 objReportGen.dbLevelDescription = Listitem.dbDescription
                 objReportGen.dbLevelType = Listitem.dbType
@@ -460,10 +465,15 @@ Public Class BLCheckListExecutionResultView
         For Each itmview In LstResultView
             ObjChecklistConfig = (From a In ObjCheckListContext.PI_ChecklistConfigurations Where a.ID = itmview.dbID And a.AlternateText.ToString.Trim.Length > 0).FirstOrDefault
             If (IIf(IsNumeric(itmview.dbParentId), itmview.dbParentId, 0) > 0 And ObjChecklistConfig Is Nothing) Then
+                strDescriptionset = If(itmview.dbLevelDescription, String.Empty)
                 GenerateExecutionResultViewForChilds(itmview.dbParentId.Value, itmview.dbLevelDescription)
                 strGetDescription = strDescriptionset.Split(":"c)
-                itmview.dbDescription = strGetDescription(1).ToString.Trim & " : " & strGetDescription(0).ToString.Trim
-            Else
+                If strGetDescription.Length > 1 Then
+                    itmview.dbDescription = strGetDescription(1).ToString.Trim & " : " & strGetDescription(0).ToString.Trim
+                Else
+                    itmview.dbDescription = strDescriptionset.Trim
+                End If
+            ElseIf ObjChecklistConfig IsNot Nothing Then
                 itmview.dbDescription = ObjChecklistConfig.AlternateText
             End If
         Next
