@@ -59,7 +59,7 @@ Public Class BLChecklistExecutionDetails_Log
 
         ' Deferred query: nothing is read until ToList runs it against the source.
         Dim q = From a In pQryExecutiondata
-                Select New BLChecklistExecutionDetails_Log With {._ActionType = a.ActionType, ._Disagree = a.Disagree, .ID = a.ID, ._DisagreedBy = -a.Disagree}
+                Select New BLChecklistExecutionDetails_Log With {._ActionType = a.ActionType, ._Disagree = a.Disagree, .ID = a.ID, ._DisagreedBy = a.DisagreedBy}
 
 
         Return q.ToList()
