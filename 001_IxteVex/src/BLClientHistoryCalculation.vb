@@ -231,7 +231,7 @@ Public Property dbIsSelected() As Boolean
         ' example, rows (Tg 100, Tf 10) and (Tg 20, Tf 20) give (10 + 1) / 2 = 5.5, which is
         ' stored as 6. It is computed before the guard below and kept only when that guard
         ' passes.
-        Dim days = lstchecklcmphis.Select(Function(a) a.Tg / a.Tf).Sum / lstchecklcmphis.Count
+        Dim days = lstchecklcmphis.Select(Function(a) If(a.Tf > 0, a.Tg / a.Tf, 0)).Sum / lstchecklcmphis.Count
         ' The guard tests the rounded averages, so an average below 0.5 counts as zero here
         ' and the days value becomes 0.
         If lb.dbavgTg > 0 And lb.dbavgTf > 0 Then
@@ -260,9 +260,9 @@ Public Property dbIsSelected() As Boolean
         Dim casm = DLCheckListExecutionDetails.GetExecutionDetailsdata(0, 0, 0, CheckListExecutionId, Nothing, Nothing, Nothing)
         ' This filter must stay identical to the one in the sum below, so that the count and
         ' the sum cover the same rows.
-        Dim scalecount As Integer = casm.Where(Function(a) a.Scale <> Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).Count
+        Dim scalecount As Integer = casm.Where(Function(a) a.Scale IsNot Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).Count
         Dim scalesum As Decimal = 0.0
-        scalesum = (casm.Where(Function(a) a.Scale <> Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).ToList.Select(Function(a) Convert.ToDecimal(a.Scale.GetValueOrDefault(0))).Sum())
+        scalesum = (casm.Where(Function(a) a.Scale IsNot Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).ToList.Select(Function(a) Convert.ToDecimal(a.Scale.GetValueOrDefault(0))).Sum())
         If scalesum > 0 And scalecount > 0 Then
             lb.dbRiskLevel = scalesum / scalecount
             ' Ties round away from zero. For example, scales 2 and 3 give 2.5, which becomes
