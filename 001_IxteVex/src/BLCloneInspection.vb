@@ -96,6 +96,7 @@ Public Class BLCloneInspection
             ' Any exception returns return_obj as it was at that moment. bReturn can already be
             ' True if the failure came after the new schedule was created, and in that case the
             ' data copy is skipped.
+            WELMERIA.Utilities.Logger.ErrorLog(ex)
             Return return_obj
         End Try
     End Function
