@@ -23,7 +23,7 @@ Public Class BLCompanyAddressRegions
     ''' </summary>
     Public Function GetAllCompanyAddressRegionsByClientAddressId(ByVal clientAddressId As Long) As List(Of BLCompanyAddressRegions)
         Try
-            Dim objDB As New BralaVex.BrareVio
+            Using objDB As New BralaVex.BrareVio
             Dim lstb As New List(Of BLCompanyAddressRegions)
             lstb = objDB.CompanyAddressRegions.
             Where(Function(a) a.ClientAddressId_DormeVelClientAddress = clientAddressId).
@@ -31,6 +31,7 @@ Public Class BLCompanyAddressRegions
                                                                  .dbClientAddressId_DormeVelClientAddress = a.ClientAddressId_DormeVelClientAddress,
                                                                  .dbRegionId_DormeVelMastRegions = a.RegionId_DormeVelMastRegions}).ToList
             Return lstb
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
@@ -81,7 +82,7 @@ Public Class BLCompanyAddressRegions
         Try
 
             Dim lstRegions As New List(Of Integer)
-            Dim objDB As New BralaVex.BrareVio
+            Using objDB As New BralaVex.BrareVio
             If (clientAddressId = 0) Then
                 lstRegions = (From a In objDB.DormeVelClientAddresses
                                Join b In objDB.CompanyAddressRegions
@@ -96,6 +97,7 @@ Public Class BLCompanyAddressRegions
                        Select b.RegionId_DormeVelMastRegions).Distinct.ToList()
             End If
             Return lstRegions
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
