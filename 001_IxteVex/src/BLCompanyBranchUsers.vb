@@ -104,6 +104,7 @@ Public Class BLCompanyBranchUsers
             End If
             Return result.Value
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
