@@ -441,7 +441,7 @@ Public Class BLConfigurationParameters
                     End If
                     ' AssetNumberRequired is a plain Boolean, so the nullable local is unwrapped
                     ' here. IsInvoicePriceRequired stays nullable.
-                    _BLConfigurationParameters.AssetNumberRequired = _dbAssetNumberRequired.Value
+                    _BLConfigurationParameters.AssetNumberRequired = _dbAssetNumberRequired.GetValueOrDefault(False)
                     _BLConfigurationParameters.IsInvoicePriceRequired = _dbInvoicePriceRequired
 
                     Dim _dbPI_ProductEntity As New PI_ProductEntity
@@ -612,12 +612,12 @@ Public Class BLConfigurationParameters
                         ' A missing AssetNumberRequired or IsInvoicePriceRequired on the master
                         ' row is treated as False, the same way GetConfigurationParameters treats
                         ' it.
-                        If res.AssetNumberRequired Is Nothing Then
+                        If res Is Nothing OrElse res.AssetNumberRequired Is Nothing Then
                             _dbAssetNumberRequired = False
                         Else
                             _dbAssetNumberRequired = res.AssetNumberRequired
                         End If
-                        If res.IsInvoicePriceRequired Is Nothing Then
+                        If res Is Nothing OrElse res.IsInvoicePriceRequired Is Nothing Then
                             _dbInvoicePriceRequired = False
                         Else
                             _dbInvoicePriceRequired = res.IsInvoicePriceRequired
@@ -625,7 +625,7 @@ Public Class BLConfigurationParameters
 
                         _BLConfigurationParameters.AssetNumberRequired = _dbAssetNumberRequired.Value
                         _BLConfigurationParameters.IsInvoicePriceRequired = _dbInvoicePriceRequired
-                        _BLConfigurationParameters.DisplayField = res.DisplayField
+                        _BLConfigurationParameters.DisplayField = If(res Is Nothing, Nothing, res.DisplayField)
 
                         ' These are the same distributor rules as in GetConfigurationParameters.
                         ' The first "D" entity wins, and if there is none, the defaults stay.
