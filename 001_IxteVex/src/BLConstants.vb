@@ -26,7 +26,7 @@ Public Class BLConstants
                 For colno As Integer = 0 To dt.Columns.Count - 1
                     ' Each value goes in through ToString, so a DBNull cell shows as an empty
                     ' cell.
-                    strHTMLTable += "<td style='border: 1px solid #ddd;padding: 5px'>" & dt.Rows(rowno)(colno).ToString() & "</td>"
+                    strHTMLTable += "<td style='border: 1px solid #ddd;padding: 5px'>" & System.Net.WebUtility.HtmlEncode(dt.Rows(rowno)(colno).ToString()) & "</td>"
                 Next
                 strHTMLTable += "</tr>"
             Next
