@@ -155,7 +155,7 @@ Public Property dbId_Product() As Integer?
 
     Public Function CommentCheckIsPresent(ID_Product As Long) As Long
         Try
-            Dim dbContext As New BrareVio
+            Using dbContext As New BrareVio
             Dim AllrecordCount As Long = 0
             If ID_Product > 0 Then
                 AllrecordCount = (From a In dbContext.PI_CorrectiveActionsGroups Where (a.Id_Product.HasValue AndAlso a.Id_Product = ID_Product) AndAlso a.GroupType = "CM" Select a.ID).FirstOrDefault()
@@ -163,6 +163,7 @@ Public Property dbId_Product() As Integer?
                 AllrecordCount = (From a In dbContext.PI_CorrectiveActionsGroups Where a.GroupType = "CM" Select a.ID).FirstOrDefault()
             End If
             Return AllrecordCount
+            End Using
         Catch ex As Exception
             Return 0
         End Try
@@ -258,7 +259,7 @@ Public Property dbId_Product() As Integer?
                 lstServiceComments = lstServiceComments.Select(Function(a) a).OrderBy(Function(a) a.dbCode).ToList
         End Select
 
-        Return lstServiceComments.Skip(pageIndex).Take(pageSize).ToList()
+        Return lstServiceComments.Skip(pageIndex * pageSize).Take(pageSize).ToList()
 
     End Function
 
@@ -290,7 +291,7 @@ Public Property dbId_Product() As Integer?
                 lstServiceComments = lstServiceComments.Select(Function(a) a).OrderBy(Function(a) a.dbCode).ToList
         End Select
 
-        Return lstServiceComments.Skip(pageIndex).Take(pageSize).ToList()
+        Return lstServiceComments.Skip(pageIndex * pageSize).Take(pageSize).ToList()
 
     End Function
 
