@@ -273,7 +273,7 @@ Public Class BLCountry
         recordCount = objs.Count
 
 
-        Return (objs.Skip(pageIndex).Take(pageSize).ToList())
+        Return (objs.Skip(pageIndex * pageSize).Take(pageSize).ToList())
     End Function
 
 #End Region
