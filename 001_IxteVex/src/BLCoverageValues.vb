@@ -96,17 +96,19 @@ Public Class BLCoverageValues
         Dim _result As Boolean = False
         Dim dbDataContext As BrareVio = New BrareVio
         Dim ExistingProjectObjectID As List(Of Integer) = New List(Of Integer)
+        Dim ExistingPairs As List(Of KeyValuePair(Of Integer, Integer)) = New List(Of KeyValuePair(Of Integer, Integer))
         For Each item In lstCoverageValues
             Dim ProjectObjectID As Integer = item.dbProjectObjctId
             ' This is one count query per item, and only for a matching project object and
             ' coverage pair.
             If (dbDataContext.PI_CoverageValues.Where(Function(a) a.ProjectObjectId = ProjectObjectID And a.Coverageid_PI_Coverage = item.dbCoverageid_PI_Coverage).Count > 0) Then
                 ExistingProjectObjectID.Add(ProjectObjectID)
+                ExistingPairs.Add(New KeyValuePair(Of Integer, Integer)(ProjectObjectID, item.dbCoverageid_PI_Coverage))
             End If
         Next
-        ' Rows with dbID 0 are new, but any project object id collected above drops all of its new
-        ' rows, not only the coverage that matched.
-        lstdbInsert = lstCoverageValues.Where(Function(a) a._dbID = 0 And Not ExistingProjectObjectID.Contains(a.dbProjectObjctId)).Select(Function(a) New BralaVex.PI_CoverageValue With {.ProjectObjectId = a.dbProjectObjctId, .Coverageid_PI_Coverage = a.dbCoverageid_PI_Coverage, .CoverageValue = a.dbCoverageValue}).ToList
+        ' Rows with dbID 0 are new; a row is skipped only when its project object and coverage
+        ' pair was found above.
+        lstdbInsert = lstCoverageValues.Where(Function(a) a._dbID = 0 And Not ExistingPairs.Contains(New KeyValuePair(Of Integer, Integer)(a.dbProjectObjctId, a.dbCoverageid_PI_Coverage))).Select(Function(a) New BralaVex.PI_CoverageValue With {.ProjectObjectId = a.dbProjectObjctId, .Coverageid_PI_Coverage = a.dbCoverageid_PI_Coverage, .CoverageValue = a.dbCoverageValue}).ToList
 
         If lstdbInsert.Count > 0 Then
             DLCoverageValues.InsertCoverageValues(lstdbInsert)
