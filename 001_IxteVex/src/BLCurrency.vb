@@ -85,7 +85,7 @@ Public Class BLCurrency
     <DataMember()> _
     Public Property dbDecimals() As Integer
         Get
-            Return Me._dbDecimals
+            Return Me._dbDecimals.GetValueOrDefault()
         End Get
         Set(ByVal value As Integer)
             Me._dbDecimals = value
