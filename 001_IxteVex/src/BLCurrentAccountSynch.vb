@@ -251,10 +251,13 @@ Public Class BLCurrentAccountSynch
             ' transaction ids.
             If (Not String.IsNullOrEmpty(erp_InvoiceNo)) Then
                 Dim existingTransId = GetTransactionIdByERPInvoiceNumber(erp_InvoiceNo)
-                transactionIdList.Add(existingTransId)
+                If (existingTransId > 0) Then
+                    transactionIdList.Add(existingTransId)
+                End If
             End If
-            blTransaction.UpdateInspectorCashPayment(blTransaction, transactionIdList, strState)
+            Return blTransaction.UpdateInspectorCashPayment(blTransaction, transactionIdList, strState)
         End If
+        Return 0
     End Function
     ''' <summary>
     ''' Finds the first "IP" transaction whose schedule has a document header with this ERP invoice
