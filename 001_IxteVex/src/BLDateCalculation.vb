@@ -194,7 +194,7 @@ Public Class BLDateCalculation
         ''Get RelatoriotypeId from the ProjectObject and based on that get NoOfDays from RelatorioType
         Days = (From a In DB.DormeVelProjectObjects _
                             Where a.ProjectObjectId = ProjectObjectId _
-                            Select a.DormeVelMastRelatorioType.NoOfDays).FirstOrDefault()
+                            Select CType(a.DormeVelMastRelatorioType.NoOfDays, Long?)).FirstOrDefault().GetValueOrDefault()
 
 
         ''Get the value from setup
