@@ -308,8 +308,8 @@ Public Class BLDistributorNotification
             ' per-mail outcomes appear only in the success and failure counts logged above.
             Return True
         Catch ex As Exception
-            ' Unlike DistributorEmailId, this path does not log the exception, so the caller sees
-            ' only False.
+            ' Like DistributorEmailId, this path logs the exception before returning False.
+            Logger.ErrorLog(ex)
             Return False
         End Try
     End Function
