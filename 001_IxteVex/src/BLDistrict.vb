@@ -66,7 +66,7 @@ Public Class BLDistrict
             _dbModifiedUserId = value
         End Set
     End Property
-    Private _dbModifiedUserId As Int64
+    Private _dbModifiedUserId As Nullable(Of Integer)
     <DataMember()> _
     Public Property dbModifiedDate() As Nullable(Of Date)
         Get
@@ -76,7 +76,7 @@ Public Class BLDistrict
             _dbModifiedDate = value
         End Set
     End Property
-    Private _dbModifiedDate As DateTime
+    Private _dbModifiedDate As Nullable(Of Date)
     <DataMember()> _
     Public Property dbCountryId_DormeVelMastCountry() As Nullable(Of Integer)
         Get
@@ -115,7 +115,7 @@ Public Class BLDistrict
 
         ' Description, ID and country all go to the check; any non-zero count skips the write and
         ' leaves the return value at 0.
-        Dim DupCount As Integer = CheckDuplicationForDistrict(entity.dbDescription, entity.dbDistrictID, entity.dbCountryId_DormeVelMastCountry)
+        Dim DupCount As Integer = CheckDuplicationForDistrict(entity.dbDescription, entity.dbDistrictID, entity.dbCountryId_DormeVelMastCountry.GetValueOrDefault())
 
         If DupCount = 0 Then
             ' Mapping runs first, so the fields set below take precedence over whatever it copied.
