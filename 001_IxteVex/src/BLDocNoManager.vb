@@ -86,9 +86,9 @@ Public Class BLDocNoManager : Inherits BaseBusiness
         objDocNoManager.RunningNumber = pDocNoManager.dbRunningNumber
         objDocNoManager.Active = pDocNoManager.dbActive
         objDocNoManager.CreatedUserId = pDocNoManager.dbCreatedUserId
-        ' CreatedDate is taken from GetCurrentDateTime on both insert and update;
-        ' dbCreatedDate is ignored.
-        objDocNoManager.CreatedDate = GetCurrentDateTime(Nothing, 0)
+        ' CreatedDate is taken from GetCurrentDateTime on insert; an update keeps
+        ' dbCreatedDate when it is set.
+        objDocNoManager.CreatedDate = If(pDocNoManager.dbID <> 0 AndAlso pDocNoManager.dbCreatedDate.HasValue, pDocNoManager.dbCreatedDate, GetCurrentDateTime(Nothing, 0))
         objDocNoManager.DocumentYear = pDocNoManager.dbDocumentYear
         objDocNoManager.PrefixYear = pDocNoManager.dbPrefixYear
         objDocNoManager.SuffixYear = pDocNoManager.dbSuffixYear
@@ -488,12 +488,13 @@ Public Class BLDocNoManager : Inherits BaseBusiness
                         End If
                     End If
 
-                    ' When the chosen rule belongs to an earlier year than the relevant date,
-                    ' a new rule for that year is inserted. It copies the prefix, suffix,
+                    ' When the chosen rule belongs to an earlier year than the relevant date
+                    ' and no rule for that year exists yet, a new rule for that year is
+                    ' inserted. It copies the prefix, suffix,
                     ' start number and year settings, and its running number starts again at
                     ' 0. For example, a 2023 rule with a schedule date in 2024 produces a new
                     ' 2024 row.
-                    If objCHDocNumberManager.DocumentYear < InspectionDate.Year Then
+                    If objCHDocNumberManager.DocumentYear < InspectionDate.Year AndAlso Not objBLDocNoManagers.Any(Function(d) d.DocumentYear.GetValueOrDefault() = InspectionDate.Year) Then
                         objBLDocNoManager = New DocNoManager
                         objBLDocNoManager.ID = 0
                         objBLDocNoManager.Active = True
@@ -523,8 +524,9 @@ Public Class BLDocNoManager : Inherits BaseBusiness
 
                     ' This picks again from the list, which now includes any row inserted
                     ' above, the rule whose year equals the schedule date's year. A rule
-                    ' chosen by created year or by an earlier year is replaced by it.
-                    objCHDocNumberManager = (From DocNumber As DocNoManager In objBLDocNoManagers Where DocNumber.DocumentYear = Inspectionscheduledate.Year Order By DocNumber.DocumentYear Descending Select DocNumber).FirstOrDefault()
+                    ' chosen by created year or by an earlier year is replaced by it when one exists;
+                    ' otherwise the row inserted above, if any, numbers the document.
+                    objCHDocNumberManager = If((From DocNumber As DocNoManager In objBLDocNoManagers Where DocNumber.DocumentYear = Inspectionscheduledate.Year Order By DocNumber.DocumentYear Descending Select DocNumber).FirstOrDefault(), If(objBLDocNoManager.ID <> 0, objBLDocNoManager, objCHDocNumberManager))
 
                     ' The year is placed before the configured prefix. For example, PrefixYear
                     ' "PCD", created date in 2024 and prefix "PRJ" give "2024PRJ".
