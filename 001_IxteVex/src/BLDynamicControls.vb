@@ -162,6 +162,7 @@ Public Class BLDynamicControls
     Public Shared Function UpdateDynamicsDatas(ByVal LstUpdateSet As List(Of BLDynamicControls)) As Boolean
         Dim LSTFormControls As New List(Of PI_FormControl)
         DLDynamicControl.UpdateFormDatas((From a In LstUpdateSet Select New PI_FormControl With {.ContainerName = a.dbContainerName, .ID = a.dbID.Value, .CreationDate = a.dbCreationDate, .CreatorUserId = a.dbCreatorUserId, .ModifiedDate = GetCurrentDateTime(Date.MinValue, 0), .ModifierUserId = a.dbModifierUserId, .ControlType = a.dbControlType, .ControlName = a.dbControlname, .ControlStatus = a.DbControlStatus}).ToList())
+        Return True
     End Function
 
     ''' <summary>
@@ -171,6 +172,7 @@ Public Class BLDynamicControls
     Public Shared Function InsertDynamicsDatas(ByVal LstUpdateSet As List(Of BLDynamicControls)) As Boolean
         Dim LSTFormControls As New List(Of PI_FormControl)
         DLDynamicControl.InsertFormdatas((From a In LstUpdateSet Select New PI_FormControl With {.ContainerName = a.dbContainerName, .ControlType = a.dbControlType, .CreationDate = GetCurrentDateTime(Date.MinValue, 0), .CreatorUserId = a.dbCreatorUserId, .ControlName = a.dbControlname, .ControlStatus = a.DbControlStatus}).ToList())
+        Return True
     End Function
 
     ''' <summary>
@@ -178,5 +180,6 @@ Public Class BLDynamicControls
     ''' </summary>
     Public Shared Function DeleteFormsUnselectedControls() As Boolean
         DLDynamicControl.DeleteFormsUnselectedControls()
+        Return True
     End Function
 End Class
