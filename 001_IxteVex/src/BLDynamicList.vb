@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports System.IO
+Imports System.Globalization
 Imports System.Drawing.Color
 Imports OfficeOpenXml
 Imports OfficeOpenXml.Style
@@ -42,6 +43,7 @@ Public Class BLDynamicList
     Public Function GetDynamicListExportToExcel(ByVal clientId As Integer, ByVal languageId As Integer, ByVal verticalId As Integer, ByVal userId As Long, ByVal listCode As String, ByVal strCommonFilter As String, ByVal lstFilter As List(Of BLListFilterColumns), ByVal sorting As String, ByVal groupBy As String) As String
         Dim lstChangedColumns As New List(Of String)
         Dim objPackage As ExcelPackage = New ExcelPackage()
+        Try
         Dim objExcel As ExportExcel = New ExportExcel()
         Dim strFilePath As String = String.Empty
         Dim objWorkSheet = objPackage.Workbook.Worksheets.Add("DataList")
@@ -87,8 +89,10 @@ Public Class BLDynamicList
 
         objPackage.SaveAs(fi)
 
-        objPackage.Dispose()
         Return strFilePath
+        Finally
+            objPackage.Dispose()
+        End Try
     End Function
     ''' <summary>
     ''' Method to get DynamicList paging Data
@@ -151,60 +155,60 @@ Public Class BLDynamicList
                         If filter.DataType.ToUpper().Trim() = L_Text Then
                             ' In case of database entries we will get number value of conditions
                             If filter.FilterCondition = Functions.enmFilterConditions.Contains Then
-                                strCondition = " LIKE '%" & filter.ColumnValue & "%'"
+                                strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "%'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.StartsWith Then
-                                strCondition = " LIKE '" & filter.ColumnValue & "%'"
+                                strCondition = " LIKE '" & SqlText(filter.ColumnValue) & "%'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.EndsWith Then
-                                strCondition = " LIKE '%" & filter.ColumnValue & "'"
+                                strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Exact Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND " & filter.ColumnName & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Date Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > '" & filter.ColumnValue & "'"
+                                strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < '" & filter.ColumnValue & "'"
+                                strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                                strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND CONVERT(varchar(10)," & filter.ColumnName & ", 111)" & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Time Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > '" & filter.ColumnValue & "'"
+                                strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < '" & filter.ColumnValue & "'"
+                                strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                                strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND CONVERT(varchar(5)," & filter.ColumnName & ", 108)" & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Number Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = " & filter.ColumnValue
+                                strCondition = " = " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> " & filter.ColumnValue
+                                strCondition = " <> " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > " & filter.ColumnValue
+                                strCondition = " > " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < " & filter.ColumnValue
+                                strCondition = " < " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between " & filter.ColumnValue & " AND " & filter.ColumnValueTo
+                                strCondition = " Between " & SqlNumber(filter.ColumnValue) & " AND " & SqlNumber(filter.ColumnValueTo)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                                 strCondition = filter.ColumnValue
                             End If
@@ -214,9 +218,9 @@ Public Class BLDynamicList
 
                         ElseIf filter.DataType.ToUpper().Trim() = L_List Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = " & filter.ColumnValue
+                                strCondition = " = " & SqlListValue(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> " & filter.ColumnValue
+                                strCondition = " <> " & SqlListValue(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                                 strWhere &= " AND " & filter.ColumnValue
                             End If
@@ -452,60 +456,60 @@ Public Class BLDynamicList
                         If filter.DataType.ToUpper().Trim() = L_Text Then
                             ' In case of database entries we will get number value of conditions
                             If filter.FilterCondition = Functions.enmFilterConditions.Contains Then
-                                strCondition = " LIKE '%" & filter.ColumnValue & "%'"
+                                strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "%'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.StartsWith Then
-                                strCondition = " LIKE '" & filter.ColumnValue & "%'"
+                                strCondition = " LIKE '" & SqlText(filter.ColumnValue) & "%'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.EndsWith Then
-                                strCondition = " LIKE '%" & filter.ColumnValue & "'"
+                                strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Exact Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND " & filter.ColumnName & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Date Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > '" & filter.ColumnValue & "'"
+                                strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < '" & filter.ColumnValue & "'"
+                                strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                                strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND CONVERT(varchar(10)," & filter.ColumnName & ", 111)" & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Time Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > '" & filter.ColumnValue & "'"
+                                strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < '" & filter.ColumnValue & "'"
+                                strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                                strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND CONVERT(varchar(5)," & filter.ColumnName & ", 108)" & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Number Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = " & filter.ColumnValue
+                                strCondition = " = " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> " & filter.ColumnValue
+                                strCondition = " <> " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > " & filter.ColumnValue
+                                strCondition = " > " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < " & filter.ColumnValue
+                                strCondition = " < " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between " & filter.ColumnValue & " AND " & filter.ColumnValueTo
+                                strCondition = " Between " & SqlNumber(filter.ColumnValue) & " AND " & SqlNumber(filter.ColumnValueTo)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                                 strCondition = filter.ColumnValue
                             End If
@@ -515,9 +519,9 @@ Public Class BLDynamicList
 
                         ElseIf filter.DataType.ToUpper().Trim() = L_List Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = " & filter.ColumnValue
+                                strCondition = " = " & SqlListValue(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> " & filter.ColumnValue
+                                strCondition = " <> " & SqlListValue(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                                 strWhere &= " AND " & filter.ColumnValue
                             End If
@@ -641,60 +645,60 @@ Public Class BLDynamicList
                         If filter.DataType.ToUpper().Trim() = L_Text Then
                             ' In case of database entries we will get number value of conditions
                             If filter.FilterCondition = Functions.enmFilterConditions.Contains Then
-                                strCondition = " LIKE '%" & filter.ColumnValue & "%'"
+                                strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "%'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.StartsWith Then
-                                strCondition = " LIKE '" & filter.ColumnValue & "%'"
+                                strCondition = " LIKE '" & SqlText(filter.ColumnValue) & "%'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.EndsWith Then
-                                strCondition = " LIKE '%" & filter.ColumnValue & "'"
+                                strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Exact Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND " & filter.ColumnName & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Date Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > '" & filter.ColumnValue & "'"
+                                strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < '" & filter.ColumnValue & "'"
+                                strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                                strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND CONVERT(varchar(10)," & filter.ColumnName & ", 111)" & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Time Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = '" & filter.ColumnValue & "'"
+                                strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> '" & filter.ColumnValue & "'"
+                                strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > '" & filter.ColumnValue & "'"
+                                strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < '" & filter.ColumnValue & "'"
+                                strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                                strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                             End If
                             If Not String.IsNullOrEmpty(strCondition) Then
                                 strWhere &= " AND CONVERT(varchar(5)," & filter.ColumnName & ", 108)" & strCondition
                             End If
                         ElseIf filter.DataType.ToUpper().Trim() = L_Number Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = " & filter.ColumnValue
+                                strCondition = " = " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> " & filter.ColumnValue
+                                strCondition = " <> " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                                strCondition = " > " & filter.ColumnValue
+                                strCondition = " > " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                                strCondition = " < " & filter.ColumnValue
+                                strCondition = " < " & SqlNumber(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                                strCondition = " Between " & filter.ColumnValue & " AND " & filter.ColumnValueTo
+                                strCondition = " Between " & SqlNumber(filter.ColumnValue) & " AND " & SqlNumber(filter.ColumnValueTo)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                                 strCondition = filter.ColumnValue
                             End If
@@ -704,9 +708,9 @@ Public Class BLDynamicList
 
                         ElseIf filter.DataType.ToUpper().Trim() = L_List Then
                             If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                                strCondition = " = " & filter.ColumnValue
+                                strCondition = " = " & SqlListValue(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                                strCondition = " <> " & filter.ColumnValue
+                                strCondition = " <> " & SqlListValue(filter.ColumnValue)
                             ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                                 strWhere &= " AND " & filter.ColumnValue
                             End If
@@ -826,11 +830,11 @@ Public Class BLDynamicList
         Dim objConn As DLADOConnection = New DLADOConnection()
         Dim listCodeTask As String = "TASKLIST"
         If Not String.IsNullOrEmpty(StartDate) Then
-            StartDate = String.Format("{0:yyyy/MM/dd}", Convert.ToDateTime(StartDate))
+            StartDate = String.Format(CultureInfo.InvariantCulture, "{0:yyyy/MM/dd}", Convert.ToDateTime(StartDate))
         End If
 
         If Not String.IsNullOrEmpty(EndDate) Then
-            EndDate = String.Format("{0:yyyy/MM/dd}", Convert.ToDateTime(EndDate))
+            EndDate = String.Format(CultureInfo.InvariantCulture, "{0:yyyy/MM/dd}", Convert.ToDateTime(EndDate))
         End If
 
 
@@ -881,7 +885,7 @@ Public Class BLDynamicList
             FilterColumn = New BLListFilterColumns()
             FilterColumn.DataType = "X"
             FilterColumn.ColumnName = "TM.ID_TM_Status"
-            FilterColumn.ColumnValue = "( TM.ID_TM_Status IN (" & statusType & "))"
+            FilterColumn.ColumnValue = "( TM.ID_TM_Status IN (" & SqlInList(statusType) & "))"
             FilterColumn.FilterCondition = Functions.enmFilterConditions.FormulaSql
             lstFilterColumn.Add(FilterColumn)
         End If
@@ -890,7 +894,7 @@ Public Class BLDynamicList
             FilterColumn = New BLListFilterColumns()
             FilterColumn.DataType = "X"
             FilterColumn.ColumnName = "TM.ID_PI_TaskType"
-            FilterColumn.ColumnValue = "( TM.ID_PI_TaskType IN (" & taskType & "))"
+            FilterColumn.ColumnValue = "( TM.ID_PI_TaskType IN (" & SqlInList(taskType) & "))"
             FilterColumn.FilterCondition = Functions.enmFilterConditions.FormulaSql
             lstFilterColumn.Add(FilterColumn)
         End If
@@ -929,11 +933,11 @@ Public Class BLDynamicList
         Dim listCodeTask As String = "TASK_OPENNCLIST"
         'filter StartDate and EndDate
         If Not String.IsNullOrEmpty(StartDate) Then
-            StartDate = String.Format("{0:yyyy/MM/dd}", Convert.ToDateTime(StartDate))
+            StartDate = String.Format(CultureInfo.InvariantCulture, "{0:yyyy/MM/dd}", Convert.ToDateTime(StartDate))
         End If
 
         If Not String.IsNullOrEmpty(EndDate) Then
-            EndDate = String.Format("{0:yyyy/MM/dd}", Convert.ToDateTime(EndDate))
+            EndDate = String.Format(CultureInfo.InvariantCulture, "{0:yyyy/MM/dd}", Convert.ToDateTime(EndDate))
         End If
 
 
@@ -1002,7 +1006,7 @@ Public Class BLDynamicList
 
             FilterColumn.ColumnName = "TM.StatusType"
 
-            FilterColumn.ColumnValue = "( TM.StatusType IN (" & statusType & "))"
+            FilterColumn.ColumnValue = "( TM.StatusType IN (" & SqlInList(statusType) & "))"
 
             FilterColumn.FilterCondition = Functions.enmFilterConditions.FormulaSql
 
@@ -1018,7 +1022,7 @@ Public Class BLDynamicList
 
             FilterColumn.ColumnName = "TM.ID_PI_TaskType"
 
-            FilterColumn.ColumnValue = "( TM.ID_PI_TaskType IN (" & taskType & "))"
+            FilterColumn.ColumnValue = "( TM.ID_PI_TaskType IN (" & SqlInList(taskType) & "))"
 
             FilterColumn.FilterCondition = Functions.enmFilterConditions.FormulaSql
 
@@ -1075,64 +1079,66 @@ Public Class BLDynamicList
 
             For Each filter In lstFilter
                 If filter.ColumnValue IsNot Nothing AndAlso Not String.IsNullOrEmpty(filter.ColumnValue.ToString()) Then
+                    ' Initialize empty condition
+                    strCondition = String.Empty
 
                     If filter.DataType.ToUpper().Trim() = L_Text Then
                         ' In case of database entries we will get number value of conditions
                         If filter.FilterCondition = Functions.enmFilterConditions.Contains Then
-                            strCondition = " LIKE '%" & filter.ColumnValue & "%'"
+                            strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "%'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.StartsWith Then
-                            strCondition = " LIKE '" & filter.ColumnValue & "%'"
+                            strCondition = " LIKE '" & SqlText(filter.ColumnValue) & "%'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.EndsWith Then
-                            strCondition = " LIKE '%" & filter.ColumnValue & "'"
+                            strCondition = " LIKE '%" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.Exact Then
-                            strCondition = " = '" & filter.ColumnValue & "'"
+                            strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                            strCondition = " <> '" & filter.ColumnValue & "'"
+                            strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                         End If
                         If Not String.IsNullOrEmpty(strCondition) Then
                             strWhere &= " AND " & filter.ColumnName & strCondition
                         End If
                     ElseIf filter.DataType.ToUpper().Trim() = L_Date Then
                         If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                            strCondition = " = '" & filter.ColumnValue & "'"
+                            strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                            strCondition = " <> '" & filter.ColumnValue & "'"
+                            strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                            strCondition = " > '" & filter.ColumnValue & "'"
+                            strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                            strCondition = " < '" & filter.ColumnValue & "'"
+                            strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                            strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                            strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                         End If
                         If Not String.IsNullOrEmpty(strCondition) Then
                             strWhere &= " AND CONVERT(varchar(10)," & filter.ColumnName & ", 111)" & strCondition
                         End If
                     ElseIf filter.DataType.ToUpper().Trim() = L_Time Then
                         If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                            strCondition = " = '" & filter.ColumnValue & "'"
+                            strCondition = " = '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                            strCondition = " <> '" & filter.ColumnValue & "'"
+                            strCondition = " <> '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                            strCondition = " > '" & filter.ColumnValue & "'"
+                            strCondition = " > '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                            strCondition = " < '" & filter.ColumnValue & "'"
+                            strCondition = " < '" & SqlText(filter.ColumnValue) & "'"
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                            strCondition = " Between '" & filter.ColumnValue & "' AND '" & filter.ColumnValueTo & "'"
+                            strCondition = " Between '" & SqlText(filter.ColumnValue) & "' AND '" & SqlText(filter.ColumnValueTo) & "'"
                         End If
                         If Not String.IsNullOrEmpty(strCondition) Then
                             strWhere &= " AND CONVERT(varchar(5)," & filter.ColumnName & ", 108)" & strCondition
                         End If
                     ElseIf filter.DataType.ToUpper().Trim() = L_Number Then
                         If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                            strCondition = " = " & filter.ColumnValue
+                            strCondition = " = " & SqlNumber(filter.ColumnValue)
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                            strCondition = " <> " & filter.ColumnValue
+                            strCondition = " <> " & SqlNumber(filter.ColumnValue)
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.GreaterThen Then
-                            strCondition = " > " & filter.ColumnValue
+                            strCondition = " > " & SqlNumber(filter.ColumnValue)
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.LessThen Then
-                            strCondition = " < " & filter.ColumnValue
+                            strCondition = " < " & SqlNumber(filter.ColumnValue)
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.Between Then
-                            strCondition = " Between " & filter.ColumnValue & " AND " & filter.ColumnValueTo
+                            strCondition = " Between " & SqlNumber(filter.ColumnValue) & " AND " & SqlNumber(filter.ColumnValueTo)
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.FormulaSql Then
                             strCondition = filter.ColumnValue
                         End If
@@ -1142,9 +1148,9 @@ Public Class BLDynamicList
 
                     ElseIf filter.DataType.ToUpper().Trim() = L_List Then
                         If filter.FilterCondition = Functions.enmFilterConditions.Equals Then
-                            strCondition = " = " & filter.ColumnValue
+                            strCondition = " = " & SqlListValue(filter.ColumnValue)
                         ElseIf filter.FilterCondition = Functions.enmFilterConditions.NotEquals Then
-                            strCondition = " <> " & filter.ColumnValue
+                            strCondition = " <> " & SqlListValue(filter.ColumnValue)
                         End If
                         If Not String.IsNullOrEmpty(strCondition) Then
                             strWhere &= " AND " & filter.ColumnName & strCondition
@@ -1172,6 +1178,30 @@ Public Class BLDynamicList
         End If
 
         Return dtData
+    End Function
+
+    ' Returns a filter value as the body of a SQL string literal
+    Private Shared Function SqlText(ByVal value As Object) As String
+        Return Convert.ToString(value).Replace("'", "''")
+    End Function
+
+    ' Returns a filter value as a SQL numeric literal
+    Private Shared Function SqlNumber(ByVal value As Object) As String
+        Return Decimal.Parse(Convert.ToString(value).Trim(), NumberStyles.Float, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)
+    End Function
+
+    ' Returns a list value as a quoted string literal or a numeric literal
+    Private Shared Function SqlListValue(ByVal value As Object) As String
+        Dim strValue As String = Convert.ToString(value).Trim()
+        If strValue.Length > 1 AndAlso strValue.StartsWith("'") AndAlso strValue.EndsWith("'") Then
+            Return "'" & SqlText(strValue.Substring(1, strValue.Length - 2).Replace("''", "'")) & "'"
+        End If
+        Return SqlNumber(strValue)
+    End Function
+
+    ' Returns a comma separated list of values for an IN clause
+    Private Shared Function SqlInList(ByVal value As String) As String
+        Return String.Join(",", value.Split(","c).Select(Function(v) SqlListValue(v)))
     End Function
 
     Public Function ConvertToDatatable(ByVal lstList As Object) As DataTable
