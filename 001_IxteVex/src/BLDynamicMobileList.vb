@@ -13,7 +13,7 @@ Public Class BLDynamicMobileList
         Dim strWhereFilter As String
         listCode = "PROJECTGROUPLIST"
 
-        strWhereFilter = " AND CONVERT(varchar(10),Isnull(AG.ScheduleDate,PB.CreationDate),111) Between '" & fromDate.ToString("yyyy/MM/dd") & "' AND '" & toDate.ToString("yyyy/MM/dd") & "' "
+        strWhereFilter = " AND CONVERT(varchar(10),Isnull(AG.ScheduleDate,PB.CreationDate),111) Between '" & fromDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & toDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "' "
 
         If userId > 0 Then
             strWhereFilter &= " AND AG.TechnicoId = " & userId.ToString
