@@ -9,7 +9,7 @@ Imports System.Linq.Dynamic.Core
 Public Class BLEACReferenceValue
     Inherits BaseBusiness
 
-    Private _dbId As Long = Int64.MaxValue
+    Private _dbId As Long = Int32.MaxValue
     Private _dbID_PI_EconomicActivities As Long
     Private _dbEACode As String
     Private _dbEACodeDesc As String
