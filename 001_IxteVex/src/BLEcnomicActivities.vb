@@ -141,7 +141,6 @@ Public Class BLEcnomicActivities
         ' pageIndex is a number of rows to skip, not a page number. For example, pageIndex 20 with
         ' pageSize 10 returns rows 21 to 30.
         Dim skipRecord As Integer = pageIndex
-        plCategory = plCategory.Skip(skipRecord).Take(pageSize).ToList
         ' Sorting must match one of these strings exactly, case included. Any other value, Nothing
         ' too, sorts by code ascending.
         Select Case Sorting
@@ -157,6 +156,7 @@ Public Class BLEcnomicActivities
             Case Else
                 plCategory = plCategory.Select(Function(a) a).OrderBy(Function(a) a.dbCode).ToList
         End Select
+        plCategory = plCategory.Skip(skipRecord).Take(pageSize).ToList
 
         Return plCategory
     End Function
