@@ -12,7 +12,7 @@ Public Class BLEconomicActivity
 
 #Region "Public Properties"
 
-    Private _dbId As Long = Long.MaxValue
+    Private _dbId As Long = Integer.MaxValue
     Private _dbDescription As String
     ''' <summary>
     ''' Each rate starts at 0 rather than Nothing, so an instance sends 0 for any rate left unset.
