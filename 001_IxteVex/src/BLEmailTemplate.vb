@@ -222,6 +222,7 @@ Public Class BLEmailTemplate
             End If
         Catch ex As Exception
             Logger.ErrorLog("Error in Business BLEmailTemplate Class in CheckDuplicationDefaultClientReportsConfig() " & ex.Message, "")
+            Throw
         End Try
     End Function
    
