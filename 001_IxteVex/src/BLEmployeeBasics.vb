@@ -600,6 +600,7 @@ Partial Public Class BLEmployeeBasics
             'get the records of current page
             Return GetData(DLEmployeeBasics.GetAllEmployeeDetails(0).Skip(pageIndex).Take(pageSize)).ToList()
         Else
+            recordCount = GetData(DLEmployeeBasics.GetAllEmployeeDetails(0)).Where(filterCondition).Count
             Return GetData(DLEmployeeBasics.GetAllEmployeeDetails(0)).Where(filterCondition).Skip(pageIndex).Take(pageSize).ToList()
         End If
     End Function
@@ -767,6 +768,7 @@ Partial Public Class BLEmployeeBasics
             Return dlEmployee.UpdateEmployeeSignatureImage(linqEmployeeBasic)
         Catch ex As Exception
             Logger.ErrorLog("Error in Business BLEmployeeBasics Class in UpdateEmployeeSignatureImage() " & ex.Message, "")
+            Throw
         End Try
     End Function
     Public Function UpdateEmployeeDetailsOthers(ByVal loginUserId As Integer, ByVal employeeId As Integer, ByVal PackageCode As String, ByVal InvoiceSeries As String) As Long
@@ -861,7 +863,7 @@ Partial Public Class BLEmployeeBasics
             tempList = list.Where(filterContition).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         Else
             recordCount = list.Count
-            tempList = list.ToList()
+            tempList = list.Skip(pageIndex * pageSize).Take(pageSize).ToList()
         End If
         Return tempList
     End Function
@@ -879,7 +881,7 @@ Partial Public Class BLEmployeeBasics
     ''' <returns>String</returns>
     ''' <remarks></remarks>
     Public Function GetEmployeeEmailId(ByVal EmployeeId As Integer) As String
-        Return GetData(GetQuery().Where(Function(a) a.EmployeeId = EmployeeId)).Select(Function(a) a.dbEmailId).FirstOrDefault().ToString
+        Return If(GetData(GetQuery().Where(Function(a) a.EmployeeId = EmployeeId)).Select(Function(a) a.dbEmailId).FirstOrDefault(), String.Empty)
     End Function
 
     Public Function GetEmployeeFromClient(pEmployeeId As Integer) As Integer
@@ -997,20 +999,22 @@ Partial Public Class BLEmployeeBasics
     End Function
     Public Function GetEmployeeImagesByID(ByVal EmployeeId As Integer) As List(Of BLEmployeeBasics)
         Dim TechnicosAll = New List(Of BLEmployeeBasics)
-        Dim _dbContext As New BrareVio()
+        Using _dbContext As New BrareVio()
         TechnicosAll = (From a In _dbContext.DormeVelEmployeeBasics
                        Where a.EmployeeId = EmployeeId And a.Sign_Image_Url <> Nothing
                         Select New BLEmployeeBasics With {.dbEmployeeId = a.EmployeeId, .dbSign_Image_Url = a.Sign_Image_Url}).ToList
+        End Using
 
         Return TechnicosAll
     End Function
 
     Public Function GetEmployeeByCode(ByVal EmployeeCode As String) As Integer
         Dim TechnicosAll = 0
-        Dim _dbContext As New BrareVio()
+        Using _dbContext As New BrareVio()
         TechnicosAll = (From a In _dbContext.DormeVelEmployeeBasics
                        Where a.EmployeeCode = EmployeeCode
                         ).Select(Function(a) a.EmployeeId).FirstOrDefault
+        End Using
 
         Return TechnicosAll
     End Function
@@ -1030,6 +1034,7 @@ Partial Public Class BLEmployeeBasics
             If filterCondition <> String.Empty Then
                 queryemp = queryemp.Where(Function(a) a.EmployeeName.ToLower.Contains(filterCondition)).Select(Function(a) a)
             End If
+            recordCount = queryemp.Count
             Result = GetData(queryemp.Skip(pageIndex).Take(pageSize)).ToList
         Else
 
@@ -1133,11 +1138,12 @@ Partial Public Class BLEmployeeBasics
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetUserID(Email As String) As Integer
-        Dim _dbContext As New BrareVio()
+        Using _dbContext As New BrareVio()
         Dim UserID As Integer = (From a In _dbContext.DormeVelEmployeeBasics
                 Where a.EmailId = Email
                 Select a.EmployeeId).FirstOrDefault()
         Return UserID
+        End Using
     End Function
 
     ''' <summary>
@@ -1147,11 +1153,12 @@ Partial Public Class BLEmployeeBasics
     ''' <returns>BLEmployeeBasics</returns>
     ''' <remarks></remarks>
     Public Function GetUserDetails(UserID As Integer) As BLEmployeeBasics
-        Dim _dbContext As New BrareVio()
+        Using _dbContext As New BrareVio()
         Dim User = (From a In _dbContext.DormeVelEmployeeBasics
                                   Where a.EmployeeId = UserID
                                   Select New BLEmployeeBasics With {.dbUserName = a.UserName, .dbEmailId = a.EmailId, .dbIsActive = a.IsActive}).FirstOrDefault
         Return User
+        End Using
     End Function
     Public Function GetEmployeeByErpUserId(ByVal erpUserId As Long) As Integer
         Dim empId = 0
