@@ -36,6 +36,7 @@ Public Class BLEnterprise
         objenterprise.HeaderImage = enterprise.HeaderImage
 
         DLEnterprise.InsertEnterprise(objenterprise)
+        Return True
 
     End Function
 
@@ -58,6 +59,7 @@ Public Class BLEnterprise
         Dim enterpriseDetails As New BLEnterprise
         ' Ids are compared as text, so 7 matches "7" but not "07".
         Dim enterprise As XElement = (From e In New BralaVex.XMLReader().GetEnterprise Where e.Element("Id") = Id.ToString()).FirstOrDefault()
+        If enterprise Is Nothing Then Return enterpriseDetails
         enterpriseDetails.Id = enterprise.Element("Id")
         enterpriseDetails.HeaderImage = enterprise.Element("HeaderImage")
         enterpriseDetails.Description = enterprise.Element("Description")
@@ -73,6 +75,7 @@ Public Class BLEnterprise
         ' The row is loaded into the same context that submits it, so only the three fields set
         ' below are changed.
         Dim a = (From d In db.Enterprises Where d.Id = enterprise.Id).FirstOrDefault
+        If a Is Nothing Then Return False
         a.EnterpriseName = enterprise.EnterpriseName
         a.Description = enterprise.Description
         a.HeaderImage = enterprise.HeaderImage
