@@ -12,7 +12,7 @@ Public Class BLEntity
 
 #Region " Properties "
 
-    Private _dbID As Int64 = Int64.MaxValue
+    Private _dbID As Int64 = Integer.MaxValue
     ''' <summary>
     ''' Indicating the ID of the specified table
     ''' </summary>
