@@ -174,9 +174,9 @@ Public Class BLEntityType
             Return pEntityType.dbID
         End If
         Dim existingEntityType As BLEntityType = New BLEntityType()
-        ' If no record has this ID, FirstOrDefault yields Nothing and the reads of its creator
-        ' fields below throw NullReferenceException.
+        ' If no record has this ID (deleted meanwhile), nothing is updated and 0 is returned.
         existingEntityType = GetEntityTypes(pEntityType.dbID).FirstOrDefault()
+        If existingEntityType Is Nothing Then Return 0
         entityTypeRecord.ID = pEntityType.dbID
         entityTypeRecord.Description = pEntityType.dbDescription
         entityTypeRecord.EntityType = pEntityType.dbEntityType
@@ -230,9 +230,7 @@ Public Class BLEntityType
         End If
 
         recordCount = lstEntityTypes.Count
-        ' Paging happens before sorting, so the Select Case below orders only the rows of this
-        ' page, not the whole result.
-        lstEntityTypes = lstEntityTypes.Skip(pageIndex).Take(pageSize).ToList()
+        ' Sorting happens before paging, so the Select Case below orders the whole result.
 
 
         ' Any unrecognised Sorting value, including Nothing, falls back to ascending
@@ -249,13 +247,14 @@ Public Class BLEntityType
             Case Else
                 lstEntityTypes = lstEntityTypes.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList()
         End Select
+        lstEntityTypes = lstEntityTypes.Skip(pageIndex).Take(pageSize).ToList()
         Return lstEntityTypes
     End Function
 
     Private Shared Function GetReadOnlyData(ByVal iqEntityTypes As IQueryable(Of PI_EntityType)) As IQueryable(Of BLEntityType)
-        ' LINQ to SQL runs GetEntityType on the client during the final projection, because it
-        ' cannot translate the call to SQL.
-        Return (From a In iqEntityTypes Select New BLEntityType With {.dbID = CInt(a.ID), .dbDescription = a.Description, .dbEntityType = a.EntityType, .dbEntityTypeDescription = GetEntityType(a.EntityType), .dbCreatedUserId = a.CreatorUserId, .dbCreatedDate = a.CreationDate, .dbModifiedUserId = a.ModifierUserId, .dbModifiedDate = a.ModifiedDate})
+        ' LINQ to SQL runs GetEntityTypeDescription on the client during the final projection,
+        ' because it cannot translate the call to SQL.
+        Return (From a In iqEntityTypes Select New BLEntityType With {.dbID = CInt(a.ID), .dbDescription = a.Description, .dbEntityType = a.EntityType, .dbEntityTypeDescription = GetEntityTypeDescription(a.EntityType), .dbCreatedUserId = a.CreatorUserId, .dbCreatedDate = a.CreationDate, .dbModifiedUserId = a.ModifierUserId, .dbModifiedDate = a.ModifiedDate})
     End Function
 
     ''' <summary>
