@@ -157,6 +157,7 @@ Public Class BLEquipmentHistory
         objPI_EquipmentsHistory.ModifiedDate = data.dbModifiedDate
         Try
             DLEquipmentHistory.SaveORUpdateEquipHistory(objPI_EquipmentsHistory)
+            identityId = CInt(objPI_EquipmentsHistory.ID)
 
         Catch ex As Exception
             ' The error is logged first and then thrown again, so the caller still receives
@@ -205,6 +206,7 @@ Public Class BLEquipmentHistory
         ' GetEquipmentHistoryData is mapped through GetDataHistory, so each returned item
         ' shows only who changed the record and when.
         Dim deliveryList = GetDataHistory(DLEquipmentHistory.GetEquipmentHistoryData).ToList
+        recordCount = deliveryList.Count
         ' Skip takes pageIndex as a row count, so pageIndex 20 with pageSize 10 returns rows
         ' 21 to 30. The full list is already loaded into memory by ToList before paging.
         Dim selectedItems = deliveryList.Skip(pageIndex).Take(pageSize)
