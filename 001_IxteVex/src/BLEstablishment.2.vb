@@ -21,6 +21,10 @@ Partial Public Class BLEstablishment
 
         Dim lstTrueDefault As List(Of BLEstablishment) = (From x As BLEstablishment In lstExistingEntity Where x.dbIsDefault = True
                                              Select x).ToList
+        If pEstablishment.dbIsCreateInspection AndAlso (Not pEstablishment.IsExistingActiveUpdate) AndAlso (IsInvoiceAddressActive(pEstablishment.dbID_PI_Entity, pEstablishment.dbID)) Then
+            Return 0
+        End If
+
         ' Clears the current default only when one exists and the new site is also marked default,
         ' so at most one site per entity stays default. Only the first default found is cleared.
         If If(lstTrueDefault.Count > 0, pEstablishment.dbIsDefault, False) Then
@@ -72,6 +76,10 @@ Partial Public Class BLEstablishment
 
         Dim lstTrueDefault As List(Of BLEstablishment) = (From x As BLEstablishment In lstExistingEntity Where x.dbIsDefault = True
                                              Select x).ToList
+        If pEntityEstablishment.dbIsCreateInspection AndAlso (Not pEntityEstablishment.IsExistingActiveUpdate) AndAlso (IsInvoiceAddressActive(pEntityEstablishment.dbID_PI_Entity, pEntityEstablishment.dbID)) Then
+            Return 0
+        End If
+
         ' Same single-default rule as on insert. It applies only when another site is already
         ' default and this one is marked default.
         If If(lstTrueDefault.Count > 0, pEntityEstablishment.dbIsDefault, False) Then
@@ -114,8 +122,9 @@ Partial Public Class BLEstablishment
 
             blet = GetEstablishment(pEntityEstablishment.dbID).FirstOrDefault
 
-            ' With an inspection, the descriptive fields and the default flag come from the stored
-            ' record rather than the caller. ERP code and client name are kept from the stored
+            ' With an inspection, the descriptive fields come from the stored record rather than the
+            ' caller, and the default flag is kept from it unless the caller marks the site default.
+            ' ERP code and client name are kept from the stored
             ' record only when the caller left them empty.
             If blet IsNot Nothing Then
                 pEntityEstablishment.dbNameofEstablishment = blet.dbNameofEstablishment
@@ -139,7 +148,7 @@ Partial Public Class BLEstablishment
                 pEntityEstablishment.dbNIF = blet.dbNIF
                 pEntityEstablishment.dbID_PI_Title = blet.dbID_PI_Title
                 pEntityEstablishment.dbCreationDate = blet.dbCreationDate
-                pEntityEstablishment.dbIsDefault = blet.dbIsDefault
+                pEntityEstablishment.dbIsDefault = blet.dbIsDefault OrElse pEntityEstablishment.dbIsDefault
 
                 If String.IsNullOrEmpty(pEntityEstablishment.dbErp_AddressCode) Then
                     pEntityEstablishment.dbErp_AddressCode = blet.dbErp_AddressCode
