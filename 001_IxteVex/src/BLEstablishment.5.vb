@@ -100,7 +100,7 @@ Partial Public Class BLEstablishment
                 EstablishmentBL.dbEntityName = lstResult(4)
                 Dim str() As String = CStr(lstResult(5)).Split(New String() {vbCrLf, vbLf}, StringSplitOptions.None)
                 EstablishmentBL.dbAddresses = str(0)
-                If str(2).Contains("-") Then
+                If str.Length > 2 AndAlso str(2).Contains("-") AndAlso str(2).Length >= str(2).IndexOf("-") + 4 Then
                     EstablishmentBL.dbPostalCode = (str(2).Substring(0, str(2).IndexOf("-") + 4)).Trim()
                     EstablishmentBL.dbLocation = (str(2).Substring(str(2).IndexOf("-") + 4)).Trim()
                 End If
@@ -176,7 +176,7 @@ Partial Public Class BLEstablishment
                 Return IList
             Else
                 Dim IList As List(Of BLEstablishment) = GetData(DLEstablishment.GetEstablishmentProjectsObjects(pProjectID)).Where(filterCondition).Skip(pageIndex * pageSize).Take(pageSize).ToList()
-                recordCount = DLEstablishment.GetEstablishmentProjectsObjects(pProjectID).Count
+                recordCount = GetData(DLEstablishment.GetEstablishmentProjectsObjects(pProjectID)).Where(filterCondition).Count()
                 Return IList
             End If
         Catch ex As Exception
@@ -211,7 +211,7 @@ Partial Public Class BLEstablishment
                              Where a.AssetNumber.ToLower().Contains(filterCondition)
                              Select a
         End If
-        Dim lstEstablishment As List(Of BLEstablishment) = GetData(QEstablishment.Skip(pageIndex).Take(pageSize)).ToList()
+        Dim lstEstablishment As List(Of BLEstablishment) = GetData(QEstablishment.Skip(pageIndex * pageSize).Take(pageSize)).ToList()
         recordCount = QEstablishment.Count
         Return lstEstablishment
     End Function
