@@ -247,7 +247,7 @@ Partial Public Class BLExternalUser
 
     Public Function GetValidClientDetail(ByVal UserId As String, ByVal password As String) As BLExternalUser
         Dim bl As New BLExternalUser
-        Dim ef As New BrareVio
+        Using ef As New BrareVio
         ' Only active users whose user type and linked entity type are both not "C" can log
         ' in, so client-type accounts are excluded here.
         Dim _getClientq = (From En In ef.PI_Entities
@@ -290,6 +290,7 @@ Partial Public Class BLExternalUser
         Else
             Return New BLExternalUser
         End If
+        End Using
     End Function
 
 #End Region
