@@ -90,7 +90,7 @@ Public Class BLFile
             Next
             Return lstSyncFiles
         Catch ex As Exception
-            Return lstSyncFiles
+            Throw
         End Try
     End Function
 
@@ -107,17 +107,17 @@ Public Class BLFile
                 If newFile.Exists Then
                     If (IsOverWrite) Then
                         newFile.Delete()
-                        Dim newFileStream As FileStream = New FileStream(newFile.FullName, FileMode.Create, FileAccess.Write)
-                        newFileStream.Write(file.dbFileByte, 0, file.dbFileByte.Length)
-                        newFileStream.Close()
+                        Using newFileStream As FileStream = New FileStream(newFile.FullName, FileMode.Create, FileAccess.Write)
+                            newFileStream.Write(file.dbFileByte, 0, file.dbFileByte.Length)
+                        End Using
                         Dim newFileInfo As FileInfo = New FileInfo(newFile.FullName)
                         newFileInfo.LastWriteTime = file.dbLastWriteTime
                     End If
                 Else
                     'create new file here
-                    Dim newFileStream As FileStream = New FileStream(newFile.FullName, FileMode.Create, FileAccess.Write)
-                    newFileStream.Write(file.dbFileByte, 0, file.dbFileByte.Length)
-                    newFileStream.Close()
+                    Using newFileStream As FileStream = New FileStream(newFile.FullName, FileMode.Create, FileAccess.Write)
+                        newFileStream.Write(file.dbFileByte, 0, file.dbFileByte.Length)
+                    End Using
                     Dim newFileInfo As FileInfo = New FileInfo(newFile.FullName)
                     newFileInfo.LastWriteTime = file.dbLastWriteTime
                 End If
@@ -185,10 +185,11 @@ Public Class BLFile
         Try
             Dim _filePath As String = GetFilePath(fileName, CType(fileType, FileType))
             Logger.TraceLog(_filePath)
-            Dim _fileStream = System.IO.File.Open(_filePath, System.IO.FileMode.Create)
-            Dim _binaryWriter = New BinaryWriter(_fileStream)
-            _binaryWriter.Write(fileBytes)
-            _binaryWriter.Close()
+            Using _fileStream = System.IO.File.Open(_filePath, System.IO.FileMode.Create)
+                Dim _binaryWriter = New BinaryWriter(_fileStream)
+                _binaryWriter.Write(fileBytes)
+                _binaryWriter.Close()
+            End Using
             Return 1
         Catch ex As Exception
             Logger.ErrorLog(ex)
@@ -256,10 +257,11 @@ Public Class BLFile
             If File.Exists(filePath) Then
                 File.Delete(filePath)
             End If
-            Dim _fileStream = System.IO.File.Open(filePath, System.IO.FileMode.Create)
-            Dim _binaryWriter = New BinaryWriter(_fileStream)
-            _binaryWriter.Write(fileBytes)
-            _binaryWriter.Close()
+            Using _fileStream = System.IO.File.Open(filePath, System.IO.FileMode.Create)
+                Dim _binaryWriter = New BinaryWriter(_fileStream)
+                _binaryWriter.Write(fileBytes)
+                _binaryWriter.Close()
+            End Using
             Return 1
         Catch ex As Exception
             Logger.ErrorLog(ex)
