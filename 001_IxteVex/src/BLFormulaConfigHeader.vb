@@ -177,8 +177,9 @@ Public Class BLFormulaConfigHeader
     Public Function DeleteFormulaConfigHeader(ByVal formulaHeaderId As Int64) As Int64
         Dim dbLayerFormulaConfigHeader As New DLFormulaConfigHeader
         Dim dbLayerFormulaConfigDetails As New DLFormulaConfigDetails
-        Dim dbDataContext = New BrareVio()
-        dbLayerFormulaConfigDetails.DeleteFormulaConfigDetails(0, dbDataContext, formulaHeaderId)
+        Using dbDataContext = New BrareVio()
+            dbLayerFormulaConfigDetails.DeleteFormulaConfigDetails(0, dbDataContext, formulaHeaderId)
+        End Using
         Return dbLayerFormulaConfigHeader.DeleteFormulaConfigHeader(formulaHeaderId)
     End Function
 
