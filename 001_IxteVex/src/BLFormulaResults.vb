@@ -197,11 +197,12 @@ Public Class BLFormulaResults
         MapToLinqEntity(lstformulaResults, formulaResultsHeader)
         If lstformulaResults.dbID > 0 Then
             use = dlFormulaResultsHeader.UpdateFormulaResultsHeader(formulaResultsHeader)
+            Return CInt(lstformulaResults.dbID)
         Else
             use = dlFormulaResultsHeader.InsertFormulaResultsHeader(formulaResultsHeader)
         End If
-        ' The id returned is the highest header id for the same formula, read back after the
-        ' write, not a value returned by the insert or update.
+        ' After an insert, the id returned is the highest header id for the same formula, read
+        ' back after the write, not a value returned by the insert.
         Return DLFormulaResults.Getdata().
             Where(Function(a) a.ID_PI_FormulaHeader = formulaResultsHeader.ID_PI_FormulaHeader).
            OrderByDescending(Function(a) a.ID).Select(Function(a) a.ID).FirstOrDefault
@@ -220,6 +221,7 @@ Public Class BLFormulaResults
         DLCheckListExecutionDetails.DeleteCheckListExecutionDetails(execDetailsID, formulaResultsDetailsID)
 
         DLFormulaResults.DeleteFormulaResult(p_FormulaResultsId)
+        Return True
     End Function
 
     ''' <summary>
@@ -395,24 +397,6 @@ Public Class BLFormulaResults
             ' Only the first parameter set is used. An empty list gives Nothing here, which
             ' ends in the logged error path.
             Dim formulaparameters2 As BLFormulaParameters = formulaParameters.FirstOrDefault
-            If Save Then
-                ' On a Long, "<> Nothing" means nonzero. An earlier result for the same
-                ' execution detail is deleted before the new one is inserted, so a resubmitted
-                ' answer leaves one result. If the insert then fails, the earlier one is
-                ' already gone.
-                If formulaparameters2.ExecutionDetailsId <> Nothing Then
-                    Dim formulaResultsId As Long? = (New BrareVio).PI_ChecklistExecutionDetails.
-                                        Where(Function(a) a.ID = formulaparameters2.ExecutionDetailsId).
-                                        Select(Function(a) a.ID_PI_FormulaResultsHeader).FirstOrDefault()
-                    If formulaResultsId.HasValue Then
-                        DeleteFormulaResults(formulaResultsId.Value)
-                    End If
-                End If
-                formulaResultsHeaderId = InsertFormulaResults(formulaParameterValues, formulaparameters2.FormulaID, userId)
-            End If
-            ' The result is evaluated again from the same inputs. Without Save,
-            ' formulaResultsHeaderId stays 0.
-            Dim result As Decimal = CalculateFormula(formulaParameterValues, formulaparameters2.FormulaID)
             ' With a question id, the stored question configuration replaces the expression,
             ' thresholds and formula sent by the caller. CompareValueTo keeps the caller's
             ' value when the configuration has none.
@@ -426,6 +410,27 @@ Public Class BLFormulaResults
 
                 formulaparameters2.FormulaID = resultAnswerConfig.dbID_PI_FormulaHeader.Value
             End If
+            If Save Then
+                ' On a Long, "<> Nothing" means nonzero. An earlier result for the same
+                ' execution detail is deleted before the new one is inserted, so a resubmitted
+                ' answer leaves one result. If the insert then fails, the earlier one is
+                ' already gone.
+                If formulaparameters2.ExecutionDetailsId <> Nothing Then
+                    Dim formulaResultsId As Long?
+                    Using db As New BrareVio
+                        formulaResultsId = db.PI_ChecklistExecutionDetails.
+                                        Where(Function(a) a.ID = formulaparameters2.ExecutionDetailsId).
+                                        Select(Function(a) a.ID_PI_FormulaResultsHeader).FirstOrDefault()
+                    End Using
+                    If formulaResultsId.HasValue Then
+                        DeleteFormulaResults(formulaResultsId.Value)
+                    End If
+                End If
+                formulaResultsHeaderId = InsertFormulaResults(formulaParameterValues, formulaparameters2.FormulaID, userId)
+            End If
+            ' The result is evaluated again from the same inputs. Without Save,
+            ' formulaResultsHeaderId stays 0.
+            Dim result As Decimal = CalculateFormula(formulaParameterValues, formulaparameters2.FormulaID)
             formulaResultValue = result
             ' A true comparison selects the positive follow-up, a false one selects the
             ' negative follow-up.
