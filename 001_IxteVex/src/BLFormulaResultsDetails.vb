@@ -206,6 +206,7 @@ Public Class BLFormulaResultsDetails
                                          .CreationDate = GetCurrentDateTime(Date.MinValue, 0)}).ToList
 
         dlFormulaResultDetail.UpdateFormulaResultsDetails(lstPI_FormulaResultsDetil)
+        Return True
 
     End Function
 
@@ -221,6 +222,7 @@ Public Class BLFormulaResultsDetails
     End Function
     Public Function DeleteFormulaResultsDetails(ByVal p_FormulaResultsId As Long) As Boolean
         DLFormulaResultsDetails.DeleteFormulaResultDetail(p_FormulaResultsId)
+        Return True
     End Function
 
 #End Region
