@@ -95,8 +95,6 @@ Public Class BLGasType
         End If
         recordCount = objGasType.Count
 
-        objGasType = objGasType.Skip(pageIndex).Take(pageSize).ToList()
-
         Select Case Sorting
             Case "dbDescription DESC"
                 objGasType = (objGasType.Select(Function(a) a).OrderByDescending(Function(a) a.dbDescription).ToList())
@@ -109,6 +107,8 @@ Public Class BLGasType
                 objGasType = (objGasType.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList())
                 Exit Select
         End Select
+
+        objGasType = objGasType.Skip(pageIndex * pageSize).Take(pageSize).ToList()
 
         Return objGasType
     End Function
