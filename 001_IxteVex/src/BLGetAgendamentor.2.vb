@@ -66,7 +66,7 @@ Partial Public Class BLGetAgendamentor
       Return (From a In allSchedules
               Join b In ag.DormeVelProjectBasics On a.ProjectId Equals b.ProjectId
               Join c In ag.DormeVelProjectObjects On a.ProjectObjectId Equals c.ProjectObjectId And b.ProjectId Equals c.ProjectId
-              Where c.ProjectId = TechnicianPO.Contains(c.ProjectId)
+              Where c.ProjectId = a.ProjectId
               Select New BLGetAgendamentor With {.dbProjectObjectId = a.ProjectObjectId, .dbObjectName = c.ObjectName, .dbProjectName = b.ProjectName, .dbProjectId = a.ProjectId, .dbScheduleDate = a.ScheduleDate, .ObjectHierarchy = GetHierarcy(a.ProjectObjectId)}).ToList()
   End Function
 
