@@ -25,7 +25,7 @@ Partial Public Class BLGetAgendamentor
             ' The inner join with timings gives one row per timing, so Distinct brings it back to
             ' one row per visit. Visits with no timing are left out here.
             Dim objQry = (From a In dbContext.DormeVelAgendamentors
-                         Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled = Nothing)
+                         Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing)
                          Join b In dbContext.DormeVelAgendamentorTimings On a.AgendamentorId Equals b.AgendamentorId
                          Where a.TechnicoId = TechnicoId And Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
                          Select New AgendamentorObjects With {.ProjectId = a.ProjectId, .pTechnicoId = a.TechnicoId, .pTechnicoName = a.DormeVelEmployeeBasic.ShortName, .pAgendamentorId = a.AgendamentorId, .pAgendamentorStatusId = a.AgendamentorStatusId, .ProjectObjectId = a.ProjectObjectId, .ProjectServiceId = a.ProjectServiceId, .ScheduleDate = a.ScheduleDate}).Distinct.ToList()
@@ -36,20 +36,20 @@ Partial Public Class BLGetAgendamentor
             ' Ids of this month's visits that have at least one timing row. The list is sent back
             ' to the server as query parameters.
             Dim lst = (From ag In dbContext.DormeVelAgendamentors
-                       Where (ag.DormeVelProjectBasic.Cancelled <> True Or ag.DormeVelProjectBasic.Cancelled = Nothing)
+                       Where (ag.DormeVelProjectBasic.Cancelled <> True Or ag.DormeVelProjectBasic.Cancelled Is Nothing)
                        Join agt In dbContext.DormeVelAgendamentorTimings On ag.AgendamentorId Equals agt.AgendamentorId
                        Where Convert.ToDateTime(ag.ScheduleDate).Month = Month And Convert.ToDateTime(ag.ScheduleDate).Year = Year
                        Select agt.AgendamentorId).Distinct.ToList()
             ' This month's visits with no timing row. They share no visit id with the timed list
             ' built below.
             Dim objQry2 = From a In dbContext.DormeVelAgendamentors
-                   Where Not lst.Contains(a.AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled = Nothing) And Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
+                   Where Not lst.Contains(a.AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing) And Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
                    Select a
             liAgendamentorObjs2 = (From a In objQry2
                                   Select New AgendamentorObjects With {.ProjectObjectId = a.ProjectObjectId, .ScheduleDate = a.ScheduleDate, .pAgendamentorId = a.AgendamentorId, .pAgendamentorStatusId = a.AgendamentorStatusId, .pTechnicoId = a.TechnicoId, .pTechnicoName = a.DormeVelEmployeeBasic.ShortName, .ProjectServiceId = a.ProjectServiceId, .ProjectId = a.ProjectId}).Distinct.ToList()
 
             liAgendamentorObjs = (From a In dbContext.DormeVelAgendamentors
-                   Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled = Nothing)
+                   Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing)
                    Join b In dbContext.DormeVelAgendamentorTimings On a.AgendamentorId Equals b.AgendamentorId
                    Where Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
                    Select New AgendamentorObjects With {.ProjectId = a.ProjectId, .ProjectObjectId = a.ProjectObjectId, .pTechnicoId = a.TechnicoId, .pAgendamentorId = a.AgendamentorId, .pTechnicoName = a.DormeVelEmployeeBasic.ShortName, .pAgendamentorStatusId = a.AgendamentorStatusId, .ProjectServiceId = a.ProjectServiceId, .ScheduleDate = a.ScheduleDate}).Distinct.ToList()
