@@ -27,11 +27,16 @@ Partial Public Class BLGetAgendamentor
             If DataContext.DormeVelProjectObjects.FirstOrDefault(Function(b) _
                                                                 b.ProjectObjectId = ObjectId).ParentId.HasValue Then
 
+                lstObject1 = DataContext.DormeVelProjectObjects.FirstOrDefault(Function(c) _
+                                                                                c.ProjectObjectId = lstObject2.ParentId)
+
+                If Not lstObject1 Is Nothing AndAlso lstObject1.ParentId.HasValue Then
                 lstObject = DataContext.DormeVelProjectObjects.FirstOrDefault(Function(c) _
                                                                                 c.ProjectObjectId = lstObject1.ParentId.GetValueOrDefault())
 
                 If Not lstObject Is Nothing Then
                     objects = lstObject.ObjectName & " -->"
+                End If
                 End If
 
             End If
