@@ -113,6 +113,7 @@ Public Class BLGridColumns
                     dlGridColumns.InsertgridColumn(dbGridColumn)
                 End If
             Next
+            Return True
 
         Catch ex As WebFaultException
             Throw ex
@@ -129,8 +130,8 @@ Public Class BLGridColumns
         Try
             Dim bllGridColumn As New DLGridColumns()
             Dim dbGridColumn As New GridColumn
-            ' Trim makes whitespace-only codes and names count as empty.
-            If grdColumns.dbGridCode.Trim = String.Empty Or grdColumns.dbColumnName.Trim = String.Empty Then
+            ' Null and whitespace-only codes and names count as empty.
+            If String.IsNullOrWhiteSpace(grdColumns.dbGridCode) Or String.IsNullOrWhiteSpace(grdColumns.dbColumnName) Then
                 Throw ExceptionContainer.PIException(GetDBString("msg_NullGridCodeColumnName", "Invalid Input"), "UpdateGridColumn")
             End If
             'function to get the gridcolumn by code
@@ -167,6 +168,7 @@ Public Class BLGridColumns
                 dbGridColumn.ID = 0
                 bllGridColumn.InsertgridColumn(dbGridColumn)
             End If
+            Return True
         Catch ex As WebFaultException
             Throw ex
         Catch ex As Exception
