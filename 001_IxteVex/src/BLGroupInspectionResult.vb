@@ -1,6 +1,7 @@
 Imports System.Runtime.Serialization
 Imports System.Collections.Generic
 Imports System.ServiceModel.Web
+Imports System.Linq.Dynamic.Core
 Imports BralaVex
 
 ''' <summary>
@@ -208,7 +209,7 @@ Public Function GetGroupInspectionResult(ByVal pageIndex As Integer, ByVal pageS
     recordCount = groupInspectionResults.Count
     ' pageIndex is used as a row offset. For example, pageIndex 20 with pageSize 10 returns
     ' rows 21 to 30.
-    Dim lstgroupInspectionResults = groupInspectionResults.Skip(pageIndex).Take(pageSize).ToList
+    Dim lstgroupInspectionResults = groupInspectionResults.OrderBy(If(String.IsNullOrWhiteSpace(Sorting), "dbID", Sorting)).Skip(pageIndex).Take(pageSize).ToList
 
     ' The labels are applied after ToList, in memory. Afterwards dbResultType holds a label
     ' instead of A, P or F. Other codes are left as stored.
