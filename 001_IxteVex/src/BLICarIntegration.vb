@@ -154,19 +154,19 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
             ' flag is set. For the same reason isMivomex is True in every branch below.
             Dim isMivomex As Boolean = clientData.IsMivoMexIntegration.Value
             If accessType.Equals(CarIntegartionSettings.AddIntervention) Then
-                accessTypeValue = If(isMivomex, clientData.IsAddIntervention, False)
+                accessTypeValue = If(isMivomex, clientData.IsAddIntervention.GetValueOrDefault(), False)
             ElseIf accessType.Equals(CarIntegartionSettings.CarIntegartion) Then
                 accessTypeValue = clientData.IsMivoMexIntegration
             ElseIf accessType.Equals(CarIntegartionSettings.ClientSearchIpad) Then
-                accessTypeValue = If(isMivomex, clientData.IsClientSearchIpad, False)
+                accessTypeValue = If(isMivomex, clientData.IsClientSearchIpad.GetValueOrDefault(), False)
             ElseIf accessType.Equals(CarIntegartionSettings.SendPdfDocument) Then
-                accessTypeValue = If(isMivomex, clientData.IsSendPdfDocument, False)
+                accessTypeValue = If(isMivomex, clientData.IsSendPdfDocument.GetValueOrDefault(), False)
             ElseIf accessType.Equals(CarIntegartionSettings.UpdateClientContact) Then
-                accessTypeValue = If(isMivomex, clientData.IsUpdateClientContact, False)
+                accessTypeValue = If(isMivomex, clientData.IsUpdateClientContact.GetValueOrDefault(), False)
             ElseIf accessType.Equals(CarIntegartionSettings.CreateWorkOrder) Then
                 ' CreateWorkOrder is read without the isMivomex guard the other flags use. It is
                 ' still reached only for rows that passed the integration filter.
-                accessTypeValue = clientData.CreateWorkOrder
+                accessTypeValue = clientData.CreateWorkOrder.GetValueOrDefault()
             End If
 
             ' True means only that the requested flag is on. The server may still be
@@ -410,6 +410,7 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
                 Next
 
             End Using
+            Return True
 
         Catch ex As WebFaultException(Of ExceptionContainer)
             Throw ex
