@@ -149,7 +149,9 @@ Public Class BLImageMaster
     Public Function ClearImageInServerPath(ByVal ImgImageList As List(Of BLImageMaster)) As Long
         If Not (ImgImageList Is Nothing) Then
             For Each Image In ImgImageList
-                IO.File.Delete(Image.dbImageFilePathname)
+                If Not String.IsNullOrEmpty(Image.dbImageFilePathname) Then
+                    IO.File.Delete(Image.dbImageFilePathname)
+                End If
             Next
         End If
     End Function
