@@ -99,7 +99,6 @@ Public Class BLImageTypeMaster
         ' This count is taken before Skip/Take, so it is the total number of matches, not the
         ' size of the page.
         recordCount = oitems.Count
-        oitems = oitems.Skip(pageIndex).Take(pageSize).ToList()
         ' Any Sorting value other than the two listed, including Nothing, gives ascending
         ' description.
         Select Case Sorting
@@ -112,6 +111,7 @@ Public Class BLImageTypeMaster
                 oitems = (From a In oitems Select a).OrderBy(Function(a) a.dbDescription).ToList()
 
         End Select
+        oitems = oitems.Skip(pageIndex).Take(pageSize).ToList()
 
         Return oitems
     End Function
