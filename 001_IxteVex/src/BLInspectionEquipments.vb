@@ -232,6 +232,7 @@ Public Class BLInspectionEquipments
                                           }).ToList
 
         obj_DLInspectionEquipments.InsertInspectionEquipments(lstPI_InspectionEquipment)
+        Return True
 
     End Function
     ''' <summary>
@@ -247,6 +248,7 @@ Public Class BLInspectionEquipments
             ' dbID passes through unchanged, so the data layer receives the caller's ID for this
             ' record.
             o_PI_InspectionEquipment.ID = loInspectionEquipments.dbID
+            o_PI_InspectionEquipment.ID_PI_ChecklistExecution = executionId
             o_PI_InspectionEquipment.EquipmentTypeCode = loInspectionEquipments.dbEquipmentTypeCode
             o_PI_InspectionEquipment.EquipmentDescription = loInspectionEquipments.dbEquipmentDescription
             o_PI_InspectionEquipment.EquipmentObservation = loInspectionEquipments.dbEquipmentObservation
