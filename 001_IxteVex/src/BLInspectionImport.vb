@@ -231,7 +231,7 @@ Public Class BLInspectionImport
     Private Function GetImportedData(ByVal ImportFromDate As Date, ByVal ImportToDate As Date) As IQueryable(Of BLInspectionImport)
         Dim objBrareVio As New BrareVio
         Dim data = (From a In objBrareVio.PI_INSP_IMPORTs
-                    Where (a.CreatedDate >= ImportFromDate.AddMilliseconds(1) AndAlso a.CreatedDate <= ImportToDate.AddHours(23).AddMinutes(59).AddSeconds(59).AddMilliseconds(59)) _
+                    Where (a.CreatedDate >= ImportFromDate AndAlso a.CreatedDate < ImportToDate.AddDays(1)) _
                     AndAlso a.Deleted <> True _
                     Select New BLInspectionImport With {.dbId = a.ID,
             .dbInsp_Error_Count = a.Insp_Error_Count,
@@ -277,6 +277,7 @@ Public Class BLInspectionImport
             Return (New DLInspectionImport).SaveOrUpdate(baseEntity)
         Catch ex As Exception
             Logger.ErrorLog(ex)
+            Throw
         End Try
     End Function
 
@@ -445,7 +446,7 @@ JumpNext1:
                                                                    On PO.ProjectObjectId Equals PS.ProjectObjectId
                                                                Join SC In context.DormeVelAgendamentors
                                                                    On PS.ProjectServiceId Equals SC.ProjectServiceId
-                                                               Where SC.ScheduleDate.Value.Date = ScheduleDate.Date AndAlso PO.Erp_CompanyCode.Contains(objRow("IssuerCompanyCode").ToString())).Count()
+                                                               Where SC.ScheduleDate.Value.Date = ScheduleDate.Date AndAlso PO.Erp_CompanyCode = objRow("IssuerCompanyCode").ToString()).Count()
                                     End If
                                 End If
                             End If
@@ -748,7 +749,7 @@ JumpNext1:
                                                         If (Not (String.IsNullOrEmpty(objRow("ScheduleDate").ToString().Trim()))) AndAlso (Not (String.IsNullOrEmpty(objRow("StartTime").ToString().Trim()))) AndAlso (Not (String.IsNullOrEmpty(objRow("EndTime").ToString().Trim()))) Then
                                                             Try
                                                                 InspectorId = Nothing
-                                                                If String.IsNullOrEmpty(objRow("InspectorName")) = False Then
+                                                                If String.IsNullOrEmpty(objRow("InspectorName").ToString()) = False Then
                                                                     InspectorId = context.DormeVelEmployeeBasics.Where(Function(a) a.EmployeeName.ToLower.Trim() = objRow("InspectorName").ToString().ToLower.Trim AndAlso a.IsActive = True AndAlso a.IsTecnico = True).Select(Function(a) a.EmployeeId).FirstOrDefault()
                                                                 End If
                                                                 If InspectorId Is Nothing OrElse InspectorId = 0 Then
@@ -782,7 +783,8 @@ JumpNext1:
                                                                 End If
                                                                 CreateSchedule(objInspectionData, objRow, errorDesc, strError)
                                                             Catch ex As Exception
-                                                                ErrorMessage = ErrorMessage + ", " + "Error When creating Schedule : " + ex.Message
+                                                                ErrMessage = ErrMessage + ", " + "Error When creating Schedule : " + ex.Message
+                                                                uploadStatus = True
                                                                 Logger.TraceLog("Could not Create Schedule.", "")
                                                                 Logger.ErrorLog(ex)
                                                             End Try
