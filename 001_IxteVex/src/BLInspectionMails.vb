@@ -167,7 +167,7 @@ Partial Public Class BLInspectionMails
 
                     ' Only the date parts are compared, so any time on the chosen day matches.
                     result = From a As BLInspectionMails In result
-                                     Where (a.dbMail_Created_Date <> Nothing AndAlso a.dbMail_Created_Date.Value.Date = MailSentDate.Date)
+                                     Where (a.dbMail_Created_Date.HasValue AndAlso a.dbMail_Created_Date.Value.Date = MailSentDate.Date)
 
                 End If
 
