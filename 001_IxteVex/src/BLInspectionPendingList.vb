@@ -394,7 +394,7 @@ Partial Public Class BLInspectionPendingList
                                         ByVal IsNotified As Boolean, ByVal result As String, ByVal Days As Integer, ByVal Product_ID As Integer, delegationAddressId As Integer) As List(Of BLCertificateGeneration)
 
         Dim response As List(Of BLCertificateGeneration)
-        Dim db As New BrareVio
+        Using db As New BrareVio
 
         If filterContition = String.Empty Then
             recordCount = GetInspectionPendingListWithDueDate(db, InspectionFromDate, InspectionToDate, IsNotified, result, Days, Product_ID, delegationAddressId).Count
@@ -403,6 +403,7 @@ Partial Public Class BLInspectionPendingList
             recordCount = GetInspectionPendingListWithDueDate(db, InspectionFromDate, InspectionToDate, IsNotified, result, Days, Product_ID, delegationAddressId).Where(filterContition).Count
             response = GetInspectionPendingListWithDueDate(db, InspectionFromDate, InspectionToDate, IsNotified, result, Days, Product_ID, delegationAddressId).Where(filterContition).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         End If
+        End Using
 
         Return response
     End Function
@@ -418,12 +419,13 @@ Partial Public Class BLInspectionPendingList
 
         Dim response As List(Of BLInspectionPendingList)
 
-        Dim db As New BrareVio
+        Using db As New BrareVio
         recordCount = GetInspectionPendingList(technicianId, db, InspectionFromDate, InspectionToDate, searchString, result, ID_Product, delegationAddressId).Count
         response = GetInspectionPendingList(technicianId, db, InspectionFromDate, InspectionToDate, searchString, result, ID_Product, delegationAddressId) _
                                         .Skip(pageIndex * pageSize) _
                                         .Take(pageSize) _
                                         .ToList()
+        End Using
 
         PI.Logging.BLLogging.InsertLogging(technicianId, GetCurrentDateTime(DateTime.MinValue, 0), PI.Logging.BLLogging.DeviceType.Desktop, "Pending Inspection Re-Inspection List", "Record Count : " & recordCount.ToString())
 
@@ -450,7 +452,12 @@ Partial Public Class BLInspectionPendingList
                 If Temp <> String.Empty Then
                     'PDF is created
                     'Upload this file in Project Documnet for THAT project with Type as Desktop SW Generated.
+                    errcode = String.Empty
                     AttachDocumentsProjects(item, Temp, errcode)
+                    If errcode <> String.Empty Then
+                        errMessage &= item.dbEntityName & ": " & errcode & " ; "
+                        Continue For
+                    End If
 
                     ' we need to dispatch this Notification File that is Notification we all will update the notification property of the checklist execution
 
@@ -535,7 +542,7 @@ Partial Public Class BLInspectionPendingList
                     If objProjectRelatorio.dbFieldName <> "---Selecionar---" Then
                         objParam = New PlaceholdersParam
                         objParam.Name = objProjectRelatorio.dbControlName
-                        objParam.Text = RelatorioDataTable(0)(objProjectRelatorio.dbFieldName).ToString()
+                        objParam.Text = RelatorioDataTable.Rows(0)(objProjectRelatorio.dbFieldName).ToString()
                         lstParam.Add(objParam)
                     End If
 
