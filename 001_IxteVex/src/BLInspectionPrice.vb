@@ -132,14 +132,16 @@ Public Class BLInspectionPrice
     End Function
 
     Public Function GetAllProduct(ByVal Id As Long) As List(Of BLPIServiceTypes)
-        Dim brareVio As New BrareVio()
-        Return (From item In brareVio.PI_TblMasterServiceTypes Select New BLPIServiceTypes With {.dbPIServiceTypeId = item.PIServiceTypeId, .dbDescription = item.Description}).ToList()
+        Using brareVio As New BrareVio()
+            Return (From item In brareVio.PI_TblMasterServiceTypes Select New BLPIServiceTypes With {.dbPIServiceTypeId = item.PIServiceTypeId, .dbDescription = item.Description}).ToList()
+        End Using
 
 
     End Function
     Public Function GetAllChecklistByProduct(ByVal Id_Product As Long) As List(Of BLPIServiceTypes)
-        Dim brareVio As New BrareVio()
-        Return (From item In brareVio.DormeVelMastserviceTypes.Where(Function(a) a.PIServiceTypeId = Id_Product) Select New BLPIServiceTypes With {.dbPIServiceTypeId = item.ServiceTypeId, .dbDescription = item.ServiceType}).ToList()
+        Using brareVio As New BrareVio()
+            Return (From item In brareVio.DormeVelMastserviceTypes.Where(Function(a) a.PIServiceTypeId = Id_Product) Select New BLPIServiceTypes With {.dbPIServiceTypeId = item.ServiceTypeId, .dbDescription = item.ServiceType}).ToList()
+        End Using
     End Function
 
     Public Function DeleteInspectionPrice(ByVal Id As Long) As String
@@ -179,7 +181,7 @@ Public Class BLInspectionPrice
     End Function
     Private Function GetReadOnlyData(ByVal iqResources As IQueryable(Of PI_InspectionPrice)) As IQueryable(Of BLInspectionPrice)
 
-        Return (From item In iqResources Select New BLInspectionPrice With {.dbId = item.ID, .dbID_District = item.ID_District, .dbID_Checklist = item.ID_Checklist, .dbProductId = item.ID_Product, .dbInspectionPrice = item.InspectionPrice, .dbVatPercentage = item.TaxValue, .dbdescription = item.Description, .dbFromDate = item.DateFrom, .dbToDate = item.DateTo, .ProductName = item.PI_TblMasterServiceType.ProductCode, .ChecklistName = item.DormeVelMastserviceType.ServiceType, .District = item.PI_District.Description})
+        Return (From item In iqResources Select New BLInspectionPrice With {.dbId = item.ID, .dbID_District = item.ID_District, .dbID_Checklist = item.ID_Checklist, .dbProductId = item.ID_Product, .dbInspectionPrice = item.InspectionPrice, .dbVatPercentage = item.TaxValue, .dbdescription = item.Description, .dbFromDate = item.DateFrom, .dbToDate = item.DateTo, .ProductName = item.PI_TblMasterServiceType.Description, .ChecklistName = item.DormeVelMastserviceType.ServiceType, .District = item.PI_District.Description})
 
     End Function
     Private Function GetData(ByVal iqResources As IQueryable(Of PI_InspectionPrice)) As IQueryable(Of BLInspectionPrice)
