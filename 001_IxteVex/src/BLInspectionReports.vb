@@ -201,6 +201,7 @@ Public Class BLInspectionReports
 
 
         Dim pck As New OfficeOpenXml.ExcelPackage
+        Try
 
         Dim e As New ExportExcel()
         pck.Workbook.Properties.Author = "Welmeria"
@@ -260,7 +261,9 @@ Public Class BLInspectionReports
         Dim newFile As New System.IO.FileInfo(fileName)
         pck.SaveAs(newFile)
 
-        pck.Dispose()
+        Finally
+            pck.Dispose()
+        End Try
 
         Return fileName
     End Function
@@ -326,9 +329,9 @@ Public Class BLInspectionReports
             End If
         End If
         If FilterBySchedueDate Then
-            inspectionReportList = inspectionReportList.Where(Function(a) (a.Schedule_DateTime.GetValueOrDefault(CType(a.ProjectCreationDate, Date)) >= InspectionFromDate.AddMilliseconds(1) AndAlso a.Schedule_DateTime.GetValueOrDefault(CType(a.ProjectCreationDate, Date)) <= InspectionToDate.AddHours(23).AddMinutes(59).AddSeconds(59).AddMilliseconds(59)))
+            inspectionReportList = inspectionReportList.Where(Function(a) (a.Schedule_DateTime.GetValueOrDefault(CType(a.ProjectCreationDate, Date)) >= InspectionFromDate AndAlso a.Schedule_DateTime.GetValueOrDefault(CType(a.ProjectCreationDate, Date)) < InspectionToDate.AddDays(1)))
         Else
-            inspectionReportList = inspectionReportList.Where(Function(a) (a.Inspection_DateTime >= CType(InspectionFromDate.AddMilliseconds(1), Date?) AndAlso a.Inspection_DateTime <= CType(InspectionToDate.AddHours(23).AddMinutes(59).AddSeconds(59).AddMilliseconds(59), Date?))).OrderBy(Function(a) a.Inspection_Date)
+            inspectionReportList = inspectionReportList.Where(Function(a) (a.Inspection_DateTime >= CType(InspectionFromDate, Date?) AndAlso a.Inspection_DateTime < CType(InspectionToDate.AddDays(1), Date?))).OrderBy(Function(a) a.Inspection_Date)
         End If
         If resultvalue <> "0" AndAlso Not String.IsNullOrEmpty(resultvalue) Then
             inspectionReportList = inspectionReportList.Where(Function(a) a.Result_DisplayText = resultvalue)
