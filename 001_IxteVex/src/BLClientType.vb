@@ -97,7 +97,7 @@ Public Class BLClientType
 
     End Function
     ''' <summary>
-    ''' The ascending description order set here fixes which rows fall in each page.
+    ''' Rows come back in ascending description order; GetPagingClientType re-sorts them before paging.
     ''' </summary>
     Private Function GetReadOnlyData(ByVal iqClientType As IQueryable(Of DormeVelMastClientType)) As IQueryable(Of BLClientType)
         Return (From a In iqClientType
@@ -120,11 +120,7 @@ Public Class BLClientType
         End If
         ' The total is the filtered count taken before paging, for the pager.
         recordCount = blClientType.Count
-        ' pageIndex is a row offset, not a page number: pageIndex 20 with pageSize 10 returns rows
-        ' 21 to 30.
-        blClientType = blClientType.Skip(pageIndex).Take(pageSize).ToList
-        ' Sorting runs after the page is cut, so it only reorders rows within this page. Unknown
-        ' values fall back to ascending.
+        ' Unknown Sorting values fall back to ascending.
         Select Case Sorting
             Case "dbDescription DESC"
                 blClientType = (From a In blClientType
@@ -136,6 +132,9 @@ Public Class BLClientType
                 blClientType = (From a In blClientType
                                        Select a Order By a.dbDescription Ascending).ToList()
         End Select
+        ' pageIndex is a row offset, not a page number: pageIndex 20 with pageSize 10 returns rows
+        ' 21 to 30.
+        blClientType = blClientType.Skip(pageIndex).Take(pageSize).ToList
 
 
         Return blClientType

@@ -180,12 +180,8 @@ Public Class BLLookupValues
 
         ' The total count is taken after filtering and before paging.
         recordCount = ListjobType.Count()
-        ' pageIndex is used as a row offset, not a page number. For example, pageIndex 20 with
-        ' pageSize 10 returns rows 21 to 30.
-        ListjobType = ListjobType.Skip(pageIndex).Take(pageSize).ToList()
 
-        ' Sorting runs after paging, so it orders only the rows of this page. An unknown sort
-        ' string falls back to ascending by description.
+        ' An unknown sort string falls back to ascending by description.
         Select Case Sorting
             Case "dbDescription DESC"
                 ListjobType = ListjobType.Select(Function(a) a).OrderByDescending(Function(a) a.dbDescription).ToList()
@@ -194,6 +190,9 @@ Public Class BLLookupValues
             Case Else
                 ListjobType = ListjobType.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList()
         End Select
+        ' pageIndex is used as a row offset, not a page number. For example, pageIndex 20 with
+        ' pageSize 10 returns rows 21 to 30.
+        ListjobType = ListjobType.Skip(pageIndex).Take(pageSize).ToList()
 
         Return ListjobType
     End Function

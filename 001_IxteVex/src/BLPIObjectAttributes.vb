@@ -386,11 +386,7 @@ Public Class BLPIObjectAttributes
         ' recordCount is the number of matching rows before paging, so the full filtered set
         ' is loaded once just to count it.
         recordCount = lstPagingAttributeTypesForBrand.Count
-        ' pageIndex is used as a row offset, not a page number. pageIndex 20 with pageSize 10
-        ' returns rows 21 to 30 of the filtered set.
-        lstPagingAttributeTypesForBrand = GetReadOnlyDataForBrand(iqAttributeTypesForBrand.Skip(pageIndex).Take(pageSize)).ToList
-        ' The sort is applied only to the rows already taken for this page. The page itself is
-        ' cut in the query's own order, and any other Sorting value falls back to ascending.
+        ' Any other Sorting value falls back to ascending.
         Select Case Sorting
             Case "dbDescription DESC"
                 lstPagingAttributeTypesForBrand = (From a In lstPagingAttributeTypesForBrand Select a Order By a.dbDescription Descending).ToList()
@@ -399,6 +395,9 @@ Public Class BLPIObjectAttributes
             Case Else
                 lstPagingAttributeTypesForBrand = (From a In lstPagingAttributeTypesForBrand Select a Order By a.dbDescription).ToList()
         End Select
+        ' pageIndex is used as a row offset, not a page number. pageIndex 20 with pageSize 10
+        ' returns rows 21 to 30 of the filtered set.
+        lstPagingAttributeTypesForBrand = lstPagingAttributeTypesForBrand.Skip(pageIndex).Take(pageSize).ToList
         Return lstPagingAttributeTypesForBrand
     End Function
 
@@ -413,7 +412,6 @@ Public Class BLPIObjectAttributes
             lstPagingAttributeTypesForModel = GetReadOnlyDataForModel(iqAttributeTypesForModel).ToList
         End If
         recordCount = lstPagingAttributeTypesForModel.Count
-        lstPagingAttributeTypesForModel = GetReadOnlyDataForModel(iqAttributeTypesForModel.Skip(pageIndex).Take(pageSize)).ToList
         Select Case Sorting
             Case "dbDescription DESC"
                 lstPagingAttributeTypesForModel = (From a In lstPagingAttributeTypesForModel Select a Order By a.dbDescription Descending).ToList()
@@ -422,13 +420,13 @@ Public Class BLPIObjectAttributes
             Case Else
                 lstPagingAttributeTypesForModel = (From a In lstPagingAttributeTypesForModel Select a Order By a.dbDescription).ToList()
         End Select
+        lstPagingAttributeTypesForModel = lstPagingAttributeTypesForModel.Skip(pageIndex).Take(pageSize).ToList
         Return lstPagingAttributeTypesForModel
     End Function
 
     'Select data for brand
     Private Shared Function GetReadOnlyDataForBrand(ByVal iqAttributeTypesForBrand As IQueryable(Of PI_ObjectBrand)) As IQueryable(Of BLPIObjectAttributes)
-        ' The projection stays IQueryable so the filter, Skip and Take run in the query, not
-        ' in memory.
+        ' The projection stays IQueryable so the filter runs in the query, not in memory.
         Return (From a In iqAttributeTypesForBrand Select New BLPIObjectAttributes() With {.dbBrandOrObjectId = a.ID, .dbDescription = a.Description})
     End Function
 

@@ -291,12 +291,6 @@ Public Class BLPIResultDescription : Inherits BaseBusiness
         ' recordCount ends as the total before paging, so it can be larger than the returned list.
         recordCount = Productlist.Count
 
-        ' pageIndex is used as a row offset, not a page number: pageIndex 20 with pageSize 10
-        ' returns rows 21 to 30 of the list.
-        Productlist = Productlist.Skip(pageIndex).Take(pageSize).ToList()
-
-        ' Sorting runs after the page is cut, so it orders only the rows of this page, not the
-        ' whole set.
         Select Case Sorting
             Case "dbDescription DESC"
                 Productlist = Productlist.Select(Function(a) a).OrderByDescending(Function(a) a.dbDescription).ToList()
@@ -309,6 +303,9 @@ Public Class BLPIResultDescription : Inherits BaseBusiness
                 Productlist = Productlist.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList()
 
         End Select
+        ' pageIndex is used as a row offset, not a page number: pageIndex 20 with pageSize 10
+        ' returns rows 21 to 30 of the list.
+        Productlist = Productlist.Skip(pageIndex).Take(pageSize).ToList()
         Return Productlist
 
     End Function

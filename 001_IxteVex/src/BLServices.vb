@@ -175,18 +175,17 @@ Public Class BLTechnicoType
             iqTechnicoTypes = (From a In iqTechnicoTypes
                               Where a.Description.ToLower.Contains(Description)
                               Select a)
-            lstTechnicoTypes = GetReadOnlyData(iqTechnicoTypes.Skip(pageIndex).Take(pageSize)).ToList
+            lstTechnicoTypes = GetReadOnlyData(iqTechnicoTypes).ToList
 
         Else
-            lstTechnicoTypes = GetReadOnlyData(iqTechnicoTypes.Skip(pageIndex).Take(pageSize)).ToList
+            lstTechnicoTypes = GetReadOnlyData(iqTechnicoTypes).ToList
         End If
 
 
         recordCount = lstTechnicoTypes.Count
-        lstTechnicoTypes = lstTechnicoTypes.Skip(pageIndex).Take(pageSize).ToList
 
-        ' Sorting applies only to the rows already in this list. An exact "dbDescription DESC"
-        ' sorts descending. Any other value, including Nothing, sorts ascending by description.
+        ' An exact "dbDescription DESC" sorts descending. Any other value, including Nothing,
+        ' sorts ascending by description.
         Select Case Sorting
             Case "dbDescription DESC"
                 lstTechnicoTypes = lstTechnicoTypes.Select(Function(a) a).OrderByDescending(Function(b) b.dbDescription).ToList
@@ -198,6 +197,7 @@ Public Class BLTechnicoType
                 lstTechnicoTypes = lstTechnicoTypes.Select(Function(a) a).OrderBy(Function(b) b.dbDescription).ToList
 
         End Select
+        lstTechnicoTypes = lstTechnicoTypes.Skip(pageIndex).Take(pageSize).ToList
 
         Return lstTechnicoTypes
     End Function

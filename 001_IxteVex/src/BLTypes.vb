@@ -113,9 +113,6 @@ Public Class BLTypes
         ' The caller receives this filtered count, taken before paging, so the pager sees the
         ' total number of matches.
         recordCount = oitems.Count
-        ' pageIndex is used directly as the number of rows to skip. With pageIndex = 20 and
-        ' pageSize = 10, rows 21 to 30 are returned.
-        oitems = oitems.Skip(pageIndex).Take(pageSize).ToList()
         ' Sorting must match one of these strings exactly. Any other value, including Nothing,
         ' falls back to ascending description.
         Select Case Sorting
@@ -131,6 +128,9 @@ Public Class BLTypes
             Case Else
                 oitems = oitems.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList()
         End Select
+        ' pageIndex is used directly as the number of rows to skip. With pageIndex = 20 and
+        ' pageSize = 10, rows 21 to 30 are returned.
+        oitems = oitems.Skip(pageIndex).Take(pageSize).ToList()
         Return oitems
     End Function
     ''' <summary>
