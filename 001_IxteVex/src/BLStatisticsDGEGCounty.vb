@@ -189,10 +189,10 @@ Partial Public Class BLStatisticsDGEGCounty
                 For inspData = 0 To inst.Count() - 1
 
                     Dim inspName = inst(inspData)
-                    ' Missing combinations give 0, and when several rows match only the first
-                    ' count is used. VB's = treats Nothing and "" as equal, so the Others row
-                    ' matches both.
-                    Dim inspTotal = lstGetResult.Where(Function(w) w.County = countyName AndAlso w.Installation = instName AndAlso w.Inspection = inspName).Select(Function(s) s.InspectionCount).FirstOrDefault()
+                    ' Missing combinations give 0, and when several rows match their counts are
+                    ' summed. VB's = treats Nothing and "" as equal, so the Others row matches
+                    ' both.
+                    Dim inspTotal = lstGetResult.Where(Function(w) w.County = countyName AndAlso w.Installation = instName AndAlso w.Inspection = inspName).Sum(Function(s) s.InspectionCount)
                     ' With colIndex at 1, the first group fills from column 2, the same as its
                     ' header.
                     currentColIndex = colIndex + inspData + 1
@@ -419,9 +419,9 @@ Partial Public Class BLStatisticsDGEGCounty
                 Dim currentColIndex = 0
                 For k = 0 To requiredType.Count() - 1
                     Dim resultName = requiredType(k)
-                    ' A missing combination gives 0. When several rows match, only the first count
-                    ' is taken, while the group Total below sums them all.
-                    Dim currentResult = lstGetResult.Where(Function(w) w.County = countyName AndAlso w.Inspection = instName AndAlso w.ResultType = resultName).Select(Function(s) s.InspectionCount).FirstOrDefault()
+                    ' A missing combination gives 0. When several rows match, their counts are
+                    ' summed, as the group Total below does.
+                    Dim currentResult = lstGetResult.Where(Function(w) w.County = countyName AndAlso w.Inspection = instName AndAlso w.ResultType = resultName).Sum(Function(s) s.InspectionCount)
                     ' +3 skips the county, overall count and blank columns. For example, 2 result
                     ' types put the first group in columns 4 and 5, its Total in 6, leave 7 empty,
                     ' and start the next group at 8.
