@@ -17,10 +17,10 @@ Public Class BLServiceInfo : Inherits BaseBusiness
     Public Property dbProjectObjectId As Integer = Integer.MaxValue
 
     ''' <summary>
-    ''' Stored as Long but exposed as Integer. Reading before any value is set throws
-    ''' OverflowException, because CInt cannot convert Long.MaxValue.
+    ''' Stored as Long but exposed as Integer. Reading before any value is set returns
+    ''' Integer.MaxValue, like the other members.
     ''' </summary>
-    Private _dbProjectServiceId As Long = Long.MaxValue
+    Private _dbProjectServiceId As Long = Integer.MaxValue
     <DataMember()>
     Public Property dbProjectServiceId As Integer
         Get
@@ -34,7 +34,7 @@ Public Class BLServiceInfo : Inherits BaseBusiness
     ''' <summary>
     ''' The same read-before-set rule as dbProjectServiceId applies.
     ''' </summary>
-    Private _dbAgendamentorId As Long = Long.MaxValue
+    Private _dbAgendamentorId As Long = Integer.MaxValue
     <DataMember()>
     Public Property dbAgendamentorId As Integer
         Get
