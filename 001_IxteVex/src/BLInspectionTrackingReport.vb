@@ -129,12 +129,11 @@ Public Class BLInspectionTrackingReport
         ' The query is deferred, so this context must still be usable when the caller enumerates
         ' the result.
         Dim Db As New BralaVex.BrareVio()
-        ' The range starts 1 ms after the from-date and ends at 23:59:59 plus 59 ms on the
-        ' to-date. For a to-date at midnight, the upper bound is 23:59:59.059 that day, and a log
-        ' at exactly midnight of the from-date is left out.
+        ' The range covers whole days: from midnight of the from-date up to, but not including,
+        ' midnight after the to-date.
         Dim InspectionTrackingList = From Dl In Db.PI_DeviceLoggings
                                      Join EB In Db.DormeVelEmployeeBasics On Dl.EmployeeId_DormeVelEmployeebasics Equals EB.EmployeeId
-                                     Where (Dl.LogTime >= InspectionFromDate.AddMilliseconds(1) AndAlso Dl.LogTime <= InspectionToDate.AddHours(23).AddMinutes(59).AddSeconds(59).AddMilliseconds(59))
+                                     Where (Dl.LogTime >= InspectionFromDate AndAlso Dl.LogTime < InspectionToDate.AddDays(1))
         ' An EmployeeId of 0 means every inspector, with only the latest log of each. Any other
         ' value gives all of that inspector's logs, newest first.
         If EmployeeId = 0 Then
@@ -178,7 +177,7 @@ Public Class BLInspectionTrackingReport
         Dim Db As New BralaVex.BrareVio()
         Dim InspectionTrackingList = From Dl In Db.PI_DeviceLoggings
                                      Join EB In Db.DormeVelEmployeeBasics On Dl.EmployeeId_DormeVelEmployeebasics Equals EB.EmployeeId
-                                     Where (Dl.LogTime >= InspectionFromDate.AddMilliseconds(1) AndAlso Dl.LogTime <= InspectionToDate.AddHours(23).AddMinutes(59).AddSeconds(59).AddMilliseconds(59))
+                                     Where (Dl.LogTime >= InspectionFromDate AndAlso Dl.LogTime < InspectionToDate.AddDays(1))
         If EmployeeId = 0 Then
 
             Dim query = From i In InspectionTrackingList

@@ -101,7 +101,7 @@ Partial Public Class ScheduleImportLog
 
         Dim db As New BrareVio
 
-        Dim ImportedData = (From a In db.PI_INSP_IMPORTs Where a.CreatedDate >= ImportFromDate.AddMilliseconds(1) AndAlso a.CreatedDate <= ImportToDate.AddHours(23).AddMinutes(59).AddSeconds(59).AddMilliseconds(59) AndAlso a.Deleted.GetValueOrDefault(False) <> True Order By a.CreatedDate Descending)
+        Dim ImportedData = (From a In db.PI_INSP_IMPORTs Where a.CreatedDate >= ImportFromDate AndAlso a.CreatedDate < ImportToDate.AddDays(1) AndAlso a.Deleted.GetValueOrDefault(False) <> True Order By a.CreatedDate Descending)
 
         Return (From a In ImportedData
                 Select New ScheduleImportLog With _
