@@ -73,7 +73,7 @@ Public Class DLCheckListExecution
         End If
 
         objDC.SubmitChanges()
-        Return UpdateReportGenerationDate
+        Return True
     End Function
 
     Public Function UpdateCertificateGeneration(ByVal entityChecklist As PI_ChecklistExecution) As Long

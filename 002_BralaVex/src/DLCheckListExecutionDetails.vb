@@ -356,6 +356,7 @@ Public Class DLCheckListExecutionDetails
             objChecklistExecutionDetails.ID_PI_FormulaResultsHeader = FormulaResultHeaderId
         End If
         Ctx.SubmitChanges()
+        Return True
     End Function
 #End Region
 
@@ -365,6 +366,7 @@ Public Class DLCheckListExecutionDetails
         Dim objChecklistExecutionDetails = (From a In Ctx.PI_ChecklistExecutionDetails Where a.ID = p_ChecklistExecutionDetailId).First
         objChecklistExecutionDetails.ID_PI_ChecklistConfiguration = configId
         Ctx.SubmitChanges()
+        Return True
     End Function
 
 

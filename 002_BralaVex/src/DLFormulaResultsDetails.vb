@@ -53,6 +53,7 @@ Public Class DLFormulaResultsDetails
                     db.SubmitChanges()
                 End If
             Next
+            Return True
 
         Catch ex As Exception
             Throw ex
@@ -66,6 +67,7 @@ Public Class DLFormulaResultsDetails
         ListResults = (From a In db.PI_FormulaResultsDetails Where a.ID_PI_FormulaResultsHeader = p_FormulaResultId).ToList
         db.PI_FormulaResultsDetails.DeleteAllOnSubmit(ListResults)
         db.SubmitChanges()
+        Return True
     End Function
 
     Public Function GetResults(ByVal pFormulaResultsHeaderId As Long) As IQueryable(Of PI_FormulaResultsDetail)
