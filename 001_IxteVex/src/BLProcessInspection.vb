@@ -682,11 +682,11 @@ Imports System.Runtime.Serialization
             objAnswerset = New BLAnswerSet
             ' The matching answer is taken out, and the list is cut to the other answers with
             ' the same order and question. The match is then marked executed and added at the
-            ' end. If the match is missing, or it was the only answer, nothing is added back
+            ' end. If the match is missing, nothing is added back
             ' and the reduced list is returned.
             objAnswerset = (From a In p_LstAnswers Where a.dbAnswerID = p_AnswerId And a.dbOrderId = p_OrderId And a.dbParentID = p_QuestionId).FirstOrDefault
             p_LstAnswers = (From a In p_LstAnswers Where a.dbAnswerID <> p_AnswerId And a.dbOrderId = p_OrderId And a.dbParentID = p_QuestionId).ToList
-            If (p_LstAnswers.Count > 0) AndAlso Not (objAnswerset Is Nothing) Then
+            If Not (objAnswerset Is Nothing) Then
                 objAnswerset.dbIsexecuted = True
                 If Not (p_BookMarkStatus Is Nothing) AndAlso p_BookMarkStatus.ToString.Trim = "Coberturas e capitais" Then
                     objAnswerset.dbBookMarkConfiq = p_BookMarkStatus
