@@ -249,7 +249,7 @@ Namespace CH
             If checklistId > 0 Then where.Add("AG.ProjectServiceId IN (SELECT ProjectServiceId FROM DormeVelProjectServices WHERE ServiceId = " & checklistId & ")")
             Dim fromDate, toDate As Date
             If Date.TryParse(StartDate, fromDate) AndAlso Date.TryParse(EndDate, toDate) Then
-                where.Add("CONVERT(varchar(10),Isnull(AG.ScheduleDate,PB.CreationDate),111) Between '" & fromDate.ToString("yyyy/MM/dd") & "' AND '" & toDate.ToString("yyyy/MM/dd") & "'")
+                where.Add("CONVERT(varchar(10),Isnull(AG.ScheduleDate,PB.CreationDate),111) Between '" & fromDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & toDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "'")
             End If
             Dim columns = where.Select(Function(w) New BLListFilterColumns With {.DataType = "X", .ColumnName = w, .ColumnValue = w, .FilterCondition = PI.TranslationLayer.Functions.enmFilterConditions.FormulaSql}).ToList()
             Dim report = New BLDynamicList().GetGenericReportExportToPDF(ClientId, languageId, verticalId, userID, InspectionListCode, String.Empty, columns, String.Empty, String.Empty)

@@ -64,7 +64,7 @@ Namespace CH
             If establishmentID > 0 Then where.Add("PO.EstablishmentID = " & establishmentID)
             Dim fromDate, toDate As Date
             If Date.TryParse(f.StartDate, fromDate) AndAlso Date.TryParse(f.EndDate, toDate) Then
-                where.Add("CONVERT(varchar(10),Isnull(AG.ScheduleDate,PB.CreationDate),111) Between '" & fromDate.ToString("yyyy/MM/dd") & "' AND '" & toDate.ToString("yyyy/MM/dd") & "'")
+                where.Add("CONVERT(varchar(10),Isnull(AG.ScheduleDate,PB.CreationDate),111) Between '" & fromDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "' AND '" & toDate.ToString("yyyy/MM/dd", System.Globalization.CultureInfo.InvariantCulture) & "'")
             End If
             Dim statuses = IdList(f.StatusType)
             If statuses <> "" Then where.Add("PB.StatusID_PI_StatusInformation IN (" & statuses & ")")
