@@ -30,10 +30,10 @@ Public Class ProInspectorJsonServiceTests
         Dim checklist = Insert("INSERT INTO DormeVelMastserviceType (ServiceType, Carga, IsAdminAccess, Is_SystemResponse, IS_Public) VALUES (@p0, 0, 0, 0, 0)", c)
         Dim question = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Type, Description, ParentId, IsActive, IsMultiLineObservation, IsMandatory, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation) " &
                               "VALUES (@p0, 'Q', 'Extintor carregado?', -1, 1, 0, 1, 0, 0, 0, 0)", checklist)
-        yes = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Type, Description, ParentId, IsActive, IsMultiLineObservation, TypeID_PI_TblMastTypes, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation) " &
-                     "VALUES (@p0, 'A', 'Sim', @p1, 1, 0, @p2, 0, 0, 0, 0)", checklist, question, positive)
-        no = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Type, Description, ParentId, IsActive, IsMultiLineObservation, TypeID_PI_TblMastTypes, Is_Critical, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation) " &
-                    "VALUES (@p0, 'A', 'Nao', @p1, 1, 0, @p2, 1, 0, 0, 0, 0)", checklist, question, negative)
+        yes = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Type, Description, ParentId, IsActive, IsMultiLineObservation, TypeID_PI_TblMastTypes, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation, SortOrder) " &
+                     "VALUES (@p0, 'A', 'Sim', @p1, 1, 0, @p2, 0, 0, 0, 0, 1)", checklist, question, positive)
+        no = Insert("INSERT INTO PI_ChecklistConfiguration (ServiceTypeID_DormeVelMastServiceType, Type, Description, ParentId, IsActive, IsMultiLineObservation, TypeID_PI_TblMastTypes, Is_Critical, Terminate, PedidoCliente, AvariaImobilizante, IncludeObservation, SortOrder) " &
+                    "VALUES (@p0, 'A', 'Nao', @p1, 1, 0, @p2, 1, 0, 0, 0, 0, 2)", checklist, question, negative)
         Dim entityType = Insert("INSERT INTO PI_EntityType (Description, EntityType, CreatorUserId, CreationDate) VALUES ('Cliente', 'C', 1, GETDATE())")
         Dim entity = Insert("INSERT INTO PI_Entity (Code, Name, NIF, ID_PI_EntityType, IsDeleted) VALUES (@p0, @p1, '500100200', @p2, 0)", c, "Entity " & c, entityType)
         Dim establishment = Insert("INSERT INTO PI_Establishment (ID_PI_Entity, NameofEstablishment, Addresses, PostalCode, Location, EMail, InvoiceAddress, IsDeleted) VALUES (@p0, @p1, 'Rua 1', '4000-001', 'Porto', 'cliente@localhost', 0, 0)", entity, "Object " & c)
