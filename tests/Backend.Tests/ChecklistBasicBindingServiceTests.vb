@@ -312,4 +312,28 @@ Public Class ChecklistBasicBindingServiceTests
         Assert.Equal(0D, CDec(Scalar("SELECT PaidValue FROM PI_Transaction WHERE ID = @p0", charge)))
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM PI_Transaction WHERE ID = @p0", payment)))
     End Sub
+
+    ' A schedule's address is its object's address.
+    <Fact>
+    Public Sub ScheduleByScheduleID_CarriesTheAddressOfItsObject()
+        Dim ids As Dictionary(Of String, Integer) = Nothing
+        Dim schedule = NewSchedule(NewTechnician(), ids)
+        Scalar("UPDATE DormeVelProjectObjects SET Address = 'Rua do Carmo 7' WHERE ProjectObjectId = @p0", ids("object"))
+        Scalar("UPDATE DormeVelAgendamentor SET ServiceCompletionDate = @p1 WHERE AgendamentorId = @p0", schedule, Date.Today)
+        Assert.Equal("Rua do Carmo 7", service.GetScheduleByScheduleID(schedule).dbAddress)
+    End Sub
+
+    ' An ad hoc schedule without a reference number doesn't stop the search by reference.
+    <Fact>
+    Public Sub AdHocSchedules_AreFoundByReference_WhenAnotherHasNone()
+        Dim technician = NewTechnician()
+        Dim ids As Dictionary(Of String, Integer) = Nothing
+        Dim withReference = NewSchedule(technician, ids)
+        Dim withoutReference = NewSchedule(technician, ids)
+        Scalar("UPDATE DormeVelAgendamentor SET Is_AdHoc = 1 WHERE AgendamentorId IN (@p0, @p1)", withReference, withoutReference)
+        Scalar("UPDATE DormeVelAgendamentor SET ReferenceNumber = NULL WHERE AgendamentorId = @p0", withoutReference)
+        Dim reference = CStr(Scalar("SELECT ReferenceNumber FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", withReference))
+        Assert.Equal({withReference}, service.GeAdHocSchedules(reference.ToLower(), technician).Select(Function(s) s.dbAgendamentorId))
+    End Sub
+
 End Class

@@ -151,9 +151,12 @@ Public Class ChecklistProcessServiceTests
         Dim columnA = Insert("INSERT INTO PI_TblMastObservation (Description, ColumnType, Active) VALUES ('Marca', 'T', 1)")
         Dim columnB = Insert("INSERT INTO PI_TblMastObservation (Description, ColumnType, Active) VALUES ('Modelo', 'T', 1)")
 
-        Assert.Equal(1L, service.InsertServiceConfiqObsColumns(CInt(question), New List(Of BLCheckListConfiqObser) From {
-            New BLCheckListConfiqObser With {.dbIDObservationColumns = columnB, .dbRowOrderid = 2, .dbIdExistInCheckListExe = False},
-            New BLCheckListConfiqObser With {.dbIDObservationColumns = columnA, .dbRowOrderid = 1, .dbIdExistInCheckListExe = False}}))
+        ' Saved twice: the second save replaces the columns, none being used yet.
+        For i = 1 To 2
+            Assert.Equal(1L, service.InsertServiceConfiqObsColumns(CInt(question), New List(Of BLCheckListConfiqObser) From {
+                New BLCheckListConfiqObser With {.dbIDObservationColumns = columnB, .dbRowOrderid = 2, .dbIdExistInCheckListExe = False},
+                New BLCheckListConfiqObser With {.dbIDObservationColumns = columnA, .dbRowOrderid = 1, .dbIdExistInCheckListExe = False}}))
+        Next
 
         Dim columns = service.GetServiceConfiqObsColumns(CInt(question))
         Assert.Equal({columnA, columnB}, columns.OrderBy(Function(o) o.dbRowOrderid).Select(Function(o) o.dbIDObservationColumns))
@@ -277,4 +280,32 @@ Public Class ChecklistProcessServiceTests
             Return XDocument.Parse(r.ReadToEnd()).Root.Element(S + "Body").Element(T + (op & "Response"))
         End Using
     End Function
+
+    ' A selected template question without a template code is skipped, not a crash.
+    <Fact>
+    Public Sub TemplateUpdate_SkipsASelectedTemplateRowWithoutTemplateCode()
+        Dim template = NewChecklist(Code())
+        Dim question = AddNode(template, 0, "Q"c, "Extintor sinalizado?")
+        Scalar("UPDATE DormeVelMastserviceType SET IsTemplate = 1 WHERE ServiceTypeId = @p0", template)
+        Dim checklist = NewChecklist(Code())
+        Scalar("UPDATE DormeVelMastserviceType SET ParentId = @p0 WHERE ServiceTypeId = @p1", template, checklist)
+
+        Assert.True(service.UpdateCheckListFromTemplateChecklist(1, checklist, New List(Of Long) From {question}))
+    End Sub
+
+    ' A company-history year with Tf 0 adds nothing to the days, and the result is stored.
+    <Fact>
+    Public Sub Results_OfACompanyHistoryWithAZeroAccidentRate_AreStored()
+        Dim executionId As Long, projectId, objectId As Integer
+        NewAnswer(executionId, projectId, objectId)
+        Scalar("UPDATE PI_TblMasterServiceType SET PIServiceGroup = 'G1' WHERE PIServiceTypeId = (SELECT m.PIServiceTypeId FROM PI_ChecklistExecution e JOIN DormeVelMastserviceType m ON m.ServiceTypeId = e.ServiceTypeID_DormeVelMastServiceType WHERE e.ID = @p0)", executionId)
+        ' The company history hangs on the execution's detail without a configuration.
+        Dim historyDetail = Insert("INSERT INTO PI_ChecklistExecutionDetails (ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID_PI_ChecklistExecution) " &
+                                   "SELECT ServiceTypeID_DormeVelMastServiceType, ProjectID_DormeVelProjectBasics, ProjectServiceID_DormeVelProjectServices, ID FROM PI_ChecklistExecution WHERE ID = @p0", executionId)
+        Insert("INSERT INTO PI_CheckListCompanyHistory (ID_PI_ChecklistExecutionDetails, annuity, Tf, Tg) VALUES (@p0, 2022, 10, 100)", historyDetail)
+        Insert("INSERT INTO PI_CheckListCompanyHistory (ID_PI_ChecklistExecutionDetails, annuity, Tf, Tg) VALUES (@p0, 2023, 0, 0)", historyDetail)
+        Assert.True(service.InsertChecklistExecutionResult(New BLChecklistExecutionResult With {.dbID_PI_ChecklistExecution = executionId}) > 0)
+        Assert.Equal(5.0, CDbl(Scalar("SELECT avgTempdisabilitydays FROM PI_ChecklistExecutionResult WHERE ID_PI_ChecklistExecution = @p0", executionId)))
+    End Sub
+
 End Class

@@ -323,4 +323,85 @@ Public Class ConfigurationServiceTests
             Return XDocument.Parse(r.ReadToEnd()).Root.Element(S + "Body").Element(T + (op & "Response"))
         End Using
     End Function
+
+    ' A rule picked by the created date's year numbers the document when the schedule's year has none.
+    <Fact>
+    Public Sub DocumentNumbers_LastYearsCreatedDateRuleNumbersAScheduleOfThisYear()
+        Dim type = "P" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim lastYear = Date.Today.Year - 1
+        Dim messageKey As String = Nothing
+        service.SaveDocNoManager(New BLDocNoManager With {.dbDocumentType = type, .dbPrefix = "FT", .dbSuffix = "/A", .dbStartNo = 0, .dbRunningNumber = 0,
+                                                          .dbActive = True, .dbCreatedUserId = 1, .dbDocumentYear = lastYear, .dbPrefixYear = "PCD"}, messageKey)
+        Dim number = service.GetDocumentNo(type, 0, New Date(lastYear, 12, 30), Date.Today, 0)
+        Assert.Equal(lastYear & "FT000001/A", number)
+    End Sub
+
+    ' The schedule year's own rule is used, not copied again on each call.
+    <Fact>
+    Public Sub DocumentNumbers_AnExistingRuleOfTheScheduleYearIsUsed_NotCopiedAgain()
+        Dim type = "Q" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim year = Date.Today.Year
+        Dim messageKey As String = Nothing
+        For Each y In {year - 1, year}
+            service.SaveDocNoManager(New BLDocNoManager With {.dbDocumentType = type, .dbPrefix = "FT", .dbSuffix = "/A", .dbStartNo = 0, .dbRunningNumber = 0,
+                                                              .dbActive = True, .dbCreatedUserId = 1, .dbDocumentYear = y, .dbPrefixYear = "ISD"}, messageKey)
+        Next
+        Dim first = service.GetDocumentNo(type, 0, New Date(year - 1, 12, 30), Date.Today, 0)
+        Dim second = service.GetDocumentNo(type, 0, New Date(year - 1, 12, 30), Date.Today, 0)
+        Assert.Equal(year & "FT000001/A", first)
+        Assert.Equal(year & "FT000002/A", second)
+        Using db As New BrareVio
+            Assert.Equal(2, db.DocNoManagers.Count(Function(d) d.DocumentType = type))
+        End Using
+    End Sub
+
+    ' The rule made for a new year numbers from its first document, so no number is given twice.
+    <Fact>
+    Public Sub DocumentNumbers_TheYearsNewRuleNumbersFromItsFirstDocument()
+        Dim type = "R" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim year = Date.Today.Year
+        Dim messageKey As String = Nothing
+        service.SaveDocNoManager(New BLDocNoManager With {.dbDocumentType = type, .dbPrefix = "FT", .dbSuffix = "/A", .dbStartNo = 0, .dbRunningNumber = 0,
+                                                          .dbActive = True, .dbCreatedUserId = 1, .dbDocumentYear = year - 2, .dbPrefixYear = "PCD"}, messageKey)
+        Dim first = service.GetDocumentNo(type, 0, New Date(year - 1, 6, 1), Date.Today, 0)
+        Dim second = service.GetDocumentNo(type, 0, New Date(year - 1, 6, 1), Date.Today, 0)
+        Assert.Equal((year - 1) & "FT000001/A", first)
+        Assert.Equal((year - 1) & "FT000002/A", second)
+    End Sub
+
+    ' The currency list is served with a currency's decimals unset.
+    <Fact>
+    Public Sub Currencies_TheShortListIsServed()
+        Dim c = Code()
+        Dim currency As New PI_Currency With {.Code_PI = c.Substring(1, 3), .Description = "Moeda " & c, .Decimals = 2, .Euro_Zone = True, .Active = True,
+                                              .CreatorUserID = 1, .CreationDate = Date.Now}
+        Using db As New BrareVio
+            db.PI_Currencies.InsertOnSubmit(currency)
+            db.SubmitChanges()
+        End Using
+        Dim list = service.GetAllCurrencies()
+        ' Written as WCF writes the reply: every member of each currency, its unset decimals too.
+        Using stream As New MemoryStream()
+            Call New System.Runtime.Serialization.DataContractSerializer(list.GetType()).WriteObject(stream, list)
+        End Using
+        Assert.Contains("Moeda " & c, list.Select(Function(x) x.dbDescription))
+        service.DeleteCurrency(currency.ID)
+    End Sub
+
+    <Fact>
+    Public Sub GasTypes_TheSecondPageHoldsTheNextRows_InDescriptionOrder()
+        Dim c = Code()
+        For Each suffix In {"d", "b", "c", "a"}
+            Dim messageKey As String = Nothing
+            service.SaveGasType(New BLGasType With {.dbDescription = "Gas " & c & suffix, .dbCreatorUserId = 1}, messageKey)
+            Assert.Equal("Added", messageKey)
+        Next
+        Dim recordCount As Integer
+        Dim first = service.GetPagingGasType(0, 2, recordCount, c, "dbDescription ASC")
+        Dim second = service.GetPagingGasType(1, 2, recordCount, c, "dbDescription ASC")
+        Assert.Equal(4, recordCount)
+        Assert.Equal({"Gas " & c & "a", "Gas " & c & "b"}, first.Select(Function(g) g.dbDescription))
+        Assert.Equal({"Gas " & c & "c", "Gas " & c & "d"}, second.Select(Function(g) g.dbDescription))
+    End Sub
+
 End Class

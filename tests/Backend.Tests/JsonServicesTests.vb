@@ -282,4 +282,23 @@ Public Class JsonServicesTests
         Assert.Contains("ProjectCode", report)
         Assert.DoesNotContain(s.Code, report)
     End Sub
+
+    ' A text filter value with an apostrophe (a name such as D'Almeida) finds its rows.
+    <Fact>
+    Public Sub TaskList_AColumnFilterWithAnApostrophe_FindsItsTask()
+        Dim s = NewSchedule(Code("Q"))
+        Dim open As Integer
+        Dim office = TwoTasks(s, open)
+        Dim answer = NewAnswer(s, "Porta corta-fogo fechada?", "Não").Item2
+        NewTask(s, s.Schedule, answer, "Cliente D'Almeida " & s.Code, open, "O")
+        Dim service As New CH.TaskManagerService
+        Dim count As Integer
+        Dim filter As New IxteVex.BLListFilterColumns With {.DataType = "T", .ColumnName = "TM.TaskTitle", .ColumnValue = "D'Almeida",
+                                                            .FilterCondition = PI.TranslationLayer.Functions.enmFilterConditions.Contains}
+        Dim found = service.GetTaskListbyProjectId(s.Client, 1, 0, office, s.Project, 10, 0,
+                                                   New PI.Business.BaseFilters With {.FilterColumns = New List(Of IxteVex.BLListFilterColumns) From {filter}}, count)
+        Assert.Equal(1, count)
+        Assert.Contains("Almeida " & s.Code, found)
+    End Sub
+
 End Class

@@ -255,4 +255,15 @@ Public Class ProInspectorJson2ServiceTests
         Assert.Equal(2, service.GetMSCARClients(1, "a", BLICarIntegration.InspectionSearchType.CustomerName, client).Count)
     End Sub
 
+    ' A mivoMex access flag left NULL answers False.
+    <Fact>
+    Public Sub MivoMexAccess_AFlagLeftUnsetAnswersFalse()
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES ('Oficina')")
+        Insert("INSERT INTO PI_MivoMexIntegration (ClientID_DormeVelClientBasic, IsMivoMexIntegration, WebServiceUrl, UserName, Password, CreatedDate, CreatedUser) " &
+               "VALUES (@p0, 1, 'http://127.0.0.1/meltenex', 'oficina', 'segredo', GETDATE(), 1)", client)
+        Dim message As String = Nothing
+        Assert.False(service.GetMivoMexIntegrationAccess(BLICarIntegration.CarIntegartionSettings.AddIntervention, client, message))
+        Assert.Equal(String.Empty, message)
+    End Sub
+
 End Class

@@ -348,4 +348,16 @@ Public Class ProInspectorJsonServiceTests
         Assert.Contains("\""dbModelo\"":\""M2\""", r.Item2)
         Assert.EndsWith(",""recordCount"":1}", r.Item2)
     End Sub
+
+    <Fact>
+    Public Sub RemoveReInspection_ClearsTheFlagOfEachSchedule()
+        Dim yes, no As Long
+        Dim technician = NewTechnician()
+        Dim first = NewSchedule(technician, Date.Today, yes, no)
+        Dim second = NewSchedule(technician, Date.Today, yes, no)
+        Scalar("UPDATE DormeVelAgendamentor SET ReInspection = 1 WHERE AgendamentorId IN (@p0, @p1)", first, second)
+        Assert.True(service.RemoveReInspection(technician, New List(Of Integer) From {first, second}))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM DormeVelAgendamentor WHERE AgendamentorId IN (@p0, @p1) AND ReInspection = 1", first, second)))
+    End Sub
+
 End Class

@@ -170,4 +170,29 @@ Public Class SchedulesJobsTests
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM PI_Transaction WHERE Code = 'PR' AND EmployeeId_ch_tblemployeebasics = @p0", technician)))
     End Sub
 
+    ' An asynchronous content whose procedure fails is counted, so the backup still ends with its zip.
+    <Fact>
+    Public Sub Backup_AnAsynchronousContentThatFails_StillEndsWithItsZip()
+        TestDatabase.ExecutePostgres(
+            "CREATE OR REPLACE PROCEDURE dbo.test_backup_content_fails(datestring varchar DEFAULT NULL, productid int DEFAULT NULL, primarykey varchar DEFAULT NULL,
+               databasename varchar DEFAULT NULL, outputname varchar DEFAULT NULL, backuppath varchar DEFAULT NULL, documentsourcepath varchar DEFAULT NULL,
+               backupdocument boolean DEFAULT NULL, INOUT success smallint DEFAULT NULL, INOUT strmessage varchar DEFAULT NULL)
+             LANGUAGE plpgsql AS $$ BEGIN RAISE EXCEPTION 'the content could not be copied'; END $$;")
+        Dim type = Insert("INSERT INTO PI_BackupTypes (Description, IsActive) VALUES ('Parcial', 1)")
+        Insert("INSERT INTO PI_BackupContent (ID_PI_BackupTypes, StoredProcedure, PrimaryKey, OutputName, IsAsynchronous) " &
+               "VALUES (@p0, 'test_backup_content_fails', 'ID', 'Falha', 1)", type)
+        Dim request = Insert("INSERT INTO PI_BackupHistory (ID_PI_BackupTypes, DateString, ProductId, BackupDocuments, BackupStatus, CreatedUserId, CreatedDate, EmailId) " &
+                             "VALUES (@p0, '', 1, 0, 'N', 1, GETDATE(), 'admin@localhost')", type)
+        Call New BLBackupHistory().ExecuteBackup()
+        ' An asynchronous content ends on another thread: wait (at most 30 s) for the backup to be done.
+        Dim done As BLBackupHistory = Nothing
+        For i = 1 To 60
+            done = New BLBackupHistory().GetBackupHistoryById(request)
+            If done.dbBackupStatus = "C" Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Equal("C", done.dbBackupStatus)
+        Assert.True(File.Exists(done.dbFilePath), done.dbFilePath)
+    End Sub
+
 End Class
