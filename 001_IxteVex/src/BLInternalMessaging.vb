@@ -229,6 +229,7 @@ Public Class BLInternalMessaging
             objBLMessageInsertion.dbSenderId = Nothing
             ' The Long returned by the list overload is not used here.
             InsertInternalMessagingDetails(objBLMessageInsertion, listTranGroupMembers)
+            Return True
         Catch ex As Exception
 
         End Try
