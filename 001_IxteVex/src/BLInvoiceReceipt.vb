@@ -25,7 +25,7 @@ Partial Public Class BLInvoiceReceipt
         Try
             Dim templateId As Integer = 0
             Dim reportPath As String = String.Empty
-            Dim context As New BrareVio()
+            Using context As New BrareVio()
             ' GetInvoiceTemplateId may set errorCode through the ByRef parameter.
             templateId = GetInvoiceTemplateId(scheduleId, errorCode)
             If (templateId > 0) Then
@@ -43,6 +43,7 @@ Partial Public Class BLInvoiceReceipt
             Else
                 Return Nothing
             End If
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
@@ -62,7 +63,7 @@ Partial Public Class BLInvoiceReceipt
             Dim filename As String
             Dim Pdffilename As String = ""
             Dim reportGeneration As New SPFTReportGeneration()
-            Dim uId As String = 1
+            Dim uId As String = scheduleId.ToString()
             Dim newFilePath As String = PI.WordReport.Utilities.GetTemplate(templateParameter.TemplateId, templateParameter.TemplateVersionId.ToString(), templateParameter.TemplateName)
             Dim extractedfolder As String = ""
             filename = templateParameter.TemplateName
@@ -72,8 +73,8 @@ Partial Public Class BLInvoiceReceipt
             ctxt = PI.WordReport.Utilities.GetFileType(ctxt)
 
             Dim fileName1() = templateParameter.TemplateName.Split(".")
-            ' For example, TemplateId 12, TemplateName "Invoice.dotx" and version 3 give
-            ' "12_@Invoice_3_1". Only the text before the first dot of the name is kept.
+            ' For example, TemplateId 12, TemplateName "Invoice.dotx", version 3 and schedule 45
+            ' give "12_@Invoice_3_45". Only the text before the first dot of the name is kept.
             Dim newFileName As String = templateParameter.TemplateId.ToString() + "_@" + fileName1(0) + "_" + templateParameter.TemplateVersionId.ToString() + "_" + uId
             filename = ctxt & (newFileName) & FileExtension
 
