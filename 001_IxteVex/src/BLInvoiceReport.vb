@@ -341,6 +341,7 @@ Public Class BLInvoiceReport
 
 		Dim ColumnNames As New List(Of String)
 		Dim EPPlusExcel As New OfficeOpenXml.ExcelPackage()
+		Try
 		Dim obj As New ExportExcel()
 		Dim strFileName As String = String.Empty
 		Dim ClsWorksheet As OfficeOpenXml.ExcelWorksheet = EPPlusExcel.Workbook.Worksheets.Add("DataList")
@@ -418,8 +419,10 @@ Public Class BLInvoiceReport
 		strFileName = String.Format("{0}{1}{2}", strFileName, Guid.NewGuid.ToString, ".xlsx")
 		Dim NewFile As New FileInfo(strFileName)
 		EPPlusExcel.SaveAs(NewFile)
-		EPPlusExcel.Dispose()
 		Return strFileName
+		Finally
+			EPPlusExcel.Dispose()
+		End Try
 	End Function
 
 	Public Function GetEntityTypeByID(EntityTypeID As Long) As String
@@ -570,7 +573,7 @@ Public Class BLInvoiceReport
 												  If((ET.dbLocation Is Nothing) Or (ET.dbLocation = ""), "", ", " & ET.dbLocation) +
 												  If((ET.dbCountry Is Nothing) Or (ET.dbCountry = ""), "", ", " & ET.dbCountry) +
 												  If((ET.dbRegion Is Nothing) Or (ET.dbRegion = ""), "", ", " & ET.dbRegion) +
-												  " - " + If((ET.dbPostalCode Is Nothing) Or (ET.dbPostalCode = ""), "", ", " & ET.dbPostalCode)).Replace(", ,", ", ").Replace(", ,", ", ")
+												  If((ET.dbPostalCode Is Nothing) Or (ET.dbPostalCode = ""), "", " - " & ET.dbPostalCode)).Replace(", ,", ", ").Replace(", ,", ", ").TrimStart(","c, " "c)
 								  }).ToList
 
 	End Function
