@@ -86,7 +86,8 @@ Partial Public Class BLJobProcess
                             ' The list belongs to the cache entry, so this object is the
                             ' cached instance. With its day mask at zero it matches no weekday
                             ' on later passes until the entry expires and the list is
-                            ' reloaded.
+                            ' reloaded. SaveSchedule adds the weekday flags back onto the zero,
+                            ' so the stored mask is unchanged.
                             objJobsSchedule.dbScheduleDays = 0
                             objBLJobs_Schedule.SaveSchedule(objJobsSchedule, String.Empty, False)
                         End If
@@ -97,6 +98,7 @@ Partial Public Class BLJobProcess
             ' Queued jobs are processed on every pass, whether or not a schedule fired. This
             ' includes jobs queued just above.
             GetNewJobProcess()
+            Return True
 
         Catch ex As Exception
             ' Any failure while scheduling or processing is logged here and ends the whole
