@@ -385,7 +385,7 @@ Public Class BLJobs_Completed
         If fromDate <> DateTime.MinValue Then
             ' toDate is only read when fromDate is set. Rows with no start time are kept on
             ' purpose, so jobs that never started still show in a date-filtered list.
-            iqJobCompleted = iqJobCompleted.Where(Function(jc) (jc.JobStartDateTime.Value.Date >= fromDate.Date And jc.JobStartDateTime.Value.Date <= toDate.Date) Or jc.JobStartDateTime = Nothing)
+            iqJobCompleted = iqJobCompleted.Where(Function(jc) (jc.JobStartDateTime.Value.Date >= fromDate.Date And jc.JobStartDateTime.Value.Date <= toDate.Date) Or Not jc.JobStartDateTime.HasValue)
             iqJobCompleted.ToString()
         End If
 
@@ -495,11 +495,12 @@ Public Class BLJobs_Completed
     ''' Returns all jobs unfiltered, with labels and a log count for each row.
     ''' </summary>
     Public Function GetCompletedJobs() As List(Of BLJobs_Completed)
-        Dim objCtx As New BrareVio
-        Dim iqryJobs = From JC In objCtx.PI_Jobs_Completeds
-                    Select JC
+        Using objCtx As New BrareVio
+            Dim iqryJobs = From JC In objCtx.PI_Jobs_Completeds
+                        Select JC
 
-        Return Me.GetData(iqryJobs).ToList()
+            Return Me.GetData(iqryJobs).ToList()
+        End Using
     End Function
 
     ''' <summary>
@@ -509,17 +510,18 @@ Public Class BLJobs_Completed
     Public Function GetPagingScheduleNamePopup(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterCondition As String) As List(Of BLJobs_Completed)
 
 
-        Dim objCtx As New BrareVio
-        Dim objJobList = From JC In objCtx.PI_Jobs_Completeds
-                         Select New BLJobs_Completed With {.dbScheduleName = JC.ScheduleName}
-        Dim objQuery = From query In objJobList
-                       Where query.dbScheduleName.Contains(filterCondition)
+        Using objCtx As New BrareVio
+            Dim objJobList = From JC In objCtx.PI_Jobs_Completeds
+                             Select New BLJobs_Completed With {.dbScheduleName = JC.ScheduleName}
+            Dim objQuery = From query In objJobList
+                           Where query.dbScheduleName.Contains(filterCondition)
 
-        recordCount = objQuery.Count
+            recordCount = objQuery.Count
 
-        Dim pagedQuery = From fq In objQuery
+            Dim pagedQuery = From fq In objQuery
 
-        Return pagedQuery.Skip(pageIndex).Take(pageSize).ToList
+            Return pagedQuery.Skip(pageIndex * pageSize).Take(pageSize).ToList
+        End Using
     End Function
     ''' <summary>
     ''' Projects stored rows into contracts with localized labels. The labels are fetched once
@@ -560,9 +562,10 @@ Public Class BLJobs_Completed
     ''' job with no log rows gives 0.
     ''' </summary>
     Private Function GetJobCompletedLogCount(ByVal jobId As Integer) As Integer
-        Dim objCTX As New BrareVio
-        Return (From JCL In objCTX.PI_JObS_Completed_Logs
-        Where JCL.ID_PI_Jobs_Completed = jobId).Count
+        Using objCTX As New BrareVio
+            Return (From JCL In objCTX.PI_JObS_Completed_Logs
+            Where JCL.ID_PI_Jobs_Completed = jobId).Count
+        End Using
 
     End Function
 End Class
