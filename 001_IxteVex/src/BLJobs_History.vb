@@ -16,29 +16,29 @@ Partial Public Class BLJobs_History
 
 
 #Region "Serialized Properties"
-    Public Property dbID() As Long
-    Public Property dbInspectioNo() As String
-    Public Property dbProcessNo() As String
-    Public Property dbEntity() As String
-    Public Property dbObject() As String
-    Public Property dbCustomerAddress() As String
-    Public Property dbResult() As String
-    Public Property dbJobStatus() As String
-    Public Property dbInspector() As String
-    Public Property dbScheduleDate() As Nullable(Of DateTime)
-    Public Property dbInspectionDate() As Nullable(Of DateTime)
-    Public Property dbValidityDate() As Nullable(Of DateTime)
-    Public Property dbRecentAction() As String
-    Public Property dbViewReport() As String
-    Public Property dbID_PI_Jobs_Completed() As Nullable(Of Long)
-    Public Property dbcommunicationlogCount() As Nullable(Of Integer)
-    Public Property dbAgendamentorId_CH_tblagendamentor() As Nullable(Of Integer)
-    Public Property dbMail_Id_tblMail() As Nullable(Of Long)
-    Public Property dbCommunicationDate() As Nullable(Of DateTime)
-    Public Property dbReferenceFileName() As String
-    Public Property dbIsLatest() As Nullable(Of Boolean)
-    Public Property dbID_PI_MailType() As Nullable(Of Integer)
-    Public Property dbEstablishmentID() As Nullable(Of Long)
+    <DataMember()> Public Property dbID() As Long
+    <DataMember()> Public Property dbInspectioNo() As String
+    <DataMember()> Public Property dbProcessNo() As String
+    <DataMember()> Public Property dbEntity() As String
+    <DataMember()> Public Property dbObject() As String
+    <DataMember()> Public Property dbCustomerAddress() As String
+    <DataMember()> Public Property dbResult() As String
+    <DataMember()> Public Property dbJobStatus() As String
+    <DataMember()> Public Property dbInspector() As String
+    <DataMember()> Public Property dbScheduleDate() As Nullable(Of DateTime)
+    <DataMember()> Public Property dbInspectionDate() As Nullable(Of DateTime)
+    <DataMember()> Public Property dbValidityDate() As Nullable(Of DateTime)
+    <DataMember()> Public Property dbRecentAction() As String
+    <DataMember()> Public Property dbViewReport() As String
+    <DataMember()> Public Property dbID_PI_Jobs_Completed() As Nullable(Of Long)
+    <DataMember()> Public Property dbcommunicationlogCount() As Nullable(Of Integer)
+    <DataMember()> Public Property dbAgendamentorId_CH_tblagendamentor() As Nullable(Of Integer)
+    <DataMember()> Public Property dbMail_Id_tblMail() As Nullable(Of Long)
+    <DataMember()> Public Property dbCommunicationDate() As Nullable(Of DateTime)
+    <DataMember()> Public Property dbReferenceFileName() As String
+    <DataMember()> Public Property dbIsLatest() As Nullable(Of Boolean)
+    <DataMember()> Public Property dbID_PI_MailType() As Nullable(Of Integer)
+    <DataMember()> Public Property dbEstablishmentID() As Nullable(Of Long)
 
 #End Region
 
@@ -134,7 +134,7 @@ Partial Public Class BLJobs_History
             GetCommunicationlogCount = (From ICL In db.PI_InspectionCommunication_Logs
                                         Where ICL.ID_PI_Jobs_Completed = jobCompletedID And ICL.ID_PI_Establishment = establishmentId).Count()
         Catch ex As Exception
-            GetCommunicationlogCount = 0
+            Throw
         End Try
 
     End Function
