@@ -374,8 +374,11 @@ Public Class BLJobs_Schedule
         Try
             Dim db As New DLJobs_Schedule
             ' Searches active schedules in memory. An ID that is not an active schedule leaves
-            ' result as Nothing, and the next line raises NullReferenceException.
+            ' result as Nothing, and 0 is returned without updating anything.
             Dim result = GetActiveJobs_Schedule.ToList.Where(Function(a) a.dbID = entity).[Select](Function(a) a).FirstOrDefault
+            If result Is Nothing Then
+                Return 0
+            End If
             Dim dbEntity As New PI_Jobs_Schedule
             ' Deactivates rather than deletes. The whole row is rewritten from the loaded
             ' copy, with Active set to False.
