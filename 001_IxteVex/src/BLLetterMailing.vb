@@ -143,17 +143,23 @@ Partial Public Class BLLetterMailing
 
     Public Function InsertInspectionLetterOnScheduleChange(ByVal scheduleId As Integer, ByVal loginUserId As Integer) As Long
         Dim letters As New PI_InspectionLetter
-        Dim dc As New BrareVio
-        Dim dl As New DLLetterMailing
-        Dim AgendamentorId = (From AG In dc.DormeVelAgendamentors Join PB In dc.DormeVelProjectBasics On AG.ProjectId Equals PB.ProjectId Where AG.AgendamentorId = scheduleId Select PB.PIServiceTypeID).FirstOrDefault
-        Dim lookupItems As List(Of BLLookupItems) = New BLLookupItems().GetLookUpDataItems(LookupGroups.InspectionLetterEntityTypeMapping, AgendamentorId.Value)
-        For Each item In lookupItems
-            letters = New PI_InspectionLetter
-            letters.AgendamentorId_CH_tblagendamentor = scheduleId
-            letters.EntityType = item.SubDescription
-            letters.ID_PI_MailType = MailType.AgentComercial
-            dl.SaveOrUpdate(loginUserId, letters, True)
-        Next
+        Dim savedId As Long = 0
+        Using dc As New BrareVio
+            Dim dl As New DLLetterMailing
+            Dim AgendamentorId = (From AG In dc.DormeVelAgendamentors Join PB In dc.DormeVelProjectBasics On AG.ProjectId Equals PB.ProjectId Where AG.AgendamentorId = scheduleId Select PB.PIServiceTypeID).FirstOrDefault
+            If Not AgendamentorId.HasValue Then
+                Return savedId
+            End If
+            Dim lookupItems As List(Of BLLookupItems) = New BLLookupItems().GetLookUpDataItems(LookupGroups.InspectionLetterEntityTypeMapping, AgendamentorId.Value)
+            For Each item In lookupItems
+                letters = New PI_InspectionLetter
+                letters.AgendamentorId_CH_tblagendamentor = scheduleId
+                letters.EntityType = item.SubDescription
+                letters.ID_PI_MailType = MailType.AgentComercial
+                savedId = dl.SaveOrUpdate(loginUserId, letters, True)
+            Next
+        End Using
+        Return savedId
     End Function
 
     Public Function SaveInspectionLetter(ByVal userId As Integer, ByVal letterMailing As BLLetterMailing) As Long
@@ -481,7 +487,7 @@ Partial Public Class BLLetterMailing
             objlettermailing.dbLastPrintDate = iletter.LastPrintDate
         End If
         objlettermailing.dbLastMailedDate = GetCurrentDateTime(Date.MinValue, 0)
-        objlettermailing.SaveInspectionLetter(0, objlettermailing)
+        result = objlettermailing.SaveInspectionLetter(0, objlettermailing) > 0
         Return result
     End Function
     Public Function UpdateLetterMailPrintedDate(ByVal scheduleId As Integer, ByVal entityType As String, ByVal inspectionResult As String) As Boolean
@@ -508,7 +514,7 @@ Partial Public Class BLLetterMailing
             objlettermailing.dbLastPrintDate = iletter.LastPrintDate
         End If
         objlettermailing.dbLastPrintDate = GetCurrentDateTime(Date.MinValue, 0)
-        objlettermailing.SaveInspectionLetter(0, objlettermailing)
+        result = objlettermailing.SaveInspectionLetter(0, objlettermailing) > 0
         Return result
     End Function
 End Class
