@@ -187,9 +187,13 @@ Public Class BLLookupItems
         If IsNothing(lt) = False Then
 
             If String.IsNullOrEmpty(description) = False Then
-                ' The text is wrapped in % so it matches anywhere in Description. Any % or _
-                ' the user types keeps its LIKE meaning.
-                lt = lt.Where(Function(a) SqlMethods.Like(a.Description, "%" + description + "%"))
+                ' The text is wrapped in % so it matches anywhere in Description. For a database
+                ' query, any % or _ the user types keeps its LIKE meaning.
+                If TypeOf lt Is EnumerableQuery(Of BLLookupItems) Then
+                    lt = lt.Where(Function(a) a.Description IsNot Nothing AndAlso a.Description.IndexOf(description, StringComparison.OrdinalIgnoreCase) >= 0)
+                Else
+                    lt = lt.Where(Function(a) SqlMethods.Like(a.Description, "%" + description + "%"))
+                End If
             End If
 
             If id <> Long.MaxValue Then
@@ -299,7 +303,8 @@ Public Class BLLookupItems
     ''' are listed.
     ''' </summary>
     Public Function GetLookUpProjectObjectsCode(ByVal pProjectID As Long, ByVal pEstablishmentID As Long) As List(Of BLLookupItems)
-        Dim projectObjects = (From a In New BrareVio().DormeVelProjectObjects
+        Using db As New BrareVio
+        Dim projectObjects = (From a In db.DormeVelProjectObjects
                               Where a.GoObjectType = "O" And a.ProjectId = pProjectID And a.EstablishmentID = pEstablishmentID
                               Select a)
 
@@ -308,6 +313,7 @@ Public Class BLLookupItems
 
         ' Highest Value first.
         Return lt.Distinct().OrderByDescending(Function(x) x.Value).ToList()
+        End Using
     End Function
 
     ''' <summary>
@@ -325,7 +331,7 @@ Public Class BLLookupItems
         Else
             Dim serviceTypes = DLServiceType.GetAllServiceTypes()
             Dim dalData = (From x In serviceTypes Where CBool(x.Active = False) Select x)
-            Dim lt = (From x In dalData Order By CBool(x.ServiceType) And x.ServiceTypeId = pServiceTypeId Select x).OrderBy(Function(a) a.ServiceType)
+            Dim lt = (From x In dalData Where x.ServiceTypeId = pServiceTypeId Order By x.ServiceType Select x).OrderBy(Function(a) a.ServiceType)
             result = (From a In lt Select New BLLookupItems() With {.Description = a.ServiceType, .Value = a.ServiceTypeId}).FirstOrDefault()
         End If
 
@@ -338,8 +344,8 @@ Public Class BLLookupItems
     ''' lists every product type.
     ''' </summary>
     Public Function GetChecklistWithQuestion(ByVal parentid As Integer) As List(Of BLLookupItems)
-        Dim db As New BrareVio
         Dim result As List(Of BLLookupItems) = Nothing
+        Using db As New BrareVio
         If parentid > 0 Then
             Dim dbTable1 As System.Data.Linq.Table(Of DormeVelMastserviceType) = db.DormeVelMastserviceTypes
             Dim dbTable2 As System.Data.Linq.Table(Of PI_ChecklistConfiguration) = db.PI_ChecklistConfigurations
@@ -355,6 +361,7 @@ Public Class BLLookupItems
             Dim joinActions = From a In dbTable1 Join b In dbTable2 On CType(a.ServiceTypeId, Integer) Equals CType(b.DormeVelMastserviceType.ServiceTypeId, Integer) Where CType(CType(b.Type, Char), String) = "Q" And a.Active = True And a.IsTemplate.GetValueOrDefault(False) = False
             result = joinActions.Select(Function(a) New BLLookupItems() With {.Description = a.a.ServiceType, .IDParent = CType(CType(a.a.PIServiceTypeId, Integer), Long), .Value = CType(a.a.ServiceTypeId, Long)}).Distinct().ToList()
         End If
+        End Using
 
         Return result
     End Function
@@ -375,7 +382,7 @@ Public Class BLLookupItems
         Dim result As List(Of BL_WELMERIA_UI_AccessLevels) = New List(Of BL_WELMERIA_UI_AccessLevels)
 
         If UserId > 0 Then
-            Dim db As New BrareVio
+            Using db As New BrareVio
             ' 0 when the employee is missing or has no access level. The permission query then
             ' matches only rows whose group is 0.
             Dim accessLevelId As Long = db.DormeVelEmployeeBasics.Where(Function(AL) AL.EmployeeId = UserId).Select(Function(a) a.AccessLevelId.GetValueOrDefault(0)).FirstOrDefault()
@@ -401,6 +408,7 @@ Public Class BLLookupItems
                                                                   .dbUI_Name = acLevels.WELMERIA_UI.UI_Name,
                                                                   .dbParentID_SHLOK_UI = acLevels.WELMERIA_UI.ParentId_WELMERIA_UI,
                                                                   .dbGroupID_DormeVelAccessLevel = acLevels.GroupID_DormeVelAccessLevel}).ToList()
+            End Using
         End If
 
         Return result
