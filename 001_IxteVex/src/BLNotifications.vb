@@ -390,10 +390,10 @@ Public Class BLNotifications
                 Dim Notification = New With {.Devicetoken = String.Empty}
                 Notification.Devicetoken = item.NotificationID
                 If Not String.IsNullOrEmpty(Notification.Devicetoken) Then
-                    ' An unread row for the same device token and the same message text only
-                    ' has its timestamp refreshed, so repeated changes to one table leave a
+                    ' An unread, non-deleted row for the same device token and the same message
+                    ' text only has its timestamp refreshed, so repeated changes to one table leave a
                     ' single unread row per device. Neither branch sends a push message.
-                    Dim ID = (From a In db.PI_Notifications Where a.Status = "N" AndAlso a.NotificationID = Notification.Devicetoken AndAlso a.ReferenceValue = Token.InfoNotificationmessage Select NotificationRowID = a.ID).FirstOrDefault
+                    Dim ID = (From a In db.PI_Notifications Where a.Status = "N" AndAlso (a.IsDelete Is Nothing Or a.IsDelete = False) AndAlso a.NotificationID = Notification.Devicetoken AndAlso a.ReferenceValue = Token.InfoNotificationmessage Select NotificationRowID = a.ID).FirstOrDefault
                     If ID = 0 Then
                         Dim notificationSave = New BLNotifications
                         Dim Count = (From a In db.PI_Notifications Where (a.IsDelete Is Nothing Or a.IsDelete = False) AndAlso a.NotificationID = Notification.Devicetoken).Count + 1
@@ -603,8 +603,8 @@ Public Class BLNotifications
             notificationSave.dbNotificationMessage = ""
             SaveNotification(notificationSave)
             If Not String.IsNullOrEmpty(notification.Devicetoken) Then
-                ' This count is taken after SaveNotification has run.
-                Dim Count = (From a In db.PI_Notifications Where (a.IsDelete Is Nothing Or a.IsDelete = False) AndAlso a.NotificationID = notification.Devicetoken).Count + 1
+                ' This count is taken after SaveNotification has run, so it already includes the new row.
+                Dim Count = (From a In db.PI_Notifications Where (a.IsDelete Is Nothing Or a.IsDelete = False) AndAlso a.NotificationID = notification.Devicetoken).Count
                 Dim EmailDataSource As New EmailDataSource
                 EmailDataSource.SendPUSHNotification("", notification.Devicetoken, "", "", "", Message, Count)
             End If
