@@ -72,18 +72,18 @@ Public Class BLObjectBrand
         End Set
     End Property
 
-    Private _dbModifiedUserId As Int64
+    Private _dbModifiedUserId As Int64?
     <DataMember()> _
    Public Property dbModifiedUserId() As Integer?
         Get
-            Return CInt((_dbModifiedUserId))
+            Return If(_dbModifiedUserId.HasValue, CInt(_dbModifiedUserId.Value), New Integer?())
         End Get
         Set(ByVal value As Integer?)
             _dbModifiedUserId = value
         End Set
     End Property
 
-    Private _dbModifiedDate As Date
+    Private _dbModifiedDate As Date?
     <DataMember()> _
    Public Property dbModifiedDate() As DateTime?
         Get
