@@ -73,18 +73,18 @@ Public Class BLObjectModel
         End Set
     End Property
 
-    Private _dbModifiedUserId As Int64
+    Private _dbModifiedUserId As Int64?
     <DataMember()> _
    Public Property dbModifiedUserId() As Integer?
         Get
-            Return CInt((_dbModifiedUserId))
+            Return If(_dbModifiedUserId.HasValue, CInt(_dbModifiedUserId.Value), New Integer?())
         End Get
         Set(ByVal value As Integer?)
             _dbModifiedUserId = value
         End Set
     End Property
 
-    Private _dbModifiedDate As Date
+    Private _dbModifiedDate As Date?
     <DataMember()> _
    Public Property dbModifiedDate() As DateTime?
         Get
@@ -145,7 +145,7 @@ Public Class BLObjectModel
             objPIObjectModel.CreatedDate = Now()
             objPIObjectModel.Description = data.dbDescription
             objPIObjectModel.Code = data.dbCode
-            objDLObjectmodel.InsertModelForInternalTables(objPIObjectModel)
+            RowID = objDLObjectmodel.InsertModelForInternalTables(objPIObjectModel)
         Else
             objPIObjectModel.ID = data.dbID
             ' As in the other save methods, dbCreatorUserID supplies the modifying user.
@@ -154,7 +154,7 @@ Public Class BLObjectModel
             objPIObjectModel.Description = data.dbDescription
             objPIObjectModel.Code = data.dbCode
 
-            objDLObjectmodel.UpdateModelForInternalTables(objPIObjectModel)
+            RowID = objDLObjectmodel.UpdateModelForInternalTables(objPIObjectModel)
         End If
         Return RowID
     End Function
