@@ -98,7 +98,7 @@ Public Class BLPIAddressType
     Public Shared Function GetPagingAddressType(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterCondition As String, ByVal Sorting As String) As List(Of BLPIAddressType)
         recordCount = (From ric In DLPIAddressType.GetAllPIAddressType()).Count()
         Dim AddressType = GetReadOnlyData(DLPIAddressType.GetAllPIAddressType(), filterCondition, Sorting)
-        Dim _item As List(Of BLPIAddressType) = (From ric In AddressType).Skip(pageIndex).Take(pageSize).ToList()
+        Dim _item As List(Of BLPIAddressType) = (From ric In AddressType).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         ' The total is the filtered row count before paging, using the same lowered Contains test
         ' as GetReadOnlyData, so it can exceed the page. For example, 30 matches with pageSize 10
         ' give 10 items and recordCount 30.
