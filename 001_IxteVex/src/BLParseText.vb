@@ -216,7 +216,7 @@ Public Class BLParseText
         End If
     End Function
     ''' <summary>
-    ''' dbSortNo is not mapped here, so rows returned from the filtered branch carry 0.
+    ''' dbSortNo is mapped here, so rows returned from the filtered branch carry the stored value.
     ''' </summary>
     Private Function GetReadOnlyData(iqTitle As IQueryable(Of PI_ParseTable)) As IQueryable(Of BLParseText)
         Dim lList As IQueryable(Of BLParseText) = (From a In iqTitle
@@ -225,7 +225,8 @@ Public Class BLParseText
                                                      .dbDescription = a.Description,
                                                      .dbUsedIn = a.UsedIn,
                                                      .dbPlaceHolderText = a.PlaceholderName,
-                                                     .dbActive = a.Active}
+                                                     .dbActive = a.Active,
+                                                     .dbSortNo = a.SortNo}
                                     )
         Return lList
     End Function
