@@ -84,6 +84,7 @@ Public Property dbInspectionTypeID() As Int32
         ListParseTextStyle = (From a In daParsetextStyleMapping.GetPhraseTextStyle.Where(Function(a) a.ID_PI_ParseTable = ParseTextId) Select New BLParseTextStyle With _
                              {.dbID = CInt(a.ID),
                              .dbParseTextID = CInt(a.ID_PI_ParseTable),
+                             .dbInspectionTypeID = CInt(a.ID_PI_RequestType),
                               .dbStyleName = a.StyleName,
                              .dbInspectionType = a.PI_RequestType.Description}).ToList
         Return ListParseTextStyle
