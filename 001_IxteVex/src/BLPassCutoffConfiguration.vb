@@ -222,7 +222,7 @@ Public Property Operation As String
             Throw ExceptionContainer.PIException("Duplication", "InsertPassCutoffConfiguration")
         End If
 
-        Dim resultSortOrder As Integer = CheckSortOrderDuplicationPassCutoffConfiguration(entity.dbSortOrder, entity.dbID, entity.ID_Product)
+        Dim resultSortOrder As Integer = If(entity.dbSortOrder.HasValue, CheckSortOrderDuplicationPassCutoffConfiguration(entity.dbSortOrder.Value, entity.dbID, entity.ID_Product), 0)
         If resultSortOrder = 0 Then
             messageKey = "Added"
         Else
@@ -254,8 +254,8 @@ Public Property Operation As String
         End If
 
         Dim sortOrder As Integer? = entity.dbSortOrder
-        If CheckSortOrderDuplicationPassCutoffConfiguration(sortOrder, entity.dbID, entity.ID_Product) = 0 Then
-            messageKey = "Added"
+        If Not sortOrder.HasValue OrElse CheckSortOrderDuplicationPassCutoffConfiguration(sortOrder.Value, entity.dbID, entity.ID_Product) = 0 Then
+            messageKey = "Updated"
         Else
             messageKey = "SortOrderDuplication"
             Throw ExceptionContainer.PIException("SortOrderDuplication", "InsertPassCutoffConfiguration")
@@ -356,7 +356,7 @@ Public Property Operation As String
             ' dbDescription, ProductDesc or ID_Product. Because the filter runs after
             ' GetReadOnlyData, it still composes into the same query.
             GetPagingPassCutoffConfiguration = GetReadOnlyData(iqPassCutoffConfiguration).Where(filterCondition).Skip(pStart).Take(pageSize).ToList()
-            recordCount = GetReadOnlyData(iqPassCutoffConfiguration).Count()
+            recordCount = GetReadOnlyData(iqPassCutoffConfiguration).Where(filterCondition).Count()
         End If
     End Function
 
@@ -400,7 +400,7 @@ Public Property Operation As String
             recordCount = DLPassCutoffConfiguration.GetPassCutoffConfigurationDetails(ID_PIConfig).Count
         Else
             GetPagingPassCutoffConfigurationDetails = GetReadOnlyDataDetails(DLPassCutoffConfiguration.GetPassCutoffConfigurationDetails(ID_PIConfig)).Where(filterCondition).Skip(pStart).Take(pageSize).ToList
-            recordCount = GetReadOnlyDataDetails(DLPassCutoffConfiguration.GetPassCutoffConfigurationDetails(ID_PIConfig)).Count()
+            recordCount = GetReadOnlyDataDetails(DLPassCutoffConfiguration.GetPassCutoffConfigurationDetails(ID_PIConfig)).Where(filterCondition).Count()
         End If
 
     End Function
@@ -419,7 +419,7 @@ Public Property Operation As String
             recordCount = DLPassCutoffConfiguration.GetAllPassCutoffConfigurationDetails.Count
         Else
             GetAllPagingPassCutoffConfigurationDetails = GetAllReadOnlyDataDetails(DLPassCutoffConfiguration.GetAllPassCutoffConfigurationDetails).Where(filterCondition).Skip(pStart).Take(pageSize).ToList
-            recordCount = GetAllReadOnlyDataDetails(DLPassCutoffConfiguration.GetAllPassCutoffConfigurationDetails()).Count
+            recordCount = GetAllReadOnlyDataDetails(DLPassCutoffConfiguration.GetAllPassCutoffConfigurationDetails()).Where(filterCondition).Count
         End If
     End Function
     ''' <summary>
