@@ -232,9 +232,8 @@ Public Class BLPaymentMethod
                                 ByVal filterCondition As String, ByVal Sorting As String) As List(Of BLPaymentMethod)
         Dim objDLPaymentMethod As New DLPaymentMethod
         Dim objData As List(Of BLPaymentMethod)
-        ' GetReadOnlyData returns an IQueryable, so Skip and Take are applied before the rows are
-        ' materialised by ToList.
-        objData = GetReadOnlyData(objDLPaymentMethod.GetAllPaymentMethod).Skip(pageIndex).Take(pageSize).ToList()
+        ' All rows are materialised here. Skip and Take are applied after filtering and sorting.
+        objData = GetReadOnlyData(objDLPaymentMethod.GetAllPaymentMethod).ToList()
         ' In Visual Basic, Nothing compares equal to String.Empty, so a Nothing filter also skips
         ' filtering.
         If (filterCondition <> String.Empty) Then
@@ -257,52 +256,52 @@ Public Class BLPaymentMethod
 
                 objData = (From a In objData
                            Order By a.dbPICode Descending
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
 
             Case "dbPICode ASC"
                 objData = (From a In objData
                            Order By a.dbPICode
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case "dbERPCode DESC"
 
                 objData = (From a In objData
                            Order By a.dbERPCode Descending
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case "dbERPCode ASC"
                 objData = (From a In objData
                            Order By a.dbERPCode
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case "dbINTCode DESC"
 
                 objData = (From a In objData
                            Order By a.dbINTCode Descending
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case "dbINTCode ASC"
                 objData = (From a In objData
                            Order By a.dbINTCode
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case "dbDescription DESC"
 
                 objData = (From a In objData
                            Order By a.dbDescription Descending
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case "dbDescription ASC"
                 objData = (From a In objData
                            Order By a.dbDescription
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
             Case Else
 
                 objData = (From a In objData
                            Order By a.dbDescription
-                           Select a).ToList()
+                           Select a).Skip(pageIndex).Take(pageSize).ToList()
                 Return objData
 
 
