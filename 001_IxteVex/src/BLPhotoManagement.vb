@@ -212,13 +212,13 @@ Partial Public Class BLPhotoManagement
             lstPhotoManagement.Clear()
         End If
 
-        lstPhotoManagement = (From pPhotoResult In pPhotoManagement Where pPhotoResult.dbPhotoManagementId <> 0
+        lstPhotoManagement = (From pPhotoResult In pPhotoManagement Where pPhotoResult.dbPhotoManagementId <> 0 AndAlso pPhotoResult.dbPhotoManagementId <> Integer.MaxValue
                          Select New DormeVelPhotoManagement() With {.PhotoAttachmentPath = pPhotoResult.dbPhotoAttachmentPath, .ServiceExecutionId = pPhotoResult.dbProjectExecutionID, .PhotoManagementId = pPhotoResult.dbPhotoManagementId, .ZonaId = pPhotoResult.dbZonaId, .AgendamentorId = pPhotoResult.dbAgendamentorId, .ElementId = pPhotoResult.dbElementId, .ProjectServiceId = pPhotoResult.dbProjectServiceId}).ToList()
         If lstPhotoManagement.Count <> 0 Then
             DLPhotoManagement.UpdatePhotoManagement(lstPhotoManagement)
         End If
 
-
+        Return True
     End Function
 
     Public Shared Function GetMaxId() As Integer
