@@ -76,6 +76,7 @@ Imports System.Runtime.Serialization
     Shared LstReportGenDataSecondLevel As New List(Of BLCheckListExecutionDetails)
     Shared LstResetNumbersForOnelevelQuestions As New List(Of BLCheckListExecutionDetails)
     Shared LstCorrectiveActions As New List(Of BLCorrectiveActions)
+    Private Shared ReadOnly m_objReportBuildLock As New Object
     <DataMember()> _
     Public Property dbID As Long
         Get
@@ -983,7 +984,7 @@ Imports System.Runtime.Serialization
                     GetCheckList.dbPrintOrderId = lstPrintorder.Substring(0, lstPrintorder.Length - 3) & "." & (GetLstNumbers(0).dbNextSubLevelId + 1)
                     GetCheckList.dbNextSubLevelId = GetLstNumbers(0).dbNextSubLevelId + 1
                 End If
-            ElseIf (GetLstNumbers.Count > 0 And Not objlevel2.dbLevelType = "A" AndAlso objlevel2.dbIsParent = True AndAlso lstPrintorder.ToString.Trim.Length = 1 AndAlso Convert.ToInt32(lstPrintorder) > 0) And (objlevel2.dbHideInReportGen = False) Then
+            ElseIf (GetLstNumbers.Count > 0 And Not objlevel2.dbLevelType = "A" AndAlso objlevel2.dbIsParent = True AndAlso lstPrintorder.ToString.Trim.Length > 0 AndAlso Not lstPrintorder Like "*.*" AndAlso Convert.ToInt32(lstPrintorder) > 0) And (objlevel2.dbHideInReportGen = False) Then
                 'Parent level sublevel question
                 GetCheckList.dbPrintOrderId = lstPrintorder & "." & (GetLstNumbers(0).dbNextSubLevelId + 1)
                 GetCheckList.dbNextSubLevelId = GetLstNumbers(0).dbNextSubLevelId + 1
@@ -1042,10 +1043,12 @@ Imports System.Runtime.Serialization
     ''' dbOrderId.
     ''' </summary>
     Public Function GetCheckListExecutionReportProcessData(ByVal m_intCheckListId As Long, ByVal booDetailReport As Boolean) As List(Of BLCheckListExecutionDetails)
-        ExecutingMissingConfiqurationBookMarkLevels(m_intCheckListId)
-        GetCheckListExecutiongGenerateListFistLevel(m_intCheckListId, booDetailReport)
+        SyncLock m_objReportBuildLock
+            ExecutingMissingConfiqurationBookMarkLevels(m_intCheckListId)
+            GetCheckListExecutiongGenerateListFistLevel(m_intCheckListId, booDetailReport)
 
-        Return (From a In LstReportGenDataFirstLevel Where (a.dbID > 0) Order By a.dbOrderId).ToList
+            Return (From a In LstReportGenDataFirstLevel Where (a.dbID > 0) Order By a.dbOrderId).ToList
+        End SyncLock
 
     End Function
     ''' <summary>
