@@ -132,7 +132,7 @@ Public Class BLProductChecklistGroup
         Dim dataContext As New BrareVio
         ' Skip takes pageIndex as a row offset, not a page number. For example, pageIndex 20
         ' with pageSize 10 returns rows 21 to 30.
-        resultSet = (From PC In dataContext.PI_ProductChecklistGroups Join CL In dataContext.DormeVelMastserviceTypes On PC.ServiceTypeId_DormeVelMastserviceType Equals CL.ServiceTypeId Where PC.PIServiceTypeId_PI_TblMasterServiceType.Equals(productId) Select New BLProductChecklistGroup With {
+        resultSet = (From PC In dataContext.PI_ProductChecklistGroups Join CL In dataContext.DormeVelMastserviceTypes On PC.ServiceTypeId_DormeVelMastserviceType Equals CL.ServiceTypeId Where PC.PIServiceTypeId_PI_TblMasterServiceType.Equals(productId) Order By PC.OrderNo, PC.ID Select New BLProductChecklistGroup With {
                                                                     .dbID = PC.ID,
                                                                     .dbPIServiceTypeId_PI_TblMasterServiceType = PC.PIServiceTypeId_PI_TblMasterServiceType,
                                                                     .dbGroupType = GetGroupTypeText(PC.GroupType),
@@ -142,8 +142,8 @@ Public Class BLProductChecklistGroup
                                                                     .dbIsGenerateCertificate = PC.IsGenerateCertificate
                                                                 }).Skip(pageIndex).Take(pageSize).AsQueryable.ToList
 
-        ' Sorting by OrderNo happens only inside the page already fetched. Rows are not
-        ' ordered across pages.
+        ' Rows are ordered by OrderNo, then ID, in the database before paging, so pages
+        ' follow one order across the whole set.
         Return resultSet.Select(Function(a) a).OrderBy(Function(a) a.dbOrderNo).ToList()
     End Function
 
