@@ -125,7 +125,7 @@ Public Class BLProductEntity
         Try
             Using dataContext As Data.BrareVio = New Data.BrareVio
                 Return (From PE In dataContext.PI_ProductEntities Join ET In dataContext.PI_EntityTypes On PE.ID_PI_EntityType Equals ET.ID
-                Where PE.PIServiceTypeId_PI_tblMasterServiceType = productId AndAlso ET.EntityType = entityType Select PE.Mandatory).FirstOrDefault.Value
+                Where PE.PIServiceTypeId_PI_tblMasterServiceType = productId AndAlso ET.EntityType = entityType Select PE.Mandatory).FirstOrDefault().GetValueOrDefault()
             End Using
             
         Catch ex As Exception
