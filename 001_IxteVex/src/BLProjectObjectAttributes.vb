@@ -23,9 +23,9 @@ Private _dbProjectObjectAttributeId As Int32 = Int32.MaxValue
 Private _dbProjectId As Int32 = Int32.MaxValue
 Private _dbProjectObjectId As Int32 = Int32.MaxValue
 Private _dbProject_Go_ObjectType As String
-Private _dbProjectAttributeId As Int32
-Private _dbGoAttributeId As Int32
-Private _dbObjectAttributeId As Int32
+Private _dbProjectAttributeId As Int32? = 0
+Private _dbGoAttributeId As Int32? = 0
+Private _dbObjectAttributeId As Int32? = 0
 Private _dbAttributeValue As String
 Private _dbDescription As String
 #End Region
@@ -67,8 +67,8 @@ Public Property dbProject_Go_ObjectType() As String
    End Set
 End Property
 ''' <summary>
-''' These three properties are Int32?, but their backing fields are plain Int32. The getters
-''' never return Nothing, and an unassigned one reads 0 rather than Int32.MaxValue.
+''' These three properties and their backing fields are Int32?. A null value is kept as
+''' Nothing, and an unassigned one reads 0 rather than Int32.MaxValue.
 ''' </summary>
 <DataMember()> _
 Public Property dbProjectAttributeId() As Int32?
