@@ -63,6 +63,7 @@ Public Class BLProjectRelatarioType
     Public Shared Function deleteProjectRelatorioType(ProjectRelatorioType As List(Of BLProjectRelatarioType)) As Boolean
         DLProjectRelatorioType.deleteProjectRelatorioType((From a In ProjectRelatorioType _
                                                            Select New DormeVelProjectRelatarioType With {.ProjectId = a.dbProjectId.Value, .ProjectRelatarioTypeId = a.dbProjectRelatarioTypeId.Value, .RelatorioTypeId = a.dbRelatorioTypeId.Value}).ToList())
+        Return True
     End Function
 
     ''' <summary>
