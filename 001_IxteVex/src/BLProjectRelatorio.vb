@@ -215,7 +215,7 @@ Public Class BLProjectRelatorio
                      .ModifiedDate = a.dbModifiedDate, _
                      .DeleveryDatetoCustomer = a.dbDeleveryDatetoCustomer, _
                      .ActualdeleveryDate = a.dbActualdeleveryDate,
-                     .ApprovedDate = .ApprovedDate, _
+                     .ApprovedDate = a.dbApprovedDate, _
                      .ReportServiceIds = a.dbReportServiceIds, _
                      .RelatorioTemplateVersionId = a.dbRelatorioTemplateVersionId
                          }).ToList()
