@@ -464,6 +464,7 @@ Imports System.Runtime.Serialization
                                                                                              .Photocomment = a.dbPhotocomment
                                                                                          }).ToList())
 
+        Return True
     End Function
 
     ''' <summary>
@@ -557,6 +558,7 @@ Imports System.Runtime.Serialization
         ' Unmapped photos are cleaned up for the first edited record only. When no row
         ' qualifies, FirstOrDefault yields 0 and 0 is passed.
         DLPhotoManagement.DeleteUnMappedPhotos((From a In lstSerExecutionIds Select a.ProjectExecutionID).FirstOrDefault)
+        Return True
     End Function
 
     Public Shared Function GetMaxId() As Integer
