@@ -216,7 +216,7 @@ Public Class BLProjectServices
             From a In BralaVex.DLProjectServices.GetTechnicoWiseService(ProjectId, TechinicoId)
             Select New BLProjectServices With {.dbProjectObjectId = a.ProjectObjectId,
                                                .dbIsRelatorio = a.IsRelatorio,
-                                               .dbServiceId = a.ProjectServiceId,
+                                               .dbServiceId = a.ServiceId,
                                                .dbDescription = a.DormeVelMastserviceType.ServiceType,
                                                .dbProjectServiceId = a.ProjectServiceId
                                               }).Distinct().ToList()
@@ -289,6 +289,7 @@ Public Class BLProjectServices
         ' An empty list, or one whose types are all assigned already, makes no insert call.
         If result.Count > 0 Then
             BralaVex.DLProjectServices.InsertAllProjectServices(result)
+            res = True
         End If
 
         Return res
