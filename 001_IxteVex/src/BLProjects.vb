@@ -808,6 +808,12 @@ Imports System.Runtime.Serialization
                             .dbIsTraducao = a.IsTraducao,
                              .dbClientId = a.ClientId,
                              .dbAddress = a.Address,
+                            .dbLocalidade = a.Localidade,
+                            .dbLattitude = a.Lattitude,
+                            .dbLongitude = a.Longitude,
+                            .dbCodigoPostal = a.CodigoPostal,
+                            .dbDistrito = a.Distrito,
+                            .dbConselho = a.Conselho,
                             .dbGestorCommercialId = a.GestorCommercialId,
                             .dbGestorCommercialId2 = a.GestorCommercialId2,
                             .dbClientInformation = a.ClientInformation,
@@ -966,7 +972,7 @@ Imports System.Runtime.Serialization
                                            .dbIsTraducao = a.IsTraducao,
                                             .dbClientId = a.ClientId,
                                            .dbGestorCommercialId = a.GestorCommercialId,
-                                            .dbGestorCommercialId2 = a.GestorCommercialId,
+                                            .dbGestorCommercialId2 = a.GestorCommercialId2,
                                            .dbClientInformation = a.ClientName,
                                             .dbMobile = a.Mobile,
                                             .dbProjectObservations = a.ProjectObservations,
@@ -985,7 +991,7 @@ Imports System.Runtime.Serialization
             Return projectBasicList.Where(filterContition).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         Else
             recordCount = projectBasicList.Count()
-            Return projectBasicList.ToList()
+            Return projectBasicList.Skip(pageIndex * pageSize).Take(pageSize).ToList()
         End If
     End Function
 
