@@ -265,7 +265,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
                                              .dbDescription = a.Description, _
                                              .dbObservation = a.Observation, _
                                              .Version = (From b In a.DormeVelRelatorioTemplateVersions Select b.VersionId).FirstOrDefault(), _
-                                             .dbRelatorioType = a.DormeVelMastRelatorioType.Description, _
+                                             .dbRelatorioType = a.TemplateType, _
                                              .dbServiceType = a.DormeVelMastserviceType.ServiceType, _
                                              .dbPIServiceTypeId = a.PIServiceTypeId, _
                                              .dbProductCode = a.PI_TblMasterServiceType.ProductCode, _
@@ -473,7 +473,9 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
             mList = GetData(pQuery.Skip(pageIndex).Take(pageSize)).ToList
         Else
             mList = GetData(pQuery).ToList()
-            mList = (From a In mList Where a.dbDescription.ToLower.Contains(filterContition.ToLower) OrElse a.dbRelatorioTemplate.ToLower.Contains(filterContition.ToLower) OrElse (a.dbObservation IsNot Nothing AndAlso a.dbObservation.ToLower.Contains(filterContition.ToLower)) OrElse a.dbProductCodeDescription.ToLower.Contains(filterContition.ToLower) OrElse (a.dbServiceType IsNot Nothing AndAlso a.dbServiceType.ToLower.Contains(filterContition.ToLower)) OrElse a.dbTemplateType.ToLower.Contains(filterContition.ToLower) Select a).ToList()
+            mList = (From a In mList Where a.dbDescription.ToLower.Contains(filterContition.ToLower) OrElse a.dbRelatorioTemplate.ToLower.Contains(filterContition.ToLower) OrElse (a.dbObservation IsNot Nothing AndAlso a.dbObservation.ToLower.Contains(filterContition.ToLower)) OrElse (a.dbProductCodeDescription IsNot Nothing AndAlso a.dbProductCodeDescription.ToLower.Contains(filterContition.ToLower)) OrElse (a.dbServiceType IsNot Nothing AndAlso a.dbServiceType.ToLower.Contains(filterContition.ToLower)) OrElse a.dbTemplateType.ToLower.Contains(filterContition.ToLower) Select a).ToList()
+            recordCount = mList.Count
+            mList = mList.Skip(pageIndex).Take(pageSize).ToList()
         End If
         Return mList
     End Function
@@ -551,7 +553,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
     Private Shared Function UpdateIsDefaultNotification(ByVal entity As BLRelatorioTemplate, ByVal templateType As String) As Boolean
         Dim templateIds As New List(Of Integer)
         Dim updated As Boolean = False
-        Dim dataContext As New BrareVio()
+        Using dataContext As New BrareVio()
         If entity.dbIsDefault = True Then
             If (entity.dbID_DormeVelMastserviceType > 0) Then
                 templateIds = (From a In dataContext.DormeVelRelatorioTemplates
@@ -569,6 +571,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
 
             Next
         End If
+        End Using
 
         Return updated
 
@@ -583,7 +586,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
     Public Shared Function DefaultCertficatePresentIntheTable(ByVal RelaterioId As Long, ByVal PIServiceTypeId As Integer, ByVal checklistId As Integer) As Boolean
         Dim result As Boolean
         Dim recordcount As Int32 = 0
-        Dim dataContext As New BrareVio()
+        Using dataContext As New BrareVio()
         If checklistId > 0 Then
             recordcount = (From a In dataContext.DormeVelRelatorioTemplates
                                         Where a.RelatorioTemplateId <> RelaterioId AndAlso a.TemplateType = "C" AndAlso a.IsDefault = True AndAlso a.PIServiceTypeId = PIServiceTypeId AndAlso a.ID_DormeVelMastserviceType = checklistId
@@ -594,6 +597,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
                                  Where a.RelatorioTemplateId <> RelaterioId AndAlso a.TemplateType = "C" AndAlso a.IsDefault = True AndAlso a.PIServiceTypeId = PIServiceTypeId AndAlso a.ID_DormeVelMastserviceType Is Nothing
                                  Select a.RelatorioTemplateId).Count()
         End If
+        End Using
 
         If recordcount = 0 Then
             result = True
