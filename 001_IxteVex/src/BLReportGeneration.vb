@@ -99,13 +99,13 @@ Partial Public Class BLReportGeneration
     Public Sub ReplaceTemplateBookmark(filePath As String)
         If Not String.IsNullOrEmpty(filePath) Then
             Dim lstPlaceHolder As New List(Of String)
-            With WordprocessingDocument.Open(filePath, True)
-                Dim lstParagraph = .MainDocumentPart.Document.Descendants(Of Paragraph)().ToList
+            Using firstDoc = WordprocessingDocument.Open(filePath, True)
+                Dim lstParagraph = firstDoc.MainDocumentPart.Document.Descendants(Of Paragraph)().ToList
                 CollectTemplatePlaceholder(lstParagraph, lstPlaceHolder)
                 ' The first handle must be closed before the same file is opened for writing again
                 ' below.
-                .Close()
-            End With
+                firstDoc.Close()
+            End Using
 
 
             Using tempDoc = WordprocessingDocument.Open(filePath, True)
@@ -131,12 +131,15 @@ Partial Public Class BLReportGeneration
         Dim indexEnd As Integer
         For Each p In lstParagraph
             innerText = p.InnerText
-            ' Each paragraph's text must close every "[#" with a later "#]". The first "#]" is
-            ' taken, so placeholders cannot nest. Removing every copy of a found placeholder from
+            ' An "[#" with no later "#]" ends the search in that paragraph. The first "#]" after it
+            ' is taken, so placeholders cannot nest. Removing every copy of a found placeholder from
             ' the working text is what lets this loop end.
             Do While (innerText.Contains("[#"))
                 indexStart = innerText.IndexOf("[#")
-                indexEnd = innerText.IndexOf("#]")
+                indexEnd = innerText.IndexOf("#]", indexStart)
+                If indexEnd < 0 Then
+                    Exit Do
+                End If
                 ' Mid is 1-based, so indexStart + 1 points at "[" and the length indexEnd -
                 ' indexStart + 2 takes in the closing "#]". For "ab[#Name#]c", indexStart is 2,
                 ' indexEnd is 8, and Mid(text, 3, 8) gives "[#Name#]".
@@ -386,7 +389,7 @@ Partial Public Class BLReportGeneration
                     ' A failed send stops the loop. Reports earlier in the list have already been
                     ' sent.
                     If Not val Then
-                        errorcode = errString
+                        If Not (integrationId > 0 AndAlso entityTypeCode = "CO") Then errorcode = errString
                         Throw ExceptionContainer.PIException(GetDBString("lblReportMailError", "Error in sending the mail...."), "GenerateReport")
                     End If
                 End If
