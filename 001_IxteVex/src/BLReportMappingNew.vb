@@ -535,7 +535,7 @@ Public Class BLReportMappingNew
             Return _NoOfEmployees
         End Get
         Set(ByVal value As Nullable(Of Integer))
-            _NoOfEmployees = value
+            _NoOfEmployees = value.GetValueOrDefault()
         End Set
     End Property
     Private _NoOfEmployees As Integer
@@ -753,7 +753,7 @@ Public Class BLReportMappingNew
                         .ExecutionStartdate = a.ExecutionStartdate,
                         .ExecutionEnddate = a.ExecutionEnddate,
                         .ExecutionStarttime = a.ExecutionStarttime.ToShortTimeString(),
-                        .ExecutionEndtime = String.Concat(a.ExecutionEnddate, " ", CStr(a.ExecutionEndtime.Hour), ":", CStr(a.ExecutionEndtime.Minute)),
+                        .ExecutionEndtime = String.Concat(a.ExecutionEnddate, " ", CStr(a.ExecutionEndtime.Hour), ":", a.ExecutionEndtime.Minute.ToString("00")),
                         .CheckListname = a.CheckListName,
                         .TechnicoName = a.TechnicoName,
                         .LocaldeTecnico = a.LocaldeTecnico,
@@ -761,7 +761,7 @@ Public Class BLReportMappingNew
                         .CurrentDate = a.CurrentDate,
                         .ProductName = a.ProductName,
                         .ReportNumber = a.ReportNumber,
-                        .ReportGenerateddateandTime = CType(a.ReportGeneratedDateandTime.Value.Date, String),
+                        .ReportGenerateddateandTime = If(a.ReportGeneratedDateandTime.HasValue, CType(a.ReportGeneratedDateandTime.Value.Date, String), Nothing),
                         .EstabelecimentoContactName = a.EstabelecimentoContactName,
                         .EstabelecimentoRole = a.EstabelecimentoRole,
                         .ClientAddress = a.ClientAddress,
