@@ -176,7 +176,7 @@ Public Class BLRiskFactor
 
     Private _dbID As Long
     Private _dbDescription As String
-    Private _dbScaleId_PI_TblMastScale As Long? = New Long
+    Private _dbScaleId_PI_TblMastScale As Long? = Nothing
     Private _dbScale As String
     Private _dbCreatorUserID As Integer? = Nothing
     Private _dbModifierUserID As Integer? = Nothing
