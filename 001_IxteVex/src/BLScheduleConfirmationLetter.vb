@@ -373,9 +373,9 @@ Partial Public Class BLScheduleConfirmationLetter
         Set(ByVal value As String)
             Me._entityMailSentStatus = value
             ' VB treats Nothing as equal to String.Empty, so both null and "" skip the mapping
-            ' and are stored as given. A non-empty value is compared as a number, so a
-            ' non-numeric string such as "abc" throws InvalidCastException.
-            If Not value = String.Empty Then
+            ' and are stored as given. A non-empty value is compared as a number only when it
+            ' is numeric, so non-numeric text such as "abc" is stored as given.
+            If Not value = String.Empty AndAlso IsNumeric(value) Then
                 ' Codes 0 to 3 are replaced by localized text, so the getter returns display
                 ' text rather than the code. Any other number, such as "7", is kept as the raw
                 ' string set on the line above.
@@ -399,8 +399,8 @@ Partial Public Class BLScheduleConfirmationLetter
         Set(ByVal value As String)
             Me._distributorMailSentStatus = value
             ' Same rules as EntityMailSentStatus. Nothing and "" are kept, 0 to 3 become
-            ' localized text, other numbers stay raw, and non-numeric text throws.
-            If Not value = String.Empty Then
+            ' localized text, other numbers stay raw, and non-numeric text is kept.
+            If Not value = String.Empty AndAlso IsNumeric(value) Then
                 If value = 0 Then
                     _distributorMailSentStatus = GetDBString("Notificationstatuswait", "Waiting")
                 ElseIf value = 1 Then
@@ -421,8 +421,8 @@ Partial Public Class BLScheduleConfirmationLetter
         Set(ByVal value As String)
             Me._clientMailSentStatus = value
             ' Same rules as EntityMailSentStatus. Nothing and "" are kept, 0 to 3 become
-            ' localized text, other numbers stay raw, and non-numeric text throws.
-            If Not value = String.Empty Then
+            ' localized text, other numbers stay raw, and non-numeric text is kept.
+            If Not value = String.Empty AndAlso IsNumeric(value) Then
                 If value = 0 Then
                     _clientMailSentStatus = GetDBString("Notificationstatuswait", "Waiting")
                 ElseIf value = 1 Then
