@@ -349,8 +349,10 @@ Public Class BLScheduleInspector
             lstResources = lstResources.Where(Function(a) BLEmployeeServices.GetEmployeeProducts(CInt(technicianID)).Contains(a.PIServiceType_Id_PI_TblMasterServiceType))
         End If
         If filterCondition = String.Empty Then
+            recordCount = lstResources.Count()
             Return GetReadOnlyData(lstResources.Skip(skipRecords).Take(pageSize)).ToList()
         Else
+            recordCount = GetReadOnlyData(lstResources).Where(filterCondition).Count()
             Return GetReadOnlyData(lstResources).Where(filterCondition).Skip(skipRecords).Take(pageSize).ToList()
         End If
 
@@ -451,6 +453,7 @@ Public Class BLScheduleInspector
             Return inspectorId
 
         Catch ex As Exception
+            Logger.ErrorLog(ex)
             Return inspectorId
         End Try
     End Function
