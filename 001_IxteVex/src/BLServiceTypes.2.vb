@@ -59,6 +59,8 @@ Partial Public Class BLServiceTypes
         serv.IsCompanyHistory = entity.dbIsCompanyHistory
         serv.IsParametersRequired = entity.dbIsParametersRequired
         serv.Active = entity.dbActive
+        serv.IsAdminAccess = entity.dbIsAdminAccess
+        serv.IS_Public = entity.dbIsPublic
         serv.Is_SystemResponse = entity.dbIs_SystemResponse
         serv.CriticalCombinationForResult = entity.dbCriticalCombinationForResult
         serv.NoCriticalQuestionsNotApproved = entity.dbNoCriticalQuestionsNotApproved
