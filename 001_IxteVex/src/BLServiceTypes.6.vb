@@ -41,7 +41,7 @@ Partial Public Class BLServiceTypes
             ' GetReadOnlyData; the count below applies the same expression so it matches the
             ' filtered rows.
             result = GetReadOnlyData(DLServiceType.GetAllServiceTypes().Where(Function(a) a.PIServiceTypeID = ID_Product)).Where(filterCondition).Skip(skipCount).Take(pageSize).ToList()
-            recordCount = GetData(DLServiceType.GetAllServiceTypes().Where(Function(a) a.PIServiceTypeID = ID_Product)).Where(filterCondition).Count()
+            recordCount = GetReadOnlyData(DLServiceType.GetAllServiceTypes().Where(Function(a) a.PIServiceTypeID = ID_Product)).Where(filterCondition).Count()
         End If
 
         Return result
