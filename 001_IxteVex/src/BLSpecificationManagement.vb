@@ -262,8 +262,10 @@ Public Class BLSpecificationManagement
 
 #Region "Public Functions"
 
+    Private Shared ReadOnly m_objReportLock As New Object()
     Shared LstCheckListExecutionReportResult As New List(Of BLSpecificationManagement)
     Public Function GetCheckListExecutionReportProcessData(ByVal m_intCheckListExeId As Long, ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterContition As String) As List(Of BLSpecificationManagement)
+        SyncLock m_objReportLock
         Dim m_blCheckListExeResult As New BLCheckListExeResult
 
         ' get CheckList Exicution Result Id based on the CheckList Exicution Id
@@ -283,7 +285,7 @@ Public Class BLSpecificationManagement
 
         ' Filtering
         LstCheckListExecutionReportResult = New List(Of BLSpecificationManagement)()
-        LstCheckListExecutionReportResult = (From a In LstReportGenDataSecondLevel Where a.dbDescription.ToString().Trim().Length > 0 Select a Order By a.dbColorType Descending).ToList()
+        LstCheckListExecutionReportResult = (From a In LstReportGenDataSecondLevel Where a.dbDescription.ToString().Trim().Length > 0 Select a Order By a.dbColorType Descending, a.dbOrderId).ToList()
         propQuery = (From a In LstCheckListExecutionReportResult Select a Order By a.dbColorType Descending, a.dbOrderId).AsQueryable()
         pageIndex = pageIndex * pageSize
         If filterContition = String.Empty And pageSize > 0 Then
@@ -297,6 +299,7 @@ Public Class BLSpecificationManagement
             recordCount = propQuery.Count()
         End If
         Return LstCheckListExecutionReportResult
+        End SyncLock
     End Function
 
     Shared intChkResultID As Int64
@@ -434,7 +437,7 @@ Public Class BLSpecificationManagement
 
 
             If GetLstNumbers.Count > 0 AndAlso bL.dbIsParent AndAlso GetLstNumbers(0).dbPrintOrderId.ToString().Trim().Length > 2 AndAlso GetLstNumbers(0).dbPrintOrderId Like "*.*" Then
-                PrioNewSpecMananagement.dbPrintOrderId = GetLstNumbers(0).dbPrintOrderId.Substring(0, GetLstNumbers(0).dbPrintOrderId.Length - 2) & "." & GetLstNumbers(0).dbNextSubLevelId + 1
+                PrioNewSpecMananagement.dbPrintOrderId = GetLstNumbers(0).dbPrintOrderId.Substring(0, GetLstNumbers(0).dbPrintOrderId.LastIndexOf(".")) & "." & GetLstNumbers(0).dbNextSubLevelId + 1
                 PrioNewSpecMananagement.dbNextSubLevelId = GetLstNumbers(0).dbNextSubLevelId + 1
             Else
                 PrioNewSpecMananagement.dbPrintOrderId = GetLstNumbers(0).dbPrintOrderId & ".1"
@@ -468,6 +471,7 @@ Public Class BLSpecificationManagement
         For Each bLConfig In lstConfiqList
             If (From a In LstReportGenDataFirstLevel Where a.dbID = bLConfig.dbID).Count = 0 Then
                 m_intMainCount = m_intMainCount + 1
+                fstLevelData = New BLSpecificationManagement()
                 fstLevelData.dbLevelDescription = bLConfig.dbDescription
                 fstLevelData.dbLevelType = bLConfig.dbType
                 fstLevelData.dbOrderId = m_intMainCount
@@ -533,6 +537,8 @@ Public Class BLSpecificationManagement
             Else
                 strDescriptionset = strDescription
             End If
+        Else
+            strDescriptionset = strDescription
         End If
     End Sub
 
