@@ -99,7 +99,7 @@ Public Class BLStatusHistory
         ' from the row. Only ProjectCreated entries of the project are selected.
         Dim StatusHistoryList = (From a In db.PI_StatusHistories
                                       Where a.ProjectId_DormeVelProjectBasics = ProjectId And a.StatusID = BLStatusInformation.StatusInformation.ProjectCreated
-                                      Select New BLStatusHistory With {.dbId = a.Id, .dbStatusID = a.StatusID, .dbProjectId_DormeVelProjectBasics = a.ProjectId_DormeVelProjectBasics, .dbProjectObjectId_DormeVelProjectObjects = a.ProjectObjectId_DormeVelProjectObjects, .dbProjectServiceId_DormeVelProjectServices = a.ProjectServiceId_DormeVelProjectServices, .dbRequestedDate = p_RequestDate, .dbPIServiceTypeId_PI_TblMasterServiceType = p_ProductGroupId, .dbStatusDate = p_RegisterDate, .dbCreatedDate = a.CreatedDate}).ToList()
+                                      Select New BLStatusHistory With {.dbId = a.Id, .dbStatusID = a.StatusID, .dbProjectId_DormeVelProjectBasics = a.ProjectId_DormeVelProjectBasics, .dbProjectObjectId_DormeVelProjectObjects = a.ProjectObjectId_DormeVelProjectObjects, .dbProjectServiceId_DormeVelProjectServices = a.ProjectServiceId_DormeVelProjectServices, .dbRequestedDate = p_RequestDate, .dbPIServiceTypeId_PI_TblMasterServiceType = p_ProductGroupId, .dbTechnicoId = a.TechnicoId, .dbStatusDate = p_RegisterDate, .dbCreatedDate = a.CreatedDate}).ToList()
 
 
         Dim lstOfObjects As New List(Of Integer)
@@ -118,7 +118,7 @@ Public Class BLStatusHistory
         End If
         ' Only the columns set here exist on these new entities. A column that must survive
         ' the update has to be copied both in the query projection and here.
-        DLStatusHistory.UpdateStatusHistoryForProjects((From a In StatusHistoryList Select New PI_StatusHistory With {.Id = a.dbId, .StatusID = a.dbStatusID, .ProjectId_DormeVelProjectBasics = a.dbProjectId_DormeVelProjectBasics, .ProjectObjectId_DormeVelProjectObjects = a.dbProjectObjectId_DormeVelProjectObjects, .ProjectServiceId_DormeVelProjectServices = a.dbProjectServiceId_DormeVelProjectServices, .PIServiceTypeId_PI_TblMasterServiceType = p_ProductGroupId, .RequestedDate = p_RequestDate, .StatusDate = p_RegisterDate, .CreatedDate = a.dbCreatedDate}).ToList())
+        DLStatusHistory.UpdateStatusHistoryForProjects((From a In StatusHistoryList Select New PI_StatusHistory With {.Id = a.dbId, .StatusID = a.dbStatusID, .ProjectId_DormeVelProjectBasics = a.dbProjectId_DormeVelProjectBasics, .ProjectObjectId_DormeVelProjectObjects = a.dbProjectObjectId_DormeVelProjectObjects, .ProjectServiceId_DormeVelProjectServices = a.dbProjectServiceId_DormeVelProjectServices, .PIServiceTypeId_PI_TblMasterServiceType = p_ProductGroupId, .RequestedDate = p_RequestDate, .TechnicoId = a.dbTechnicoId, .StatusDate = p_RegisterDate, .CreatedDate = a.dbCreatedDate}).ToList())
 
         Return True
     End Function
