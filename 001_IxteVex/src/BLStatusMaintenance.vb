@@ -278,6 +278,7 @@ Public Class BLStatusMaintenance
             End If
             Return True
         Catch ex As Exception
+            Logger.ErrorLog(ex)
             Return False
         End Try
     End Function
@@ -375,7 +376,7 @@ Public Class BLStatusMaintenance
             project = (From a In DBContext.DormeVelProjectBasics Where a.ProjectId = pProjectId Select a).FirstOrDefault()
             ' Only objects of type "O" are cascaded to. Other object types under the project keep
             ' no cancellation reason.
-            Projects = (From a In DBContext.DormeVelProjectObjects Where a.ProjectId = project.ProjectId AndAlso a.GoObjectType = "O" Select a).ToList
+            Projects = (From a In DBContext.DormeVelProjectObjects Where a.ProjectId = pProjectId AndAlso a.GoObjectType = "O" Select a).ToList
 
             If Not project Is Nothing Then
                 project.CancelledReason = CancelledReason
