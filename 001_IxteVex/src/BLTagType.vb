@@ -241,7 +241,7 @@ Public Class BLTagType
                 TagList = TagList.Select(Function(item) item).OrderBy(Function(item) item.dbDescription).ToList()
         End Select
 
-        Return TagList.Skip(pageIndex).Take(pageSize).ToList()
+        Return TagList.Skip(pageIndex * pageSize).Take(pageSize).ToList()
     End Function
 
 
