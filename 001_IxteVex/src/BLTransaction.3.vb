@@ -39,6 +39,7 @@ Partial Public Class BLTransaction
 
         ''Create a ExcelPackage
         Dim package As ExcelPackage = New ExcelPackage()
+        Try
         Dim ec As ExportExcel = New ExportExcel()
 
         ''Set the properties of the WorkBook
@@ -107,8 +108,10 @@ Partial Public Class BLTransaction
 
         package.SaveAs(tempFile)
 
-        package.Dispose()
         Return filePath
+        Finally
+            package.Dispose()
+        End Try
 
     End Function
 
@@ -156,7 +159,7 @@ Partial Public Class BLTransaction
         Dim obj As String
         Try
             obj = String.Empty
-            Dim db As New BrareVio
+            Using db As New BrareVio
             Dim detailList = (From Trans In db.PI_TransactionDetails
                                    Where Trans.ID_PI_Transaction_Parent = Id_PI_Tranasaction
                                     Select Trans.ID_PI_Transaction).ToList()
@@ -172,6 +175,7 @@ Partial Public Class BLTransaction
                                         Select Trans.DocumentNumber).FirstOrDefault + ","
                 End If
             Next
+            End Using
 
             Dim position As Integer
 
@@ -200,7 +204,7 @@ Partial Public Class BLTransaction
         Dim obj As String
         Try
             obj = String.Empty
-            Dim db As New BrareVio
+            Using db As New BrareVio
             Dim detailList = (From Trans In db.PI_TransactionDetails
                                    Where Trans.ID_PI_Transaction_Parent = Id_PI_Tranasaction
                                     Select Trans.ID_PI_Transaction).ToList()
@@ -214,6 +218,7 @@ Partial Public Class BLTransaction
                                         Select Trans.TransactionDate).FirstOrDefault()) + ","
                 End If
             Next
+            End Using
 
             Dim position As Integer
 
@@ -242,7 +247,7 @@ Partial Public Class BLTransaction
         Dim obj As String
         Try
             obj = String.Empty
-            Dim db As New BrareVio
+            Using db As New BrareVio
             Dim detailList = (From Trans In db.PI_TransactionDetails
                                    Where Trans.ID_PI_Transaction_Parent = Id_PI_Tranasaction
                                     Select Trans.ID_PI_Transaction).ToList()
@@ -258,6 +263,7 @@ Partial Public Class BLTransaction
                                         Select user.EmployeeName).FirstOrDefault + ","
                 End If
             Next
+            End Using
 
             Dim position As Integer
 
