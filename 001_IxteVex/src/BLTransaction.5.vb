@@ -50,14 +50,14 @@ Partial Public Class BLTransaction
                         paymentValue = CType(item.BalanceValue, Decimal)
                         item.dbPaidValue = item.dbPaidValue + paymentValue
                         excessValue = excessValue - paymentValue
-                        messageKey = messageKey + String.Concat(item.dbDocumentNumber, "\t", paymentValue.ToString(), "\n")
+                        messageKey = messageKey + String.Concat(item.dbDocumentNumber, vbTab, paymentValue.ToString(), vbLf)
                     Else ' amount less than or equal to pending
                         paymentValue = excessValue
                         item.dbPaidValue = item.dbPaidValue + paymentValue
                         If (item.dbTransactionValue - item.dbPaidValue) > 0 Then
-                            messageKey = messageKey + String.Concat(msg_partiallyPaid, copyEPValueTransactio.dbDocumentNumber, "\n")
+                            messageKey = messageKey + String.Concat(msg_partiallyPaid, copyEPValueTransactio.dbDocumentNumber, vbLf)
                         End If
-                        messageKey = messageKey + String.Concat(item.dbDocumentNumber, "\t", paymentValue.ToString(), "\n")
+                        messageKey = messageKey + String.Concat(item.dbDocumentNumber, vbTab, paymentValue.ToString(), vbLf)
 
                         excessValue = 0
                     End If
