@@ -124,7 +124,7 @@ Partial Public Class BLTransaction
                         objTD.dbPaidValue = TotalPaidvalue
                         objTD.SaveOrUpdateTransacrionDetails(objTD)
 
-                        messageKey = messageKey & "\n" & GetDBString("msgExcessPayment", "Excess Payment: ") & CType(TotalPaidvalue, String)
+                        messageKey = messageKey & vbCrLf & GetDBString("msgExcessPayment", "Excess Payment: ") & CType(TotalPaidvalue, String)
                         ' Zeroed so the paid value below counts the excess as used.
                         TotalPaidvalue = 0
                     End If
