@@ -78,7 +78,7 @@ Partial Public Class BLTransaction
 
                         ' messageKey gains one line per original document: its number and the
                         ' amount taken back.
-                        messageKey = messageKey & objBLTransaction.dbDocumentNumber & "\t" & transDetail.dbPaidValue.ToString & "\n"
+                        messageKey = messageKey & objBLTransaction.dbDocumentNumber & vbTab & transDetail.dbPaidValue.ToString & vbNewLine
                         ' For example, a document with 300 paid, of which this payment covered
                         ' 100, is left with 200 paid, so 100 of its balance is open again.
                         objBLTransaction.dbPaidValue -= transDetail.dbPaidValue
