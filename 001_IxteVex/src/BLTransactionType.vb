@@ -135,7 +135,7 @@ Public Class BLTransactionType
   Public Function InsertPI_TransactionType(ByVal entity As BLTransactionType, ByRef strmessages As String) As Long
     Dim objDlTransactionType As PI_TransactionType
     objDlTransactionType = New PI_TransactionType()
-    Dim context As New BrareVio
+    Using context As New BrareVio
     objDlTransactionType.ID = entity.dbId
     objDlTransactionType.Code = entity.dbCode
     objDlTransactionType.ColorCode = entity.dbColorCode
@@ -154,6 +154,7 @@ Public Class BLTransactionType
       strmessages = "Duplicate"
       Return Nothing
     End If
+    End Using
 
 
   End Function
@@ -180,7 +181,8 @@ Public Class BLTransactionType
 
     Dim objClient As BLTransactionType
     objClient = New BLTransactionType
-    Return (From a In (New BrareVio).PI_TransactionTypes Where a.ID = Clientid
+    Using context As New BrareVio
+    Return (From a In context.PI_TransactionTypes Where a.ID = Clientid
            Select New BLTransactionType With {.dbId = a.ID, _
                                               .dbCode = a.Code, _
                                               .dbColorCode = a.ColorCode, _
@@ -191,6 +193,7 @@ Public Class BLTransactionType
                                               .DocumentNumberType = a.DocNoManager.DocumentType, _
                                               .dbERPCode = a.ERPCode, _
                                               .dbINTCode = a.INTCode}).FirstOrDefault
+    End Using
 
 
   End Function
