@@ -171,6 +171,7 @@ Public Class BLTransparancyData
             Throw ex
         Catch ex As Exception
             Logger.ErrorLog(ex)
+            Throw
         End Try
     End Function
 
