@@ -125,6 +125,7 @@ Public Class BLUserGroup
 			Throw wfe
 		Catch ex As Exception
 			Logger.ErrorLog(ex)
+			Throw
 		End Try
 		Return userGroupId
 	End Function
@@ -164,7 +165,7 @@ Public Class BLUserGroup
 			Return pagedList
 		Catch ex As Exception
 			Logger.ErrorLog(ex)
-			Return Nothing
+			Throw
 		End Try
 	End Function
 
