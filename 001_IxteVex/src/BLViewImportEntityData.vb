@@ -64,8 +64,10 @@ Public Class BLViewImportEntityData
                 Return False
             End If
         Catch ex As Exception
-            m_dbConnection.Close()
+            If m_dbConnection IsNot Nothing Then m_dbConnection.Close()
+            messageKey = "msgSynchronizeConnection"
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business BLViewImportEntityData Class in Connection Problem " & ex.Message, "")
+            Return False
         End Try
     End Function
 
@@ -124,6 +126,7 @@ Public Class BLViewImportEntityData
 
                 If tblName.Rows.Count = 0 Then
                     messageKey = "msgSynchronizeEntityView"
+                    CloseConnection()
                     ' Leaving here returns False with messageKey set, and no rows are read.
                     Exit Function
                 End If
@@ -229,6 +232,7 @@ Public Class BLViewImportEntityData
             ' Only errors outside the per-row Try reach here, for example a failed query on the
             ' view.
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business BLViewImportEntityData Class in UpdateInsertEnityAndEstablishment() " & ex.Message, "")
+            If m_dbConnection IsNot Nothing Then CloseConnection()
             Return False
         End Try
     End Function
@@ -250,6 +254,7 @@ Public Class BLViewImportEntityData
 
                 If tblName.Rows.Count = 0 Then
                     messageKey = "msgSynchronizeContactView"
+                    CloseConnection()
                     Exit Function
                 End If
 
@@ -398,6 +403,7 @@ Public Class BLViewImportEntityData
             End If
         Catch ex As Exception
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business BLViewImportEntityData Class in UpdateInsertContact_Entity() " & ex.Message, "")
+            If m_dbConnection IsNot Nothing Then CloseConnection()
             Return False
         End Try
     End Function
