@@ -52,7 +52,9 @@ Public Class BLViewImportInspection
             End If
 
         Catch ex As Exception
-            m_dbConnection.Close()
+            If m_dbConnection IsNot Nothing Then
+                m_dbConnection.Close()
+            End If
             Logger.ErrorLog(ex)
         End Try
     End Function
@@ -122,6 +124,7 @@ Public Class BLViewImportInspection
                 If m_dbConnection.GetSchema("Tables", New String() {Nothing, Nothing, "VW_SyncInspection", Nothing}).Rows.Count = 0 Then
                     messageKey = "msgSynchronizeInspectionView"
                     Logger.TraceLog("VW_SyncInspection not found", "")
+                    CloseConnection()
                     Exit Function
 
                 End If
@@ -219,9 +222,9 @@ Public Class BLViewImportInspection
 
 
                                     'Product and Servicetype
-                                    Dim itu As Integer?
+                                    Dim itu As Integer? = Nothing
                                     Dim itv As Long
-                                    Dim itw As Long?
+                                    Dim itw As Long? = Nothing
                                     itv = 0
                                     IdChecklist = 0
                                     'Check if the Inspector Is not Null first we get the Idproduct by Model first if not found then we get with Brand Default true
@@ -302,16 +305,16 @@ Public Class BLViewImportInspection
 
 
 
-                                    Dim objNatureza = From NA In dc.DormeVelMastNaturezas Where NA.Description.ToLower().Trim = dr("Brand").ToString.ToLower().Trim() Select NA.NaturezaId
+                                    Dim objNatureza = From NA In dc.DormeVelMastNaturezas Where NA.Description.ToLower().Trim = dr("Model").ToString.ToLower().Trim() Select NA.NaturezaId
 
                                     longLegalNatureId = objNatureza.FirstOrDefault()
                                     Logger.TraceLog("Brand Associated Id = " & longLegalNatureId.ToString, "")
 
-                                    ' Created from the Brand text when no Natureza matches it. A 0
+                                    ' Created from the Model text when no Natureza matches it. A 0
                                     ' returned on failure fails validation.
                                     If longLegalNatureId Is Nothing OrElse longLegalNatureId = 0 Then
 
-                                        longLegalNatureId = InsertNatureza(dr("Brand").ToString().Trim())
+                                        longLegalNatureId = InsertNatureza(dr("Model").ToString().Trim())
                                         Logger.TraceLog("Brand Associated and Id = " & longLegalNatureId.ToString, "")
 
                                     End If
@@ -364,11 +367,11 @@ Public Class BLViewImportInspection
                                     itx.dbObjectRegionId = longRegionId
                                     itx.dbProjectShortName = strProductCode
                                     itx.dbProjectID_PI_Entity_Distributor = IdWorkShop
-                                    itx.ValidatePostalcode = objConfig.GetPostalCodeManadatory(CInt(itv))
+                                    itx.ValidatePostalcode = objConfig.GetPostalCodeManadatory(CInt(itu.GetValueOrDefault()))
                                     itx.dbProjectSupplierNo = Convert.ToString(dr("ReferenceId")).Trim()
                                     ' The ERP code carries the work order number, and that is what
                                     ' the duplicate check matches on.
-                                    itx.dbERP_Code = CStr(itw.Value)
+                                    itx.dbERP_Code = If(itw.HasValue, CStr(itw.Value), Nothing)
                                     Dim lstSetup As New List(Of BLSetup)
                                     lstSetup = BLSetup.GetSetupData()
                                     ' The client always comes from the first setup row. An empty
@@ -459,6 +462,9 @@ Public Class BLViewImportInspection
             End If
         Catch ex As Exception
             Logger.ErrorLog(ex)
+            If m_dbConnection IsNot Nothing Then
+                CloseConnection()
+            End If
 
             Return False
         End Try
