@@ -183,7 +183,7 @@ Public Class BLWelmeriaReportService
     ''' it is never stored.
     ''' </summary>
     Public Shared Function insertWelmeriaReportService(ByVal objBlWelmeriaReportService As IxteVex.BLWelmeriaReportService) As Long
-        BralaVex.DLWelmeriaReportService.insertWelmeriaReportService(New BralaVex.WelmeriaReportService With {
+        Return BralaVex.DLWelmeriaReportService.insertWelmeriaReportService(New BralaVex.WelmeriaReportService With {
                                                             .GeneratedReportName = objBlWelmeriaReportService.dbGeneratedReportName,
                                                             .IsMainReport = objBlWelmeriaReportService.dbIsMainReport,
                                                             .ProjectId = objBlWelmeriaReportService.dbProjectId,
