@@ -123,6 +123,7 @@ Imports System.Runtime.Serialization
                                                         .ZonaName = a.dbZonaName, .LocalId = a.dbLocal}).ToList)
         DLZona.EditZona((From a In zonas Where a.dbZonaID <> 0 AndAlso a.dbZonaID <> 0 AndAlso a.dbZonaID <> Integer.MaxValue
                          Select New DormeVelZona() With {.AgendamentorId = a.dbAgendamentorId, .ZonaID = a.dbZonaID, .ZonaName = a.dbZonaName, .LocalId = a.dbLocal}).ToList)
+        Return True
     End Function
 
     Public Shared Sub DeleteZona(ByVal pZonaId As Int32, ByVal pPAgendamentorId As Integer)
