@@ -434,7 +434,7 @@ Public MustInherit Class BaseBusiness
             Return False
         End If
         ' regular expression        
-        Dim pattern As String = "^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,4})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z"
+        Dim pattern As String = "^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z"
         Dim regularexp As New System.Text.RegularExpressions.Regex(pattern)
         Return regularexp.Match(email).Success
     End Function
