@@ -24,6 +24,7 @@ Partial Public Class BlProjectSummery : Inherits BaseBusiness
     Public Property dbReportStatus As String
 
     Private Shared ProjectSummery As New List(Of BlProjectSummery)
+    Private Shared ReadOnly ProjectSummeryLock As New Object()
 
     ''' <summary>
     ''' Builds the rows in display order: the project-name row, then each group's name row followed
@@ -39,8 +40,9 @@ Partial Public Class BlProjectSummery : Inherits BaseBusiness
         Dim OTypeObject As New DormeVelProjectObject
         Dim lstGoObjects As New List(Of DormeVelProjectObject)
 
-        ' The list is shared across calls and returned by reference, so each call empties the list
-        ' that an earlier caller received.
+        ' The list is shared across calls, so it is filled under a lock and each caller receives
+        ' its own copy.
+        SyncLock ProjectSummeryLock
         ProjectSummery.Clear()
         ObjPSummery = (From a In db.DormeVelProjectObjects Where (a.ProjectId = ProjectId And a.GoObjectType = "P") Select New BlProjectSummery With {
                                                         .dbProjectName = a.DormeVelProjectBasic.ProjectName}).FirstOrDefault()
@@ -89,7 +91,8 @@ Partial Public Class BlProjectSummery : Inherits BaseBusiness
             Next
         End If
 
-        Return ProjectSummery
+        Return New List(Of BlProjectSummery)(ProjectSummery)
+        End SyncLock
     End Function
 
 End Class
