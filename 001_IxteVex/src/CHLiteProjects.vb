@@ -660,7 +660,12 @@ Partial Public Class CHLiteProjects
                                     )
                                     Select p.EndDate).FirstOrDefault()
                     objCHLiteProjects(index).dbExeClosedDate = findDates
-                    objCHLiteProjects(index).dbIsExecuted = objPI_ChecklistExecution.Count <> 0 ' if the pi_checklist for check in check out is greater than 0 it means started or completed.
+                    objCHLiteProjects(index).dbIsExecuted = (From p In objPI_ChecklistExecution
+                                    Where (p.ProjectServiceID_DormeVelProjectServices = objCHLiteProjects.Item(index).dbProjectServiceId _
+                                    And p.ProjectID_DormeVelProjectBasics = objCHLiteProjects.Item(index).dbProjectId _
+                                    And p.AgendamentorId_DormeVelAgendamentor = objCHLiteProjects.Item(index).dbAgendamentorId
+                                    )
+                                    Select p).Any() ' if the pi_checklist for check in check out is greater than 0 it means started or completed.
                 Next
             End If
 
@@ -706,7 +711,7 @@ Partial Public Class CHLiteProjects
         Dim objDBBasics As New BrareVio
         Dim findResults As IQueryable(Of DormeVelAgendamentor) = (From p In objDBBasics.DormeVelAgendamentors
                                                                 Where (p.TechnicoId = pTechnicoId) And (p.ProjectId = pProjectid))
-        If (findResults.Where(Function(a) a.AgendamentorStatusId = 4).ToList() IsNot Nothing) Then
+        If (findResults.Where(Function(a) a.AgendamentorStatusId = 4).ToList().Count > 0) Then
             DLAgendamentor.UpdateStatus(pProjectid, pTechnicoId)
         End If
         Return Nothing
