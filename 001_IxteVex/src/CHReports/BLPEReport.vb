@@ -379,17 +379,16 @@ Namespace CHReports
                 ' HasValue compared with Nothing is a comparison with False, so this is true only
                 ' when the slot holds an id. The same applies to the other two slots.
                 If (itm2.TechnicoId.HasValue <> Nothing) Then
-                    ' PEDate must be set, because .Value throws InvalidOperationException
-                    ' otherwise. PEId 42 gives "PE 42-" followed by the four-digit year of PEDate.
-                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoId, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.Value.ToString("yyyy")})
+                    ' A missing PEDate is read as Date.MinValue. PEId 42 gives "PE 42-" followed
+                    ' by the four-digit year of PEDate.
+                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoId, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.GetValueOrDefault(Date.MinValue).ToString("yyyy")})
                     ' LastOrDefault refers to the row just added above.
                     PeBL.LastOrDefault().PEDate = itm2.PEDate.GetValueOrDefault(Date.MinValue)
                     PeBL.LastOrDefault().ReportName = itm2.DormeVelProjectRelatorio.ReportName
-                    ' A missing allocation or completion date is stored as Date.MinValue rather
-                    ' than left null.
-                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate.GetValueOrDefault(Date.MinValue)
+                    ' A missing allocation or completion date is left null.
+                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
-                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate
                     PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
                     ' The same employee lookup serves both the commercial manager and the
                     ' technician.
@@ -399,14 +398,14 @@ Namespace CHReports
                 End If
 
                 If (itm2.TechnicoAssign1Id.HasValue <> Nothing) Then
-                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoAssign1Id, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.Value.ToString("yyyy")})
+                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoAssign1Id, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.GetValueOrDefault(Date.MinValue).ToString("yyyy")})
                     PeBL.LastOrDefault().PEDate = itm2.PEDate.GetValueOrDefault(Date.MinValue)
                     PeBL.LastOrDefault().ReportName = itm2.DormeVelProjectRelatorio.ReportName
                     ' Slot 1 takes its allocation and completion dates from the columns with
                     ' suffix 1, and slot 2 from those with suffix 2.
-                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate1.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate1
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
-                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate1.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate1
                     PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(itm2.TechnicoAssign1Id)
                     PeBL.LastOrDefault().ReportId = itm2.ProjectRelatorioId
@@ -414,12 +413,12 @@ Namespace CHReports
                 End If
 
                 If (itm2.TechnicoAssign2Id.HasValue <> Nothing) Then
-                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoAssign2Id, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.Value.ToString("yyyy")})
+                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoAssign2Id, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.GetValueOrDefault(Date.MinValue).ToString("yyyy")})
                     PeBL.LastOrDefault().PEDate = itm2.PEDate.GetValueOrDefault(Date.MinValue)
                     PeBL.LastOrDefault().ReportName = itm2.DormeVelProjectRelatorio.ReportName
-                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate2.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate2
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
-                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate2.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate2
                     PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(itm2.TechnicoAssign2Id)
                     PeBL.LastOrDefault().ReportId = itm2.ProjectRelatorioId
@@ -430,12 +429,12 @@ Namespace CHReports
                 ' the report. Its technician name comes from the lookup with id 0, which is
                 ' Nothing.
                 If (itm2.TechnicoId.HasValue = Nothing And itm2.TechnicoAssign1Id.HasValue = Nothing And itm2.TechnicoAssign2Id.HasValue = Nothing) Then
-                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoAssign2Id, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.Value.ToString("yyyy")})
+                    PeBL.Add(New BLPEReport With {.Technicoid = itm2.TechnicoAssign2Id, .ProjectName = itm2.DormeVelProjectBasic.ProjectName, .ClientName = itm2.DormeVelProjectBasic.DormeVelClientBasic.ClientName, .PENumber = "PE " & itm2.PEId.ToString() & "-" & itm2.PEDate.GetValueOrDefault(Date.MinValue).ToString("yyyy")})
                     PeBL.LastOrDefault().PEDate = itm2.PEDate.GetValueOrDefault(Date.MinValue)
                     PeBL.LastOrDefault().ReportName = itm2.DormeVelProjectRelatorio.ReportName
-                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate2.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate2
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
-                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate2.GetValueOrDefault(Date.MinValue)
+                    PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate2
                     PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(0)
                     PeBL.LastOrDefault().ReportId = itm2.ProjectRelatorioId
@@ -445,30 +444,30 @@ Namespace CHReports
 
             ' The database step keeps a request when any slot's allocation date is in range. Here
             ' each row is checked against its own slot's date, which drops the other technicians'
-            ' rows of that request.
+            ' rows of that request. A slot with no date is compared as Date.MinValue.
             If (filter.ResponseDate = True) Then
                 If (filter.FromDate <> Date.MinValue AndAlso filter.FromDate <> Date.MaxValue) Then
-                    PeBL = PeBL.Where(Function(a) a.AllocatedDate >= filter.FromDate).ToList()
+                    PeBL = PeBL.Where(Function(a) a.AllocatedDate.GetValueOrDefault(Date.MinValue) >= filter.FromDate).ToList()
                 End If
 
                 If (filter.ToDate <> Date.MinValue AndAlso filter.ToDate <> Date.MaxValue) Then
-                    PeBL = PeBL.Where(Function(a) a.AllocatedDate <= filter.ToDate).ToList()
+                    PeBL = PeBL.Where(Function(a) a.AllocatedDate.GetValueOrDefault(Date.MinValue) <= filter.ToDate).ToList()
                 End If
             End If
 
             If (filter.ClosingDate = True) Then
                 If (filter.FromDate <> Date.MinValue AndAlso filter.FromDate <> Date.MaxValue) Then
-                    PeBL = PeBL.Where(Function(a) a.TechnicoCompletedDate >= filter.FromDate).ToList()
+                    PeBL = PeBL.Where(Function(a) a.TechnicoCompletedDate.GetValueOrDefault(Date.MinValue) >= filter.FromDate).ToList()
                 End If
 
                 If (filter.ToDate <> Date.MinValue AndAlso filter.ToDate <> Date.MaxValue) Then
-                    PeBL = PeBL.Where(Function(a) a.TechnicoCompletedDate <= filter.ToDate).ToList()
+                    PeBL = PeBL.Where(Function(a) a.TechnicoCompletedDate.GetValueOrDefault(Date.MinValue) <= filter.ToDate).ToList()
                 End If
             End If
 
             ' The database filter keeps a request when any of its three slots matches. After the
             ' rows are split per slot, this keeps only the rows for the requested technician.
-            If (filter.Technicoid <> 0) Then
+            If (filter.Technicoid <> 0 AndAlso filter.Technicoid <> Integer.MaxValue) Then
                 PeBL = PeBL.Where(Function(a) a.Technicoid = filter.Technicoid).ToList()
             End If
 
