@@ -49,12 +49,12 @@ Namespace CHReports
             ' With no scheduled projects the result is an empty list, never the full report list.
             If projectQuery.Count > 0 Then
                 query = (From a In query Where projectQuery.Contains(a.DormeVelProjectBasic.ProjectId))
-                ' TechnicoName is Nothing when the project has no schedule rows.
+                ' TechnicoName is Nothing when the report's object has no schedule row of this technico.
                 Return (From a In query
                         Select New BLRptRelatorioCarga() With _
                         {
                         .ReportNo = a.ReportName,
-                         .TechnicoName = (From b In a.DormeVelProjectObject.DormeVelAgendamentors Select b.DormeVelEmployeeBasic.EmployeeName).FirstOrDefault,
+                         .TechnicoName = (From b In a.DormeVelProjectObject.DormeVelAgendamentors Where b.TechnicoId.GetValueOrDefault(0) = technicoId Select b.DormeVelEmployeeBasic.EmployeeName).FirstOrDefault,
                          .DeadLineDate = a.DeadlineDate,
                          .ProjectId = a.ProjectId}).ToList()
             End If
