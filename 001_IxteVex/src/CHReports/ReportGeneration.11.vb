@@ -201,7 +201,7 @@ Namespace CHReports
                        .ExecutionEnddate = a.ExecutionEnddate,
                        .ExecutionEndtime = a.ExecutionEndtime,
                        .ReportNumber = a.ReportNumber,
-                       .ReportGeneratedDateandTime = IIf(String.IsNullOrEmpty(a.ReportGenerateddateandTime), String.Empty, String.Format("{0:dd/MM/yyyy}", Convert.ToDateTime(a.ReportGenerateddateandTime))),
+                       .ReportGeneratedDateandTime = If(String.IsNullOrEmpty(a.ReportGenerateddateandTime), String.Empty, String.Format("{0:dd/MM/yyyy}", Convert.ToDateTime(a.ReportGenerateddateandTime))),
                        .EstabelecimentoContactName = IIf(a.EstabelecimentoContactName = Nothing, "", a.EstabelecimentoContactName),
                        .EstabelecimentoRole = IIf(a.EstabelecimentoRole = Nothing, "", a.EstabelecimentoRole),
                        .ClientAddress = IIf(a.ClientAddress = Nothing, "", a.ClientAddress),
