@@ -173,9 +173,9 @@ Partial Public Class ReportGeneration
                     objBLChecklistExecutionLoging = New BLChecklistExecutionLoging
                     objBLChecklistExecutionLoging.dbID_PI_ChecklistExecution = certificate.dbChecklistExecutionID
                     objBLChecklistExecutionLoging.dbLogingType = "Generate"
-                    ' loginUserId is read with .Value, so it must be supplied whenever any
-                    ' certificate succeeds.
-                    objBLChecklistExecutionLoging.dbCreatedUserId = loginUserId.Value
+                    ' The creator is set only when loginUserId is supplied; otherwise the log
+                    ' entry keeps its default creator value.
+                    If loginUserId.HasValue Then objBLChecklistExecutionLoging.dbCreatedUserId = loginUserId.Value
                     submitLogData.Add(objBLChecklistExecutionLoging)
                 Else
                     sbFailedCertificate.Append("\n")
