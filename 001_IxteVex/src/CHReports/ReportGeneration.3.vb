@@ -5,6 +5,7 @@ Imports WELMERIA.Utilities
 Imports System.ServiceModel
 Imports System.ServiceModel.Web
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports PI.Connector
 Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Wordprocessing
@@ -57,8 +58,7 @@ Namespace CHReports
 				Dim intputFormat As String = String.Empty
 				Dim DocumentFileLocation As String = String.Empty
 				' Lowercased so it matches the lowercased Word path built before conversion,
-				' because the case-sensitive Replace that strips this prefix from the stored path
-				' depends on that match.
+				' although the Replace that strips this prefix from the stored path ignores case.
 				DocumentFileLocation = ConfigurationManager.AppSettings("DocumentFileLocation").ToString().ToLower()
 				Dim pGenerateDocumentData = (From a In objBrareVio.PI_ReportGenerations Where a.ID = p_ReportGenerationID Select a).FirstOrDefault()
 				If pGenerateDocumentData IsNot Nothing Then
@@ -191,7 +191,7 @@ Namespace CHReports
 				' tracked by that context.
 				Dim pGenerateDocumentDataForFileId = (From a In objBrareVio.PI_ReportGenerations Where a.ID = p_ReportGenerationID Select a).FirstOrDefault()
 				If pGenerateDocumentDataForFileId IsNot Nothing Then
-					pGenerateDocumentDataForFileId.ReportFile = WordFilePath.Replace(DocumentFileLocation, "")
+					pGenerateDocumentDataForFileId.ReportFile = Regex.Replace(WordFilePath, Regex.Escape(DocumentFileLocation), "", RegexOptions.IgnoreCase)
 					' The extension comes from the final file. For example, FileID "X-1" and
 					' output "a.pdf" give "X-1.pdf", and an empty FileID gives just ".pdf".
 					pGenerateDocumentDataForFileId.FileID = FileID & Path.GetExtension(WordFilePath)
