@@ -9,6 +9,8 @@ Namespace CHReports
     Partial Public Class ReportGeneration
         Inherits BaseBusiness
 
+        Private Shared ReadOnly AdhocReportLock As New Object()
+
 #Region " GetReports "
 
         Public Function GetReports(ByVal inspectionID As String) As List(Of LookupData)
@@ -35,21 +37,24 @@ Namespace CHReports
 
                 BLAdHocReportGeneration.Insert_AdHocReportGeneration(AgendamentorId, TemplateId, TemplateVersionId, UserId)
 
-                ' Must run before the document is built, so the shared ReportGeneration_AdHoc
-                ' source holds this schedule's findings rather than a previous call's.
-                GetAdhocExecutionProcessdatas(AgendamentorId)
+                Dim DocName As String
+                SyncLock AdhocReportLock
+                    ' Must run before the document is built, so the shared ReportGeneration_AdHoc
+                    ' source holds this schedule's findings rather than a previous call's.
+                    GetAdhocExecutionProcessdatas(AgendamentorId)
 
-                Dim OBjRelatorio As BLRelatorioTemplate = BLRelatorioTemplate.GetRelatorioTemplate(TemplateId).FirstOrDefault()
-                Dim TemplateData As String = ""
-                If OBjRelatorio IsNot Nothing Then
-                    ' When no template row exists, TemplateData stays empty and the document is
-                    ' still requested with it.
-                    TemplateData = OBjRelatorio.dbRelatorioTemplate
-                End If
+                    Dim OBjRelatorio As BLRelatorioTemplate = BLRelatorioTemplate.GetRelatorioTemplate(TemplateId).FirstOrDefault()
+                    Dim TemplateData As String = ""
+                    If OBjRelatorio IsNot Nothing Then
+                        ' When no template row exists, TemplateData stays empty and the document is
+                        ' still requested with it.
+                        TemplateData = OBjRelatorio.dbRelatorioTemplate
+                    End If
 
-                ' CInt throws for a TemplateId above Int32.MaxValue, and the general catch below
-                ' turns that into a Nothing result.
-                Dim DocName = New PI.WordReport.AdHocReport().AdHocPrintDoc(AgendamentorId, CInt(TemplateId), CStr(TemplateVersionId), TemplateData)
+                    ' CInt throws for a TemplateId above Int32.MaxValue, and the general catch below
+                    ' turns that into a Nothing result.
+                    DocName = New PI.WordReport.AdHocReport().AdHocPrintDoc(AgendamentorId, CInt(TemplateId), CStr(TemplateVersionId), TemplateData)
+                End SyncLock
                 Logger.TraceLog("GenerateAdhocReport - Word Report Created" & DocName, "")
                 ' PDF conversion is skipped for an empty or missing document name, which is then
                 ' returned unchanged.
