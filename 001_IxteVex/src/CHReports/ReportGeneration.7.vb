@@ -183,6 +183,7 @@ Partial Public Class ReportGeneration
             Dim cntrGrandChild As Integer
             Dim srvcTypeID As Integer
             Dim lstReportDatasource = New List(Of ReportDatasource)
+            _ReportDatasourceList = New List(Of ReportDatasource)
 
             ' An unknown execution ID gives service type 0, as in the methods above.
             srvcTypeID = (From a In objCheckListDB.PI_ChecklistExecutions Where a.ID = executionID Select a.ServiceTypeID_DormeVelMastServiceType).FirstOrDefault
