@@ -31,7 +31,7 @@ Namespace CHReports
         ''' <remarks>Return Complete pdf file to Download from services</remarks>
         Public Function GeneratePDFGASReport(executionID As Integer, dsgasReport As DataSourceforGasReport) As String
             Try
-                Dim dbContext As New BrareVio
+                Using dbContext As New BrareVio
                 Dim lstReportData As New List(Of Business.ReportDatasource)
                 ' With no matching execution, serviceTypeID becomes 0.
                 Dim serviceTypeID As Integer = (From a In dbContext.PI_ChecklistExecutions Where a.ID = executionID Select a.ServiceTypeID_DormeVelMastServiceType).FirstOrDefault
@@ -54,6 +54,7 @@ Namespace CHReports
                 Dim pdfReport = New GasPDFReport(dsgasReport) With {.ReportDatasource = ReportDatasourceList.Where(Function(a) a.dbHideInReportGen = False).Select(Function(a) New ReportData With {.Description = a.dbLevelDescription, .AlternateDescription = a.dbAltDescription, .HeadingLevel = a.dbOrderId, .HideInReport = a.dbHideInReportGen, .IsCritical = If(a.dbIs_Critical Is Nothing, False, a.dbIs_Critical), .LevelType = a.dbLevelType, .Answers = CopyAnswerToReportDatasource(a.Answers)}).ToList}
 
                 Return pdfReport.Create()
+                End Using
 
             Catch ex As WebFaultException
                 Throw ex
