@@ -22,7 +22,7 @@ Namespace CHReports
             If checklistconfigurations.Count = 1 Then
                 For Each chk In checklistconfigurations
                     If chk.Type = "L" Then
-                        CheckSubLevelOrQuestion(dbContext, executionID, chk.ID, Answertype)
+                        Return CheckSubLevelOrQuestion(dbContext, executionID, chk.ID, Answertype)
                     ElseIf chk.Type = "Q" Then
 
                         ' Picks the question's sub-items whose master type flag equals Answertype;
@@ -43,6 +43,7 @@ Namespace CHReports
             Else
                 Return True
             End If
+            Return False
 
         End Function
     End Class
