@@ -197,7 +197,7 @@ Public Class CurrentaccountExcel
             Return _dbBalanceValue
         End Get
         Set(value As Nullable(Of Decimal))
-            _dbBalanceValue = value
+            _dbBalanceValue = value.GetValueOrDefault()
         End Set
     End Property
 
@@ -211,7 +211,7 @@ Public Class CurrentaccountExcel
             Return _dbActualBalanceValue
         End Get
         Set(value As Nullable(Of Decimal))
-            _dbActualBalanceValue = value
+            _dbActualBalanceValue = value.GetValueOrDefault()
         End Set
     End Property
     Private _Paidtype As String
