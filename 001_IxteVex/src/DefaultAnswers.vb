@@ -94,8 +94,10 @@ Public Property Observation() As String
     ''' fields. An empty list stores nothing and returns True.
     ''' </summary>
     Public Function SaveDefaultAnswers(lstOfDefaultAnswers As List(Of DefaultAnswers)) As Boolean
+        Dim currentAnswer As DefaultAnswers = Nothing
         Try
             For Each DefaultAnswer As DefaultAnswers In lstOfDefaultAnswers
+                currentAnswer = DefaultAnswer
                 Dim BL As New BLCheckListExecution
                 ' A Nothing asset id makes this comparison Nothing, which If treats as False. So
                 ' missing, zero and negative ids all take the branch that passes 0.
@@ -109,6 +111,11 @@ Public Property Observation() As String
             Next
             Return True
         Catch ex As Exception
+            If currentAnswer IsNot Nothing Then
+                Logger.ErrorLog("SaveDefaultAnswers failed for AnswerID " & currentAnswer.AnswerID & ", ScheduleId " & currentAnswer.ScheduleId & ", UserId " & currentAnswer.UserId, ex.ToString())
+            Else
+                Logger.ErrorLog(ex)
+            End If
             Return False
         End Try
     End Function
