@@ -44,6 +44,9 @@ Public Class DocNoManagerMaster
 
 #End Region
 
+    Private _projectCreatedDate As Date? = Nothing
+    Private _projectScheduledDate As Date? = Nothing
+
 
     ''' <summary>
     ''' Document creation based on configure and renewal logic here.
@@ -71,6 +74,8 @@ Public Class DocNoManagerMaster
 
             Dim parsedInspectionscheduledate As Date = Date.Parse(Inspectionscheduledate)
             Inspectionscheduledate = parsedInspectionscheduledate.Date
+            _projectCreatedDate = InspectionCreateddate
+            _projectScheduledDate = Inspectionscheduledate
 
             ' If the connection cannot be opened, dt stays empty, no master is read, and the call
             ' ends in the mapping error below.
@@ -86,7 +91,7 @@ Public Class DocNoManagerMaster
             If dt.Rows.Count > 0 Then
                 objDocMasters = (From a In dt Select New DocNoManagerMaster With {.dbId = a.Field(Of Long)("ID"), _
                                                                                                                                 .dbDocType = a.Field(Of String)("DocumentType"), _
-                                                                                                                                .dbClientId = a.Field(Of Int32)("ClientID_DormeVelClientBasic"), _
+                                                                                                                                .dbClientId = a.Field(Of Int32?)("ClientID_DormeVelClientBasic"), _
                                                                                                                                 .dbValidFrom = a.Field(Of Date)("ValidFrom"), _
                                                                                                                                 .dbValidTo = a.Field(Of Date)("ValidTo"), _
                                                                                                                                 .dbIsAutoRenewal = a.Field(Of Boolean)("IsAutoRenewal"), _
@@ -230,7 +235,7 @@ Public Class DocNoManagerMaster
                                 objDocMaseter.dbClientId = lst.dbClientId
                                 objDocMaseter.dbValidFrom = lst.dbValidTo.AddDays(1)
                                 Dim diff = lst.dbValidTo.Subtract(lst.dbValidFrom)
-                                objDocMaseter.dbValidTo = objDocumentMaster.dbValidFrom.AddDays(diff.TotalDays)
+                                objDocMaseter.dbValidTo = objDocMaseter.dbValidFrom.AddDays(diff.TotalDays)
                                 objDocMaseter.dbIsAutoRenewal = True
                                 objDocMaseter.dbIsActive = True
                                 objDocMaseter.dbCreateUserId = lst.dbCreateUserId
@@ -649,8 +654,10 @@ Public Class DocNoManagerMaster
                         documentNumber = validTo.Year.ToString
                     ElseIf objData.dbValue = "DocumentValidityStartYear" Then
                         documentNumber = validfrom.Year.ToString
-                    ElseIf objData.dbValue = "ProjectCreatedDate" OrElse objData.dbValue = "ProjectScheduledDate" Then
-                        documentNumber = DateTime.Now.Year.ToString
+                    ElseIf objData.dbValue = "ProjectCreatedDate" Then
+                        documentNumber = _projectCreatedDate.GetValueOrDefault(DateTime.Now).Year.ToString
+                    ElseIf objData.dbValue = "ProjectScheduledDate" Then
+                        documentNumber = _projectScheduledDate.GetValueOrDefault(DateTime.Now).Year.ToString
                     ElseIf employeeId <> 0 AndAlso objData.dbValue = "EmployeeCode" Then
                         code = (From a In objemp.GetEmployeeDetails(employeeId) Select a).FirstOrDefault.dbShortName
                         If code Is Nothing Then
@@ -764,7 +771,7 @@ Public Class DocNoManagerMaster
                     objDocNoManagerMaster = (From a In dt Select New DocNoManagerMaster With {
                                                                                                         .dbId = a.Field(Of Long)("ID"),
                                                                                                         .dbDocType = a.Field(Of String)("DocumentType"),
-                                                                .dbClientId = a.Field(Of Int32)("ClientID_DormeVelClientBasic"),
+                                                                .dbClientId = a.Field(Of Int32?)("ClientID_DormeVelClientBasic"),
                                                                 .dbValidFrom = a.Field(Of Date)("ValidFrom"),
                                                                 .dbValidTo = a.Field(Of Date)("ValidTo"),
                                                                 .dbIsAutoRenewal = a.Field(Of Boolean)("IsAutoRenewal"),
