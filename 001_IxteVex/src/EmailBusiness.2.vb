@@ -108,7 +108,7 @@ Partial Public Class EmailBusiness
                 End If
 
                 If strEmailSubject.Contains("$InspectionDate$") Then
-                    strEmailSubject = strEmailSubject.Replace("$InspectionDate$", If(lstCertificate.dbScheduleDate, String.Empty))
+                    strEmailSubject = strEmailSubject.Replace("$InspectionDate$", If(lstCertificate.dbInspectionDate, String.Empty))
                 End If
 
                 If strEmailSubject.Contains("$NotificationLink$") Then
@@ -130,7 +130,7 @@ Partial Public Class EmailBusiness
                 End If
 
                 If strEmailSubject.Contains("$SendDate$") Then
-                    strEmailSubject = strEmailSubject.Replace("$SendDate$", lstCertificate.dbLocalide)
+                    strEmailSubject = strEmailSubject.Replace("$SendDate$", GetCurrentDateTime(Date.MinValue, 0).ToShortDateString)
                 End If
 
                 If strEmailSubject.Contains("$ScheduleCode$") Then
@@ -190,7 +190,7 @@ Partial Public Class EmailBusiness
             End If
 
             ToAddress = lstCertificate.dbToEmailId
-            Dim emailId = MailSender.SendMailWithLog(lstCertificate.dbFromEmailId, ToAddress, ccAddress, "", If(mailTemplate IsNot Nothing, mailTemplate.MAIL_SUBJECT, "Pending Notification"), strEmailText, lstCertificate.dbScheduleID, strAttachmentFiles, "", 0, "", Nothing)
+            Dim emailId = MailSender.SendMailWithLog(lstCertificate.dbFromEmailId, ToAddress, ccAddress, "", If(mailTemplate IsNot Nothing, If(String.IsNullOrEmpty(strEmailSubject), mailTemplate.MAIL_SUBJECT, strEmailSubject), "Pending Notification"), strEmailText, lstCertificate.dbScheduleID, strAttachmentFiles, "", 0, "", Nothing)
 
             '7DEC2016
             Dim BLNotificationLog As New BLNotificationLog
@@ -202,6 +202,8 @@ Partial Public Class EmailBusiness
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business EmailBusiness Class in PendingNotificationSendMail() " & ex.Message, "")
             Return False
 
+        Finally
+            db.Dispose()
         End Try
     End Function
     ''' <summary>
@@ -359,6 +361,8 @@ Partial Public Class EmailBusiness
         Catch ex As Exception
             Logger.ErrorLog(ex)
             Return False
+        Finally
+            db.Dispose()
         End Try
     End Function
 
