@@ -115,8 +115,8 @@ Partial Public Class EmailBusiness
             newlst.Add(New KeyValuePair(Of String, String)("$ClientName$", If(clientName, String.Empty)))
             ' The replacement runs once per field against the unchanged template, with the pair
             ' list grown each time. Only the last result is kept, and it carries every pair. With
-            ' three fields it runs with 2, 3 and 4 pairs. If lstMailData is empty or the template
-            ' message is empty, strText stays empty and the mail goes out with an empty body.
+            ' three fields it runs with 2, 3 and 4 pairs. With no fields it runs once after the
+            ' loop. If the template message is empty, strText stays empty and the body is empty.
             For i = 0 To lstMailData.Count - 1
                 If Not [String].IsNullOrEmpty(mailMessage) Then
                     ' Placeholders take the form $FieldName$, so a field "ContractNo" fills
@@ -126,6 +126,7 @@ Partial Public Class EmailBusiness
                     strText = objEmailBusiness.ReplaceTextValue(newlst, mailMessage)
                 End If
             Next
+            If lstMailData.Count = 0 AndAlso Not [String].IsNullOrEmpty(mailMessage) Then strText = objEmailBusiness.ReplaceTextValue(newlst, mailMessage)
             Dim mailBody As String = strText.ToString()
             ' Returns the logged send result, or 0 when anything throws.
             Return sans.SendMailWithLog(mailFromAddress, pStrEmailId, "", "", mailSubject, mailBody, 0, Nothing, "", 0, "", Nothing)
@@ -172,14 +173,15 @@ Partial Public Class EmailBusiness
             Dim newlst As New List(Of KeyValuePair(Of String, String))
             newlst.Add(New KeyValuePair(Of String, String)("$ClientName$", If(clientName, String.Empty)))
             ' The replacement runs once per field against the unchanged template, and only the
-            ' last pass is kept. With no fields, or an empty template message, MailBody ends up
-            ' empty.
+            ' last pass is kept. With no fields it runs once after the loop. With an empty
+            ' template message, MailBody ends up empty.
             For i = 0 To lstMailData.Count - 1
                 If Not [String].IsNullOrEmpty(mailMessage) Then
                     newlst.Add(New KeyValuePair(Of String, String)("$" + lstMailData(i).FieldName + "$", If(lstMailData(i).FieldValue, String.Empty)))
                     strText = objEmailBusiness.ReplaceTextValue(newlst, mailMessage)
                 End If
             Next
+            If lstMailData.Count = 0 AndAlso Not [String].IsNullOrEmpty(mailMessage) Then strText = objEmailBusiness.ReplaceTextValue(newlst, mailMessage)
             Dim mailBody As String = strText.ToString()
             objEmail.MailFrom = mailFromAddress
             objEmail.MailTo = pStrEmailId
@@ -338,9 +340,9 @@ Partial Public Class EmailBusiness
 
             Dim mailMsg As String
             If mailTemplate IsNot Nothing Then
-                ' subject1 is replaced by the template subject here, so $Subject$ gets the
-                ' template's subject and the Subject argument never reaches the mail.
-                subject1 = mailTemplate.MAIL_SUBJECT.ToString()
+                ' subject1 takes the template subject only when the caller passes none, so
+                ' $Subject$ and the mail otherwise carry the Subject argument.
+                If [String].IsNullOrEmpty(subject1) Then subject1 = mailTemplate.MAIL_SUBJECT.ToString()
                 mailMessage = mailTemplate.MAIL_MESSAGE.ToString()
             Else
                 Throw ExceptionContainer.PIException(GetDBString("msg_ConfigureComplaintEmailTemplate", "Please contact support team to configure email template for complaint"), "SendComplaintMail")
