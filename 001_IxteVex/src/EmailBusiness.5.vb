@@ -398,8 +398,7 @@ Partial Public Class EmailBusiness
             Else
                 ' Unlike the other senders, a missing template raises an exception instead of
                 ' returning 1. The message comes from GetDBString, with the given default text. It
-                ' is rethrown only if it is a WebFaultException(Of ExceptionContainer). Any other
-                ' exception type turns into a return of 0 below.
+                ' is rethrown to the caller by the handlers below, whatever its exception type.
                 Throw ExceptionContainer.PIException(GetDBString("msg_ConfigureComplaintEmailTemplate", "Please contact support team to configure email template for complaint"), "SendComplaintMail")
             End If
             Dim MailBody As String
@@ -414,9 +413,8 @@ Partial Public Class EmailBusiness
         Catch ex As WebFaultException(Of ExceptionContainer)
             Throw ex
         Catch ex As Exception
-            ' Any failure other than a WebFaultException(Of ExceptionContainer) returns 0 instead
-            ' of reaching the caller.
-            Return 0
+            ' Any other failure is rethrown as well, so it reaches the caller.
+            Throw ex
         End Try
     End Function
 
