@@ -222,6 +222,7 @@ Partial Public Class EmailBusiness
                 Throw ExceptionContainer.PIException(GetDBString("msg_ConfigureComplaintEmailTemplate", "Please contact support team to configure email template for complaint"), "SendComplaintMail")
             End If
             EmailSubject = EmailSubject.Replace("$ChecklistName$", ChecklistName)
+            EmailSubject = EmailSubject.Replace("$WBS$", WBS)
             EmailSubject = EmailSubject.Replace("$ProjectCode$", ProjectCode)
             EmailSubject = EmailSubject.Replace("$ActivityName$", ActivityName)
             EmailSubject = EmailSubject.Replace("$StartDate$", StartDate)
@@ -232,6 +233,7 @@ Partial Public Class EmailBusiness
             lstParameters.Add(New KeyValuePair(Of String, String)("$ActivityName$", ActivityName))
             lstParameters.Add(New KeyValuePair(Of String, String)("$ChecklistName$", ChecklistName))
             lstParameters.Add(New KeyValuePair(Of String, String)("$StartDate$", StartDate))
+            lstParameters.Add(New KeyValuePair(Of String, String)("$WBS$", WBS))
             lstParameters.Add(New KeyValuePair(Of String, String)("$UrlLink$", Url))
             lstParameters.Add(New KeyValuePair(Of String, String)("$PDFUrl$", PDFUrl))
             lstParameters.Add(New KeyValuePair(Of String, String)("$JobSite$", EntityName))
