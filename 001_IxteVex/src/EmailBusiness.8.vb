@@ -92,8 +92,9 @@ Partial Public Class EmailBusiness
             ' WebFaultException is passed on so the WCF fault reaches the caller unchanged.
             Throw wex
         Catch ex As Exception
-            ' Any other failure is swallowed and reported as 0. The caller cannot tell a failed
+            ' Any other failure is logged and reported as 0. The caller cannot tell a failed
             ' lookup from a failed send.
+            Logger.ErrorLog(ex)
             sendSuccess = 0
         End Try
 
@@ -279,6 +280,7 @@ Partial Public Class EmailBusiness
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
         Catch ex As Exception
+            Logger.ErrorLog(ex)
             sendSuccess = 0
         End Try
 
@@ -336,6 +338,7 @@ Partial Public Class EmailBusiness
         Catch ex As Exception
             ' As with the other mail methods, non-fault failures are reported as 0 instead of
             ' being thrown.
+            Logger.ErrorLog(ex)
             result = 0
         End Try
         Return result
