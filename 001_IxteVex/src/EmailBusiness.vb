@@ -37,7 +37,7 @@ Partial Public Class EmailBusiness
     Public Function SendUserPassword(ByVal NewPassword As String, ByVal pStrUserName As String, ByVal sLoginId As String, ByVal pStrEmailId As String, Optional ByVal Client_Id As Integer = 0, Optional ByVal languageId As Integer = 0) As Boolean
         Try
 
-                Dim db As New BrareVio()
+            Using db As New BrareVio()
                 Dim objEmailBusiness As New EmailBusiness()
 
                 Dim emailTemplateBusiness As New BLEmailTemplate()
@@ -81,12 +81,14 @@ Partial Public Class EmailBusiness
                 values.Add(New KeyValuePair(Of String, String)("$LanguageId$", If(languageVersion, String.Empty)))
                 messageBody = ReplaceTextValue(values, messageBody).ToString
 
-            If (objMail.SendMailSANS(fromEMail, pStrEmailId, "", "", subject, messageBody)) Then
-                Return True
-            Else
-                Return False
-            End If
+                If (objMail.SendMailSANS(fromEMail, pStrEmailId, "", "", subject, messageBody)) Then
+                    Return True
+                Else
+                    Return False
+                End If
+            End Using
         Catch ex As Exception
+            Logger.ErrorLog(ex)
             Return False
         End Try
 
@@ -309,6 +311,7 @@ Partial Public Class EmailBusiness
             Return objMail.SendMailWithLog(fromEMail, pStrEmailId, "", "", subject, messageBody, 0, Nothing, "", 0, "", Nothing) 'Send the email
 
         Catch ex As Exception
+            Logger.ErrorLog(ex)
             Return 0
         End Try
     End Function
