@@ -68,6 +68,7 @@ Partial Public Class EmailDataSource
     Public Shared lstInspectionValidityDate As New ArrayList
     Public Shared lstInvoiceLetter As New ArrayList
     Public Shared lstDataBackup As New ArrayList
+    Private Shared ReadOnly lstLock As New Object
 
     <DataMember()>
     Public Property ScheduleId As Integer
@@ -105,6 +106,7 @@ Partial Public Class EmailDataSource
         ' instances. That includes each field entry created in BuildEmailDataSource and each
         ' row projected in ReportEmailTemplateList. Clear first, then Insert at 0..n, leaves
         ' each list holding its names in exactly the index order written.
+        SyncLock lstLock
         lstCertificate.Clear()
         lstCertificate.Insert(0, "CertificateName")
         lstCertificate.Insert(1, "CertificateNumber")
@@ -248,6 +250,7 @@ Partial Public Class EmailDataSource
         lstDataBackup.Clear()
         lstDataBackup.Insert(0, "BackupFileName")
         lstDataBackup.Insert(1, "Password")
+        End SyncLock
 
     End Sub
     Public Function GetMailDataSource(ByVal pAgendamentorsId As Integer, ByVal mailtemplaterecord As BralaVex.PI_EmailTemplate, ByVal pTechnicoId As Integer, ByRef resultID As Long, Optional ByVal pLoginUserid As Integer = 0, Optional ByVal strPdfUrl As String = "", Optional isSendMail As Boolean = True) As EmailDataSource
@@ -264,11 +267,12 @@ Partial Public Class EmailDataSource
         ' employee 0.
         Dim surveyer = If(pTechnicoId <> pLoginUserid, (From b In context.DormeVelEmployeeBasics Where b.EmployeeId = pLoginUserid).FirstOrDefault(), (From b In context.DormeVelEmployeeBasics Where b.EmployeeId = pTechnicoId).FirstOrDefault())
         ' If(..., False) makes a null EstablishmentID compare as no match rather than Nothing.
-        Dim entityid = (From a In context.PI_Establishments Where (If(a.ID = objAgendamentor.dbEstablishmentId, False))).[Select](Function(a) New With {.Name = a.PI_Entity.Name, .Address = a.PI_Entity.Address}).FirstOrDefault()
+        Dim entityid = If(objAgendamentor Is Nothing, Nothing, (From a In context.PI_Establishments Where (If(a.ID = objAgendamentor.dbEstablishmentId, False))).[Select](Function(a) New With {.Name = a.PI_Entity.Name, .Address = a.PI_Entity.Address}).FirstOrDefault())
 
         If entityid IsNot Nothing Then
             entityName = entityid.Name
         End If
+        context.Dispose()
 
         'INSPECTION DATA.
         Dim strFromEmailId As String = String.Empty
@@ -1174,9 +1178,10 @@ Partial Public Class EmailDataSource
         If objAgendamentor IsNot Nothing AndAlso agendamentor.Count > 0 Then
 
             strProjectOf = objAgendamentor.dbProjectName
-            ' This requires the schedule to have a date, because .Value on an empty Nullable
-            ' throws InvalidOperationException. GetMailDataSource checks HasValue first.
-            strDate = CStr(objAgendamentor.dbScheduleDate.Value)
+            ' strDate is set only when the schedule has a date, as in GetMailDataSource.
+            If objAgendamentor.dbScheduleDate.HasValue Then
+                strDate = CStr(objAgendamentor.dbScheduleDate.Value)
+            End If
 
             Dim clientid = objAgendamentor.dbProjectId
 
