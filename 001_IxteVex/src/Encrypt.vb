@@ -24,7 +24,7 @@ Public Class Encrypt
             lngText = Asc(Mid(strText, i, 1)) * generalkey
             lngTemp = lngTemp + lngText + Chr(255)
         Next i
-        lngTemp = Mid(lngTemp, 1, Len(lngTemp) - 1)
+        If Len(lngTemp) > 0 Then lngTemp = Mid(lngTemp, 1, Len(lngTemp) - 1)
         encryptWord = lngTemp
     End Function
     Private Shared Function asciiTransformation(ByVal encryptedString As String, Optional ByVal encryptKey As String = "") As String
