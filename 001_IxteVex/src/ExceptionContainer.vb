@@ -140,7 +140,7 @@ Public Class ExceptionContainer
 
         If Not IsNothing(ex.InnerException) Then
             If Not String.IsNullOrEmpty(ex.InnerException.Message) Then
-                errorMessage = BuildInnerExceptionMessages(ex.InnerException, errorMessage)
+                errorMessage = BuildInnerExceptionMessages(ex, errorMessage)
             End If
 
         End If
