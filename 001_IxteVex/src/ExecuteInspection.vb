@@ -11,7 +11,7 @@ Imports BralaVex
     ''' matched against ServiceTypeID_DormeVelMastServiceType.
     ''' </summary>
     Public Function GetQuestions(pChecklistId As Long) As List(Of ChecklistQuestions)
-        Dim db As New BrareVio()
+        Using db As New BrareVio()
         ' The inner self-join drops any question whose ParentId matches no row, so such questions
         ' never appear in the result.
         Dim questionList = From questions In db.PI_ChecklistConfigurations
@@ -21,6 +21,7 @@ Imports BralaVex
                         Select New ChecklistQuestions With {.ID = questions.ID, .Description = questions.Description, .ParentId = questions.ParentId, .ParentDesc = Levels.Description, .Type = questions.Type, .DefaultDesc = questions.DefaultDesc, .AlternateText = questions.Alert, .AlertimageUrl = questions.Alert_Image_Url}
 
         Return questionList.ToList()
+        End Using
     End Function
 
 
