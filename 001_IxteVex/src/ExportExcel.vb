@@ -42,7 +42,7 @@ Public Class ExportExcel
                     If Not obj Is Nothing Then
                         Dim Date1 As Date = obj
                         ExcelWorkSheet1.Cells(j + 1, i).Value = Date1.ToShortDateString
-                        ExcelWorkSheet1.Cells(j, i + 1, lst.Count + 3, i + 1).Style.Numberformat.Format = "dd/mm/yyyy"
+                        ExcelWorkSheet1.Cells(j + 1, i).Style.Numberformat.Format = "dd/mm/yyyy"
                     Else
                         ExcelWorkSheet1.Cells(j + 1, i).Value = ""
                     End If
@@ -462,9 +462,9 @@ Public Class ExportExcel
                             ExcelWorkSheet1.Cells(j + 1, i).Style.Numberformat.Format = "#,##0.00"
                         ElseIf TypeOf obj Is Integer Or TypeOf obj Is Long Then
                             ExcelWorkSheet1.Cells(j + 1, i).Value = obj
-                            ExcelWorkSheet1.Cells(j, i + 1, lst.Count + 3, i + 1).Style.Numberformat.Format = "#,##0"
+                            ExcelWorkSheet1.Cells(j + 1, i).Style.Numberformat.Format = "#,##0"
                         Else
-                            If pi.Name = "InspectionDate" Then
+                            If pi.Name = "InspectionDate" AndAlso obj IsNot Nothing Then
                                 ' The value's text must have at least 10 characters, otherwise
                                 ' Substring throws.
                                 ExcelWorkSheet1.Cells(j + 1, i).Value = obj.ToString.Substring(0, 10)
@@ -542,9 +542,9 @@ Public Class ExportExcel
                             Worksheet.Cells(RowsWritten + 1, i).Style.Numberformat.Format = "#,##0.00"
                         ElseIf TypeOf obj Is Integer Or TypeOf obj Is Long Then
                             Worksheet.Cells(RowsWritten + 1, i).Value = obj
-                            Worksheet.Cells(RowsWritten, i + 1, lst.Count + 3, i + 1).Style.Numberformat.Format = "#,##0"
+                            Worksheet.Cells(RowsWritten + 1, i).Style.Numberformat.Format = "#,##0"
                         Else
-                            If pi.Name = "InspectionDate" Then
+                            If pi.Name = "InspectionDate" AndAlso obj IsNot Nothing Then
                                 Worksheet.Cells(RowsWritten + 1, i).Value = obj.ToString.Substring(0, 10)
                             Else
                                 If obj Is Nothing Then
