@@ -122,10 +122,11 @@ Partial Public Class InspectionImportPRIVATE
                 row("PostalCode") = FixedLength(CStr(row("PostalCode")), 20)
                 errorLengthFields = errorLengthFields & ", " & GetDBString("msg_ImpObjectPostalCodeLengthExceeded", "Object PostalCode Length more than 20 characters")
             End If
+            ' County is stored as Conselho, VarChar(50).
             If Convert.ToString(row("County")).Trim.Length > 50 Then
                 lengthValid = False
-                row("County") = FixedLength(CStr(row("County")), 20)
-                errorLengthFields = errorLengthFields & ", " & GetDBString("msg_ImpObjectCountyLengthExceeded", "Object County Length more than 20 characters")
+                row("County") = FixedLength(CStr(row("County")), 50)
+                errorLengthFields = errorLengthFields & ", " & GetDBString("msg_ImpObjectCountyLengthExceeded", "Object County Length more than 50 characters")
             End If
             If Convert.ToString(row("Phone")).Trim.Length > 20 Then
                 lengthValid = False
@@ -135,7 +136,7 @@ Partial Public Class InspectionImportPRIVATE
             If Convert.ToString(row("Email")).Trim.Length > 50 Then
                 lengthValid = False
                 row("Email") = FixedLength(CStr(row("Email")), 50)
-                errorLengthFields = errorLengthFields & ", " & GetDBString("msg_ImpObjectObservationLengthExceeded", "Object Email Length more than 50 characters")
+                errorLengthFields = errorLengthFields & ", " & GetDBString("msg_ImpObjectEmailLengthExceeded", "Object Email Length more than 50 characters")
             End If
             If Convert.ToString(row("Observation")).Trim.Length > 200 Then
                 lengthValid = False
