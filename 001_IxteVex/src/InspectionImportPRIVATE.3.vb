@@ -113,7 +113,7 @@ Partial Public Class InspectionImportPRIVATE
                 End If
                 lsMessage = String.Empty
                 If Not objInspection.ImportValidatePostalCode(row.Item("InvoicePostalCode").ToString().ToLower().Trim(), row.Item("InvoiceLocation").ToString().ToLower().Trim(), lsMessage) Then
-                    validData = True
+                    validData = False
                 End If
             End If
 
