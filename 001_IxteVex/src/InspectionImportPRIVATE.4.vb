@@ -35,7 +35,7 @@ Partial Public Class InspectionImportPRIVATE
             If pImportType = String.Empty OrElse pImportType = BLInspectionImport.ImportTypes.ENT_OBJ_SCH.ToString() Then
                 If Convert.ToString(row("TradingCompany")).Trim = String.Empty Then
                     blnValid = False
-                    errorRequiredFields = GetDBString("msg_ImpTradingCompanyEmpty", "Trading Company Empty")
+                    errorRequiredFields = errorRequiredFields & ", " & GetDBString("msg_ImpTradingCompanyEmpty", "Trading Company Empty")
                 End If
             End If
             If Convert.ToString(row("FileDate")).Trim = String.Empty Then
