@@ -67,9 +67,9 @@ Partial Public Class InspectionImportPRIVATE
                 End Select
             Next
         Catch ex As Exception
-            ' Nothing becomes 0 for an Integer result.
+            ' A failed save is reported as -1; the success path returns 0.
             Logger.ErrorLog(ex)
-            Return Nothing
+            Return -1
         End Try
     End Function
 
