@@ -135,8 +135,8 @@ Partial Public Class InspectionImportPRIVATE
             llEntityId = 0
             ' Check If NIF is not Empty 
             If Convert.ToString(row("NIF")).Trim <> String.Empty Then
-                ' Compares against the untrimmed cell value, unlike the emptiness test above.
-                llEntityId = (From EN In dc.PI_Entities Where EN.NIF = Convert.ToString(row("NIF"))).Select(Function(a) a.ID).FirstOrDefault
+                ' Compares against the trimmed cell value, like the emptiness test above.
+                llEntityId = (From EN In dc.PI_Entities Where EN.NIF = Convert.ToString(row("NIF")).Trim).Select(Function(a) a.ID).FirstOrDefault
                 ' if condition because we need to take the defoult without NIF
                 If (Not loConfig Is Nothing) AndAlso (Not String.IsNullOrEmpty(loConfig.dbDefaultNIF)) AndAlso loConfig.dbDefaultNIF = Convert.ToString(row("NIF")).Trim Then
                     llEntityId = 0
@@ -216,7 +216,7 @@ Partial Public Class InspectionImportPRIVATE
                         pData.dbObjectID = 0
                         blEstablishmentNoExsisting = True
                     End If
-                ElseIf Not String.IsNullOrEmpty(CStr(row("CUIId"))) Then
+                ElseIf Not String.IsNullOrEmpty(Convert.ToString(row("CUIId"))) Then
                     ' The CUIId is looked up in the AssetNumber column.
                     Dim listOfEstablishment1 = From ES In dc.PI_Establishments Where ES.AssetNumber.ToLower = Convert.ToString(row("CUIId")).ToLower
                     Dim oEstablishment1 = (From ES In listOfEstablishment1 Select New With {.ID = ES.ID, .ID_PI_Entity = ES.ID_PI_Entity}).FirstOrDefault()
