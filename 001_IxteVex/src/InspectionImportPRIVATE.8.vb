@@ -66,7 +66,7 @@ Partial Public Class InspectionImportPRIVATE
             ' The NIF lookup runs only when a NIF is given; a blank NIF goes straight to the
             ' name and address match below.
             If Not Convert.ToString(row("InvoiceNIF")).Trim() = String.Empty Then
-                dbInvoceEntityId = (From EN In dc.PI_Entities Where EN.NIF = Convert.ToString(row("InvoiceNIF")) Select EN.ID).FirstOrDefault
+                dbInvoceEntityId = (From EN In dc.PI_Entities Where EN.NIF = Convert.ToString(row("InvoiceNIF")).Trim() Select EN.ID).FirstOrDefault
                 ' The configured default NIF never identifies an entity, so its match is
                 ' discarded. When NIFs are optional, it is also blanked in the row and in
                 ' pData.
