@@ -65,7 +65,14 @@ Partial Public Class InspectionImportPRIVATE
 
                 ' The date part and the HH:mm time are added separately. The second text in
                 ' each GetDBString call is the fallback when no localized string is found.
-                errorMessage = GetDBString("msg_ImportDuplicateFile", "Ficheiro já importado no dia") + " " + ObjFileDetailsInfo.CreatedDate.Date + ", " + ObjFileDetailsInfo.CreatedDate.ToString("HH:mm") + " " + GetDBString("msg_By", "por") + " " + ObjFileDetailsInfo.EmployeeName
+                If ObjFileDetailsInfo IsNot Nothing Then
+                    errorMessage = GetDBString("msg_ImportDuplicateFile", "Ficheiro já importado no dia") + " " + ObjFileDetailsInfo.CreatedDate.Date + ", " + ObjFileDetailsInfo.CreatedDate.ToString("HH:mm") + " " + GetDBString("msg_By", "por") + " " + ObjFileDetailsInfo.EmployeeName
+                Else
+                    Dim lastCreatedDate = (From IM In oContext.PI_INSP_IMPORTs
+                                           Where IM.FileCode.ToLower.Contains(filename.ToLower)
+                                           Order By IM.CreatedDate Descending Select IM.CreatedDate).FirstOrDefault
+                    errorMessage = GetDBString("msg_ImportDuplicateFile", "Ficheiro já importado no dia") + " " + lastCreatedDate.Date + ", " + lastCreatedDate.ToString("HH:mm")
+                End If
 
             End If
 
@@ -73,8 +80,8 @@ Partial Public Class InspectionImportPRIVATE
         Catch ex As Exception
             'log exception here
             WELMERIA.Utilities.Logger.ErrorLog(ex)
-            ' Any failure returns 0, the same value as "not imported before".
-            Return 0
+            ' Any failure is logged and passed on to the caller.
+            Throw
         End Try
 
     End Function
