@@ -109,9 +109,9 @@ Partial Public MustInherit Class InspectionPRIVATE
             End If
 
         Catch ex As Exception
-            ' Errors are logged here and not rethrown, so the caller still goes on to the next
-            ' step.
+            ' Errors are logged here and not rethrown; False tells the caller this step failed.
             WELMERIA.Utilities.Logger.ErrorLog(ex)
+            Return False
         End Try
 
 
@@ -162,6 +162,7 @@ Partial Public MustInherit Class InspectionPRIVATE
             End If
         Catch ex As Exception
             WELMERIA.Utilities.Logger.ErrorLog(ex)
+            Return False
         End Try
 
         Return True
@@ -225,6 +226,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
         Catch ex As Exception
             WELMERIA.Utilities.Logger.ErrorLog(ex)
+            Return False
         End Try
 
         Return True
@@ -262,6 +264,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                 End If
             End Using
+            Return True
         Catch ex As WebFaultException
             ' WebFaultException passes through without logging, so the HTTP fault reaches the
             ' client as raised. All other exceptions are logged and then rethrown.
