@@ -271,11 +271,12 @@ Partial Public MustInherit Class InspectionPRIVATE
             End Using
 
         Catch ex As WebFaultException(Of ExceptionContainer)
-            ' Web faults reach the HTTP caller. Any other error is only logged, and the method
-            ' returns normally with pdata partly updated.
+            ' Web faults reach the HTTP caller. Any other error is logged and then passed on
+            ' to the caller.
             Throw ex
         Catch ex As Exception
             SHLOK.Utilities.Logger.ErrorLog(ex)
+            Throw
         End Try
     End Sub
 
