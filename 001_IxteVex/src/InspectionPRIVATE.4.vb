@@ -103,7 +103,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                         Logger.TraceLog(errorMessage, "")
                         Return True
                     Else
-                        errorMessage = "MABIT-AddOrGetClient returns BossClientCode : " + proI.BossClientCode + " BossClientAddressCode : " + proI.BossClientAddressCode + " for NIF: " + nifCliente + " Name : " + nameClient
+                        errorMessage = "MABIT-AddOrGetClient returns BossClientCode : " + If(proI Is Nothing, String.Empty, proI.BossClientCode) + " BossClientAddressCode : " + If(proI Is Nothing, String.Empty, proI.BossClientAddressCode) + " for NIF: " + nifCliente + " Name : " + nameClient
                         Logger.TraceLog(errorMessage, "")
                         ' Return Nothing in a Boolean function gives False. The caller then
                         ' keeps its previous ERP values but still logs errorMessage.
@@ -149,7 +149,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                         Logger.TraceLog(errorMessage, "")
                         Return True
                     Else
-                        errorMessage = "LANMETO Erp InserirAtualizarFichaCliente and ConsultaFichaCliente returns ClientCode : " + Erp_Client.ClientCode + " for NIF: " + nifCliente + " Name : " + nameClient
+                        errorMessage = "LANMETO Erp InserirAtualizarFichaCliente and ConsultaFichaCliente returns ClientCode : " + If(Erp_Client Is Nothing, String.Empty, Erp_Client.ClientCode) + " for NIF: " + nifCliente + " Name : " + nameClient
                         Logger.TraceLog(errorMessage, "")
                         Return Nothing
                     End If
