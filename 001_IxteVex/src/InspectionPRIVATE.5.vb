@@ -69,7 +69,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                             If BLConfigurationParameters.dbDefaultNIF = sInvoiceNIF Then
                                 lRi = 0
                                 If (Not Is_NifRequired) Then
-                                    pdata.dbEntityNIF = String.Empty
+                                    pdata.dbInvoiceEntityNIF = String.Empty
                                 End If
                             End If
 
@@ -118,7 +118,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                 End If
 
                 If pdata.dbInvoiceID_PI_EntityType = Nothing AndAlso pdata.dbInvoiceID_PI_EntityType = Nothing Then
-                    pdata.dbID_PI_EntityType = (From a In objData.PI_EntityTypes Where a.EntityType = "C" Select a.ID).FirstOrDefault()
+                    pdata.dbInvoiceID_PI_EntityType = (From a In objData.PI_EntityTypes Where a.EntityType = "C" Select a.ID).FirstOrDefault()
 
                 End If
 
@@ -151,8 +151,8 @@ Partial Public MustInherit Class InspectionPRIVATE
                     objGetInvoiceEntity.dbCountryId_DormeVelMastCountry = pdata.dbInvoiceEntityCountryId_DormeVelMastCountry
                     objGetInvoiceEntity.dbCountry = pdata.dbInvoiceEntityCountry
                 Else
-                    If (pdata.dbID_PI_PostalCode = 0) Then
-                        pdata.dbID_PI_PostalCode = Nothing
+                    If (pdata.dbInvoiceID_PI_PostalCode = 0) Then
+                        pdata.dbInvoiceID_PI_PostalCode = Nothing
                     End If
                     objGetInvoiceEntity.dbTelephone = pdata.dbInvoiceTelephone
                     objGetInvoiceEntity.dbEmail = pdata.dbInvoiceEmail
