@@ -27,7 +27,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                     ' An early exit returns 0 and saves nothing.
                     Exit Function
                 End If
-                If (pData.dbProjectDistributorRequired = True AndAlso pData.dbProjectID_PI_Entity_Distributor Is Nothing) Then
+                If (pData.dbProjectDistributorRequired = True AndAlso pData.dbProjectID_PI_Entity_Distributor.GetValueOrDefault() = 0) Then
                     Logger.TraceLog("dbProjectDistributorRequired not found", String.Empty)
                     Exit Function
                 End If
