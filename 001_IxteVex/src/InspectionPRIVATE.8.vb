@@ -150,9 +150,9 @@ Partial Public MustInherit Class InspectionPRIVATE
 
             ' Nothing is saved when the parent id is 0 or less, or when the contact name is empty.
             If ParentID > 0 AndAlso pData.dbContactName <> String.Empty Then
-                Dim MyContext As New Data.BrareVio
                 'Find Contact ID
                 Dim ContactID As Int64? = 0
+                Using MyContext As New Data.BrareVio
                 'Pass Contact Data
                 If ContactType = "PO" Then
                     If (From CO In MyContext.PI_Contacts
@@ -188,6 +188,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                 If ContactID Is Nothing Then
                     ContactID = 0
                 End If
+                End Using
 
 
                 objContact.dbID = ContactID.Value
@@ -220,6 +221,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                     ' came back.
                     pData.SaveStatus(3) = 1
                 End If
+                Return True
             End If
 
 
@@ -252,7 +254,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
             ' A work order is created only when the client's integration allows CreateWorkOrder
             ' and the schedule id is positive.
-            If objBLICar.GetMivoMexIntegrationAccess(BLICarIntegration.CarIntegartionSettings.CreateWorkOrder, CInt(pClientID), "") AndAlso pScheduleId > 0 Then
+            If pClientID.HasValue AndAlso objBLICar.GetMivoMexIntegrationAccess(BLICarIntegration.CarIntegartionSettings.CreateWorkOrder, CInt(pClientID), "") AndAlso pScheduleId > 0 Then
 
                 Dim TasksId As Int64 = 0
                 ' The supplier number is read as an existing task id. A non-numeric value throws,
