@@ -54,7 +54,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                     Agendamentor.AgendamentorStatusId = objinspection.AgendamentorStatusId
                     Agendamentor.ServiceComletedInLITE = objinspection.ServiceComletedInLITE
-                    Agendamentor.Is_AdHoc = objBLAgendamentor.dbIs_AdHoc
+                    Agendamentor.Is_AdHoc = objinspection.Is_AdHoc
 
                     'Status close
                     Agendamentor.StatusID_PI_StatusInformation = 7
@@ -150,9 +150,10 @@ Partial Public MustInherit Class InspectionPRIVATE
 
         Catch wex As WebFaultException(Of ExceptionContainer)
             ' Web faults are rethrown so the caller's HTTP response keeps them. Any other
-            ' exception is swallowed and ends in 0.
+            ' exception is logged and ends in 0.
             Throw wex
         Catch ex As Exception
+            WELMERIA.Utilities.Logger.ErrorLog(ex)
 
             Return 0
         End Try
@@ -210,7 +211,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                 ' When both codes are missing, the two messages are joined into one fault, so
                 ' the user sees both sections at once.
                 If objectPostalCodeId = 0 AndAlso invoicePostalCodeId = 0 AndAlso hasInvoiceNumber = False Then
-                    Throw ExceptionContainer.PIException(GetDBString("msg_RequerentInvalidPostalCode", "Invalid Postal Code. Please select valid Postal Code (Ex. XXXX-XXX) in Requerente section.") & "\n" & GetDBString("msg_InvoiceInvalidPostalCode", "Invalid Postal Code. Please select valid Postal Code (Ex. XXXX-XXX) in Dados facturação section."), "Save Inspection")
+                    Throw ExceptionContainer.PIException(GetDBString("msg_RequerentInvalidPostalCode", "Invalid Postal Code. Please select valid Postal Code (Ex. XXXX-XXX) in Requerente section.") & Environment.NewLine & GetDBString("msg_InvoiceInvalidPostalCode", "Invalid Postal Code. Please select valid Postal Code (Ex. XXXX-XXX) in Dados facturação section."), "Save Inspection")
 
                 ElseIf objectPostalCodeId = 0 Then
                     Throw ExceptionContainer.PIException(GetDBString("msg_RequerentInvalidPostalCode", "Invalid Postal Code. Please select valid Postal Code (Ex. XXXX-XXX) in Requerente section."), "Save Inspection")
