@@ -43,6 +43,7 @@ Partial Public MustInherit Class InspectionPRIVATE
             ' entry goes first in the caller's list. With no project object but a caller list,
             ' that list is used unchanged.
             If pData.dbProjectObjectId > 0 Then
+                obeMultipleObjects.dbSource = pData.dbSource
                 obeMultipleObjects.InspDistWithQty = pData.dbProjectObjectINS_DIS_COUNT.GetValueOrDefault(0)
                 obeMultipleObjects.InspDistWithOutQty = pData.dbProjectObjectINS_NO_DISP_COUNT.GetValueOrDefault(0)
 
