@@ -78,7 +78,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                         pData.dbLatitude = ObjBLEstablishment.dbLatitude
                         pData.dbLongitude = ObjBLEstablishment.dbLongitude
                         pData.dbObjectPostalCode = ObjBLEstablishment.dbPostalCode
-                        pData.dbObjectCountry = ObjBLEstablishment.dbCounty
+                        pData.dbCounty = ObjBLEstablishment.dbCounty
                         pData.dbObjectLocation = ObjBLEstablishment.dbLocation
                         pData.dbObjectTelephone = ObjBLEstablishment.dbTelephone
                         pData.dbObjectEmail = ObjBLEstablishment.dbEMail
@@ -172,6 +172,12 @@ Partial Public MustInherit Class InspectionPRIVATE
                     End If
                 ElseIf pData.dbObjectID > 0 Then
                     ent = ent.GetEstablishment(pData.dbObjectID).SingleOrDefault
+                    ' An establishment that no longer exists cannot be updated, so it is saved
+                    ' as a new one.
+                    If ent Is Nothing Then
+                        ent = New BLEstablishment
+                        pData.dbObjectID = 0
+                    End If
                 End If
                 Dim captureSupplierAddress As String = String.Empty
                 Dim supplierName As String = String.Empty
@@ -230,6 +236,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                         End If
                         If Not String.IsNullOrEmpty(captureLog) Then
                             pData.CaptureLog = pData.CaptureLog & ",  " & "Object :" & captureLog
+                            captureLog = String.Empty
                         End If
 
 
@@ -237,6 +244,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                 Catch ex As Exception
                     If Not String.IsNullOrEmpty(captureLog) Then
                         pData.CaptureLog = pData.CaptureLog & ",  " & "Object :" & captureLog
+                        captureLog = String.Empty
                     End If
                     pData.IsExceptionError = True
                     Logger.ErrorLog(ex)
