@@ -109,8 +109,10 @@ Public Class BLNatureza
     End Function
 
     Public Function GetNaturezaByDescription(ByVal natureza As String) As BLNatureza
-        Return GetData(From a In (New BrareVio).DormeVelMastNaturezas _
-                      Where a.Description.ToLower = natureza.ToLower.Trim Select a).FirstOrDefault()
+        Using db As New BrareVio
+            Return GetData(From a In db.DormeVelMastNaturezas _
+                          Where a.Description.ToLower = natureza.ToLower.Trim Select a).FirstOrDefault()
+        End Using
     End Function
 
 
