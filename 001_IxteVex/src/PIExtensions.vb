@@ -28,15 +28,15 @@ Public Module PIExtensions
     ''' <returns>date time object</returns>
     <System.Runtime.CompilerServices.Extension> _
     Public Function StringToFormatedDate(ByRef theString As String) As Date?
-        ' Null or empty input gives Nothing. Unparsable text gives DateTime.MinValue, which
-        ' callers cannot tell apart from a real MinValue. Parsing follows the current culture.
+        ' Null or empty input gives Nothing. Unparsable text also gives Nothing, so no
+        ' made-up date is returned. Parsing follows the current culture.
         Try
             If String.IsNullOrEmpty(theString) Then
                 Return Nothing
             End If
             Return Convert.ToDateTime(theString)
         Catch ex As Exception
-            Return DateTime.MinValue
+            Return Nothing
         End Try
 
 
