@@ -151,9 +151,9 @@ Partial Public Class QuickInspection
         Try
             Dim newUserId = CreateNewUser(userName, emailId, messageKey)
             If newUserId > 0 Then
-                CheckCommonIdsForDeviceUser(deviceId, newUserId)
+                CheckCommonIdsForDeviceUser(deviceId, newUserId, True)
             End If
-            Return True
+            Return newUserId > 0
         Catch ex As Exception
             Return False
         End Try
@@ -165,7 +165,10 @@ Partial Public Class QuickInspection
             Dim userDetails = From userData In BLEmployeeBasics.GetQuery(0) Where userData.UserName = userName
             If userDetails.Count > 0 Then
                 employeeBasics = employeeBasics.GetData(userDetails).FirstOrDefault()
-                GeneratePassword(employeeBasics.dbEmployeeId)
+                If GeneratePassword(employeeBasics.dbEmployeeId) Is Nothing Then
+                    messageKey = "Error"
+                    Return False
+                End If
                 Return True
             Else
                 messageKey = "Invalied UserName"
@@ -240,12 +243,12 @@ Partial Public Class QuickInspection
     End Function
     Private Shared Function gerar_letra() As String
         Try
-            Dim numero As Integer
+            Dim numero As UInteger
             Dim randomBytes(3) As Byte
             Using randomGenerator As New System.Security.Cryptography.RNGCryptoServiceProvider()
                 randomGenerator.GetBytes(randomBytes)
             End Using
-            numero = CInt(BitConverter.ToUInt32(randomBytes, 0) Mod 9999UI) + 1234
+            numero = BitConverter.ToUInt32(randomBytes, 0)
             Return CStr(numero)
         Catch ex As Exception
             Throw ex
@@ -430,7 +433,11 @@ Partial Public Class QuickInspection
         End Using
     End Function
 
-    Public Function CheckCommonIdsForDeviceUser(ByVal pDeviceId As String, ByVal pUserId As Integer) As QuickInspection
+    ''' <summary>
+    ''' An error is logged and the ids found so far are returned; with rethrow (sign-up) it is
+    ''' thrown on as well.
+    ''' </summary>
+    Public Function CheckCommonIdsForDeviceUser(ByVal pDeviceId As String, ByVal pUserId As Integer, Optional ByVal rethrow As Boolean = False) As QuickInspection
         Dim commonIds As New QuickInspection
         Try
 
@@ -461,6 +468,7 @@ Partial Public Class QuickInspection
 
         Catch ex As Exception
             Logger.ErrorLog(ex)
+            If rethrow Then Throw
         End Try
 
         Return commonIds
