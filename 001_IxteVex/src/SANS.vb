@@ -54,7 +54,7 @@ Public Class SANS
     End Property
     ''' <summary>
     ''' Returns False both when AddNewMail reports failure and when anything throws. Callers
-    ''' cannot tell the two apart, and the exception is not logged.
+    ''' cannot tell the two apart from the return value; the exception is written to the trace log.
     ''' </summary>
     Public Function SendMailSANS(ByVal mailFrom As String, ByVal mailTo As String, ByVal mailCC As String, ByVal mailBCC As String, ByVal subject As String, ByVal mailBody As String) As Boolean
         Dim objMessage As New Message
@@ -76,6 +76,7 @@ Public Class SANS
                 Return False
             End If
         Catch ex As Exception
+            Logger.TraceLog("SendMailSANS() " & ex.Message, "")
             Return False
         End Try
     End Function
@@ -123,8 +124,8 @@ Public Class SANS
     End Function
     ''' <summary>
     ''' A productEntityID of 0 means "no product" and is stored as a null reference. Returns
-    ''' True even when SaveOrUpdateInspectionMails reports an error in _error; that text only
-    ''' reaches the trace log. Returns False only when an exception is thrown.
+    ''' False when SaveOrUpdateInspectionMails fails (it logs the error and returns id 0), or
+    ''' when an exception is thrown.
     ''' </summary>
     Public Function SaveInspectionMails(ByVal ID_Agendamendtor As Long, ByVal ID_Mail As Long?, ByVal NotificationType As String, ByVal productEntityID As Long, ByVal entityType As String) As Boolean
         Try
@@ -144,8 +145,11 @@ Public Class SANS
                     .dbProductEntityID = productEntityID
                 End If
 
-                .SaveOrUpdateInspectionMails(objSaveInspectionMails, _error)
+                Dim savedId As Long = .SaveOrUpdateInspectionMails(objSaveInspectionMails, _error)
                 Logger.TraceLog("SaveInspectionMails() " & _error, "")
+                If savedId <= 0 Then
+                    Return False
+                End If
             End With
             Return True
         Catch ex As Exception
