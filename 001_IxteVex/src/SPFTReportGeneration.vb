@@ -101,6 +101,7 @@ Public Class SPFTReportGeneration
             dataSourceData = New WELMERIA.MSWord.PlaceholdersParam
             bookMarkData = New WELMERIA.MSWord.PlaceholdersParam
             dataSourceData = dataSource.Find(Function(x) x.Name = conditionalBookMark.ConditionalBookMark)
+            If dataSourceData Is Nothing Then dataSourceData = New WELMERIA.MSWord.PlaceholdersParam
             bookMarkData = dataSource.Find(Function(x) x.Name = conditionalBookMark.BookMark)
             bookMarkaddedFromConditional = False
             result = String.Empty
