@@ -130,9 +130,10 @@ Public Class UserEquipments
     End Property
 
     ''' <summary>
-    ''' This property has no DataMember attribute, so DataContract serialization leaves it out and a
-    ''' WCF client never receives ValidThru.
+    ''' This property is marked DataMember, so DataContract serialization includes it and a
+    ''' WCF client receives ValidThru.
     ''' </summary>
+    <DataMember> _
     Public Property dbValidTo() As Nullable(Of Date)
         Get
             Return _dbValidTo
