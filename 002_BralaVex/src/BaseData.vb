@@ -51,6 +51,9 @@ Public MustInherit Class BaseData
     Public Sub BeginTrans()
         ' BeginTransaction needs the dbtrans connection to be open. The transaction is stored
         ' on dbtrans so its SubmitChanges calls run inside it.
+        If dbtrans.Connection.State = System.Data.ConnectionState.Closed Then
+            dbtrans.Connection.Open()
+        End If
         dbtrans.Transaction = dbtrans.Connection.BeginTransaction
     End Sub
     ''' <summary>
@@ -59,6 +62,7 @@ Public MustInherit Class BaseData
     Public Sub CommitTrans()
         ' Valid only after BeginTrans, because Transaction is Nothing until then.
         dbtrans.Transaction.Commit()
+        dbtrans.Connection.Close()
     End Sub
     ''' <summary>
     ''' Rollbacks the transaction
@@ -66,6 +70,7 @@ Public MustInherit Class BaseData
     Public Sub RolbackTrans()
         ' Valid only after BeginTrans, because Transaction is Nothing until then.
         dbtrans.Transaction.Rollback()
+        dbtrans.Connection.Close()
     End Sub
 
 
