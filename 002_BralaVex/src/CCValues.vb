@@ -5,7 +5,7 @@ Imports System.Linq.Expressions
 Imports CH.Entities
 Public Class CCValues
 
-    Private _Type As Boolean
+    Private _Type As Boolean?
 
     Public Property MaxValue As Long?
     Public Property ParentId As Long?
@@ -16,8 +16,8 @@ Public Class CCValues
             Return _Type
         End Get
         Set(ByVal value As Boolean?)
-            ' Assigning Nothing throws; reads never return Nothing and default to False.
-            _Type = value.Value
+            ' Nothing is kept as assigned; reads return Nothing until a value is set.
+            _Type = value
         End Set
     End Property
 End Class
