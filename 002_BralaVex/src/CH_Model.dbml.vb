@@ -180,11 +180,11 @@ Public Class DormeVelPhotoManagement
 	''' <summary>
 	''' The five foreign key columns in ThisKey pair by position with OtherKey, so
 	''' ServiceExecutionId matches the parent's ProjectExecutionID. ZonaId is paired with the
-	''' parent's ElementId and ElementId with the parent's ZonaId. DeleteOnNull means that setting
+	''' parent's ZonaId and ElementId with the parent's ElementId. DeleteOnNull means that setting
 	''' this reference to Nothing on a tracked photo deletes the photo row on SubmitChanges, instead
 	''' of leaving an orphan.
 	''' </summary>
-	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="DormeVelServiceExecution_DormeVelPhotoManagement", Storage:="_DormeVelServiceExecution", ThisKey:="ServiceExecutionId,AgendamentorId,ProjectServiceId,ZonaId,ElementId", OtherKey:="ProjectExecutionID,AgendamentorId,ProjectServiceId,ElementId,ZonaId", IsForeignKey:=true, DeleteOnNull:=true, DeleteRule:="CASCADE")>  _
+	<Global.System.Data.Linq.Mapping.AssociationAttribute(Name:="DormeVelServiceExecution_DormeVelPhotoManagement", Storage:="_DormeVelServiceExecution", ThisKey:="ServiceExecutionId,AgendamentorId,ProjectServiceId,ZonaId,ElementId", OtherKey:="ProjectExecutionID,AgendamentorId,ProjectServiceId,ZonaId,ElementId", IsForeignKey:=true, DeleteOnNull:=true, DeleteRule:="CASCADE")>  _
 	Public Property DormeVelServiceExecution() As DormeVelServiceExecution
 		Get
 			Return Me._DormeVelServiceExecution.Entity
@@ -215,10 +215,10 @@ Public Class DormeVelPhotoManagement
 					Me._AgendamentorId = value.AgendamentorId
 					Me._ProjectServiceId = value.ProjectServiceId
 					' Following the positional pairing in the association, ZonaId takes the
-					' parent's ElementId and the next line gives ElementId the parent's ZonaId.
+					' parent's ZonaId and the next line gives ElementId the parent's ElementId.
 					' These two lines and the ThisKey/OtherKey order must change together.
-					Me._ZonaId = value.ElementId
-					Me._ElementId = value.ZonaId
+					Me._ZonaId = value.ZonaId
+					Me._ElementId = value.ElementId
 				Else
 					' A detached photo gets 0 in all five key columns, since they are Int NOT NULL
 					' and cannot hold Nothing.
