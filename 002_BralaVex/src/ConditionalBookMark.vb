@@ -190,7 +190,7 @@ Public Class ConditionalBookMark
         End Set
     End Property
 
-    <Column(Storage:="_ConditionalBookMark", DbType:="NVarChar(100)")> _
+    <Column(Name:="ConditionalBookMark", Storage:="_ConditionalBookMark", DbType:="NVarChar(100)")> _
     Public Property ConditionalBookMark() As String
         Get
             Return Me._ConditionalBookMark
