@@ -107,9 +107,11 @@ Partial Public Class DLAgendamentor
                     End If
                 Next
             End If
+            blnsucess = True
         Catch ex As Exception
             Throw ex
         End Try
+        Return blnsucess
     End Function
     ''' <summary>
     ''' Delete Agandammentor Service based on Agendamentorid
