@@ -64,6 +64,7 @@ Partial Public Class DLAgendamentor
                 ' The row's own technician is recorded as the modifier, not the caller.
                 oAgendamentor.ModifiedUserId = oAgendamentor.TechnicoId
                 oDataContext.SubmitChanges()
+                Return True
             End If
         Catch ex As Exception
             Throw ex
