@@ -6,8 +6,8 @@ Partial Public Class DLAgendamentor
 
     Public Shared Function getAgendamentorTimingDateProjectIdForDiffTech(ByVal technicoId As Integer?, ByVal ScheduleDate As DateTime, ByVal p_Projectid As Integer, ByVal p_ProjectObjectId As Long, ByVal p_ChecklistId As Long, Optional ByVal p_AgendamentorID As Integer = 0) As IQueryable(Of DormeVelAgendamentorTiming)
         Dim db As BrareVio = New BrareVio
-        ' Only timings with both start and end times set count. The query is deferred and runs
-        ' when enumerated.
+        ' Only timings with both start and end times set count. Timings of all dates are returned:
+        ' the caller compares each slot's date itself. The query is deferred and runs when enumerated.
         Return From a In db.DormeVelAgendamentors
                Join b In db.DormeVelAgendamentorTimings
                On a.AgendamentorId Equals b.AgendamentorId
@@ -27,9 +27,9 @@ Partial Public Class DLAgendamentor
         Dim db As BrareVio = DataContext
         db.DormeVelAgendamentorTimings.InsertAllOnSubmit(pAgendamentorTiming)
         db.SubmitChanges()
-        ' Nothing converts to False, so this returns False even on success. A failed submit shows
+        ' Returns True once the rows are submitted. A failed submit shows
         ' up as an exception.
-        Return Nothing
+        Return True
     End Function
 
 #End Region
