@@ -118,6 +118,7 @@ Partial Public Class DLAgendamentor
             agendamentorContext.ModifiedDate = BaseData.GetCurrentDateTime(DateTime.MinValue, 0)
 
             brareVio.SubmitChanges()
+            isSaved = True
         Catch ex As Exception
             Throw ex
 
@@ -138,11 +139,11 @@ Partial Public Class DLAgendamentor
             agendamentorContext.TechnicoId = agendamentorData.TechnicoId
             agendamentorContext.Price = agendamentorData.Price
             agendamentorContext.VATPercent = agendamentorData.VATPercent
-            ' The salesman is overwritten only when one is supplied. The other fields below are
-            ' copied even when they are null.
+            ' The salesman and the modifying user are overwritten only when supplied. The other
+            ' fields below are copied even when they are null.
             If agendamentorData.ID_EmployeeBasic_Salesman.HasValue Then agendamentorContext.ID_EmployeeBasic_Salesman = agendamentorData.ID_EmployeeBasic_Salesman
             agendamentorContext.ID_Establishment_InvoiceAddress = agendamentorData.ID_Establishment_InvoiceAddress
-            agendamentorContext.ModifiedUserId = agendamentorContext.ModifiedUserId
+            If agendamentorData.ModifiedUserId.HasValue Then agendamentorContext.ModifiedUserId = agendamentorData.ModifiedUserId
             agendamentorContext.ModifiedDate = BaseData.GetCurrentDateTime(DateTime.MinValue, 0)
             agendamentorContext.InspectionType = agendamentorData.InspectionType
             agendamentorContext.ID_PI_RequestType = agendamentorData.ID_PI_RequestType
@@ -154,6 +155,7 @@ Partial Public Class DLAgendamentor
             agendamentorContext.ServiceNo = agendamentorData.ServiceNo
 
             brareVio.SubmitChanges()
+            isSaved = True
         Catch ex As Exception
             Throw ex
 
@@ -176,6 +178,7 @@ Partial Public Class DLAgendamentor
                 agendamentorContext.EndTime = Nothing
                 agendamentorContext.StatusID_PI_StatusInformation = Nothing
                 brareVio.SubmitChanges()
+                isDeAllotaed = True
             End If
             
         Catch ex As Exception
@@ -228,6 +231,7 @@ Partial Public Class DLAgendamentor
                 agendamentorContext.AgendamentorStatusId = 1
                 brareVio.SubmitChanges()
             End If
+            isSaved = True
 
         Catch ex As Exception
             Throw ex
