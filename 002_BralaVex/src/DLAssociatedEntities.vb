@@ -28,6 +28,7 @@ Public Class DLAssociatedEntities : Inherits BaseData
 
                 dc.PI_ObjectAssociatedEntities.InsertOnSubmit(pAssociatedEntity)
                 dc.SubmitChanges()
+                Return pAssociatedEntity.ID
 
             End Using
         Catch ex As Exception
@@ -100,7 +101,7 @@ Public Class DLAssociatedEntities : Inherits BaseData
     End Function
 
     Public Shared Function UpdateObjectAssociatedEntities(ByVal pObjectAssociated As PI_ObjectAssociatedEntity) As Long
-        Dim db1 As New BrareVio
+        Using db1 As New BrareVio
 
         Using db As New BrareVio
 
@@ -130,6 +131,7 @@ Public Class DLAssociatedEntities : Inherits BaseData
             db1.PI_ObjectAssociatedEntities.Attach(pObjectAssociated, objPIOA)
             db1.SubmitChanges()
         End If
+        End Using
         Return pObjectAssociated.ID
 
     End Function
@@ -190,6 +192,8 @@ Public Class DLAssociatedEntities : Inherits BaseData
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            db.Dispose()
         End Try
     End Function
 
