@@ -29,6 +29,7 @@ Public Class DLBookmarkConfigurationMapping : Inherits BaseData
         ' Clears only the name; the row itself stays.
         DBBookmark.BookmarkName = Nothing
         context.SubmitChanges()
+        result = True
         Return result
     End Function
 #End Region
