@@ -77,8 +77,8 @@ Partial Public Class DLCheckListConfig
                .Where(Function(a) a.ServiceTypeID_DormeVelMastServiceType = pChecklistID _
                                   AndAlso a.Type = "Q" _
                                   AndAlso a.IsActive = True) _
-               .Skip(pStartIndex).Take(pageSize) _
-               .OrderBy(Function(b) b.SortOrder)
+               .OrderBy(Function(b) b.SortOrder) _
+               .Skip(pStartIndex).Take(pageSize)
     End Function
     Public Shared Function GetCheckListConfigQuestion_Count(ByVal pChecklistID As Long) As Integer
         ' Uses the same filter as GetCheckListConfigQuestion_Paging so the total matches the rows
@@ -94,8 +94,8 @@ Partial Public Class DLCheckListConfig
         Return GetData() _
                .Where(Function(a) a.ServiceTypeID_DormeVelMastServiceType = checklistId _
                                   AndAlso a.IsActive = True) _
-               .Skip(startIndex).Take(pageSize) _
-               .OrderBy(Function(b) b.SortOrder)
+               .OrderBy(Function(b) b.SortOrder) _
+               .Skip(startIndex).Take(pageSize)
     End Function
 
     Function GetChecklistConfigurations(ByVal checklistId As Long) As IQueryable(Of PI_ChecklistConfiguration)
