@@ -174,6 +174,9 @@ Partial Public Class DLCheckListConfig
                 objscf.AvariaImobilizante = ServiceConfigTemp.AvariaImobilizante
                 objScf.IncludeObservation = ServiceConfigTemp.IncludeObservation
                 objscf.RelatorioTemplateId_DormeVelRelatorioTemplate = ServiceConfigTemp.RelatorioTemplateId_DormeVelRelatorioTemplate
+                objScf.TemplateUniqueCode = ServiceConfigTemp.TemplateUniqueCode
+                objScf.ModifierUserId = ServiceConfigTemp.ModifierUserId
+                objScf.ParentIDs = ServiceConfigTemp.ParentIDs
                 UpdateConfiqurationList(objScf)
             End If
         Next
