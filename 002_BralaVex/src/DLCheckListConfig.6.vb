@@ -55,7 +55,9 @@ Partial Public Class DLCheckListConfig
             ' If the failure happens before a transaction starts, the method returns False. Once a
             ' transaction exists, the error is rethrown.
             If hasTrans IsNot Nothing AndAlso "" IsNot hasTrans Then
-                hasTrans.Rollback()
+                If hasTrans.Connection IsNot Nothing Then
+                    hasTrans.Rollback()
+                End If
                 Throw ex
             End If
             Return False
@@ -167,6 +169,7 @@ Partial Public Class DLCheckListConfig
         ' If no item has this ID, FirstOrDefault yields Nothing and this assignment throws.
         objDc.PI_ChecklistConfigurations.FirstOrDefault(Function(a) a.ID = intCheckListId).BookMarkName = Nothing
         objDc.SubmitChanges()
+        blnSucceed = True
         Return blnSucceed
     End Function
     Public Shared Function CheckFormulaConfigured(ByVal ID_PI_FormulaHeader As Long) As Boolean
