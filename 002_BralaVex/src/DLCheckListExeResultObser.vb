@@ -78,11 +78,12 @@ Public Class DLCheckListExeResultObser
         Dim dc As BrareVio = BaseData.DataContext
         Dim Observation As New PI_CheckListExecutionResultViewObser
         ' Matches the requested ID, any row with a blank description and a non-null observation,
-        ' or any row with both null. Only the first match is deleted.
+        ' or any row with both null. Only the first match is deleted, the requested ID taking precedence.
         Observation = (From a In dc.PI_CheckListExecutionResultViewObsers _
             Where a.ID = p_ObserId Or
                     ((a.Description.Trim.Length = 0) And Not a.Observation Is Nothing) Or
-                    ((a.Description Is Nothing) And (a.Observation Is Nothing))).FirstOrDefault
+                    ((a.Description Is Nothing) And (a.Observation Is Nothing)) _
+            Order By If(a.ID = p_ObserId, 0, 1)).FirstOrDefault
         If Not Observation Is Nothing Then
             dc.PI_CheckListExecutionResultViewObsers.DeleteOnSubmit(Observation)
             dc.SubmitChanges()
