@@ -117,6 +117,7 @@ Public Class DLCheckListExecutionDetails
         ' here.
         Ctx.PI_ChecklistExecutionDetails.Attach(p_ChecklistProperty, objOldChecklistProperty)
         Ctx.SubmitChanges()
+        Return True
 
     End Function
 
@@ -479,13 +480,19 @@ Public Class DLCheckListExecutionDetails
         Dim sqlcmd As SqlClient.SqlCommand
         ' If the connection does not open, nothing is updated.
         If objCon.OpenConnection Then
-            sqlcmd = New SqlClient.SqlCommand(strQry, objCon.m_dbConnection)
-            sqlcmd.CommandType = CommandType.Text
-            ' A Nothing text is stored as an empty string, not NULL. Without a size, the parameter
-            ' takes its length from the value.
-            sqlcmd.Parameters.Add("@FreeTexts", SqlDbType.NVarChar).Value = If(Freetext, "")
-            sqlcmd.Parameters.AddWithValue("@ID", ID)
-            sqlcmd.ExecuteNonQuery()
+            Try
+                sqlcmd = New SqlClient.SqlCommand(strQry, objCon.m_dbConnection)
+                sqlcmd.CommandType = CommandType.Text
+                ' A Nothing text is stored as an empty string, not NULL. Without a size, the parameter
+                ' takes its length from the value.
+                sqlcmd.Parameters.Add("@FreeTexts", SqlDbType.NVarChar).Value = If(Freetext, "")
+                sqlcmd.Parameters.AddWithValue("@ID", ID)
+                sqlcmd.ExecuteNonQuery()
+                Return True
+            Finally
+                If sqlcmd IsNot Nothing Then sqlcmd.Dispose()
+                objCon.m_dbConnection.Close()
+            End Try
         End If
 
     End Function
