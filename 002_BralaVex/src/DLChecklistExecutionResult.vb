@@ -77,10 +77,9 @@ Public Class DLChecklistExecutionResult
             Else
 
                 Dim original As PI_ChecklistExecutionResult
-                ' The stored row is looked up by checklist execution, not by result Id, and the
-                ' first match is used. Its bookmark names are copied over the caller's values so
-                ' an update never changes them.
-                original = GetChecklistExecutionResult(entityResult.ID_PI_ChecklistExecution).FirstOrDefault
+                ' The stored row is looked up by result Id. Its bookmark names are copied over the
+                ' caller's values so an update never changes them.
+                original = GetChecklistExecutionResultBasedOnID(entityResult.Id).FirstOrDefault
                 entityResult.BookMarkName = original.BookMarkName
                 entityResult.CmpHisBookMarkName = original.CmpHisBookMarkName
                 ' Attaching with the original lets LINQ to SQL compare the two and write only the
