@@ -39,8 +39,9 @@ Public Class DLChecklistManagement
                 update.IsDeleted = True
             End If
             _DataContext.SubmitChanges()
-            ' When no row has this ID, update is Nothing here and this line throws, after
+            ' When no row has this ID, update is Nothing here and 0 is returned, after
             ' SubmitChanges has already run with nothing to save.
+            If update Is Nothing Then Return 0
             Return update.ID
         Catch ex As Exception
             Throw ex
@@ -59,7 +60,7 @@ Public Class DLChecklistManagement
 
         If (From a In _DataContext.PI_ChecklistManagements Where a.PIServiceTypeId_PI_tblMasterServiceType = ServiceTypeId And a.ID_PI_RequestType = RequestTypeId _
             And a.NaturezaId_DormeVelMastNatureza = Naturezaid And a.NewInspection = NewInspeccao _
-                And a.ReInspection = Reinspeccao And a.ServiceTypeId_DormeVelMastServiceType = checklistid And a.ID_Verticals IsNot Nothing Select a).Count = 0 Then
+                And a.ReInspection = Reinspeccao And a.ServiceTypeId_DormeVelMastServiceType = checklistid And a.ID_Verticals IsNot Nothing And a.ID <> ChecklistManagementid Select a).Count = 0 Then
             Return True
         Else
             Return False
@@ -70,8 +71,8 @@ Public Class DLChecklistManagement
         Dim _DataContext As New BrareVio
         ' When editing, the row itself is excluded so it does not count as its own duplicate.
         If ChecklistManagementid > 0 Then
-            Count = (From a In _DataContext.PI_ChecklistManagements Where a.IsDeleted = False AndAlso a.PIServiceTypeId_PI_tblMasterServiceType = ServiceTypeId And a.BrandID_PI_EconomicActivities = BrandID _
-                     And a.NaturezaId_DormeVelMastNatureza = Naturezaid And a.ServiceTypeId_DormeVelMastServiceType = checklistid And a.Employeeid_DormeVelEmployeeBasics = Techncian _
+            Count = (From a In _DataContext.PI_ChecklistManagements Where a.IsDeleted = False AndAlso a.PIServiceTypeId_PI_tblMasterServiceType = ServiceTypeId And Object.Equals(a.BrandID_PI_EconomicActivities, BrandID) _
+                     And Object.Equals(a.NaturezaId_DormeVelMastNatureza, Naturezaid) And a.ServiceTypeId_DormeVelMastServiceType = checklistid And Object.Equals(a.Employeeid_DormeVelEmployeeBasics, Techncian) _
                      And a.ID_Verticals.HasValue And a.ID <> ChecklistManagementid Select a).Count()
         Else
             ' On create, each branch matches the filters that were supplied and requires the
