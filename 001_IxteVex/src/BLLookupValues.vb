@@ -138,6 +138,9 @@ Public Class BLLookupValues
         ' instance that is never read.
         If pLookupValues.dbID > 0 Then
             objold = GetLookupValuesbyId(pLookupValues.dbID)
+            If objold Is Nothing Then
+                Throw ExceptionContainer.PIException("Record no longer exists. Please refresh and try again", "SaveLookupValues")
+            End If
         End If
         ObjLookupValues.ID = pLookupValues.dbID
         ObjLookupValues.Description = pLookupValues.dbDescription
@@ -145,7 +148,7 @@ Public Class BLLookupValues
 
         If pLookupValues.dbID > 0 Then
             ' Creation stamps come from the stored row, not the caller, so an update cannot change
-            ' them. If no row has this ID, objold is Nothing and this line throws.
+            ' them. If no row has this ID, the save is rejected above.
             ObjLookupValues.CreatedUserId = objold.dbCreatedUserId
             ObjLookupValues.CreatedDate = objold.dbCreatedDate
             ObjLookupValues.ModifiedDate = GetCurrentDateTime(DateTime.MinValue, 0)
