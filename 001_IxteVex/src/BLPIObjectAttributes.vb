@@ -134,8 +134,7 @@ Public Class BLPIObjectAttributes
     ''' <param name="messageKey">Message parameter</param>
     ''' <returns>save message </returns>
     Public Function SaveOrUpdateObjectAttributes(ByVal userID As Int32, ByVal objAttributes As BLPIObjectAttributes, ByRef messageKey As String) As Long
-        ' Any exception here is swallowed and the function returns 0. messageKey may already
-        ' hold "Added" or "Updated" by then.
+        ' Any exception here is passed on to the caller.
         Try
             Dim objDLObjAttributes As New DLObjectAttributes
             Dim objObjectAttributes As New PI_ObjectAttribute
@@ -144,7 +143,7 @@ Public Class BLPIObjectAttributes
             If Not IsNothing(objAttributes) Then
 
                 ' dbID_PI_Establishment.Value throws when the establishment id is Nothing. The
-                ' catch below then turns that into a return of 0.
+                ' catch below then passes that on to the caller.
                 If IsNothing(objDLObjAttributes.GetObjectAttributesByObjectID(objAttributes.dbID_PI_Establishment.Value).FirstOrDefault()) Then
 
                     messageKey = "Added"
@@ -171,11 +170,11 @@ Public Class BLPIObjectAttributes
 
             Else
                 messageKey = "Invalid Object ID"
-                ' False converts to 0 in the Long result, the same value an exception
-                ' produces.
+                ' False converts to 0 in the Long result.
                 Return False
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Function
 
@@ -190,9 +189,8 @@ Public Class BLPIObjectAttributes
         Dim objDLObjectAttributes As New DLObjectAttributes
         Dim odb As IQueryable(Of PI_ObjectAttribute) = objDLObjectAttributes.GetObjectAttributesByObjectID(ObjectID)
         If Not IsNothing(odb.FirstOrDefault) Then
-            ' Both dates are reported as the current time, not the stored creation and
-            ' modification dates.
-            objBlPIObjectAttribute = (From a In odb Select New BLPIObjectAttributes() With {.dbID = a.ID, .dbID_PI_Establishment = a.ID_PI_Establishment, .dbID_PI_ObjectBrand = a.ID_PI_ObjectBrand, .dbID_PI_ObjectModel = a.ID_PI_ObjectModel, .dbCreatorUserID = a.CreatedUserId, .dbCreationDate = Now, .dbModifiedUserId = a.ModifiedUserId, .dbModifiedDate = Now}).FirstOrDefault
+            ' Both dates are reported as the stored creation and modification dates.
+            objBlPIObjectAttribute = (From a In odb Select New BLPIObjectAttributes() With {.dbID = a.ID, .dbID_PI_Establishment = a.ID_PI_Establishment, .dbID_PI_ObjectBrand = a.ID_PI_ObjectBrand, .dbID_PI_ObjectModel = a.ID_PI_ObjectModel, .dbCreatorUserID = a.CreatedUserId, .dbCreationDate = a.CreatedDate, .dbModifiedUserId = a.ModifiedUserId, .dbModifiedDate = a.ModifiedDate}).FirstOrDefault
         Else
             ' When no row exists, callers get an empty object rather than Nothing, with only
             ' the two dates filled in.
