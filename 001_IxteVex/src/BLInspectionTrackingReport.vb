@@ -137,11 +137,11 @@ Public Class BLInspectionTrackingReport
         ' An EmployeeId of 0 means every inspector, with only the latest log of each. Any other
         ' value gives all of that inspector's logs, newest first.
         If EmployeeId = 0 Then
-            ' Single expects exactly one log per inspector at the latest LogTime, so two logs tied
-            ' at that time make it fail.
+            ' First takes one log per inspector at the latest LogTime, so two logs tied at that
+            ' time give just one of them.
             Dim query = From i In InspectionTrackingList
                         Group i By i.Dl.EmployeeId_DormeVelEmployeebasics Into g = Group
-                        Select g.Single(Function(i) i.Dl.LogTime = g.Max(Function(o) o.Dl.LogTime))
+                        Select g.First(Function(i) i.Dl.LogTime = g.Max(Function(o) o.Dl.LogTime))
 
             InspectionTrackingList = From Val In query.AsQueryable
         Else
@@ -182,7 +182,7 @@ Public Class BLInspectionTrackingReport
 
             Dim query = From i In InspectionTrackingList
                         Group i By i.Dl.EmployeeId_DormeVelEmployeebasics Into g = Group
-                        Select g.Single(Function(i) i.Dl.LogTime = g.Max(Function(o) o.Dl.LogTime))
+                        Select g.First(Function(i) i.Dl.LogTime = g.Max(Function(o) o.Dl.LogTime))
 
             InspectionTrackingList = From Val In query.AsQueryable
 
