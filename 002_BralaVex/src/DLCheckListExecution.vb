@@ -121,9 +121,10 @@ Public Class DLCheckListExecution
         Dim objDC As New BrareVio()
         Dim objEntityProduct = (From a In objDC.PI_ChecklistExecutions
                              Where a.ID = p_ChecklistExecutionId).FirstOrDefault()
+        If objEntityProduct Is Nothing Then Return False
         objDC.PI_ChecklistExecutions.DeleteOnSubmit(objEntityProduct)
         objDC.SubmitChanges()
-        ' True is returned whenever no exception occurred.
+        ' True is returned whenever the row was found and no exception occurred.
         DeleteCheckListExecution = True
     End Function
 
@@ -162,7 +163,7 @@ Public Class DLCheckListExecution
         If Not objPI_ChecklistExecution Is Nothing Then
             ' Under this condition the end date is overwritten with the current time. Otherwise
             ' the existing end date is kept.
-            If (Not objPI_ChecklistExecution.EndDate.HasValue OrElse String.IsNullOrEmpty(CStr(objPI_ChecklistExecution.Result.GetValueOrDefault(CChar(String.Empty))))) Then
+            If (Not objPI_ChecklistExecution.EndDate.HasValue OrElse Not objPI_ChecklistExecution.Result.HasValue) Then
                 objPI_ChecklistExecution.EndDate = GetCurrentDateTime()
             End If
             objPI_ChecklistExecution.ModifiedDate = GetCurrentDateTime()
