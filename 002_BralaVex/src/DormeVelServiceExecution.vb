@@ -580,7 +580,7 @@ Public Class DormeVelServiceExecution
 	'''<summary>
 	'''There are no comments for DormeVelPhotoManagement in the schema.
 	'''</summary>
-	<Association(Name:="DormeVelServiceExecution_DormeVelPhotoManagement", Storage:="_DormeVelPhotoManagements", ThisKey:="ProjectExecutionID,AgendamentorId,ProjectServiceId,ElementId,ZonaId", OtherKey:="ServiceExecutionId,AgendamentorId,ProjectServiceId,ZonaId,ElementId")>  _
+	<Association(Name:="DormeVelServiceExecution_DormeVelPhotoManagement", Storage:="_DormeVelPhotoManagements", ThisKey:="ProjectExecutionID,AgendamentorId,ProjectServiceId,ZonaId,ElementId", OtherKey:="ServiceExecutionId,AgendamentorId,ProjectServiceId,ZonaId,ElementId")>  _
 	Public Property DormeVelPhotoManagements() As EntitySet(Of DormeVelPhotoManagement)
 		Get
 			Return Me._DormeVelPhotoManagements
