@@ -114,7 +114,7 @@ Partial Public Class BLLetterMailing
         End Get
         Set(ByVal value As String)
             _mailSentStatus = value
-            Select Case value
+            Select Case If(IsNumeric(value), value, String.Empty)
                 Case String.Empty
                 Case NotificationStatus.Waiting
                     _mailSentStatus = IxteVex.BLLetterMailing.GetDBString("Notificationstatuswait", "Waiting")
