@@ -432,7 +432,7 @@ Public Class BLCheckListExecutionResultView
 
             Dim objSecondLevelDetails As New BLCheckListExecutionResultView
             If GetLstNumbers.Count > 0 AndAlso item.dbIsParent AndAlso Not GetLstNumbers(0).dbPrintOrderId.ToString.Trim.Length <= 2 AndAlso GetLstNumbers(0).dbPrintOrderId Like "*.*" Then
-                objSecondLevelDetails.dbPrintOrderId = GetLstNumbers(0).dbPrintOrderId.Substring(0, GetLstNumbers(0).dbPrintOrderId.Length - 2) & "." & GetLstNumbers(0).dbNextSubLevelId + 1
+                objSecondLevelDetails.dbPrintOrderId = GetLstNumbers(0).dbPrintOrderId.Substring(0, GetLstNumbers(0).dbPrintOrderId.LastIndexOf(".")) & "." & GetLstNumbers(0).dbNextSubLevelId + 1
                 objSecondLevelDetails.dbNextSubLevelId = GetLstNumbers(0).dbNextSubLevelId + 1
             Else
                 objSecondLevelDetails.dbPrintOrderId = GetLstNumbers(0).dbPrintOrderId & "." & 1
