@@ -178,7 +178,7 @@ Partial Public Class ReportGeneration
                     If loginUserId.HasValue Then objBLChecklistExecutionLoging.dbCreatedUserId = loginUserId.Value
                     submitLogData.Add(objBLChecklistExecutionLoging)
                 Else
-                    sbFailedCertificate.Append("\n")
+                    sbFailedCertificate.Append(vbCrLf)
                     ' Failures are listed by schedule number, each followed by the message
                     ' SPFTCertificate returned.
                     sbFailedCertificate.Append(certificate.dbScheduleNumber)
@@ -200,10 +200,10 @@ Partial Public Class ReportGeneration
                 ' Each GetDBString call passes a Portuguese fallback text. The counts line appears
                 ' only when its count is above zero. For example, 3 successes and 1 failure
                 ' produce both lines and then the failed list.
-                strBuilder.Append(GetDBString("msg_CertificateGeneratedCount", "Contagem de certificados gerados:") + " " + intSucess.ToString() + "\n")
+                strBuilder.Append(GetDBString("msg_CertificateGeneratedCount", "Contagem de certificados gerados:") + " " + intSucess.ToString() + vbCrLf)
             End If
             If FailedCount > 0 Then
-                strBuilder.Append(GetDBString("msg_CertificateFailedCount", "Contagem de certificados falhados:") + " " + FailedCount.ToString() + " \n")
+                strBuilder.Append(GetDBString("msg_CertificateFailedCount", "Contagem de certificados falhados:") + " " + FailedCount.ToString() + " " + vbCrLf)
             End If
             If sbFailedCertificate.Length > 0 Then
                 strBuilder.Append(GetDBString("msg_CertificateGenerationFailed", "Os números de marcação seguintes falharam") + " " + Convert.ToString(sbFailedCertificate) + "")
