@@ -299,7 +299,7 @@ Partial Public Class BLAgendamentor
     ''' Checks whether an email addresses is in valid format or not.
     ''' </summary>
     Private Shared Function IsEmailAddressValid(email As String) As Boolean
-        Dim rgx As Regex = New System.Text.RegularExpressions.Regex("^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,4})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z")
+        Dim rgx As Regex = New System.Text.RegularExpressions.Regex("^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z")
         Dim matchedValue As Match = rgx.Match(email)
         Return matchedValue.Success
     End Function

@@ -87,12 +87,12 @@ Partial Public Class EmailBusiness
     ''' <summary>
     ''' Accepts a local part of word characters and the listed symbols, in dot-separated runs,
     ''' so a leading, trailing or doubled dot fails. The domain is either dotted labels ending
-    ''' in a 2 to 4 letter top label, or four dot-separated groups of 1 to 3 digits. \z anchors
+    ''' in a top label of 2 or more letters, or four dot-separated groups of 1 to 3 digits. \z anchors
     ''' at the very end of the string, so a trailing newline also fails.
     ''' </summary>
     Private Function IsEmailAddressValid(ByVal email As String) As Boolean
         Dim validEmail As Boolean
-        Dim rx As New Regex("^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,4})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z")
+        Dim rx As New Regex("^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z")
         ' Regex.Match throws ArgumentNullException when email is Nothing, and nothing here
         ' catches it.
         validEmail = rx.Match(email).Success
