@@ -53,8 +53,8 @@ Partial Public Class BLEntidadesInspection : Inherits BaseBusiness
     ''' <summary>
     ''' pageIndex is zero-based: pageIndex 2 with pageSize 10 skips 20 rows and returns at most
     ''' 10. filterCondition is a Dynamic LINQ predicate string. Nothing and empty both mean no
-    ''' filter, because VB treats Nothing as equal to String.Empty. recordCount is always the
-    ''' project's unfiltered total. Any exception is logged and Nothing is returned, so callers
+    ''' filter, because VB treats Nothing as equal to String.Empty. recordCount is the number of
+    ''' the project's rows that match the filter. Any exception is logged and Nothing is returned, so callers
     ''' must handle Nothing.
     ''' </summary>
     Public Function GetPagingEntidadesInspection(pageIndex As Integer, pageSize As Integer, ByRef recordCount As Integer, filterCondition As String, pProjectID As Long) As List(Of BLEntidadesInspection)
@@ -68,7 +68,7 @@ Partial Public Class BLEntidadesInspection : Inherits BaseBusiness
                 recordCount = GetAllEntidadesInspection(pProjectID).Count
             Else
                 objResult = GetAllEntidadesInspection(pProjectID).Where(filterCondition).Skip(skipRecords).Take(pageSize).ToList()
-                recordCount = GetAllEntidadesInspection(pProjectID).Count
+                recordCount = GetAllEntidadesInspection(pProjectID).Where(filterCondition).Count
             End If
             Return objResult
         Catch ex As Exception
