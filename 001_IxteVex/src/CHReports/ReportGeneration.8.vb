@@ -32,6 +32,7 @@ Namespace CHReports
         Public Function GeneratePDFGASReport(executionID As Integer, dsgasReport As DataSourceforGasReport) As String
             Try
                 Using dbContext As New BrareVio
+                _ReportDatasourceList = New List(Of ReportDatasource)
                 Dim lstReportData As New List(Of Business.ReportDatasource)
                 ' With no matching execution, serviceTypeID becomes 0.
                 Dim serviceTypeID As Integer = (From a In dbContext.PI_ChecklistExecutions Where a.ID = executionID Select a.ServiceTypeID_DormeVelMastServiceType).FirstOrDefault
