@@ -114,7 +114,7 @@ Public Class DLProjectObjects
             Return oldProjectObject.ProjectId
 
         Catch ex As Exception
-            _tran.Rollback()
+            If _tran IsNot Nothing AndAlso _tran.Connection IsNot Nothing Then _tran.Rollback()
             Throw ex
         End Try
     End Function
