@@ -588,7 +588,7 @@ Public Class BLViewImportInspection
 
 
             Dim longEntityID As Long?
-            longEntityID = (From EN In objDC.PI_Entities Where EN.NIF = Convert.ToString(row("NIF")) Select EN.ID).FirstOrDefault()
+            longEntityID = (From EN In objDC.PI_Entities Where EN.NIF = Convert.ToString(row("NIF")).Trim() Select EN.ID).FirstOrDefault()
             ' The entity is matched by the row's NIF. The Nothing check covers an empty result,
             ' and 0 marks no existing entity.
             If longEntityID Is Nothing Then
