@@ -289,7 +289,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
                                                .dbDescription = a.Description, _
                                                .dbObservation = a.Observation, _
                                                .Version = (From b In a.DormeVelRelatorioTemplateVersions Select b.VersionId).FirstOrDefault(), _
-                                               .dbRelatorioType = a.DormeVelMastRelatorioType.Description, _
+                                               .dbRelatorioType = a.TemplateType, _
                                                .dbServiceType = a.DormeVelMastserviceType.ServiceType, _
                                                .dbPIServiceTypeId = a.PIServiceTypeId, _
                                                .dbProductCode = a.PI_TblMasterServiceType.ProductCode, _
@@ -345,7 +345,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
                                              .dbDescription = a.Description, _
                                              .dbObservation = a.Observation, _
                                              .Version = (From c In a.DormeVelRelatorioTemplateVersions Order By c.RelatorioTemplateVersionId Descending Select b = c.VersionId).FirstOrDefault(), _
-                                             .dbRelatorioType = a.DormeVelMastRelatorioType.Description, _
+                                             .dbRelatorioType = a.TemplateType, _
                                              .dbServiceType = a.DormeVelMastserviceType.ServiceType, _
                                              .dbPIServiceTypeId = a.PIServiceTypeId, _
                                              .dbProductCode = a.PI_TblMasterServiceType.ProductCode, _
@@ -374,7 +374,7 @@ Public Property dbDefaultBookMarkValue() As String = String.Empty
                                              .dbDescription = a.Description, _
                                              .dbObservation = a.Observation, _
                                              .Version = (From c In a.DormeVelRelatorioTemplateVersions Order By c.RelatorioTemplateVersionId Descending Select b = c.VersionId).FirstOrDefault(), _
-                                             .dbRelatorioType = a.DormeVelMastRelatorioType.Description, _
+                                             .dbRelatorioType = a.TemplateType, _
                                              .dbServiceType = a.DormeVelMastserviceType.ServiceType, _
                                              .dbPIServiceTypeId = a.PIServiceTypeId, _
                                              .dbProductCode = a.PI_TblMasterServiceType.ProductCode, _
