@@ -104,6 +104,17 @@ Public Class ChecklistBasicBindingServiceTests
         Assert.Null(wrong)
     End Sub
 
+    ' Signing up with a user name that is taken fails and creates no second employee.
+    <Fact>
+    Public Sub Signup_WithATakenUserName_FailsAsADuplicate()
+        Dim userName = Code()
+        NewTechnician(userName)
+        Dim messageKey As String = Nothing
+        Assert.False(service.Signup(userName, "novo@localhost", Code(), messageKey))
+        Assert.Equal("UserName Duplicate", messageKey)
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM DormeVelEmployeeBasics WHERE UserName = @p0", userName)))
+    End Sub
+
     <Fact>
     Public Sub Lookups_ListTheProjectsChecklists_TheirTechnicians_AndTheTechniciansEntities()
         Dim technician = NewTechnician()
@@ -116,6 +127,16 @@ Public Class ChecklistBasicBindingServiceTests
         Assert.StartsWith("Checklist ", checklists(0).Description)
         Assert.Equal({CLng(technician)}, service.GetTechniciansLookup(ids("checklist")).Select(Function(l) l.ID))
         Assert.Equal({CLng(ids("entity"))}, service.GetEntitiesForTechnician(technician).Select(Function(l) l.ID))
+    End Sub
+
+    ' A deactivated checklist is found by its id, whatever its name.
+    <Fact>
+    Public Sub DeActiveCheckList_GivesTheInactiveChecklistOfTheId()
+        Dim name = "Checklist " & Code()
+        Dim checklist = Insert("INSERT INTO DormeVelMastserviceType (ServiceType, Carga, IsAdminAccess, Is_SystemResponse, IS_Public, Active) VALUES (@p0, 0, 0, 0, 0, 0)", name)
+        Dim inactive = service.GetDeActiveCheckList(checklist)
+        Assert.Equal(name, inactive.Description)
+        Assert.Equal(CLng(checklist), inactive.Value)
     End Sub
 
     <Fact>

@@ -253,6 +253,28 @@ Public Class ChecklistProcessServiceTests
         Assert.Equal("%PDF", Encoding.ASCII.GetString(File.ReadAllBytes(attachment), 0, 4))
     End Sub
 
+    ' A client whose default format is the property audit (10) gets the schedule's report as a PDF.
+    <Fact>
+    Public Sub Report_InThePropertyAuditFormat_IsAPdf()
+        Dim c = Code()
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'G2')", c)
+        Dim checklist = NewChecklist(c, product)
+        Dim answer = AddNode(checklist, AddNode(checklist, AddNode(checklist, 0, "L"c, "Extintores"), "Q"c, "Sinalizados?"), "A"c, "Sim")
+        Dim technician = NewTechnician()
+        Dim schedule = NewSchedule(c, product, checklist, technician)
+        Dim errorCode As Long
+        service.SaveExecution(schedule, technician, answer, 0, "", 0, "", 0, errorCode)
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", c)
+        Scalar("UPDATE DormeVelProjectBasics SET ClientId = @p0 WHERE ProjectCode = @p1", client, "Project " & c)
+        Insert("INSERT INTO PI_ClientReportsConfig (ClientID, ID_ReportFormats, IsDefault, CreatorUserId, CreationDate, PIServiceTypeId_PI_TblMasterServiceType) VALUES (@p0, @p1, 1, 1, GETDATE(), @p2)",
+               client, Insert("INSERT INTO ReportFormats (ReportFormatCode, Description, Visible) VALUES (10, 'PDF', 1)"), product)
+        Dim template = Insert("INSERT INTO DormeVelRelatorioTemplate (RelatorioTemplate, Description, IsDefault, TemplateType, PIServiceTypeId) VALUES ('Relatorio.dotx', @p0, 1, 'R', @p1)", c, product)
+        Insert("INSERT INTO DormeVelRelatorioTemplateVersion (RelatorioTemplateId, VersionId) VALUES (@p0, '1')", template)
+
+        Dim report = New BLReportGeneration().GetFilePath(New CH.ProInspectorJson().V3GenerateReport(0, 0, 0, schedule, template, Nothing))
+        Assert.Equal("%PDF", Encoding.ASCII.GetString(File.ReadAllBytes(report), 0, 4))
+    End Sub
+
     <Fact>
     Public Sub Results_StoresReadsAndDeletesAnExecutionsResult()
         Dim executionId As Long, projectId, objectId As Integer
@@ -261,6 +283,20 @@ Public Class ChecklistProcessServiceTests
         Assert.Equal("A", service.GetChecklistExecutionResult(executionId).Single().dbResult)
         Assert.True(service.DeleteChecklistExecutionResult(executionId))
         Assert.Empty(service.GetChecklistExecutionResult(executionId))
+    End Sub
+
+    ' Deleting one observation of a result deletes that one, not the first observation without a description.
+    <Fact>
+    Public Sub ResultObservations_DeletingOne_KeepsTheOther()
+        Dim executionId As Long, projectId, objectId As Integer
+        NewAnswer(executionId, projectId, objectId)
+        Dim result = service.InsertChecklistExecutionResult(New BLChecklistExecutionResult With {.dbID_PI_ChecklistExecution = executionId, .dbResult = "A"})
+        ' Inserted directly: the stand-in takes no sql_variant parameter, the type of Observation.
+        Insert("INSERT INTO PI_CheckListExecutionResultViewObser (ID_PI_ChecklistExecutionResult, Description, Observation) VALUES (@p0, '', 'Extintor fora de prazo')", result)
+        Dim second = Insert("INSERT INTO PI_CheckListExecutionResultViewObser (ID_PI_ChecklistExecutionResult, Description, Observation) VALUES (@p0, 'Porta', 'Porta de saida obstruida')", result)
+
+        Assert.True(service.DeleteCheckListResultObservation(second))
+        Assert.Equal({"Extintor fora de prazo"}, service.GetExecutionResultObservation(result).Select(Function(o) o.dbObservation))
     End Sub
 
     Private Shared ReadOnly S As XNamespace = "http://schemas.xmlsoap.org/soap/envelope/"

@@ -205,6 +205,27 @@ Public Class ConfigurationServiceTests
     End Sub
 
     <Fact>
+    Public Sub InvoiceObjectPopup_TheLocationJoinsOnlyTheFilledParts()
+        Dim c = Code()
+        Dim entity As PI_Entity
+        Using db As New BrareVio
+            Dim type As New PI_EntityType With {.Description = "Tipo " & c, .EntityType = "C"c, .CreatorUserId = 1, .CreationDate = Date.Now}
+            db.PI_EntityTypes.InsertOnSubmit(type)
+            db.SubmitChanges()
+            entity = New PI_Entity With {.Code = c, .Name = "Alfa " & c, .ID_PI_EntityType = type.ID, .CreationDate = Date.Now}
+            db.PI_Entities.InsertOnSubmit(entity)
+            db.SubmitChanges()
+            db.PI_Establishments.InsertAllOnSubmit({New PI_Establishment With {.ID_PI_Entity = entity.ID, .NameofEstablishment = "Sede " & c, .Addresses = "Rua A", .Location = "Porto", .PostalCode = "4000-001"},
+                                                    New PI_Establishment With {.ID_PI_Entity = entity.ID, .NameofEstablishment = "Filial " & c, .Location = "Braga"}})
+            db.SubmitChanges()
+        End Using
+        Dim recordCount As Integer
+        Dim objects = service.GetInvoiceObjectPopup(0, 10, recordCount, c.ToLower(), 0, entity.ID)
+        Assert.Equal("Rua A, Porto - 4000-001", objects.Single(Function(o) o.dbObjectName = "Sede " & c).dbLocation)
+        Assert.Equal("Braga", objects.Single(Function(o) o.dbObjectName = "Filial " & c).dbLocation)
+    End Sub
+
+    <Fact>
     Public Sub QuarterlyObjectiveImports_PageTheImportsAndTheirLines_AndRollBack()
         Dim c = Code()
         Dim client As Integer
@@ -402,6 +423,19 @@ Public Class ConfigurationServiceTests
         Assert.Equal(4, recordCount)
         Assert.Equal({"Gas " & c & "a", "Gas " & c & "b"}, first.Select(Function(g) g.dbDescription))
         Assert.Equal({"Gas " & c & "c", "Gas " & c & "d"}, second.Select(Function(g) g.dbDescription))
+    End Sub
+
+    <Fact>
+    Public Sub PassCutoffConfiguration_IsAddedWithoutASortOrder_AndUpdatedToAFreeOne()
+        Dim c = Code()
+        Dim messageKey As String = Nothing, fieldKey As String = Nothing
+        Dim rule As New BLPassCutoffConfiguration With {.dbDescription = "Corte " & c, .dbResult = "A", .ID_Product = NewProduct(c), .dbCreatorUserId = 1, .dbSortOrder = Nothing}
+        rule.dbID = CInt(service.InsertPassCutoffConfiguration(rule, messageKey, fieldKey))
+        Assert.Equal("Added", messageKey)
+        rule.dbSortOrder = 5
+        service.UpdatePassCutoffConfiguration(rule, messageKey, fieldKey)
+        Assert.Equal("Updated", messageKey)
+        Assert.Equal(5, service.GetPassCutoffConfiguration(rule.dbID).Single().dbSortOrder)
     End Sub
 
 End Class

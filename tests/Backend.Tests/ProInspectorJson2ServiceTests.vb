@@ -159,6 +159,21 @@ Public Class ProInspectorJson2ServiceTests
     End Sub
 
     <Fact>
+    Public Sub ProjectUpdate_KeepsTheLocationTheCallerDidNotSend()
+        Dim c = Code()
+        Dim client = Insert("INSERT INTO DormeVelClientBasic (ClientName) VALUES (@p0)", c)
+        Dim country = Insert("INSERT INTO DormeVelMastCountry (Description) VALUES ('Portugal')")
+        Scalar("INSERT INTO DormeVelClientAddress (ClientId, IsMainAddress, Address, CodigpoPostal, CountryId) VALUES (@p0, 1, 'Rua 1', '4000-001', @p1)", client, country)
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'PRD')", c)
+        Dim projectCode As String = Nothing
+        Dim project = service.SaveProjectNew(client, 0, 0, 1, Values("ProjectCode", c, "ProjectShortName", c, "PIServiceTypeID", product.ToString(),
+                                                                     "Localidade", "Porto", "Distrito", "Porto", "Conselho", "Matosinhos", "CodigoPostal", "4450-001"), projectCode)
+        service.SaveProjectNew(client, 0, 0, 1, Values("ProjectId", project.ToString(), "ProjectShortName", c & "B"), projectCode)
+        Assert.Equal(c & "B", CStr(Scalar("SELECT ProjectShortName FROM DormeVelProjectBasics WHERE ProjectId = @p0", project)))
+        Assert.Equal("Porto|Porto|Matosinhos|4450-001", CStr(Scalar("SELECT CONCAT(Localidade, '|', Distrito, '|', Conselho, '|', CodigoPostal) FROM DormeVelProjectBasics WHERE ProjectId = @p0", project)))
+    End Sub
+
+    <Fact>
     Public Sub Contacts_TheNewMainContactIsTheOneAnInspectionGets()
         Dim entityId = NewEntity("Entity " & Code())
         Dim objectId = NewObject(entityId, "Object")

@@ -360,4 +360,15 @@ Public Class ProInspectorJsonServiceTests
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM DormeVelAgendamentor WHERE AgendamentorId IN (@p0, @p1) AND ReInspection = 1", first, second)))
     End Sub
 
+    <Fact>
+    Public Sub CreateReInspection_TheNewScheduleKeepsTheAdHocFlag()
+        Dim yes, no As Long
+        Dim technician = NewTechnician()
+        Dim schedule = NewSchedule(technician, Date.Today, yes, no)
+        Scalar("UPDATE DormeVelAgendamentor SET Is_AdHoc = 1 WHERE AgendamentorId = @p0", schedule)
+        Scalar("INSERT INTO PI_StatusInformation (ID, Description) SELECT 7, 'AgendamentorScheduleAllocated' WHERE NOT EXISTS (SELECT 1 FROM PI_StatusInformation WHERE ID = 7)")
+        Assert.True(service.CreateReInspection(New PI.Entity.ObjectValidity With {.ScheduleId = schedule, .UserId = technician, .ReInspectionDate = Date.Today.AddDays(7)}))
+        Assert.True(CBool(Scalar("SELECT Is_AdHoc FROM DormeVelAgendamentor WHERE ProjectObjectId = (SELECT ProjectObjectId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0) AND AgendamentorId <> @p0", schedule)))
+    End Sub
+
 End Class
