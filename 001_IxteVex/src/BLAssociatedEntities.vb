@@ -11,45 +11,45 @@ Imports System.Dynamic
     Partial Public Class BLAssociatedEntities
               Inherits BaseBusiness
 
-        Public Property dbID As Long
-        Public Property dbID_PI_Establishment As Long
-        Public Property dbID_PI_Entity As Long?
-        Public Property dbDistributorEntityType As Long?
-        Public Property dbID_PI_Entity_Distributor As Long?
-        Public Property dbID_Establishment_InvoiceAddress As Long?
-        Public Property dbEntity As String
-        Public Property dbID_PI_EntityType As Long?
-        Public Property dbEntityType As String
-        Public Property dbEntityTypeDesc As String
-        Public Property dbID_PI_TblMasterServiceType As Integer?
-        Public Property dbProduct As String
-        Public Property dbStartDate As Date?
-        Public Property dbActive As Boolean?
-        Public Property dbComment As String
-        Public Property dbObjectName As String
-        Public Property dbAgendamentorId_DormeVelAgendamentor As Long?
+        <DataMember()> Public Property dbID As Long
+        <DataMember()> Public Property dbID_PI_Establishment As Long
+        <DataMember()> Public Property dbID_PI_Entity As Long?
+        <DataMember()> Public Property dbDistributorEntityType As Long?
+        <DataMember()> Public Property dbID_PI_Entity_Distributor As Long?
+        <DataMember()> Public Property dbID_Establishment_InvoiceAddress As Long?
+        <DataMember()> Public Property dbEntity As String
+        <DataMember()> Public Property dbID_PI_EntityType As Long?
+        <DataMember()> Public Property dbEntityType As String
+        <DataMember()> Public Property dbEntityTypeDesc As String
+        <DataMember()> Public Property dbID_PI_TblMasterServiceType As Integer?
+        <DataMember()> Public Property dbProduct As String
+        <DataMember()> Public Property dbStartDate As Date?
+        <DataMember()> Public Property dbActive As Boolean?
+        <DataMember()> Public Property dbComment As String
+        <DataMember()> Public Property dbObjectName As String
+        <DataMember()> Public Property dbAgendamentorId_DormeVelAgendamentor As Long?
 
-        Public Property dbCreatedUserId As Long?
-        Public Property dbCreatedDate As Date?
-        Public Property dbModifiedUserId As Long?
-        Public Property dbModifiedDate As Date?
-        Public Property dbShortEntityType As String
-        Public Property dbIsRealEntity As Boolean
+        <DataMember()> Public Property dbCreatedUserId As Long?
+        <DataMember()> Public Property dbCreatedDate As Date?
+        <DataMember()> Public Property dbModifiedUserId As Long?
+        <DataMember()> Public Property dbModifiedDate As Date?
+        <DataMember()> Public Property dbShortEntityType As String
+        <DataMember()> Public Property dbIsRealEntity As Boolean
 
-        Public Property dbEntityID As Long
-        Public Property dbEntityName As String
-        Public Property dbNIF As String
-        Public Property dbAddress As String
-        Public Property dbDoorNo As String
-        Public Property dbFloor As String
-        Public Property dbBlock As String
-        Public Property dbLocation As String
-        Public Property dbCountry As String
-        Public Property dbRegion As String
-        Public Property dbPostalCode As String
-        Public Property dbInvoiceObjectID As Long
+        <DataMember()> Public Property dbEntityID As Long
+        <DataMember()> Public Property dbEntityName As String
+        <DataMember()> Public Property dbNIF As String
+        <DataMember()> Public Property dbAddress As String
+        <DataMember()> Public Property dbDoorNo As String
+        <DataMember()> Public Property dbFloor As String
+        <DataMember()> Public Property dbBlock As String
+        <DataMember()> Public Property dbLocation As String
+        <DataMember()> Public Property dbCountry As String
+        <DataMember()> Public Property dbRegion As String
+        <DataMember()> Public Property dbPostalCode As String
+        <DataMember()> Public Property dbInvoiceObjectID As Long
         Public Property _dbInvoiceObject As String
-        Public Property dbInvoiceObject As String
+        <DataMember()> Public Property dbInvoiceObject As String
             Get
                 Return _dbInvoiceObject
             End Get
@@ -57,8 +57,8 @@ Imports System.Dynamic
                 _dbInvoiceObject = value
             End Set
         End Property
-        Public Property dbComercializadoraEntityType As Long?
-        Public Property dbID_PI_Entity_Comercializadora As Long?
+        <DataMember()> Public Property dbComercializadoraEntityType As Long?
+        <DataMember()> Public Property dbID_PI_Entity_Comercializadora As Long?
 
         ''' <summary>
         ''' This returns one page of the establishment's active links. recordCount is set to the

@@ -56,7 +56,7 @@ Public Class BLInvoiceReport
 
 #Region " Properties "
 
-	Public Property dbEntityName() As String
+	<DataMember()> Public Property dbEntityName() As String
 		Get
 			Return _EntityName
 		End Get
@@ -65,7 +65,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbEntityID() As Long
+	<DataMember()> Public Property dbEntityID() As Long
 		Get
 			Return _EntityID
 		End Get
@@ -74,7 +74,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbObjectID() As Long
+	<DataMember()> Public Property dbObjectID() As Long
 		Get
 			Return _ObjectID
 		End Get
@@ -83,7 +83,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbObjectName() As String
+	<DataMember()> Public Property dbObjectName() As String
 		Get
 			Return _ObjectName
 		End Get
@@ -92,7 +92,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbInvoiceObjectID() As Long
+	<DataMember()> Public Property dbInvoiceObjectID() As Long
 		Get
 			Return _InvoiceObjectID
 		End Get
@@ -101,7 +101,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbInvoiceObject() As String
+	<DataMember()> Public Property dbInvoiceObject() As String
 		Get
 			Return _InvoiceObject
 		End Get
@@ -110,7 +110,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbNIF() As String
+	<DataMember()> Public Property dbNIF() As String
 		Get
 			Return _NIF
 		End Get
@@ -119,7 +119,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbLocation() As String
+	<DataMember()> Public Property dbLocation() As String
 		Get
 			Return _Location
 		End Get
@@ -131,7 +131,7 @@ Public Class BLInvoiceReport
 	''' <summary>
 	''' Location is kept separate from dbLocation and is never set by the methods in this class.
 	''' </summary>
-	Public Property Location() As String
+	<DataMember()> Public Property Location() As String
 		Get
 			Return _Location1
 		End Get
@@ -140,7 +140,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbPostalCode() As String
+	<DataMember()> Public Property dbPostalCode() As String
 		Get
 			Return _PostalCode
 		End Get
@@ -149,7 +149,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbRegion() As String
+	<DataMember()> Public Property dbRegion() As String
 		Get
 			Return _Region
 		End Get
@@ -158,7 +158,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbCountry() As String
+	<DataMember()> Public Property dbCountry() As String
 		Get
 			Return _Country
 		End Get
@@ -167,7 +167,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbBlock() As String
+	<DataMember()> Public Property dbBlock() As String
 		Get
 			Return _Block
 		End Get
@@ -176,7 +176,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbFloor() As String
+	<DataMember()> Public Property dbFloor() As String
 		Get
 			Return _Floor
 		End Get
@@ -185,7 +185,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbDoorNo() As String
+	<DataMember()> Public Property dbDoorNo() As String
 		Get
 			Return _DoorNo
 		End Get
@@ -194,7 +194,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbAddress() As String
+	<DataMember()> Public Property dbAddress() As String
 		Get
 			Return _Address
 		End Get
@@ -203,7 +203,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property groupinspection() As String
+	<DataMember()> Public Property groupinspection() As String
 		Get
 			Return _groupinspection
 		End Get
@@ -212,7 +212,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property inspectiontype() As String
+	<DataMember()> Public Property inspectiontype() As String
 		Get
 			Return _inspectiontype
 		End Get
@@ -221,7 +221,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property Description() As String
+	<DataMember()> Public Property Description() As String
 		Get
 			Return _Description
 		End Get
@@ -231,7 +231,7 @@ Public Class BLInvoiceReport
 	End Property
 
 
-	Public Property validate() As System.Nullable(Of DateTime)
+	<DataMember()> Public Property validate() As System.Nullable(Of DateTime)
 		Get
 			Return _validate
 		End Get
@@ -240,7 +240,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property Process() As String
+	<DataMember()> Public Property Process() As String
 		Get
 			Return _Process
 		End Get
@@ -249,7 +249,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbAssetNumber() As String
+	<DataMember()> Public Property dbAssetNumber() As String
 		Get
 			Return _assetNumber
 		End Get
@@ -258,7 +258,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property ResultDisplayText As String
+	<DataMember()> Public Property ResultDisplayText As String
 		Get
 			Return _ResultDisplayText
 		End Get
@@ -267,7 +267,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property Result As String
+	<DataMember()> Public Property Result As String
 		Get
 			Return _Result
 		End Get
@@ -276,7 +276,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property InspectionDate As System.Nullable(Of DateTime)
+	<DataMember()> Public Property InspectionDate As System.Nullable(Of DateTime)
 		Get
 			Return _InspectionDate
 		End Get
@@ -289,7 +289,7 @@ Public Class BLInvoiceReport
 	''' The backing field is a Long, so the value set must be numeric text. The getter returns
 	''' that number as text.
 	''' </summary>
-	Public Property dbCountyID As String
+	<DataMember()> Public Property dbCountyID As String
 		Get
 			Return _CountyID
 		End Get
@@ -298,7 +298,7 @@ Public Class BLInvoiceReport
 		End Set
 	End Property
 
-	Public Property dbCounty As String
+	<DataMember()> Public Property dbCounty As String
 		Get
 			Return _County
 		End Get

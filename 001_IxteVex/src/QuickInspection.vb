@@ -13,7 +13,7 @@ Partial Public Class QuickInspection
     Private _dbID_ProjectObject As Long
     Private _dbID_CheckList As Long
 
-    Public Property ID_User() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_User() As Long
         Get
             Return Me._dbID_User
         End Get
@@ -21,7 +21,7 @@ Partial Public Class QuickInspection
             Me._dbID_User = value
         End Set
     End Property
-    Public Property ID_Client() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_Client() As Long
         Get
             Return Me._dbID_Client
         End Get
@@ -29,7 +29,7 @@ Partial Public Class QuickInspection
             Me._dbID_Client = value
         End Set
     End Property
-    Public Property ID_Entity() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_Entity() As Long
         Get
             Return Me._dbID_Entity
         End Get
@@ -37,7 +37,7 @@ Partial Public Class QuickInspection
             Me._dbID_Entity = value
         End Set
     End Property
-    Public Property ID_Project() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_Project() As Long
         Get
             Return Me._dbID_Project
         End Get
@@ -45,7 +45,7 @@ Partial Public Class QuickInspection
             Me._dbID_Project = value
         End Set
     End Property
-    Public Property ID_Establishment() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_Establishment() As Long
         Get
             Return Me._dbID_Establishment
         End Get
@@ -53,7 +53,7 @@ Partial Public Class QuickInspection
             Me._dbID_Establishment = value
         End Set
     End Property
-    Public Property ID_ProjectObject() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_ProjectObject() As Long
         Get
             Return Me._dbID_ProjectObject
         End Get
@@ -61,7 +61,7 @@ Partial Public Class QuickInspection
             Me._dbID_ProjectObject = value
         End Set
     End Property
-    Public Property ID_CheckList() As Long
+    <System.Runtime.Serialization.DataMember> Public Property ID_CheckList() As Long
         Get
             Return Me._dbID_CheckList
         End Get
