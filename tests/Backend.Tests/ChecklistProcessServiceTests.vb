@@ -291,9 +291,9 @@ Public Class ChecklistProcessServiceTests
         Dim executionId As Long, projectId, objectId As Integer
         NewAnswer(executionId, projectId, objectId)
         Dim result = service.InsertChecklistExecutionResult(New BLChecklistExecutionResult With {.dbID_PI_ChecklistExecution = executionId, .dbResult = "A"})
-        ' Inserted directly: the stand-in takes no sql_variant parameter, the type of Observation.
-        Insert("INSERT INTO PI_CheckListExecutionResultViewObser (ID_PI_ChecklistExecutionResult, Description, Observation) VALUES (@p0, '', 'Extintor fora de prazo')", result)
-        Dim second = Insert("INSERT INTO PI_CheckListExecutionResultViewObser (ID_PI_ChecklistExecutionResult, Description, Observation) VALUES (@p0, 'Porta', 'Porta de saida obstruida')", result)
+        service.SaveCheckListResultObservation(New BLCheckListExeResultObser With {.dbID = 0, .dbID_PI_ChecklistExecutionResult = result, .dbDescription = "", .dbObservation = "Extintor fora de prazo"})
+        service.SaveCheckListResultObservation(New BLCheckListExeResultObser With {.dbID = 0, .dbID_PI_ChecklistExecutionResult = result, .dbDescription = "Porta", .dbObservation = "Porta de saida obstruida"})
+        Dim second = service.GetExecutionResultObservation(result).Single(Function(o) o.dbDescription = "Porta").dbID
 
         Assert.True(service.DeleteCheckListResultObservation(second))
         Assert.Equal({"Extintor fora de prazo"}, service.GetExecutionResultObservation(result).Select(Function(o) o.dbObservation))
