@@ -450,7 +450,7 @@ Namespace SqlServerStandIn
                     If l = -1 Then Return p
                     Dim raw = r.Bytes(l)
                     p.Value = If(p.Type = &H22, CObj(raw), If(p.Type = &H63, Encoding.Unicode, Latin1).GetString(raw))
-                Case &H62 ' SQL_VARIANT: its base type, that type's property bytes, then the value; kept as text (Translator: sql_variant is text)
+                Case &H62 ' SQL_VARIANT: its base type, that type's property bytes, then the value (the code sends only text in one)
                     p.MaxLen = r.I32()
                     Dim l = r.I32()
                     If l = 0 Then Return p
@@ -459,17 +459,8 @@ Namespace SqlServerStandIn
                     Select Case base
                         Case &HE7, &HEF : p.Value = Encoding.Unicode.GetString(b)
                         Case &HA7, &HAF : p.Value = Latin1.GetString(b)
-                        Case &H30 : p.Value = b(0)
-                        Case &H32 : p.Value = If(b(0) <> 0, 1, 0)
-                        Case &H34 : p.Value = BitConverter.ToInt16(b, 0)
-                        Case &H38 : p.Value = BitConverter.ToInt32(b, 0)
-                        Case &H7F : p.Value = BitConverter.ToInt64(b, 0)
-                        Case &H3B : p.Value = BitConverter.ToSingle(b, 0)
-                        Case &H3E : p.Value = BitConverter.ToDouble(b, 0)
-                        Case &H24 : p.Value = New Guid(b)
                         Case Else : Throw New NotSupportedException(String.Format("sql_variant base type 0x{0:X2} ({1})", base, p.Name))
                     End Select
-                    p.Value = Convert.ToString(p.Value, Globalization.CultureInfo.InvariantCulture)
                 Case Else
                     Throw New NotSupportedException(String.Format("RPC parameter type 0x{0:X2} ({1})", p.Type, p.Name))
             End Select
