@@ -178,7 +178,7 @@ Public Class ConfigurationServiceTests
             ' Alfa is linked to the product itself; the product takes Beta's type only for the other product.
             db.PI_EntityProducts.InsertOnSubmit(New PI_EntityProduct With {.ID_PI_Entity = linked.ID, .PIServiceTypeId_PI_TblMasterServiceType = product})
             db.PI_ProductEntities.InsertOnSubmit(New PI_ProductEntity With {.ID_PI_EntityType = typeId, .PIServiceTypeId_PI_tblMasterServiceType = otherProduct})
-            db.PI_Establishments.InsertAllOnSubmit({New PI_Establishment With {.ID_PI_Entity = linked.ID, .NameofEstablishment = "Sede " & c, .Addresses = "Rua A", .Location = "Porto"},
+            db.PI_Establishments.InsertAllOnSubmit({New PI_Establishment With {.ID_PI_Entity = linked.ID, .NameofEstablishment = "Sede " & c, .Addresses = "Rua A", .Location = "Porto", .PostalCode = "4000-001"},
                                                     New PI_Establishment With {.ID_PI_Entity = linked.ID, .NameofEstablishment = "Filial " & c, .Location = "Braga"}})
             db.SubmitChanges()
         End Using
@@ -202,27 +202,10 @@ Public Class ConfigurationServiceTests
         Assert.Equal({"Filial " & c, "Sede " & c}, objects.Select(Function(o) o.dbInvoiceObject).OrderBy(Function(n) n))
         Assert.All(objects, Sub(o) Assert.Equal(linked.ID, o.dbID_PI_Entity))
         Assert.Equal({"Sede " & c}, service.GetInvoiceObjectPopup(0, 10, recordCount, "sede", product, linked.ID).Select(Function(o) o.dbObjectName))
-    End Sub
-
-    <Fact>
-    Public Sub InvoiceObjectPopup_TheLocationJoinsOnlyTheFilledParts()
-        Dim c = Code()
-        Dim entity As PI_Entity
-        Using db As New BrareVio
-            Dim type As New PI_EntityType With {.Description = "Tipo " & c, .EntityType = "C"c, .CreatorUserId = 1, .CreationDate = Date.Now}
-            db.PI_EntityTypes.InsertOnSubmit(type)
-            db.SubmitChanges()
-            entity = New PI_Entity With {.Code = c, .Name = "Alfa " & c, .ID_PI_EntityType = type.ID, .CreationDate = Date.Now}
-            db.PI_Entities.InsertOnSubmit(entity)
-            db.SubmitChanges()
-            db.PI_Establishments.InsertAllOnSubmit({New PI_Establishment With {.ID_PI_Entity = entity.ID, .NameofEstablishment = "Sede " & c, .Addresses = "Rua A", .Location = "Porto", .PostalCode = "4000-001"},
-                                                    New PI_Establishment With {.ID_PI_Entity = entity.ID, .NameofEstablishment = "Filial " & c, .Location = "Braga"}})
-            db.SubmitChanges()
-        End Using
-        Dim recordCount As Integer
-        Dim objects = service.GetInvoiceObjectPopup(0, 10, recordCount, c.ToLower(), 0, entity.ID)
-        Assert.Equal("Rua A, Porto - 4000-001", objects.Single(Function(o) o.dbObjectName = "Sede " & c).dbLocation)
-        Assert.Equal("Braga", objects.Single(Function(o) o.dbObjectName = "Filial " & c).dbLocation)
+        ' The location joins only the filled parts.
+        Dim invoiceObjects = service.GetInvoiceObjectPopup(0, 10, recordCount, c.ToLower(), product, linked.ID)
+        Assert.Equal("Rua A, Porto - 4000-001", invoiceObjects.Single(Function(o) o.dbObjectName = "Sede " & c).dbLocation)
+        Assert.Equal("Braga", invoiceObjects.Single(Function(o) o.dbObjectName = "Filial " & c).dbLocation)
     End Sub
 
     <Fact>
