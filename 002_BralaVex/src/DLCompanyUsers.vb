@@ -3,7 +3,7 @@ Public Class DLCompanyBranchUsers
 
 #Region "Public"
     Public Shared Function SaveOrUpdateCompanyBranchUser(companyBranchUser As CompanyBranchUser) As Long
-        Dim context As New BrareVio
+        Using context As New BrareVio
         context.Connection.Open()
 
         If companyBranchUser.ID = 0 Then
@@ -32,6 +32,7 @@ Public Class DLCompanyBranchUsers
         End If
 
         context.SubmitChanges()
+        End Using
 
         Return companyBranchUser.ID
     End Function
@@ -47,6 +48,9 @@ Public Class DLCompanyBranchUsers
             Dim client = (From a In context.CompanyBranchUsers
                           Where a.ID = companyBranchUserId
                           Select a).FirstOrDefault()
+            If client Is Nothing Then
+                Return False
+            End If
             context.CompanyBranchUsers.DeleteOnSubmit(client)
             context.SubmitChanges()
             Return True
@@ -77,10 +81,10 @@ Public Class DLCompanyUsers
 
 #Region "Public"
     Public Shared Function SaveOrUpdateCompanyUser(companyUser As CompanyUser) As Long
-        Dim context As New BrareVio
+        Using context As New BrareVio
         context.Connection.Open()
 
-        Dim clientDatas As IQueryable(Of CompanyUser) = GetData()
+        Dim clientDatas As IQueryable(Of CompanyUser) = context.CompanyUsers
         ' Company users are matched by employee, not by ID, so one employee maps to one row
         ' and a caller's ID is ignored.
         Dim clientData As CompanyUser = (From currentData In clientDatas
@@ -98,6 +102,7 @@ Public Class DLCompanyUsers
         End If
 
         context.SubmitChanges()
+        End Using
 
         Return companyUser.ID
     End Function
@@ -113,6 +118,9 @@ Public Class DLCompanyUsers
             Dim client = (From a In context.CompanyUsers
                           Where a.ID = CompanyUserId
                           Select a).FirstOrDefault()
+            If client Is Nothing Then
+                Return 0
+            End If
             context.CompanyUsers.DeleteOnSubmit(client)
             context.SubmitChanges()
             Return client.ID
@@ -133,7 +141,7 @@ Public Class DLEmployeeSection
     Public Shared Function SaveOrUpdateSectionWorkshop(sectionWorkshop As PI_MivoMex_EmployeeSection) As Long
 
 
-        Dim context As New BrareVio
+        Using context As New BrareVio
         context.Connection.Open()
         ' Only new records (ID 0) are written. Any other ID is returned unchanged with nothing
         ' saved.
@@ -151,6 +159,7 @@ Public Class DLEmployeeSection
             context.SubmitChanges()
 
         End If
+        End Using
 
         Return sectionWorkshop.ID
     End Function
@@ -246,7 +255,7 @@ Public Class DLICarIntegration
                Select a Order By a.CreatedDate)
     End Function
     Public Function SaveOrUpdate(pData As PI_MivoMexIntegration) As Long
-        Dim context As New BrareVio
+        Using context As New BrareVio
         context.Connection.Open()
 
         If pData.ID = 0 Then
@@ -261,6 +270,7 @@ Public Class DLICarIntegration
             context.PI_MivoMexIntegrations.Attach(pData, Data)
         End If
         context.SubmitChanges()
+        End Using
         Return pData.ID
     End Function
 #End Region
