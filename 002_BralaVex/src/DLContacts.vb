@@ -74,9 +74,11 @@ Public Class DLContacts
         Dim obj As PI_Contact = (From a In db.PI_Contacts
                     Where a.ID = pContactId
                     Select a).FirstOrDefault()
-        db.PI_Contacts.DeleteOnSubmit(obj)
-        db.SubmitChanges()
-        Return obj.ID
+        If obj IsNot Nothing Then
+            db.PI_Contacts.DeleteOnSubmit(obj)
+            db.SubmitChanges()
+        End If
+        Return pContactId
     End Function
 
 End Class
