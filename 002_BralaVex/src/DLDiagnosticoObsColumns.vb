@@ -19,6 +19,7 @@ Public Class DLDiagnosticoObsColumns
 
         dtb.DormeVelMastDiagnosticoObsColumns.InsertAllOnSubmit(newlstDiagnosticoObsColumns)
         dtb.SubmitChanges()
+        rowCounts = newlstDiagnosticoObsColumns.Count
         Return rowCounts
     End Function
     Public Shared Function DeleteDiagnosticoObsColumns(ByVal pDiagonosticId As Integer,
@@ -102,7 +103,7 @@ Public Class DLDiagnosticoObsColumns
                                  Select New With {.Count =
                                           (From b In dtb.DormeVelServiceExecutions
                                   Where b.DiagnosticoId = a.DiagnosticoID And b.ParameterId = CDbl(goof_ParamId) And
-                                 (From c In dtb.DormeVelServiceObservations Where c.IDObservationMaster = a.IDObservationColumns).Count > 0).Count
+                                 (From c In dtb.DormeVelServiceObservations Where c.CodeServiceExecution = b.Code And c.IDObservationMaster = a.IDObservationColumns).Count > 0).Count
                                    }).ToList
 
 
