@@ -64,7 +64,7 @@ Public Class DLDocNoManager
         Dim target As DocNoManager
         Dim dtcontext As New BrareVio()
         dtcontext.Connection.Open()
-        dtcontext.Transaction = dtcontext.Connection.BeginTransaction(IsolationLevel.ReadUncommitted)
+        dtcontext.Transaction = dtcontext.Connection.BeginTransaction(IsolationLevel.Serializable)
         Try
 
             With dtcontext.DocNoManagers
@@ -95,9 +95,10 @@ Public Class DLDocNoManager
 
         Catch ex As Exception
             ' On a caught failure the transaction is rolled back, so nothing is saved, and the
-            ' caller gets StartNo + 1.
-            target.RunningNumber = target.StartNo + 1
+            ' error is passed on to the caller.
             dtcontext.Transaction.Rollback()
+            dtcontext.Connection.Close()
+            Throw
         End Try
 
         dtcontext.Connection.Close()
