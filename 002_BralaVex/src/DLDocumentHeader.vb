@@ -21,6 +21,7 @@ Public Class DLDocumentHeader
 
         Dim _BrareVio As New BrareVio()
         _BrareVio.Connection.Open()
+        Try
 
         ' ID 0 marks a new header. The creation date is stamped, and PrintCount always starts at 0
         ' whatever the caller sent.
@@ -47,6 +48,10 @@ Public Class DLDocumentHeader
         End If
 
         _BrareVio.SubmitChanges()
+        Finally
+            _BrareVio.Connection.Close()
+            _BrareVio.Dispose()
+        End Try
 
 
         Return pData.ID
@@ -70,6 +75,7 @@ Public Class DLDocumentHeader
                     entity.PrintCount = entity.PrintCount + 1
                     entity.InvoiceProvidedBy = strInvoiceProvidedBy
                     .SubmitChanges()
+                    Return True
                 End If
             Catch ex As Exception
                 Throw ex
