@@ -53,6 +53,9 @@ Public Class DLEACReferenceValue
             With context
                 Dim EACReferenceValue As PI_EACReferenceValue = (From c In .PI_EACReferenceValues _
                            Where c.ID = pId And count = 0).FirstOrDefault
+                If EACReferenceValue Is Nothing Then
+                    Return 0
+                End If
                 .PI_EACReferenceValues.DeleteOnSubmit(EACReferenceValue)
                 .SubmitChanges()
                 Return EACReferenceValue.ID
