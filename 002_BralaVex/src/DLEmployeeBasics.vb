@@ -131,9 +131,8 @@ Public Class DLEmployeeBasics : Inherits BaseData
         Catch ex As Exception
             If Not (trans Is Nothing) AndAlso Not trans Is "" Then
                 trans.Rollback()
-                Throw ex
             End If
-            Return Nothing
+            Throw ex
         Finally
             xDB.Connection.Close()
         End Try
