@@ -29,7 +29,9 @@ Public Class DLEmployeeRegions
     Public Shared Function UpdateEmployeeRegion(ByVal Region As DormeVelEmployeeRegion) As Long
 
         Dim dc As BrareVio = DataContext
-        Dim original As DormeVelEmployeeRegion = GetEmployeeRegion(Region.EmployeeRegionId)
+        Dim original As DormeVelEmployeeRegion = (From a In New BrareVio().DormeVelEmployeeRegions
+                                                  Where a.EmployeeRegionId = Region.EmployeeRegionId
+                                                  Select a).Single()
 
         ' The second argument gives LINQ to SQL the values to compare against when it decides
         ' which columns to update.
