@@ -41,7 +41,9 @@ Public Class DLEmployeeServices
     Public Shared Function UpdateEmployeeService(ByVal Service As DormeVelEmployeeService) As Long
 
         Dim dc As BrareVio = DataContext
-        Dim original As DormeVelEmployeeService = GetEmployeeService(Service.EmployeeServicesId)
+        Dim original As DormeVelEmployeeService = (From a In New BrareVio().DormeVelEmployeeServices
+                                                   Where a.EmployeeServicesId = Service.EmployeeServicesId
+                                                   Select a).Single()
 
         ' The original values passed here are what LINQ to SQL compares against to choose the
         ' columns to update.
