@@ -16,10 +16,10 @@ Public Class DLEnterprise
     Public Shared Function UpdateEnterprise(ByVal enterprise As Enterprise) As Boolean
         Dim DataContext As BrareVio = BaseData.DataContext
         Try
-            ' Attach has no original values, so Refresh with KeepChanges loads the stored values
+            ' Attach has no original values, so Refresh with KeepCurrentValues loads the stored values
             ' while keeping the caller's. Only the fields that differ are then written.
             DataContext.Enterprises.Attach(enterprise)
-            DataContext.Refresh(System.Data.Linq.RefreshMode.KeepChanges, DataContext.Enterprises)
+            DataContext.Refresh(System.Data.Linq.RefreshMode.KeepCurrentValues, enterprise)
             DataContext.SubmitChanges()
             Return True
         Catch ex As Exception
