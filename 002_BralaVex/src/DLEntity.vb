@@ -116,7 +116,7 @@ Public Class DLEntity
             ' Commit it all.
             transaction.Commit()
         Catch ex As Exception
-            transaction.Rollback()
+            If transaction IsNot Nothing Then transaction.Rollback()
             objData.Connection.Close()
             Return False
         End Try
