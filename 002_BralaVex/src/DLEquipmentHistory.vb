@@ -9,7 +9,7 @@ Public Class DLEquipmentHistory
     End Function
 
     Public Shared Function SaveORUpdateEquipHistory(ByVal pData As PI_EquipmentsHistory) As Long
-        Dim dataContext = New BrareVio
+        Using dataContext = New BrareVio
         dataContext.Connection.Open()
         ' An ID of 0 marks a new row; any other ID is treated as an update.
         If pData.ID = 0 Then
@@ -21,12 +21,13 @@ Public Class DLEquipmentHistory
             Dim currnetData = GetData.Where(Function(ByVal currentData) currentData.ID = pData.ID).FirstOrDefault
             ' The creator always comes from the stored row, not from the caller.
             pData.CreatorUserId = currnetData.CreatorUserId
-            pData.CreationDate = GetCurrentDateTime(Date.MinValue, 0)
+            pData.CreationDate = currnetData.CreationDate
             pData.ModifiedDate = GetCurrentDateTime(Date.MinValue, 0)
             dataContext.PI_EquipmentsHistories.Attach(pData, currnetData)
         End If
         dataContext.SubmitChanges()
         Return pData.ID
+        End Using
     End Function
 
     Public Shared Function GetEquipmentHistoryData() As IQueryable(Of PI_EquipmentsHistory)
