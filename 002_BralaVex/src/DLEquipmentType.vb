@@ -34,7 +34,7 @@ Public Class DLEquipmentType
     ''' <param name="pData">The data.</param>
     Public Function SaveOrUpdate(ByVal pData As DormeVelEquipmentType) As Long
 
-        Dim context = New BrareVio()
+        Using context = New BrareVio()
         context.Connection.Open()
         If pData.EquipmentTypeId = 0 Then
             pData.CreationDate = BaseData.GetCurrentDateTime(Date.MinValue, 0)
@@ -55,6 +55,7 @@ Public Class DLEquipmentType
         End If
         context.SubmitChanges()
         Return pData.EquipmentTypeId
+        End Using
     End Function
 
     ''' <summary>
