@@ -150,7 +150,7 @@ Public Class DLEstablishment
 
     End Function
     Public Shared Function GetProjectObjectId(ByVal pProjectId As Long, ByVal pObjectName As String) As IQueryable(Of DormeVelProjectObject)
-        Return (From a In DataContext.DormeVelProjectObjects Where a.ObjectName = pObjectName Select a)
+        Return (From a In DataContext.DormeVelProjectObjects Where a.ProjectId = pProjectId And a.ObjectName = pObjectName Select a)
     End Function
     Public Shared Function GetEstablishmentId(ByVal pEstabishmentName As String) As IQueryable(Of PI_Establishment)
         Dim objcontext As New BrareVio
