@@ -60,8 +60,8 @@ Public Class DLFilterSentMessage : Inherits BaseData
         ' turns one row per recipient into one row per message group.
         dc = (From a In dc
               Where a.SenderId = LoginUserId And a.IsSenderDelete = False
-              Select New CH_dvReadorUnreadMessage With {
-                  .GroupId = a.GroupId}).Distinct
+              Select a.GroupId).Distinct.AsEnumerable.Select(Function(g) New CH_dvReadorUnreadMessage With {
+                  .GroupId = g}).AsQueryable
 
         Return dc
 
