@@ -32,6 +32,7 @@ Public Class DLFormulaConfigHeader
     End Function
     Public Function UpdateFormulaConfigHeader(ByVal pFormulaHeader As PI_FormulaHeader) As Long
         ' The ID must match a stored header, since its creator and creation date are read from it.
+        Dim DB As New BrareVio
         Dim existingFormulaHeader As PI_FormulaHeader = (From a In DataContext.PI_FormulaHeaders
                                                          Where a.ID = pFormulaHeader.ID
                                                          Select a).FirstOrDefault
@@ -42,8 +43,8 @@ Public Class DLFormulaConfigHeader
         pFormulaHeader.CreationDate = existingFormulaHeader.CreationDate
         ' Attaching with the stored row as original lets SubmitChanges write only the columns that
         ' differ.
-        DataContext.PI_FormulaHeaders.Attach(pFormulaHeader, existingFormulaHeader)
-        DataContext.SubmitChanges()
+        DB.PI_FormulaHeaders.Attach(pFormulaHeader, existingFormulaHeader)
+        DB.SubmitChanges()
         Return (existingFormulaHeader.ID)
     End Function
     Public Function DeleteFormulaConfigHeader(ByVal p_FormulaHeaderId As Long) As Long
