@@ -2,13 +2,13 @@ Public Class DLGeneratedReports
     Inherits BaseData
 
     ''' <summary>
-    ''' Shared range set by GetScheduleStatistics and read by the other two methods, so it must be
-    ''' called first; concurrent callers overwrite each other's range.
+    ''' Range set by GetScheduleStatistics and read by the other two methods, so it must be
+    ''' called first on the same thread; each thread keeps its own range.
     ''' </summary>
-    Private Shared toMonthGlobal As Integer
-    Private Shared toDayGlobal As Integer
-    Private Shared FromDate As DateTime
-    Private Shared ToDate As Date
+    <ThreadStatic> Private Shared toMonthGlobal As Integer
+    <ThreadStatic> Private Shared toDayGlobal As Integer
+    <ThreadStatic> Private Shared FromDate As DateTime
+    <ThreadStatic> Private Shared ToDate As Date
 
 
     'Schedule
@@ -26,23 +26,27 @@ Public Class DLGeneratedReports
         End If
         FromDate = New Date(fromYear, fromMonth, 1)
         ToDate = New Date(toYear, toMonthGlobal, toDayGlobal)
+        Dim scheduleFrom As Date = New Date(fromYear, fromMonth, 1)
+        Dim scheduleTo As Date = If(toMonth = 12, New Date(toYear, 12, 31), New Date(toYear, toMonth + 1, 1))
 
         Dim scheduleList = From schedule In db.DormeVelAgendamentors _
-        Where IIf(ToDate.Month.Equals(12), schedule.ScheduleDate <= ToDate, schedule.ScheduleDate < ToDate) AndAlso _
-        schedule.ScheduleDate >= FromDate _
+        Where IIf(scheduleTo.Day.Equals(31), schedule.ScheduleDate <= scheduleTo, schedule.ScheduleDate < scheduleTo) AndAlso _
+        schedule.ScheduleDate >= scheduleFrom _
          Group schedule By key = schedule.ScheduleDate.Value.Year, Month = schedule.ScheduleDate.Value.Month Into Group _
         Order By key Descending, Month Descending Select New UsageStatistics With {.Month = Month, .Type = "Schedule", .Counts = Group.Count, .Year = key}
-        ' The query runs only when enumerated and reads the shared dates then.
+        ' The query runs only when enumerated and uses the dates captured by this call.
         Return scheduleList
 
     End Function
 
     Public Shared Function GetExecutionStatistics() As IQueryable(Of UsageStatistics)
         Dim db As New BrareVio
+        Dim executionFrom As Date = FromDate
+        Dim executionTo As Date = ToDate
 
         Dim executionList = From execution In db.PI_ChecklistExecutions _
-                 Where IIf(ToDate.Month.Equals(12), execution.InspectionDate <= ToDate, execution.InspectionDate < ToDate) AndAlso _
-                   execution.InspectionDate >= FromDate _
+                 Where IIf(executionTo.Day.Equals(31), execution.InspectionDate <= executionTo, execution.InspectionDate < executionTo) AndAlso _
+                   execution.InspectionDate >= executionFrom _
                  Group execution By key = execution.InspectionDate.Value.Year, Month = execution.InspectionDate.Value.Month Into Group _
                  Select New UsageStatistics With {.Month = Month, .Type = "Execution", .Counts = Group.Count, .Year = key}
 
@@ -54,10 +58,12 @@ Public Class DLGeneratedReports
         Dim db As New BrareVio
         ' The join yields one row per default report, so an execution with several default reports
         ' counts several times.
+        Dim reportFrom As Date = FromDate
+        Dim reportTo As Date = ToDate
         Dim executionList = From execution In db.PI_ChecklistExecutions _
                   Join reports In db.PI_ReportGenerations On execution.ID Equals reports.ID_PI_ChecklistExecution _
-                  Where IIf(ToDate.Month.Equals(12), execution.InspectionDate <= ToDate, execution.InspectionDate < ToDate) AndAlso _
-                    execution.InspectionDate >= FromDate AndAlso reports.IsDefault = True _
+                  Where IIf(reportTo.Day.Equals(31), execution.InspectionDate <= reportTo, execution.InspectionDate < reportTo) AndAlso _
+                    execution.InspectionDate >= reportFrom AndAlso reports.IsDefault = True _
                   Group execution By key = execution.InspectionDate.Value.Year, Month = execution.InspectionDate.Value.Month Into Group _
                   Select New UsageStatistics With {.Month = Month, .Type = "Reports", .Counts = Group.Count, .Year = key}
 
