@@ -33,7 +33,7 @@ Public Class DLInspectionCommunication
     ''' Save or update InspectionCommunication
     ''' </summary>
     Function SaveOrUpdate(ByVal pData As PI_InspectionCommunication) As Long
-        Dim lContext As New BrareVio()
+        Using lContext As New BrareVio()
         lContext.Connection.Open()
 
         ' The stored row is read through the shared DataContext, not through lContext, so it
@@ -62,6 +62,7 @@ Public Class DLInspectionCommunication
 
         lContext.SubmitChanges()
         Return pData.ID
+        End Using
     End Function
 
     Public Function UpdateLatestCommunication(ByVal lstInspectionCommunication As List(Of PI_InspectionCommunication)) As Boolean
