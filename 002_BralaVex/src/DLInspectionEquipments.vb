@@ -12,7 +12,7 @@ Public Class DLInspectionEquipments
     ''' </summary>
     Public Function SaveInspectionEquipments(ByVal pData As PI_InspectionEquipment) As Long
 
-        Dim db As New BrareVio
+        Using db As New BrareVio
         db.Connection.Open()
 
         If pData.ID = 0 Then
@@ -21,6 +21,7 @@ Public Class DLInspectionEquipments
         End If
 
         db.SubmitChanges()
+        End Using
 
         Return pData.ID
 
