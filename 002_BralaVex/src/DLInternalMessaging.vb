@@ -8,10 +8,15 @@ Public Class DLInternalMessaging : Inherits BaseData
 
 #Region "Public Function"
 
+    Private Shared ReadOnly GroupIdLock As New Object
+
     'Insert Internal Message Details
     Public Shared Function InsertInternalMessagingDetails(ByVal entityInternalMessage As DormeVelTranInternalMessage, ByVal entityTranGroupMembers As List(Of DormeVelTranGroupMember)) As Long
         Dim transaction As System.Data.Common.DbTransaction = Nothing
         Dim entityTranMessageGroup As New DormeVelTranMessageGroup
+        ' Group ids are handed out one sender at a time: the lock is held until the transaction
+        ' has committed or rolled back.
+        SyncLock GroupIdLock
         With DataContext
             ' The connection is opened here so every SubmitChanges below shares one connection and
             ' transaction. Finally closes it on both paths.
@@ -21,8 +26,8 @@ Public Class DLInternalMessaging : Inherits BaseData
                 .Transaction = transaction
                 .DormeVelTranInternalMessages.InsertOnSubmit(entityInternalMessage)
                 .SubmitChanges()
-                ' The new group id is the highest GroupId on messages plus one, read inside the
-                ' transaction: max 41 gives 42.
+                ' The new group id is the highest committed GroupId on messages plus one, read
+                ' through a new context: max 41 gives 42.
                 Dim maximum As Integer = DLInternalMessaging.GetMaximum(DataContext)
                 maximum += 1
                 entityTranMessageGroup.GroupId = maximum
@@ -61,6 +66,7 @@ Public Class DLInternalMessaging : Inherits BaseData
                 .Connection.Close()
             End Try
         End With
+        End SyncLock
     End Function
 
     'Get Maximum GroupId
