@@ -13,7 +13,7 @@ Public Class DLJobs_Completed
     ''' Save or update jobs completed
     ''' </summary>
     Function SaveOrUpdate(ByVal userId As Integer?, ByVal pData As PI_Jobs_Completed) As Long
-        Dim lContext As New BrareVio()
+        Using lContext As New BrareVio()
         lContext.Connection.Open()
 
         Dim lResult = (From a In GetAllJobs_Completed()
@@ -40,6 +40,7 @@ Public Class DLJobs_Completed
 
         lContext.SubmitChanges()
         Return pData.ID
+        End Using
     End Function
 
     Public Shared Function GetData() As IQueryable(Of PI_Jobs_Completed)
