@@ -9,7 +9,7 @@ Public Class DLLetterMailing
     End Function
 
     Public Function SaveOrUpdate(userId As Integer, pData As PI_InspectionLetter, isScheduleChanges As Boolean) As Long
-        Dim context As New BrareVio()
+        Using context As New BrareVio()
         context.Connection.Open()
         ' A letter is keyed by schedule, entity type and mail type; if several rows match, the one
         ' created first is updated.
@@ -63,6 +63,7 @@ Public Class DLLetterMailing
         context.SubmitChanges()
 
         Return pData.ID
+        End Using
     End Function
 
 
