@@ -42,7 +42,7 @@ Public Class DLLicenseInfo
     ''' <param name="pData"></param>
     ''' <remarks></remarks>
     Public Function SaveOrUpdate(pData As PI_LicenseInfo) As Long
-        Dim objDataContext As New BrareVio
+        Using objDataContext As New BrareVio
         objDataContext.Connection().Open()
 
         ' Insert for new license info
@@ -62,6 +62,7 @@ Public Class DLLicenseInfo
         End If
         objDataContext.SubmitChanges()
         Return pData.ID
+        End Using
 
     End Function
 
