@@ -47,6 +47,9 @@ Public Class DLLookupValues
         Try
             Dim lDataContext As BrareVio = DataContext
             Dim resultValues As PI_LookupValue = (From a In lDataContext.PI_LookupValues Where a.ID = id Select a).FirstOrDefault
+            If resultValues Is Nothing Then
+                Return False
+            End If
             lDataContext.PI_LookupValues.DeleteOnSubmit(resultValues)
             ' True is returned only after SubmitChanges completes; any exception goes to the
             ' caller.
