@@ -36,11 +36,13 @@ Public Class DLNotificationLog
 					' stay inactive.
 					ctx.SubmitChanges()
 				Next
+				result = lstMsgs.Count > 0
 
 			Catch ex As Exception
 				Throw ex
 
 			End Try
+			Return result
 		End Function
 
 		Public Function GetNotification(ByVal NotificationId As Long) As IQueryable(Of PI_Notificationlog)
