@@ -73,6 +73,7 @@ Public Class DLNotifications
                 dbGNotification.ModifiedDate = BaseData.GetCurrentDateTime(Date.MinValue, 0)
                 dbGNotification.ModifierUserId = UserId
                 _BrareVio.SubmitChanges()
+                retVal = True
             End If
 
             Return retVal
@@ -159,7 +160,7 @@ Public Class DLNotifications
         Dim _BrareVio As BrareVio = BaseData.DataContext
         Dim dbGNotification As New PI_Notification
         Try
-            dbGNotification = (From AG In _BrareVio.PI_Notifications
+            dbGNotification = (From AG In GetAllNotification()
                                         Where AG.ID = Notification.ID
                                         Select AG).FirstOrDefault
 
