@@ -18,9 +18,9 @@ Public Class DLObjectInspectionHistory
                     Dim qOldOIH = (From OIH In .Where(Function(x) x.ID_PI_Establishment = pInspectionHistory.ID_PI_Establishment And x.AgendamentorId_DormeVelAgendamentor = pInspectionHistory.AgendamentorId_DormeVelAgendamentor And x.Active = True).OrderByDescending(Function(x) x.InspectionDate))
                     If qOldOIH.Count > 0 Then
                         ' Deactivates the newest active record of any action for this
-                        ' establishment and schedule. UpdateStatus uses its own context, so this
-                        ' change is committed before, and separately from, the insert.
-                        Call UpdateStatus(qOldOIH.FirstOrDefault.ID)
+                        ' establishment and schedule. This uses the same context, so this
+                        ' change is committed together with the insert.
+                        qOldOIH.FirstOrDefault.Active = False
                     End If
                     ''SE MUDAR STATUS DO ULTIMO(ANTERIOR) PARA FALSE , QUANDO FOR INSERIDO UM NOVO
                     .InsertOnSubmit(pInspectionHistory)
