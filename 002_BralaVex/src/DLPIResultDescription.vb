@@ -20,7 +20,7 @@ Public Class DLPIResultDescription
     End Function
 
     Public Function GetResultsDescription(ByVal ResultID As Long) As IQueryable(Of PI_ResultDescription)
-        Dim obj As IQueryable(Of PI_ResultDescription) = GetAllResults(ResultID)
+        Dim obj As IQueryable(Of PI_ResultDescription) = DataContext.PI_ResultDescriptions
         Return (From a In obj
                 Where a.ID = ResultID
                 Select a).AsQueryable
