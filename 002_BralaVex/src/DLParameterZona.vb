@@ -25,5 +25,6 @@ Public Class DLParameterZona
             .DormeVelParameterZones.DeleteAllOnSubmit(_items.ToList)
             .SubmitChanges()
         End With
+        Return True
     End Function
 End Class
