@@ -44,6 +44,8 @@ Public Class DLPedidodoEsclarecimento : Inherits BaseData
             ' is sent in the update.
             context.Refresh(RefreshMode.KeepCurrentValues, context.WELMERIAAlerts)
             context.SubmitChanges()
+            Return True
         End If
+        Return False
     End Function
 End Class
