@@ -129,9 +129,19 @@ Public Class DLPhotoManagement
             ' e.g. 15, 3, 7, 42, 9, 2, "a.jpg" gives "15_3_7_42_9_2_a.jpg". An empty list throws
             ' here.
             lPhotoGeneratedName = lPhotoManagementId.ToString + "_" + PhotoManagement(0).AgendamentorId.ToString + "_" + PhotoManagement(0).ElementId.ToString + "_" + PhotoManagement(0).ServiceExecutionId.ToString + "_" + PhotoManagement(0).ProjectServiceId.ToString + "_" + PhotoManagement(0).ZonaId.ToString + "_" + PhotoManagement(0).PhotoAttachmentPath.ToString
-            ' Every inserted row gets the same ID and the same generated name, both built from the
-            ' first item; the other items supply only their own key columns.
-            PhotoManagement = (From a In PhotoManagement Select New DormeVelPhotoManagement With {.PhotoAttachmentPath = lPhotoGeneratedName, .ServiceExecutionId = a.ServiceExecutionId, .PhotoManagementId = lPhotoManagementId, .ZonaId = a.ZonaId, .AgendamentorId = a.AgendamentorId, .ElementId = a.ElementId, .ProjectServiceId = a.ProjectServiceId}).ToList()
+            ' Every inserted row gets its own ID and generated name, built from its own item; the
+            ' first row uses the ID and name above.
+            Dim lRows As New List(Of DormeVelPhotoManagement)
+            For i As Integer = 0 To PhotoManagement.Count - 1
+                Dim a As DormeVelPhotoManagement = PhotoManagement(i)
+                Dim lRowId As Integer = lPhotoManagementId
+                If i > 0 Then
+                    lRowId = DLServiceConfig.GetRowNumber(lMaxId)
+                    lPhotoGeneratedName = lRowId.ToString + "_" + a.AgendamentorId.ToString + "_" + a.ElementId.ToString + "_" + a.ServiceExecutionId.ToString + "_" + a.ProjectServiceId.ToString + "_" + a.ZonaId.ToString + "_" + a.PhotoAttachmentPath.ToString
+                End If
+                lRows.Add(New DormeVelPhotoManagement With {.PhotoAttachmentPath = lPhotoGeneratedName, .ServiceExecutionId = a.ServiceExecutionId, .PhotoManagementId = lRowId, .ZonaId = a.ZonaId, .AgendamentorId = a.AgendamentorId, .ElementId = a.ElementId, .ProjectServiceId = a.ProjectServiceId})
+            Next
+            PhotoManagement = lRows
             db.DormeVelPhotoManagements.InsertAllOnSubmit(PhotoManagement)
             db.SubmitChanges()
             Return lPhotoManagementId
