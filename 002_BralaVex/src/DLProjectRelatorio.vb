@@ -40,7 +40,7 @@ Public Class DLProjectRelatorio
                 inserttransaction.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         Finally
             _context.Connection.Close()
@@ -249,6 +249,7 @@ Public Class DLProjectRelatorio
             If Not report.ActualdeleveryDate.HasValue Then
                 report.ActualdeleveryDate = pActualdeleveryDate
                 Context.SubmitChanges()
+                Return True
             End If
         End If
     End Function
