@@ -8,6 +8,7 @@ Public Class DLProjectRelatorioType
         Dim itemsToDel = (From a In DataContext.DormeVelProjectRelatarioTypes Where array.Contains(a.ProjectId) Select a).ToList
         DataContext.DormeVelProjectRelatarioTypes.DeleteAllOnSubmit(itemsToDel)
         DataContext.SubmitChanges()
+        Return True
     End Function
 
     Public Shared Function GetProjectRelatorioType(ByVal ProjectId As Integer) As IQueryable(Of DormeVelProjectRelatarioType)
