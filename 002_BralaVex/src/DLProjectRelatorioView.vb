@@ -56,8 +56,8 @@ Public Class DLProjectRelatorioView
                 tran.Rollback()
                 Throw ex
             Else
-                ' A failure before BeginTransaction returns Nothing without rethrowing.
-                Return Nothing
+                ' A failure before BeginTransaction is rethrown; there is nothing to roll back.
+                Throw
             End If
 
         Finally
