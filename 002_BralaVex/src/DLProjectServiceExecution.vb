@@ -75,8 +75,10 @@ Public Class DLProjectServiceExecution
       ProjectObject = (From a In dbContext.DormeVelServiceExecutions
                        Where a.ProjectExecutionID = ServiceExecutionId
                        Select a).FirstOrDefault
-      dbContext.DormeVelServiceExecutions.DeleteOnSubmit(ProjectObject)
-      dbContext.SubmitChanges()
+      If ProjectObject IsNot Nothing Then
+        dbContext.DormeVelServiceExecutions.DeleteOnSubmit(ProjectObject)
+        dbContext.SubmitChanges()
+      End If
       Return True
     Catch ex As Exception
       Throw ex
@@ -189,7 +191,7 @@ Public Class DLProjectServiceExecution
       dc.DormeVelPhotoManagements.DeleteAllOnSubmit(Of DormeVelPhotoManagement)(serviceExecutionToUnMapPhotos)
       dc.SubmitChanges()
     End If
-    Return False
+    Return True
 
   End Function
 
