@@ -129,6 +129,7 @@ Public Class DLProjectSubReport : Inherits BaseData
         ProjectSubReportDB = (From a In context.DormeVelProjectSubReports Where a.ProjectSubReportId = SubReportId).FirstOrDefault
         ProjectSubReportDB.ReportStatusId = Status
         context.SubmitChanges()
+        result = True
         Return result
     End Function
 End Class
