@@ -148,6 +148,8 @@ Public Class DLProjects
                 Throw ex
             End If
             Return Nothing
+        Finally
+            m_DataContext.Connection.Close()
         End Try
     End Function
 #End Region
@@ -158,15 +160,24 @@ Public Class DLProjects
         Dim m_Transaction As DbTransaction = Nothing
 
         m_DataContext.Connection.Open()
-        m_Transaction = m_DataContext.Connection.BeginTransaction()
-        m_DataContext.Transaction = m_Transaction
-        ' SingleOrDefault throws if the id matches more than one row, and the next line throws if
-        ' it matches none.
-        Dim CancelledProject = (From a In m_DataContext.DormeVelProjectBasics Where a.ProjectId = ProjectId Select a).SingleOrDefault
-        CancelledProject.Cancelled = True
-        m_DataContext.SubmitChanges()
-        m_Transaction.Commit()
-        Return CancelledProject.ProjectId
+        Try
+            m_Transaction = m_DataContext.Connection.BeginTransaction()
+            m_DataContext.Transaction = m_Transaction
+            ' SingleOrDefault throws if the id matches more than one row, and the next line throws if
+            ' it matches none.
+            Dim CancelledProject = (From a In m_DataContext.DormeVelProjectBasics Where a.ProjectId = ProjectId Select a).SingleOrDefault
+            CancelledProject.Cancelled = True
+            m_DataContext.SubmitChanges()
+            m_Transaction.Commit()
+            Return CancelledProject.ProjectId
+        Catch ex As Exception
+            If m_Transaction IsNot Nothing Then
+                m_Transaction.Rollback()
+            End If
+            Throw
+        Finally
+            m_DataContext.Connection.Close()
+        End Try
 
     End Function
 #End Region
@@ -263,7 +274,7 @@ Public Class DLProjects
                 query = (From a In .CH_DVFillProjectGrids
                          Join b In .DormeVelAgendamentors On a.ProjectId Equals b.ProjectId
                     Where b.TechnicoId = TechnicoId
-                    Select a Order By If(a.ModifiedDate.HasValue, a.ModifiedDate.Value, a.CreationDate) Descending).Distinct()
+                    Select a Distinct Order By If(a.ModifiedDate.HasValue, a.ModifiedDate.Value, a.CreationDate) Descending)
             Else
                 query = (From a In DataContext.CH_DVFillProjectGrids Select a Order By If(a.ModifiedDate.HasValue, a.ModifiedDate.Value, a.CreationDate) Descending)
             End If
