@@ -151,7 +151,9 @@ Public Class DLRelatorioInfo
             ' Only the first matching marker is removed, even if several rows share this id.
             deleteIsReportInProcess = (From _Data In _DataContext.IsReportInProcesses
                                      Where _Data.ReprotID = pReportId).FirstOrDefault
-            _DataContext.IsReportInProcesses.DeleteOnSubmit(deleteIsReportInProcess)
+            If deleteIsReportInProcess IsNot Nothing Then
+                _DataContext.IsReportInProcesses.DeleteOnSubmit(deleteIsReportInProcess)
+            End If
 
             _DataContext.SubmitChanges()
 
