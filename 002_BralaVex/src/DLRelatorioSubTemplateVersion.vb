@@ -136,7 +136,7 @@ Public Class DLRelatorioSubTemplateVersion
     Public Shared Function GetSubTemplateVersionId(ByVal SubTemplateId As Integer) As Integer
         Dim pMaxId = (From a In DataContext.DormeVelRelatorioSubTemplateVersions
                       Where a.RelatorioSubTemplateId = SubTemplateId
-                      Select a.RelatorioSubTemplateVersionId).Max
+                      Select CType(a.RelatorioSubTemplateVersionId, Integer?)).Max.GetValueOrDefault
         Return pMaxId
     End Function
     Public Shared Function GetDocumentSubVersion(ByVal pRelatorioSubTemplateVersionId As Integer) As IQueryable(Of DormeVelRelatorioSubTemplateVersion)
