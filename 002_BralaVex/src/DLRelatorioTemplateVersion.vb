@@ -100,15 +100,15 @@ Public Class DLRelatorioTemplateVersion
     Public Shared Function GetMaximum(ByVal dc As BrareVio, ByVal RelatorioTemplateId As Integer) As Integer
         Dim RefId As Nullable(Of Integer) = (From a In dc.DormeVelRelatorioTemplateVersions _
                                         Where a.RelatorioTemplateId = RelatorioTemplateId _
-                                        Select a.RelatorioTemplateVersionId).Max
-        Return IIf(IsDBNull(RefId), 0, RefId)
+                                        Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max
+        Return RefId.GetValueOrDefault()
     End Function
 
     ''Get Main TemplateVersion details
     Public Shared Function GetMainVersionids(ByVal pRelatorioTemplateId As Integer) As IQueryable(Of DormeVelRelatorioTemplateVersion)
         Dim MainTemplate = From a In DataContext.DormeVelRelatorioTemplateVersions _
                         Where a.RelatorioTemplateId = pRelatorioTemplateId _
-                        Order By a.VersionId Descending _
+                        Order By a.VersionId.Length Descending, a.VersionId Descending _
                         Select a
         Return MainTemplate
     End Function
@@ -124,13 +124,13 @@ Public Class DLRelatorioTemplateVersion
         If MainTemplateId > 0 Then
             TemplateVersion = (From a In dc.DormeVelRelatorioTemplateVersions _
                                        Where a.RelatorioTemplateId = MainTemplateId _
-                                       Select a.RelatorioTemplateVersionId).Max
+                                       Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max
         Else
             TemplateVersion = (From a In dc.DormeVelRelatorioTemplateVersions _
                                           Select a.RelatorioTemplateVersionId).Max
         End If
 
-        Return TemplateVersion
+        Return TemplateVersion.GetValueOrDefault()
     End Function
     Public Shared Function GetDocumentMainVersion(ByVal pRelatorioTemplateVersionId As Integer) As IQueryable(Of DormeVelRelatorioTemplateVersion)
         ' Only versions whose template has TemplateType "R" are returned.
