@@ -17,7 +17,7 @@ Public Class DLScheduleConfirmationLetter
     ''' ID, creator and creation date and gets the modifier set. A new one gets the creator set.
     ''' </summary>
     Public Function SaveOrUpdate(ByVal userId As Integer, ByVal pData As PI_ScheduleConfirmationLetter) As Long
-        Dim dc As New BrareVio
+        Using dc As New BrareVio
         dc.Connection.Open()
         Dim data As PI_ScheduleConfirmationLetter = _
                 GetData().
@@ -40,6 +40,7 @@ Public Class DLScheduleConfirmationLetter
             dc.PI_ScheduleConfirmationLetters.InsertOnSubmit(pData)
         End If
         dc.SubmitChanges()
+        End Using
 
         Return pData.ID
     End Function
