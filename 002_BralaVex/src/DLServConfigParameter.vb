@@ -46,7 +46,6 @@ Public Class DLServConfigParameter
                 ' without a zone list puts the same links back.
                 lstParemZona = DLParameterZona.GetAllParameterZona(ParameterID).ToList
             End If
-            DLParameterZona.DeleteParamZona(ParameterID, New List(Of Integer))
             ' The stored row is passed as the original, so LINQ to SQL updates only the values
             ' that differ from it.
             _BrareVio.DormeVelMastParameters.Attach(entityParems, ParameterOld)
@@ -61,6 +60,9 @@ Public Class DLServConfigParameter
         ' Changes are submitted before the zone links are built, so a newly inserted row's
         ' ParameterID is available to them.
         _BrareVio.SubmitChanges()
+        If ParameterID <> 0 Then
+            DLParameterZona.DeleteParamZona(ParameterID, New List(Of Integer))
+        End If
         If Not lstParemZona Is Nothing Then
             ' New link objects are built so each one carries the saved ParameterID.
             lstParemZona = (From a In lstParemZona Select New DormeVelParameterZone With {.LocalId = a.LocalId, .ParameterID = entityParems.ParameterID, .ParamZoneId = a.ParamZoneId}).ToList
@@ -125,7 +127,7 @@ Public Class DLServConfigParameter
 
                 Throw ex
             Else
-                Return Nothing
+                Throw
             End If
         Finally
             _BrareVio.Connection.Close()
