@@ -58,6 +58,7 @@ Public Class DLServiceExecution
         Dim objDB As BrareVio = DataContext
         Try
             objDB.DormeVelServiceExecutions.Attach(objServiceExecution)
+            objDB.Refresh(RefreshMode.KeepCurrentValues, objServiceExecution)
             objDB.SubmitChanges()
             Return True
         Catch ex As Exception
@@ -305,7 +306,8 @@ Public Class DLServiceExecution
     Public Shared Function DeleteServiceObservationDetails(ByVal Execution As List(Of DormeVelServiceObservation)) As Boolean
         Dim objDB As New BrareVio
         Try
-            objDB.DormeVelServiceObservations.DeleteAllOnSubmit(Execution)
+            Dim ids = (From a In Execution Select a.ID).ToList
+            objDB.DormeVelServiceObservations.DeleteAllOnSubmit(From a In objDB.DormeVelServiceObservations Where ids.Contains(a.ID))
             objDB.SubmitChanges()
             Return True
         Catch ex As Exception
