@@ -95,14 +95,13 @@ Public Class DLStaticContent
     Public Shared Function DeleteStaticContentByReport(ByVal pReportGenerationId As Long) As Boolean
         Dim _localDB As New BrareVio()
         Try
-            ' Only one row is deleted per call, the first match, in no set order. Other rows for
-            ' the same report remain.
-            Dim _staticContent As PI_ReportBookMarkContent = (From a In _localDB.PI_ReportBookMarkContents
+            ' Every row for the report is deleted in a single submit.
+            Dim _staticContents As PI_ReportBookMarkContent() = (From a In _localDB.PI_ReportBookMarkContents
                          Where a.ID_PI_ReportGeneration = pReportGenerationId
-                         Select a).FirstOrDefault()
+                         Select a).ToArray()
             ' With no matching row nothing is submitted and True is still returned.
-            If _staticContent IsNot Nothing Then
-                _localDB.PI_ReportBookMarkContents.DeleteOnSubmit(_staticContent)
+            If _staticContents.Length > 0 Then
+                _localDB.PI_ReportBookMarkContents.DeleteAllOnSubmit(_staticContents)
                 _localDB.SubmitChanges()
             End If
 
