@@ -30,10 +30,9 @@ Public Class DLStatusHistory
             Catch e As System.Exception
                 If lTransaction IsNot Nothing AndAlso lTransaction IsNot "" Then
                     lTransaction.Rollback()
-                    Throw e
                 End If
-                ' Reached when the condition above fails; the exception is then not rethrown and 0
-                ' is returned.
+                Throw
+                ' Not reached; the exception is always rethrown above.
                 Return 0
 
             Finally
