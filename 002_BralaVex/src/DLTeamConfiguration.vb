@@ -85,7 +85,7 @@ Public Class DLTeamConfiguration
                     transaction.Rollback()
                     Throw ex
                 Else
-                    Return Nothing
+                    Throw
                 End If
             Finally
                 dataContext.Connection.Close()
