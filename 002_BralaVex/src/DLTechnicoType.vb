@@ -18,10 +18,12 @@ Public Class DLTechnicoType
     Public Shared Function GetTechnicoTypesID() As Integer
         Try
             Dim entities = From a In DataContext.DormeVelMastTechnicoTypes Select a
-            ' On an empty table FirstOrDefault gives Nothing, reading the id throws, and the empty
-            ' Catch makes the function return 0.
-            Return entities.FirstOrDefault.TechnicoTypeId
+            ' On an empty table FirstOrDefault gives Nothing and the function returns 0.
+            Dim firstEntity = entities.FirstOrDefault
+            If firstEntity Is Nothing Then Return 0
+            Return firstEntity.TechnicoTypeId
         Catch ex As Exception
+            Throw
         End Try
         Return 0
     End Function
