@@ -40,7 +40,7 @@ Public Class DLTransparancyData
     ''' </summary>
     Public Function CheckDuplicationUserGroup(ByVal name As String, ByVal Id As Long) As Integer
         Dim query As Integer
-        Dim ctx As New BrareVio
+        Using ctx As New BrareVio
         If Id = 0 Then
             query = (From a As PI_TransparancyData In ctx.PI_TransparancyDatas
                 Where a.Name = name).Count
@@ -48,10 +48,11 @@ Public Class DLTransparancyData
             query = (From a As PI_TransparancyData In ctx.PI_TransparancyDatas
                 Where a.Name = name And a.ID <> Id).Count
         End If
+        End Using
         Return query
     End Function
     Public Function DeleteTransparancyUserId(ByVal Id As Long) As Long
-        Dim ctx As New BrareVio
+        Using ctx As New BrareVio
         Try
             Dim entity = (From a As PI_TransparancyData In ctx.PI_TransparancyDatas
                             Where a.ID = Id).FirstOrDefault
@@ -61,6 +62,7 @@ Public Class DLTransparancyData
         Catch ex As Exception
             Throw ex
         End Try
+        End Using
     End Function
 #End Region
 
