@@ -20,6 +20,7 @@ Public Class DLVersionManagement
             If vmEntity IsNot Nothing Then
                 vmEntity.NotificationSent = True
                 dataContext.SubmitChanges()
+                Return True
             End If
         Catch ex As Exception
             Throw ex
