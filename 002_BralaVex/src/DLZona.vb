@@ -61,7 +61,7 @@ Public Class DLZona
     Public Shared Function GetMaxId() As Integer
         Dim localMaxId As Integer
         Dim dc = New BrareVio
-        localMaxId = (From a In dc.DormeVelZonas Select a.ZonaID).Max
+        localMaxId = If((From a In dc.DormeVelZonas Select CType(a.ZonaID, Integer?)).Max, 0)
         Return IIf(IsDBNull(localMaxId), 0, localMaxId)
     End Function
 
