@@ -1903,7 +1903,7 @@ Partial Public Class DormeVelEmployeeBasic
                 Else
                     Me._ID_Employees_DefaultSalesman = CType(Nothing,Integer?)
                 End If
-                Me.SendPropertyChanged("DormeVelEmployeeBasic")
+                Me.SendPropertyChanged("dhu")
             End If
         End Set
     End Property
