@@ -1757,7 +1757,7 @@ Public Class DormeVelProjectObject
                 Else
                     Me._ParentId = CType(Nothing,Integer?)
                 End If
-                Me.SendPropertyChanged("DormeVelProjectObject")
+                Me.SendPropertyChanged("dhv")
             End If
         End Set
     End Property
