@@ -31,7 +31,7 @@ Public Class IsReportInProcess
 						= false) Then
 				Me.SendPropertyChanging
 				Me._IsReportInProcess = value
-				Me.SendPropertyChanged("IsReportInProcess")
+				Me.SendPropertyChanged("dhq")
 			End If
 		End Set
 	End Property
