@@ -285,7 +285,7 @@ Public Class PI_EntityObject
                 Else
                     Me._ParentId = Nothing
                 End If
-                Me.SendPropertyChanged("PI_EntityObject")
+                Me.SendPropertyChanged("ParentEntityObject")
             End If
         End Set
     End Property
