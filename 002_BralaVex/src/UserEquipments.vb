@@ -33,7 +33,7 @@ Public Class UserEquipments
     ''' <param name="pData"></param>
     ''' <remarks></remarks>
     Public Function SaveOrUpdate(pData As PI_UserEquipment) As Long
-        Dim objDataContext As New BrareVio
+        Using objDataContext As New BrareVio
         objDataContext.Connection().Open()
 
         If (pData.ID = 0) Then
@@ -54,6 +54,7 @@ Public Class UserEquipments
         objDataContext.SubmitChanges()
 
         Return pData.ID
+        End Using
     End Function
 
 
