@@ -370,7 +370,7 @@ Public Class WELMERIA_UI
                 Else
                     Me._ParentId_WELMERIA_UI = Nothing
                 End If
-                Me.SendPropertyChanged("WELMERIA_UI")
+                Me.SendPropertyChanged("dht")
             End If
         End Set
     End Property
