@@ -41,6 +41,7 @@ Public Class XMLReader
     Public Function GetXPathNodeValue(ByVal xPath As String) As String
         Try
             ' If several nodes match, only the first is used.
+            If Doc.DocumentElement Is Nothing Then Return String.Empty
             Dim docNode = Doc.DocumentElement.SelectSingleNode(xPath)
             If docNode IsNot Nothing Then
                 Return docNode.InnerText
