@@ -2470,7 +2470,7 @@ BodyStyle:=WebMessageBodyStyle.Wrapped)>
         Function GetAllObjectContacts(ByVal clientId As Int32, ByVal languageId As Int32, verticalId As Int32, userId As Int32, objectId As Int64, ByVal filterCondition As String, ByVal pageSize As Integer, ByVal pageIndex As Integer, ByRef recordCount As Int64) As String
         '-------------------------Project Documents---------------------
         <OperationContract>
-        <WebInvoke(UriTemplate:="GetProjectDocumentList?projectId={projectId}&projectObjectId={projectObjectId}&objectId={objectId}&entityId={entityId}&search={search}&jtStartIndex={jtStartIndex}&jtPageSize={jtPageSize}&jtSorting ={jtSorting}&RecordCount={RecordCount}",
+        <WebInvoke(UriTemplate:="GetProjectDocumentList?projectId={projectId}&projectObjectId={projectObjectId}&objectId={objectId}&entityId={entityId}&search={search}&jtStartIndex={jtStartIndex}&jtPageSize={jtPageSize}&jtSorting={jtSorting}&RecordCount={RecordCount}",
                                                                   Method:="GET",
                                                                   ResponseFormat:=WebMessageFormat.Json,
                                                                   BodyStyle:=WebMessageBodyStyle.Wrapped)>
