@@ -51,10 +51,11 @@ Public Class DLProjectObjects
             _sm.SubmitChanges()
             _tran.Commit()
         Catch ex As Exception
-            _tran.Rollback()
+            If _tran IsNot Nothing Then _tran.Rollback()
             Throw ex
+        Finally
+            _sm.Connection.Close()
         End Try
-        _sm.Connection.Close()
 
         Return entityProjectObjects
     End Function
@@ -116,6 +117,8 @@ Public Class DLProjectObjects
         Catch ex As Exception
             If _tran IsNot Nothing AndAlso _tran.Connection IsNot Nothing Then _tran.Rollback()
             Throw ex
+        Finally
+            _sm.Connection.Close()
         End Try
     End Function
     Public Shared Function UpdateProjectObject(ByVal data As DormeVelProjectObject) As Integer
