@@ -204,13 +204,12 @@ Public Class DLProjectObjects
 
             Return entityProjectOutrosElements.ProjectObjectId
         Catch ex As Exception
-            ' _tran is never assigned in this method, so any failure returns 0 instead of
-            ' throwing.
+            ' _tran is never assigned in this method, so any failure is rethrown below.
             If Not _tran Is Nothing AndAlso Not _tran Is "" Then
                 _tran.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         End Try
     End Function
@@ -235,7 +234,7 @@ Public Class DLProjectObjects
                 _tran.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         Finally
             _sm.Connection.Close()
@@ -261,7 +260,7 @@ Public Class DLProjectObjects
                 _tran.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         Finally
             _sm.Connection.Close()

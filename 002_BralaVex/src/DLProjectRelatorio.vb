@@ -72,7 +72,7 @@ Public Class DLProjectRelatorio
                 transaction.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         Finally
             _context.Connection.Close()
@@ -99,7 +99,7 @@ Public Class DLProjectRelatorio
                 transaction.Rollback()
                 Throw ex
             Else
-                Return Nothing
+                Throw
             End If
         Finally
             _dContext.Connection.Close()

@@ -125,9 +125,9 @@ Public Class DLRelatorioSubTemplate
                     tran.Rollback()
                     Throw ex
                 Else
-                    ' If the failure came before a transaction existed, the caller gets Nothing
-                    ' instead of an exception.
-                    Return Nothing
+                    ' If the failure came before a transaction existed, the exception is rethrown
+                    ' as it is; there is nothing to roll back.
+                    Throw
                 End If
 
             Finally

@@ -70,7 +70,7 @@ Public Class DLServConfElementClassfy : Inherits BaseData
                 tx.Rollback()
                 Throw ex
             Else
-                Return Nothing
+                Throw
             End If
         Finally
             dc.Connection.Close()

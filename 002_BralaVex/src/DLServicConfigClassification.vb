@@ -100,9 +100,8 @@ Public Class DLServicConfigClassification
                 transaction.Rollback()
                 Throw ex
             Else
-                ' Reached when no transaction was started, and returns Nothing instead of
-                ' throwing.
-                Return Nothing
+                ' Reached when no transaction was started; the exception is rethrown as it is.
+                Throw
             End If
         Finally
             ctx.Connection.Close()

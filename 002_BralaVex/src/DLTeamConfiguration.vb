@@ -39,6 +39,9 @@ Public Class DLTeamConfiguration
             dataContext.Transaction = transaction
             Dim entityPiTeam = (From a In dataContext.DormeVelPITEAMs
                              Where a.ID = clientId).FirstOrDefault
+            If entityPiTeam Is Nothing Then
+                Return 0
+            End If
             dataContext.DormeVelPITEAMs.DeleteOnSubmit(entityPiTeam)
             dataContext.SubmitChanges()
             transaction.Commit()
@@ -49,7 +52,7 @@ Public Class DLTeamConfiguration
                 transaction.Rollback()
                 Throw ex
             Else
-                Return Nothing
+                Throw
             End If
         Finally
             dataContext.Connection.Close()
