@@ -114,6 +114,9 @@ Public Class DLDocNoManager
                 _result = (From a In .DocNoManagers _
                             Where a.ID = pDocNoManagerId _
                             Select a).FirstOrDefault()
+                If _result Is Nothing Then
+                    Return 0
+                End If
                 .DocNoManagers.DeleteOnSubmit(_result)
                 .SubmitChanges()
                 Return _result.ID

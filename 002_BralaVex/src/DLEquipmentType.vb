@@ -66,8 +66,11 @@ Public Class DLEquipmentType
         Dim result As String
         Try
             Dim context = DataContext
-            ' An unknown id leaves currentData as Nothing, so the delete fails.
+            ' An unknown id leaves currentData as Nothing, so nothing is deleted and 0 is returned.
             Dim currentData = context.DormeVelEquipmentTypes.Where(Function(a) a.EquipmentTypeId = EquipmentId).FirstOrDefault
+            If currentData Is Nothing Then
+                Return 0
+            End If
             context.DormeVelEquipmentTypes.DeleteOnSubmit(currentData)
             context.SubmitChanges()
             result = currentData.EquipmentTypeId

@@ -534,8 +534,11 @@ Public Class DLGerarRelatorio
             Dim _GerarRelatorio As PI_ReportGeneration = (From a In DataContext.PI_ReportGenerations
                     Where a.ID = pGerarRelatorioId).FirstOrDefault
 
-            ' An unknown ID leaves _GerarRelatorio as Nothing, so the delete throws after the
-            ' static content has already been removed.
+            ' An unknown ID leaves _GerarRelatorio as Nothing, so nothing is deleted and 0 is
+            ' returned.
+            If _GerarRelatorio Is Nothing Then
+                Return 0
+            End If
             DataContext.PI_ReportGenerations.DeleteOnSubmit(_GerarRelatorio)
             DataContext.SubmitChanges()
             Return _GerarRelatorio.ID

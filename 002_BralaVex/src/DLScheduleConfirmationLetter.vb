@@ -47,8 +47,11 @@ Public Class DLScheduleConfirmationLetter
     Public Function DeleteScheduleConfirmationLetter(ByVal ScheduleConfirmationLetterId As Long) As Long
         Try
             Dim dc = DataContext
-            ' An id with no row gives Nothing here, and DeleteOnSubmit then throws.
+            ' An id with no row gives Nothing here, so nothing is deleted and 0 is returned.
             Dim data = (From a In dc.PI_ScheduleConfirmationLetters Where a.ID = ScheduleConfirmationLetterId Select a).FirstOrDefault
+            If data Is Nothing Then
+                Return 0
+            End If
             dc.PI_ScheduleConfirmationLetters.DeleteOnSubmit(data)
             dc.SubmitChanges()
             Return data.ID

@@ -93,9 +93,12 @@ Public Class DLServiceExecution
     Public Shared Function DeleteServiceExecutionData(ByVal ServiceExecutionId As String) As Boolean
         Dim objDB As BrareVio = DataContext
         Try
-            ' If no row has this code, Nothing is passed to DeleteOnSubmit, which throws. If codes
+            ' If no row has this code, nothing is deleted and False is returned. If codes
             ' repeat, only the first match is deleted.
             Dim objServiceExecution As DormeVelServiceExecution = (From a In objDB.DormeVelServiceExecutions Where a.Code = ServiceExecutionId Select a).FirstOrDefault()
+            If objServiceExecution Is Nothing Then
+                Return False
+            End If
             objDB.DormeVelServiceExecutions.DeleteOnSubmit(objServiceExecution)
             objDB.SubmitChanges()
             Return True
@@ -286,7 +289,7 @@ Public Class DLServiceExecution
     Public Shared Function GetServiceExecutionObservationData(ByVal CodeServiceExecution As String) As IQueryable(Of DormeVelServiceObservation)
         Dim objServiceObservation As IQueryable(Of DormeVelServiceObservation)
         Try
-            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where a.CodeServiceExecution = CodeServiceExecution Order By a.RowId Select a).Distinct()
+            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where a.CodeServiceExecution = CodeServiceExecution Select a Distinct Order By a.RowId)
         Catch ex As Exception
             Throw ex
         End Try
@@ -296,7 +299,7 @@ Public Class DLServiceExecution
     Public Shared Function GetAllServiceExecutionObservationData(ByVal CodeServiceExecution As List(Of String)) As IQueryable(Of DormeVelServiceObservation)
         Dim objServiceObservation As IQueryable(Of DormeVelServiceObservation)
         Try
-            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where CodeServiceExecution.Contains(a.CodeServiceExecution) Order By a.RowId Select a).Distinct()
+            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where CodeServiceExecution.Contains(a.CodeServiceExecution) Select a Distinct Order By a.RowId)
         Catch ex As Exception
             Throw ex
         End Try

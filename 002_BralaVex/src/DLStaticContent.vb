@@ -81,6 +81,9 @@ Public Class DLStaticContent
             Dim _staticContent As PI_ReportBookMarkContent = (From a In _localDB.PI_ReportBookMarkContents
                          Where a.ID = pStaticContentId
                          Select a).FirstOrDefault()
+            If _staticContent Is Nothing Then
+                Return 0
+            End If
 
             _localDB.PI_ReportBookMarkContents.DeleteOnSubmit(_staticContent)
             _localDB.SubmitChanges()
