@@ -41,7 +41,7 @@ Public Class DLEquipmentSerialNumber
     ''' <param name="pData">The data.</param>
     Public Shared Function SaveOrUpdate(ByVal pData As DormeVelEquipmentSerialNumber) As Long
 
-        Dim context = New BrareVio()
+        Using context = New BrareVio()
         context.Connection.Open()
         ' An id of 0 marks a new record; any other id is treated as an edit of a stored row.
         If pData.EquipmentSerialNumberId = 0 Then
@@ -62,6 +62,7 @@ Public Class DLEquipmentSerialNumber
         End If
         context.SubmitChanges()
         Return pData.EquipmentSerialNumberId
+        End Using
 
     End Function
     Public Shared Function GetUserEquipmentInformation(userId As Integer) As IQueryable(Of PI_UserEquipment)

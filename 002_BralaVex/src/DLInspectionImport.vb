@@ -19,7 +19,7 @@ Public Class DLInspectionImport
     ''' InspectionImportInsert
     ''' </summary>
     Public Function SaveOrUpdate(ByVal pData As PI_INSP_IMPORT) As Long
-        Dim currentDataCtx = New BrareVio
+        Using currentDataCtx = New BrareVio
         currentDataCtx.Connection.Open()
         ' A zero ID (Nothing on a numeric key) marks a new record to insert.
         If pData.ID = Nothing Then
@@ -37,6 +37,7 @@ Public Class DLInspectionImport
         End If
         currentDataCtx.SubmitChanges()
         Return pData.ID
+        End Using
     End Function
 #End Region
 

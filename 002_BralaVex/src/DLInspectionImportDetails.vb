@@ -19,7 +19,7 @@ Public Class DLInspectionImportDetails
     ''' Inspection Import Details
     ''' </summary>
     Public Function SaveOrUpdate(ByVal pData As PI_INSP_IMPORT_DETAIL) As Long
-        Dim currentDataCtx = New BrareVio
+        Using currentDataCtx = New BrareVio
         currentDataCtx.Connection.Open()
         ' A zero ID marks a new detail line. Any other ID means the stored line is read and used
         ' as the original state for Attach.
@@ -31,6 +31,7 @@ Public Class DLInspectionImportDetails
         End If
         currentDataCtx.SubmitChanges()
         Return pData.ID
+        End Using
     End Function
 #End Region
 
@@ -39,7 +40,7 @@ Public Class DLInspectionImportDetails
     ''' Delete Inspection Import Details
     ''' </summary>
     Public Function DeleteInspectionImportDetails(ByVal pID As Object) As Boolean
-        Dim currentDataCtx = New BrareVio
+        Using currentDataCtx = New BrareVio
         currentDataCtx.Connection.Open()
         ' The line is matched by its import ID, not its own ID, and only the first match is
         ' deleted.
@@ -49,6 +50,7 @@ Public Class DLInspectionImportDetails
         ' Returns True whenever SubmitChanges completes, because a failed submit raises an
         ' exception instead.
         Return True
+        End Using
 
     End Function
 #End Region
