@@ -126,9 +126,9 @@ Public Class DLRelatorioSubTemplateVersion
     End Function
 
     Public Shared Function GetSubTemplateMaximim() As Integer
-        ' Max over a non-nullable column throws when the table is empty.
+        ' An empty table gives 0.
         Dim pMaxId = (From a In DataContext.DormeVelRelatorioSubTemplateVersions
-                      Select a.RelatorioSubTemplateVersionId).Max
+                      Select CType(a.RelatorioSubTemplateVersionId, Integer?)).Max.GetValueOrDefault
 
         Return pMaxId
     End Function

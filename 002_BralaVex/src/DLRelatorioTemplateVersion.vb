@@ -114,7 +114,7 @@ Public Class DLRelatorioTemplateVersion
     End Function
     Public Shared Function GetMainTemplateMaximum() As Integer
         Dim TemplateId As Integer = (From a In DataContext.DormeVelRelatorioTemplateVersions _
-                                        Select a.RelatorioTemplateVersionId).Max
+                                        Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max.GetValueOrDefault()
         Return TemplateId
     End Function
     Public Shared Function GetMainTemplateVersionId(ByVal MainTemplateId As Integer) As Integer
@@ -127,7 +127,7 @@ Public Class DLRelatorioTemplateVersion
                                        Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max
         Else
             TemplateVersion = (From a In dc.DormeVelRelatorioTemplateVersions _
-                                          Select a.RelatorioTemplateVersionId).Max
+                                          Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max
         End If
 
         Return TemplateVersion.GetValueOrDefault()

@@ -24,9 +24,9 @@ Partial Public Class DLServiceType : Inherits BaseData
     Public Shared Function GetMaxServiceId() As Long
 
 
-        ' Max throws if the table is empty, because there is no value to convert to Long.
+        ' An empty table gives 0.
         Return (From a In DataContext.DormeVelMastserviceTypes
-                Select a.ServiceTypeId).Max()
+                Select CType(a.ServiceTypeId, Integer?)).Max().GetValueOrDefault()
 
     End Function
 
