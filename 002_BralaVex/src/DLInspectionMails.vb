@@ -28,9 +28,7 @@ Public Class DLInspectionMails
                 currentData.NotificationType = pData.NotificationType
                 currentData.ID_PI_ProductEntity = pData.ID_PI_ProductEntity
                 currentData.LastSentDate = pData.LastSentDate
-                ' The loaded row, with pData's values copied onto it, is passed as the original
-                ' state for the attached pData.
-                _dataContext.PI_InspectionMails.Attach(pData, currentData)
+                ' The loaded row is tracked, so the values copied onto it are written on submit.
             End If
             _dataContext.SubmitChanges()
         End Using

@@ -96,6 +96,7 @@ Public Class DLNotifications
             If dbGNotification IsNot Nothing Then
                 dbGNotification.ModifiedDate = BaseData.GetCurrentDateTime(Date.MinValue, 0)
                 _BrareVio.SubmitChanges()
+                retVal = True
             End If
 
             Return retVal
@@ -203,6 +204,7 @@ Public Class DLNotifications
             ' All changed rows go to the database in one SubmitChanges. An empty list submits
             ' nothing.
             _BrareVio.SubmitChanges()
+            retVal = True
 
             Return retVal
 
@@ -235,6 +237,7 @@ Public Class DLNotifications
             Next
 
             _BrareVio.SubmitChanges()
+            retVal = True
 
             Return retVal
 
