@@ -22,9 +22,10 @@ Public Class DLAccessLevel
                         Where a.Description = pDescription
                         Select a)
             If result IsNot Nothing Then
-                ' When no row has this description, FirstOrDefault gives Nothing and reading its
-                ' id throws, so the catch below returns 0.
-                AccesslevelId = result.FirstOrDefault().AccessLevelId
+                ' When no row has this description, FirstOrDefault gives Nothing and the function
+                ' returns 0.
+                Dim firstLevel = result.FirstOrDefault()
+                If firstLevel IsNot Nothing Then AccesslevelId = firstLevel.AccessLevelId
             Else
                 result = (From a In DataContext.DormeVelAccessLevels
                             Select a)
@@ -34,9 +35,7 @@ Public Class DLAccessLevel
             Return AccesslevelId
 
         Catch ex As Exception
-            ' Any failure yields 0, so a caller cannot tell an unknown description from a database
-            ' error.
-            Return 0
+            Throw
         End Try
 
     End Function
