@@ -38,7 +38,7 @@ Public Class DLprojectDocuments : Inherits BaseData
                     ' When the object is not found, the establishment id falls back to 0.
                     Dim pEStableshmentId As Long = (From a In .DormeVelProjectObjects
                                 Where a.ProjectObjectId = ProjectObjectId
-                                Select a.EstablishmentID).FirstOrDefault
+                                Select a.EstablishmentID).FirstOrDefault.GetValueOrDefault
 
                     ' This returns the project's general documents and those of this object, plus
                     ' every document of the object's establishment, whatever its project.
@@ -266,7 +266,7 @@ Public Class DLprojectDocuments : Inherits BaseData
         Dim dc As BrareVio = DataContext
         Dim pEStableshmentId As Long = (From a In dc.DormeVelProjectObjects
                             Where a.ProjectObjectId = ProjectObjectId
-                            Select a.EstablishmentID).FirstOrDefault
+                            Select a.EstablishmentID).FirstOrDefault.GetValueOrDefault
         Return (From a In dc.DormeVelProjectDocuments
                     Where (a.ProjectId = Projectid And a.ProjectObjectId = ProjectObjectId) Or (a.ProjectId = Projectid And a.ProjectObjectId Is Nothing) Or a.EstablishmentId_PI_Establishment = pEStableshmentId
                     Select a)
