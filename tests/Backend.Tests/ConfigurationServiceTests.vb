@@ -161,6 +161,23 @@ Public Class ConfigurationServiceTests
     End Sub
 
     <Fact>
+    Public Sub EquipmentHistory_AnUpdateKeepsTheStoredCreationDate()
+        Dim type = service.SaveORUpdateEquipmentType(New BLEquipmentType With {.dbEquipmentTypeCode = Code().Substring(0, 6), .dbEquipmentDescription = "Manometro", .dbCreatorUserId = 1})
+        Dim serial As New DormeVelEquipmentSerialNumber With {.EquipmentTypeId = type, .SerialNumber = Code(), .ValidFrom = Date.Today, .ValidThru = Date.Today.AddYears(5)}
+        Using db As New BrareVio
+            db.DormeVelEquipmentSerialNumbers.InsertOnSubmit(serial)
+            db.SubmitChanges()
+        End Using
+        Dim id = service.SaveORUpdateEquipmentHistory(New BLEquipmentHistory With {.dbSerialNoId = serial.EquipmentSerialNumberId, .dbValidFrom = Date.Today, .dbValidTo = Date.Today.AddYears(1), .dbCreatorUserId = 1})
+        Using db As New BrareVio
+            db.PI_EquipmentsHistories.Single(Function(a) a.ID = id).CreationDate = New Date(2020, 1, 2)
+            db.SubmitChanges()
+        End Using
+        service.SaveORUpdateEquipmentHistory(New BLEquipmentHistory With {.dbID = id, .dbSerialNoId = serial.EquipmentSerialNumberId, .dbValidFrom = Date.Today, .dbValidTo = Date.Today.AddYears(2), .dbModifierUserId = 1})
+        Assert.Equal(New Date(2020, 1, 2), New BrareVio().PI_EquipmentsHistories.Single(Function(a) a.ID = id).CreationDate.Value)
+    End Sub
+
+    <Fact>
     Public Sub Popups_EntitiesOfATypeAndProduct_AndTheObjectsOfAnEntity()
         Dim c = Code()
         Dim typeCode = "0123456789"(New Random().Next(0, 10))

@@ -219,6 +219,7 @@ Public Class ProInspectorJsonServiceTests
         Dim header = New BLDocumentHeader().GetDocumentHeaderByInspectionId(schedule)
         Assert.Equal({"C", "FT", "49.20"}, {header.dbPostingStatus, header.dbDocType, header.dbTotalValue.Value.ToString("0.00", Globalization.CultureInfo.InvariantCulture)})
         Assert.False(String.IsNullOrEmpty(header.dbDocumentId))
+        Assert.True(service.UpdateDocumentPrintCount(schedule))
     End Sub
 
     <Fact>
@@ -347,6 +348,21 @@ Public Class ProInspectorJsonServiceTests
         Assert.Equal(HttpStatusCode.OK, r.Item1)
         Assert.Contains("\""dbModelo\"":\""M2\""", r.Item2)
         Assert.EndsWith(",""recordCount"":1}", r.Item2)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectDocumentList_IsSortedAsAsked_OverHttp()
+        Dim yes, no As Long
+        Dim project = CInt(Scalar("SELECT ProjectId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", NewSchedule(NewTechnician(), Date.Today, yes, no)))
+        Dim master = CInt(Scalar("SELECT COALESCE(MAX(ID), 0) + 1 FROM PI_LookupMaster"))
+        Scalar("INSERT INTO PI_LookupMaster (ID, Description) VALUES (@p0, @p1)", master, Code())
+        Dim type = Insert("INSERT INTO PI_LookupValues (ID_PI_LookupMaster, Description) VALUES (@p0, 'Planta')", master)
+        For Each name In {"A.pdf", "B.pdf"}
+            Insert("INSERT INTO DormeVelProjectDocuments (ProjectId, DocumentPath, DocumentName, ID_PI_lookupvalues, IsInvoiceDocument) VALUES (@p0, @p1, @p1, @p2, 0)", project, name, type)
+        Next
+        Dim r = Send("GET", "GetProjectDocumentList?projectId=" & project & "&projectObjectId=0&objectId=0&entityId=0&search=&jtStartIndex=0&jtPageSize=10&jtSorting=" & Uri.EscapeDataString("DocumentName DESC") & "&RecordCount=0", Nothing)
+        Assert.Equal(HttpStatusCode.OK, r.Item1)
+        Assert.True(r.Item2.IndexOf("B.pdf") < r.Item2.IndexOf("A.pdf"), r.Item2)
     End Sub
 
     <Fact>
