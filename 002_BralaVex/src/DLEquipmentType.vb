@@ -34,7 +34,7 @@ Public Class DLEquipmentType
     ''' <param name="pData">The data.</param>
     Public Function SaveOrUpdate(ByVal pData As DormeVelEquipmentType) As Long
 
-        Dim context = New BrareVio()
+        Using context = New BrareVio()
         context.Connection.Open()
         If pData.EquipmentTypeId = 0 Then
             pData.CreationDate = BaseData.GetCurrentDateTime(Date.MinValue, 0)
@@ -55,6 +55,7 @@ Public Class DLEquipmentType
         End If
         context.SubmitChanges()
         Return pData.EquipmentTypeId
+        End Using
     End Function
 
     ''' <summary>
@@ -65,8 +66,11 @@ Public Class DLEquipmentType
         Dim result As String
         Try
             Dim context = DataContext
-            ' An unknown id leaves currentData as Nothing, so the delete fails.
+            ' An unknown id leaves currentData as Nothing, so nothing is deleted and 0 is returned.
             Dim currentData = context.DormeVelEquipmentTypes.Where(Function(a) a.EquipmentTypeId = EquipmentId).FirstOrDefault
+            If currentData Is Nothing Then
+                Return 0
+            End If
             context.DormeVelEquipmentTypes.DeleteOnSubmit(currentData)
             context.SubmitChanges()
             result = currentData.EquipmentTypeId

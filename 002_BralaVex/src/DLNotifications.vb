@@ -73,6 +73,7 @@ Public Class DLNotifications
                 dbGNotification.ModifiedDate = BaseData.GetCurrentDateTime(Date.MinValue, 0)
                 dbGNotification.ModifierUserId = UserId
                 _BrareVio.SubmitChanges()
+                retVal = True
             End If
 
             Return retVal
@@ -95,6 +96,7 @@ Public Class DLNotifications
             If dbGNotification IsNot Nothing Then
                 dbGNotification.ModifiedDate = BaseData.GetCurrentDateTime(Date.MinValue, 0)
                 _BrareVio.SubmitChanges()
+                retVal = True
             End If
 
             Return retVal
@@ -159,7 +161,7 @@ Public Class DLNotifications
         Dim _BrareVio As BrareVio = BaseData.DataContext
         Dim dbGNotification As New PI_Notification
         Try
-            dbGNotification = (From AG In _BrareVio.PI_Notifications
+            dbGNotification = (From AG In GetAllNotification()
                                         Where AG.ID = Notification.ID
                                         Select AG).FirstOrDefault
 
@@ -202,6 +204,7 @@ Public Class DLNotifications
             ' All changed rows go to the database in one SubmitChanges. An empty list submits
             ' nothing.
             _BrareVio.SubmitChanges()
+            retVal = True
 
             Return retVal
 
@@ -234,6 +237,7 @@ Public Class DLNotifications
             Next
 
             _BrareVio.SubmitChanges()
+            retVal = True
 
             Return retVal
 

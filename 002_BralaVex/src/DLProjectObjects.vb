@@ -51,10 +51,11 @@ Public Class DLProjectObjects
             _sm.SubmitChanges()
             _tran.Commit()
         Catch ex As Exception
-            _tran.Rollback()
+            If _tran IsNot Nothing Then _tran.Rollback()
             Throw ex
+        Finally
+            _sm.Connection.Close()
         End Try
-        _sm.Connection.Close()
 
         Return entityProjectObjects
     End Function
@@ -116,6 +117,8 @@ Public Class DLProjectObjects
         Catch ex As Exception
             If _tran IsNot Nothing AndAlso _tran.Connection IsNot Nothing Then _tran.Rollback()
             Throw ex
+        Finally
+            _sm.Connection.Close()
         End Try
     End Function
     Public Shared Function UpdateProjectObject(ByVal data As DormeVelProjectObject) As Integer
@@ -201,13 +204,12 @@ Public Class DLProjectObjects
 
             Return entityProjectOutrosElements.ProjectObjectId
         Catch ex As Exception
-            ' _tran is never assigned in this method, so any failure returns 0 instead of
-            ' throwing.
+            ' _tran is never assigned in this method, so any failure is rethrown below.
             If Not _tran Is Nothing AndAlso Not _tran Is "" Then
                 _tran.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         End Try
     End Function
@@ -232,7 +234,7 @@ Public Class DLProjectObjects
                 _tran.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         Finally
             _sm.Connection.Close()
@@ -258,7 +260,7 @@ Public Class DLProjectObjects
                 _tran.Rollback()
                 Throw ex
             Else
-                Return 0
+                Throw
             End If
         Finally
             _sm.Connection.Close()

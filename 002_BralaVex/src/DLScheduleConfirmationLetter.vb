@@ -17,7 +17,7 @@ Public Class DLScheduleConfirmationLetter
     ''' ID, creator and creation date and gets the modifier set. A new one gets the creator set.
     ''' </summary>
     Public Function SaveOrUpdate(ByVal userId As Integer, ByVal pData As PI_ScheduleConfirmationLetter) As Long
-        Dim dc As New BrareVio
+        Using dc As New BrareVio
         dc.Connection.Open()
         Dim data As PI_ScheduleConfirmationLetter = _
                 GetData().
@@ -40,14 +40,18 @@ Public Class DLScheduleConfirmationLetter
             dc.PI_ScheduleConfirmationLetters.InsertOnSubmit(pData)
         End If
         dc.SubmitChanges()
+        End Using
 
         Return pData.ID
     End Function
     Public Function DeleteScheduleConfirmationLetter(ByVal ScheduleConfirmationLetterId As Long) As Long
         Try
             Dim dc = DataContext
-            ' An id with no row gives Nothing here, and DeleteOnSubmit then throws.
+            ' An id with no row gives Nothing here, so nothing is deleted and 0 is returned.
             Dim data = (From a In dc.PI_ScheduleConfirmationLetters Where a.ID = ScheduleConfirmationLetterId Select a).FirstOrDefault
+            If data Is Nothing Then
+                Return 0
+            End If
             dc.PI_ScheduleConfirmationLetters.DeleteOnSubmit(data)
             dc.SubmitChanges()
             Return data.ID

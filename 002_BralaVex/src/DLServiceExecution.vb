@@ -58,6 +58,7 @@ Public Class DLServiceExecution
         Dim objDB As BrareVio = DataContext
         Try
             objDB.DormeVelServiceExecutions.Attach(objServiceExecution)
+            objDB.Refresh(RefreshMode.KeepCurrentValues, objServiceExecution)
             objDB.SubmitChanges()
             Return True
         Catch ex As Exception
@@ -92,9 +93,12 @@ Public Class DLServiceExecution
     Public Shared Function DeleteServiceExecutionData(ByVal ServiceExecutionId As String) As Boolean
         Dim objDB As BrareVio = DataContext
         Try
-            ' If no row has this code, Nothing is passed to DeleteOnSubmit, which throws. If codes
+            ' If no row has this code, nothing is deleted and False is returned. If codes
             ' repeat, only the first match is deleted.
             Dim objServiceExecution As DormeVelServiceExecution = (From a In objDB.DormeVelServiceExecutions Where a.Code = ServiceExecutionId Select a).FirstOrDefault()
+            If objServiceExecution Is Nothing Then
+                Return False
+            End If
             objDB.DormeVelServiceExecutions.DeleteOnSubmit(objServiceExecution)
             objDB.SubmitChanges()
             Return True
@@ -285,7 +289,7 @@ Public Class DLServiceExecution
     Public Shared Function GetServiceExecutionObservationData(ByVal CodeServiceExecution As String) As IQueryable(Of DormeVelServiceObservation)
         Dim objServiceObservation As IQueryable(Of DormeVelServiceObservation)
         Try
-            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where a.CodeServiceExecution = CodeServiceExecution Order By a.RowId Select a).Distinct()
+            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where a.CodeServiceExecution = CodeServiceExecution Select a Distinct Order By a.RowId)
         Catch ex As Exception
             Throw ex
         End Try
@@ -295,7 +299,7 @@ Public Class DLServiceExecution
     Public Shared Function GetAllServiceExecutionObservationData(ByVal CodeServiceExecution As List(Of String)) As IQueryable(Of DormeVelServiceObservation)
         Dim objServiceObservation As IQueryable(Of DormeVelServiceObservation)
         Try
-            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where CodeServiceExecution.Contains(a.CodeServiceExecution) Order By a.RowId Select a).Distinct()
+            objServiceObservation = (From a In DataContext.DormeVelServiceObservations Where CodeServiceExecution.Contains(a.CodeServiceExecution) Select a Distinct Order By a.RowId)
         Catch ex As Exception
             Throw ex
         End Try
@@ -305,7 +309,8 @@ Public Class DLServiceExecution
     Public Shared Function DeleteServiceObservationDetails(ByVal Execution As List(Of DormeVelServiceObservation)) As Boolean
         Dim objDB As New BrareVio
         Try
-            objDB.DormeVelServiceObservations.DeleteAllOnSubmit(Execution)
+            Dim ids = (From a In Execution Select a.ID).ToList
+            objDB.DormeVelServiceObservations.DeleteAllOnSubmit(From a In objDB.DormeVelServiceObservations Where ids.Contains(a.ID))
             objDB.SubmitChanges()
             Return True
         Catch ex As Exception
