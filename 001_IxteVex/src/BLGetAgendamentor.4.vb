@@ -43,9 +43,7 @@ Partial Public Class BLGetAgendamentor
 
             If lstObject2.ParentId.HasValue Then
 
-                lstObject1 = DataContext.DormeVelProjectObjects.FirstOrDefault(Function(c) _
-                                                                                c.ProjectObjectId = lstObject2.ParentId)
-
+                ' lstObject1 is the parent row read above.
                 ' A ParentId that points to no row is skipped, and the object name is still
                 ' returned.
                 If Not lstObject1 Is Nothing Then
