@@ -29,7 +29,7 @@ Public Class DLEmployeeRegions
     Public Shared Function UpdateEmployeeRegion(ByVal Region As DormeVelEmployeeRegion) As Long
 
         Dim dc As BrareVio = DataContext
-        Dim original As DormeVelEmployeeRegion = (From a In New BrareVio().DormeVelEmployeeRegions
+        Dim original As DormeVelEmployeeRegion = (From a In GetData()
                                                   Where a.EmployeeRegionId = Region.EmployeeRegionId
                                                   Select a).Single()
 

@@ -41,7 +41,7 @@ Public Class DLEmployeeServices
     Public Shared Function UpdateEmployeeService(ByVal Service As DormeVelEmployeeService) As Long
 
         Dim dc As BrareVio = DataContext
-        Dim original As DormeVelEmployeeService = (From a In New BrareVio().DormeVelEmployeeServices
+        Dim original As DormeVelEmployeeService = (From a In GetData()
                                                    Where a.EmployeeServicesId = Service.EmployeeServicesId
                                                    Select a).Single()
 
