@@ -80,8 +80,8 @@ Public Class BLReportGeneratedcount
         Dim blReportGenerateCount As New List(Of BLReportGeneratedcount)()
 
         tempData = (From query In DLGeneratedReports.GetScheduleStatistics(fromYear, fromMonth, toYear, toMonth) Select query).ToList()
-        tempData.AddRange((From query In DLGeneratedReports.GetExecutionStatistics() Where query.Year * 100 + query.Month >= fromYear * 100 + fromMonth AndAlso query.Year * 100 + query.Month <= toYear * 100 + toMonth Select query).ToList())
-        tempData.AddRange((From query In DLGeneratedReports.GetReportGeneratedStatistics() Where query.Year * 100 + query.Month >= fromYear * 100 + fromMonth AndAlso query.Year * 100 + query.Month <= toYear * 100 + toMonth Select query).ToList())
+        tempData.AddRange((From query In DLGeneratedReports.GetExecutionStatistics() Select query).ToList())
+        tempData.AddRange((From query In DLGeneratedReports.GetReportGeneratedStatistics() Select query).ToList())
 
         ' Each pass takes the year and month of the first remaining row. The pass ends by removing
         ' every row for that pair, so there is one pass per distinct pair.

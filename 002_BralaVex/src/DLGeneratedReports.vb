@@ -26,8 +26,8 @@ Public Class DLGeneratedReports
         End If
         FromDate = New Date(fromYear, fromMonth, 1)
         ToDate = New Date(toYear, toMonthGlobal, toDayGlobal)
-        Dim scheduleFrom As Date = New Date(fromYear, fromMonth, 1)
-        Dim scheduleTo As Date = If(toMonth = 12, New Date(toYear, 12, 31), New Date(toYear, toMonth + 1, 1))
+        Dim scheduleFrom As Date = FromDate
+        Dim scheduleTo As Date = ToDate
 
         Dim scheduleList = From schedule In db.DormeVelAgendamentors _
         Where IIf(scheduleTo.Day.Equals(31), schedule.ScheduleDate <= scheduleTo, schedule.ScheduleDate < scheduleTo) AndAlso _
