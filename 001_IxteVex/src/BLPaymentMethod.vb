@@ -256,56 +256,48 @@ Public Class BLPaymentMethod
 
                 objData = (From a In objData
                            Order By a.dbPICode Descending
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
 
             Case "dbPICode ASC"
                 objData = (From a In objData
                            Order By a.dbPICode
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case "dbERPCode DESC"
 
                 objData = (From a In objData
                            Order By a.dbERPCode Descending
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case "dbERPCode ASC"
                 objData = (From a In objData
                            Order By a.dbERPCode
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case "dbINTCode DESC"
 
                 objData = (From a In objData
                            Order By a.dbINTCode Descending
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case "dbINTCode ASC"
                 objData = (From a In objData
                            Order By a.dbINTCode
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case "dbDescription DESC"
 
                 objData = (From a In objData
                            Order By a.dbDescription Descending
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case "dbDescription ASC"
                 objData = (From a In objData
                            Order By a.dbDescription
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
             Case Else
 
                 objData = (From a In objData
                            Order By a.dbDescription
-                           Select a).Skip(pageIndex).Take(pageSize).ToList()
-                Return objData
+                           Select a).ToList()
 
 
         End Select
+        Return objData.Skip(pageIndex).Take(pageSize).ToList()
     End Function
 
     ''' <summary>
