@@ -32,8 +32,6 @@ Public Class DLStatusHistory
                     lTransaction.Rollback()
                 End If
                 Throw
-                ' Not reached; the exception is always rethrown above.
-                Return 0
 
             Finally
                 'Close the connection
