@@ -3,7 +3,7 @@ Imports IxteVex
 Imports Xunit
 
 ''' <summary>
-''' Members the business layer called on its own types but lacked (gaps/ixtevex.md Appendix H),
+''' Members the business layer called on its own types but lacked,
 ''' through the data layer and the SQL Server stand-in (DatabaseFixture).
 ''' </summary>
 <Collection("Database")>

@@ -6,8 +6,7 @@ Imports IxteVex
 Imports Xunit
 
 ''' <summary>
-''' Certificates and inspection lists of the business layer (group A: reports, certificates,
-''' letters, e-mails) over the SQL Server stand-in.
+''' Certificates and inspection lists of the business layer over the SQL Server stand-in.
 ''' </summary>
 <Collection("Database")>
 Public Class ReportsAndLettersTests
