@@ -119,7 +119,7 @@ Partial Public Class BLAgendamentor
     Private _dbERP_Code As String
     Private _dbClosedDate As Nullable(Of Date)
 
-    ' The nested class BLRemoveTechnoName stands in BLAgendamentor.13.vb.
+    ' The nested class BLRemoveTechnoName stands in BLAgendamentor.DistributorMail.vb.
 
 #End Region
 

@@ -981,7 +981,7 @@ Partial Public Class BLCheckListConfig
     End Property
     ''' <summary>
     ''' The field below carries no DataMember, so DataContractSerializer neither writes nor
-    ''' reads it. Its initializer, like those of the properties in BLCheckListConfig.2.vb,
+    ''' reads it. Its initializer, like those of the properties in BLCheckListConfig.QuestionSettings.vb,
     ''' applies only to records built with New.
     ''' </summary>
     Dim _dbIsForceComments As Boolean? = False

@@ -5,7 +5,7 @@ Namespace CH
     ''' <summary>
     ''' The inspection app's SOAP service (CH.ServiceContract.IChecklistBasicBinding): each operation hands its work
     ''' to the business layer. It inherits Inspection, as the code reaches InspectionPRIVATE's Protected members
-    ''' through it. The operations that need more than one call are in ChecklistBasicBinding.2.vb.
+    ''' through it. The operations that need more than one call are in ChecklistBasicBinding.CompositeOperations.vb.
     ''' </summary>
     Partial Public Class ChecklistBasicBinding
         Inherits Inspection

@@ -4,7 +4,7 @@ Namespace CH
     ''' <summary>
     ''' The configuration lists of the web portal (CH.ServiceContract.IConfiguration), served at /CH/Configuration.svc:
     ''' each operation is the business method that does its work. The operations no business method does are in
-    ''' Configuration.2.vb.
+    ''' Configuration.PopupsAndImports.vb.
     ''' </summary>
     Partial Public Class Configuration
         Implements CH.ServiceContract.IConfiguration

@@ -12,7 +12,7 @@ Namespace CH
     ''' The mobile app's JSON service (CH.ServiceContract.IProInspectorJson, wrapped JSON over webHttpBinding): each
     ''' operation hands its work to the business layer, or where none does it, to the data layer.
     ''' The class is in two Partial files: this one declares it and holds the operations declared up to line 1300 of
-    ''' IProInspectorJson.vb, with the helpers at its end; ProInspectorJson.2.vb holds the operations after that line and
+    ''' IProInspectorJson.vb, with the helpers at its end; ProInspectorJson.MasterDataOperations.vb holds the operations after that line and
     ''' repeats neither the Inherits nor the Implements line.
     ''' It Inherits Inspection because the inspection saves it joins (SaveInspectionDetail, ScheduleReInspection here;
     ''' SaveEntity, SaveContacts, CreateReInspection, SaveSchedule in the other file) and the project's services list

@@ -11,7 +11,7 @@ Namespace CH
     ''' PO project object, AG schedule) with the filters the app sends; the String results are JSON text
     ''' (JsonServicesText). Paging as the business layer's: pageIndex from 0. The operations of the BPM activity
     ''' executions, layouts, reviews, registrations and publish log answer with a business error: the data
-    ''' layer has none of their tables (ProInspectorJsonV1.2.vb).
+    ''' layer has none of their tables (ProInspectorJsonV1.EntitiesAndProcesses.vb).
     ''' </summary>
     Partial Public Class ProInspectorJsonV1
         Implements CH.ServiceContract.IProInspectorJsonV1

@@ -5,7 +5,7 @@ Partial Public Class BLCheckListExecutionDetails
 #Region "Report control fields"
 
     ' Fields of a checklist row as the Word report's execution data source lists them
-    ' (CHReports/ReportGeneration.5.vb copies them into PI.WordReport.DataSource.BLCheckListExecution).
+    ' (CHReports/ReportGeneration.ExecutionProcessData.vb copies them into PI.WordReport.DataSource.BLCheckListExecution).
     ' No data-layer column feeds them, so they stay empty unless a caller sets them.
     Public Property dbAutofillValue As String
     Public Property dbBlock As String
