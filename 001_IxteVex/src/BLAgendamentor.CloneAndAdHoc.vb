@@ -138,7 +138,7 @@ Partial Public Class BLAgendamentor
                   .dbScheduleDate = a.ScheduleDate}).ToList()
 
         ' An empty or whitespace-only ReferenceNo returns every ad hoc schedule.
-        If ReferenceNo.ToString().Trim().Length > 0 Then
+        If ReferenceNo.Trim().Length > 0 Then
             ' Case-insensitive substring match, applied in memory after the database query.
             AdHocList = AdHocList.Where(Function(m) m.dbReferenceNumber IsNot Nothing AndAlso m.dbReferenceNumber.ToUpper().Contains(ReferenceNo.ToUpper())).ToList()
 

@@ -40,11 +40,11 @@ Partial Public Class BLAgendamentor : Inherits BaseBusiness
             Dim objDataContext As New BrareVio()
             ' A count above zero means the schedule exists and the logged-in user created it.
             ' Any other user gets -00006, and so does a schedule id that does not exist.
-            Dim AgendamentorCountReToWf = (From a In objDataContext.DormeVelAgendamentors _
+            Dim ownScheduleCount = (From a In objDataContext.DormeVelAgendamentors _
                                 Where a.AgendamentorId = AgendamentorId And a.CreatedUserId = LoginUserid _
                                 Select AgId = a.AgendamentorId).Distinct.Count
 
-            If AgendamentorCountReToWf > 0 Then
+            If ownScheduleCount > 0 Then
                 Dim ProjectSearch = (From AG In objDataContext.DormeVelAgendamentors
                              Where AG.AgendamentorId = AgendamentorId
                              Select New With {AG.ProjectId, AG.ProjectObjectId}).FirstOrDefault
@@ -94,13 +94,13 @@ Partial Public Class BLAgendamentor : Inherits BaseBusiness
         Try
             Dim AgendamentorId As Long
             Dim objBrareVio As New BrareVio
-            Dim AssginorStartSmall As String = ConfigurationManager.AppSettings("Format")
+            Dim formatSetting As String = ConfigurationManager.AppSettings("Format")
             ' Only the date part of ScheduleDate is compared. If no schedule matches,
             ' FirstOrDefault yields 0 and the lookups below return Nothing.
             AgendamentorId = (From a In objBrareVio.DormeVelAgendamentors Where a.ProjectObjectId = ProjectObjectId And Convert.ToDateTime(a.ScheduleDate).Date = ScheduleDate Select AgId = a.AgendamentorId).FirstOrDefault
             'Passing Agendamentor id for getting the timings 
 
-            'Checking the AssginorStartSmall is wf/sans and delete the sans
+            'Checking the Format setting is wf/sans and delete the sans
             Dim objAg = (From a In objBrareVio.DormeVelAgendamentors Where CLng(a.AgendamentorId) = AgendamentorId Select a).FirstOrDefault
             ' The row and its timings are loaded before the delete call below, so the SANS
             ' path receives them.
@@ -111,8 +111,8 @@ Partial Public Class BLAgendamentor : Inherits BaseBusiness
 
             ' The SANS deletion runs only when the "Format" app setting equals FORMAT2,
             ' ignoring case. A missing or empty setting skips it.
-            If Not String.IsNullOrEmpty(AssginorStartSmall) Then
-                If AssginorStartSmall.ToUpper = "FORMAT2" Then
+            If Not String.IsNullOrEmpty(formatSetting) Then
+                If formatSetting.ToUpper = "FORMAT2" Then
                     If objAg IsNot Nothing Then
                         AgendamentorDeleteViaSANS(AgendamentorId, LoginUser, objAg, objAgtimings)
                     End If
@@ -122,8 +122,8 @@ Partial Public Class BLAgendamentor : Inherits BaseBusiness
             If objAgA IsNot Nothing Then
                 ' Status 7 history for this schedule is replaced by a status 8 entry. This is
                 ' skipped when no schedule matched the object and date.
-                BLStatusHistory.DeleteInStatusHistoryForObjects(objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, 7, AgendamentorId) 'deleting the status history for schedule
-                BLStatusHistory.InsertStatusHistory(objAg.AgendamentorId, objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, 8, Nothing, Nothing)
+                BLStatusHistory.DeleteInStatusHistoryForObjects(objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, BLStatusInformation.StatusInformation.AgendamentorScheduleAllocated, AgendamentorId) 'deleting the status history for schedule
+                BLStatusHistory.InsertStatusHistory(objAg.AgendamentorId, objAg.ProjectId, objAg.ProjectObjectId, objAg.ProjectServiceId, BLStatusInformation.StatusInformation.AgendamentorScheduleDeleted, Nothing, Nothing)
             End If
             Return True
         Catch ex As Exception
@@ -137,23 +137,23 @@ Partial Public Class BLAgendamentor : Inherits BaseBusiness
     Public Shared Function DeleteAgendamentorService(ByVal pAgendamentorid As Integer) As Boolean
         Try
             Dim objBrareVio As New BrareVio
-            Dim AgeId As Integer = 0
+            Dim executionId As Integer = 0
             ' Only the first checklist execution joined to this schedule is examined.
             Dim objExecution = (From CE In objBrareVio.PI_ChecklistExecutions Join SC In objBrareVio.DormeVelAgendamentors On CE.AgendamentorId_DormeVelAgendamentor Equals SC.AgendamentorId
                      Where SC.AgendamentorId = pAgendamentorid Select CE.ID, SC.StatusID_PI_StatusInformation).FirstOrDefault
 
             If objExecution IsNot Nothing Then
-                AgeId = objExecution.ID
-                If AgeId > 0 Then
+                executionId = objExecution.ID
+                If executionId > 0 Then
                     ' A schedule that already has a checklist execution can only be deleted
-                    ' when its status is 7 and its checklist data is deleted. Resetting AgeId
+                    ' when its status is 7 and its checklist data is deleted. Resetting executionId
                     ' to 0 is what lets the deletion continue. Otherwise the function returns
                     ' False and nothing is removed.
-                    If objExecution.StatusID_PI_StatusInformation = 7 AndAlso (New IxteVex.Inspection()).DeleteChecklistExecutiondInspectionData(objBrareVio, pAgendamentorid) Then AgeId = 0
+                    If objExecution.StatusID_PI_StatusInformation = 7 AndAlso (New IxteVex.Inspection()).DeleteChecklistExecutiondInspectionData(objBrareVio, pAgendamentorid) Then executionId = 0
                 End If
             End If
 
-            If AgeId = 0 Then
+            If executionId = 0 Then
                 ' Below script is to check inspections re-schedule letter already sent to the customer or not. If sent, project is not allowed to delete.
                 If (From ric In objBrareVio.PI_InspectionCommunications Where ric.AgendamentorId_CH_tblagendamentor = pAgendamentorid _
                     AndAlso ric.EntityType <> "T").Count > 0 Then

@@ -300,8 +300,7 @@ Partial Public Class BLAgendamentor
     ''' </summary>
     Private Shared Function IsEmailAddressValid(email As String) As Boolean
         Dim rgx As Regex = New System.Text.RegularExpressions.Regex("^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z")
-        Dim matchedValue As Match = rgx.Match(email)
-        Return matchedValue.Success
+        Return rgx.Match(email).Success
     End Function
 
 #End Region

@@ -12,7 +12,7 @@ Partial Public Class BLAgendamentor
     ''' </summary>
     Public Shared Function GetAllAgendamentors() As List(Of BLAgendamentor)
         Dim queryResult = DLAgendamentor.GetAllAgendamentors()
-        Dim ListOfMaintenanceRequest = (From a In queryResult
+        Return (From a In queryResult
                                         Select New BLAgendamentor With {
                                             .dbAgendamentorId = a.AgendamentorId,
                                             .dbAgendamentorStatusId = a.AgendamentorStatusId,
@@ -30,8 +30,6 @@ Partial Public Class BLAgendamentor
                                                                                 .dbScheduleDate = b.ScheduleDate
                                                                             }).ToList
                                         }).ToList()
-
-        Return ListOfMaintenanceRequest
     End Function
     ''' <summary>
     ''' Returns only the id and reference number, leaving every other field at its default.
@@ -41,13 +39,12 @@ Partial Public Class BLAgendamentor
         Dim queryResult = DLAgendamentor.GetAllAgendamentors()
 
         ' Appointments without a reference number are skipped.
-        Dim ListOfReferenceNumber = (From a In queryResult
+        Return (From a In queryResult
                                      Where a.ReferenceNumber <> Nothing
                                      Select New BLAgendamentor With {
                                             .dbAgendamentorId = a.AgendamentorId,
                                             .dbReferenceNumber = a.ReferenceNumber
                                          }).ToList()
-        Return ListOfReferenceNumber
     End Function
     ''' <summary>
     ''' Failures are logged and reported as False rather than thrown. The alerts collected in

@@ -12,24 +12,24 @@ Partial Public Class BLAgendamentor
     ''' </summary>
     Public Shared Sub ProjectStartDateUpdation()
         Using context As BrareVio = New BrareVio()
-        Dim empId As List(Of Integer)
+        Dim projectIdsWithoutStartDate As List(Of Integer)
         Dim empIds As New List(Of DormeVelProjectBasic)
         ' Only projects whose StartDate is still null are candidates. With none, the method does
         ' no further queries.
-        empId = (From a In context.DormeVelProjectBasics
+        projectIdsWithoutStartDate = (From a In context.DormeVelProjectBasics
         Where a.StartDate.HasValue = False
         Select (a.ProjectId)).ToList()
         Try
-            If empId.Count > 0 Then
+            If projectIdsWithoutStartDate.Count > 0 Then
                 ' The query is deferred and runs inside the join below. It takes the minimum per
                 ' project, so visits on the 5th and the 12th give the 5th.
                 Dim scheDates = (From a In context.DormeVelAgendamentors
-           Where empId.Contains(a.ProjectId)
+           Where projectIdsWithoutStartDate.Contains(a.ProjectId)
            Group By a.ProjectId Into schdate = Min(a.ScheduleDate))
 
                 ' This is an inner join, so a project with no visit rows is dropped and keeps its
                 ' null StartDate. The list passed on is newest-created first.
-                Dim c = (From a In context.DormeVelProjectBasics
+                Dim datedProjects = (From a In context.DormeVelProjectBasics
               Order By a.CreationDate Descending
               Join b In scheDates On a.ProjectId Equals b.ProjectId
               Select New BLProjects With {.dbProjectId = a.ProjectId, _
@@ -65,7 +65,7 @@ Partial Public Class BLAgendamentor
                 ' New DormeVelProjectBasic objects are built with every column copied from the row
                 ' just read and only StartDate replaced. A column added to the table must be
                 ' carried through both projections, or it is handed over at its default value.
-                DLAgendamentor.ProjectStartDateUpdation((From a In c
+                DLAgendamentor.ProjectStartDateUpdation((From a In datedProjects
                     Select New DormeVelProjectBasic With {.ProjectId = a.dbProjectId.Value, _
                                      .ProjectName = a.dbProjectName, _
                                      .ProjectShortName = a.dbProjectShortName, _

@@ -52,7 +52,6 @@ Partial Public Class BLAgendamentor
         Return blnMailCC
     End Function
 
-    'BO-124 - [S]
     Public Function GetAgendamentor(agendamentorId As Long) As BLAgendamentor
         Try
             Using objBrareVio As New BrareVio()
@@ -75,10 +74,9 @@ Partial Public Class BLAgendamentor
                 With objBrareVio
                     ' Yields 0 when no schedule matches. Errors are logged and not rethrown,
                     ' so the function also returns 0 on failure.
-                    Dim productId As Integer = (From AG In .DormeVelAgendamentors
+                    Return (From AG In .DormeVelAgendamentors
                                            Where AG.AgendamentorId = scheduleId
                                            Select AG.DormeVelProjectBasic.PIServiceTypeID).FirstOrDefault()
-                    Return productId
                 End With
             End Using
         Catch ex As Exception
@@ -100,10 +98,9 @@ Partial Public Class BLAgendamentor
                 With objBrareVio
                     ' Yields 0 when no schedule matches. Errors are logged and not rethrown,
                     ' so the function also returns 0 on failure.
-                    Dim clientId As Integer = (From AG In .DormeVelAgendamentors
+                    Return (From AG In .DormeVelAgendamentors
                                            Where AG.AgendamentorId = scheduleId
                                            Select scheduleClientId = AG.DormeVelProjectBasic.ClientId).FirstOrDefault()
-                    Return clientId
                 End With
             End Using
         Catch ex As Exception
@@ -124,10 +121,9 @@ Partial Public Class BLAgendamentor
                     ' Reads the NIF of the schedule's establishment through the project
                     ' object. The value is Nothing when no schedule matches. Errors are logged
                     ' and rethrown.
-                    Dim CarPlateNo As String = (From AG In .DormeVelAgendamentors
+                    Return (From AG In .DormeVelAgendamentors
                                            Where AG.AgendamentorId = scheduleId
                                            Select AG.DormeVelProjectObject.PI_Establishment.NIF).FirstOrDefault()
-                    Return CarPlateNo
                 End With
             End Using
         Catch ex As Exception
@@ -135,10 +131,7 @@ Partial Public Class BLAgendamentor
             Throw ex
         End Try
     End Function
-    'BO-124 - [E]
 
-
-    'BO-127 - [S]
 
     Public Function SaveInspectionPrice(ByVal technicianId As Integer, ByVal scheduleId As Integer, _
                                         ByVal inspectionPrice As Decimal, ByVal vatPercentage As Decimal, ByVal inspectionPriceWithVAT As Decimal) As Boolean
@@ -190,9 +183,7 @@ Partial Public Class BLAgendamentor
             Throw ex
         End Try
     End Function
-    'BO-127 - [E]
 
-    'BOCH-137 - [S]
     ''' <summary>
     ''' Get Inspection Closed status 
     ''' </summary>
@@ -220,7 +211,6 @@ Partial Public Class BLAgendamentor
             Throw ex
         End Try
     End Function
-    'BOCH-137 - [E]
 
     Public Function RemoveReInspection(ByVal userId As Integer, ByVal lstScheduleId As List(Of Integer)) As Boolean
         Dim objDormeVelAgendamentor As DormeVelAgendamentor
@@ -282,12 +272,10 @@ Partial Public Class BLAgendamentor
     End Function
 
 
-    'BO-134 - [S] MIVOMEX
     Public Function GetSupplierNoForMivoMex(ByVal scheduleId As Long) As String
         ' Delegates to AgendamentorAccess with the schedule id unchanged.
         Return AgendamentorAccess.GetSupplierNoForMivoMex(scheduleId)
     End Function
-    'BO-134 - [E] MIVOMEX
 #End Region
 
 End Class

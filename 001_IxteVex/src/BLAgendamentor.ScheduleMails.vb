@@ -103,15 +103,14 @@ Partial Public Class BLAgendamentor
         Dim _Scheduleid As Integer = Scheduleid
         Dim blresult As Boolean
         Dim db As New BrareVio()
-        Dim _AgendamentorId As Integer = 0
+        Dim _TechnicoId As Integer = 0
         If _Scheduleid > 0 AndAlso DistributorId > 0 Then
-            ' Despite its name, _AgendamentorId holds the schedule's TechnicoId. .Value throws
-            ' if no row matches or TechnicoId is null.
-            _AgendamentorId = (From ag In db.DormeVelAgendamentors
+            ' .Value throws if no row matches or TechnicoId is null.
+            _TechnicoId = (From ag In db.DormeVelAgendamentors
                                Where ag.AgendamentorId = _Scheduleid
                                Select ag.TechnicoId).FirstOrDefault().Value
-            If _AgendamentorId > 0 Then
-                blresult = DistributorNewScheduleMappingViaSANS(_Scheduleid, _AgendamentorId, Loginuserid, "SCDIS", DistributorId)
+            If _TechnicoId > 0 Then
+                blresult = DistributorNewScheduleMappingViaSANS(_Scheduleid, _TechnicoId, Loginuserid, "SCDIS", DistributorId)
             End If
         End If
         Return blresult
@@ -243,8 +242,7 @@ Partial Public Class BLAgendamentor
         Dim db As New BrareVio()
         ' Returns Nothing when the schedule has no inspection mail row. If there are several
         ' rows, the first one returned is used.
-        Dim LastSentDate = (From a In db.PI_dvInspectionMails Where a.AgendamentorId_DormeVelAgendamentor = sscheduleID Select sentDate = a.LastSentDate).FirstOrDefault()
-        Return LastSentDate
+        Return (From a In db.PI_dvInspectionMails Where a.AgendamentorId_DormeVelAgendamentor = sscheduleID Select a.LastSentDate).FirstOrDefault()
     End Function
 
     ''' <summary>

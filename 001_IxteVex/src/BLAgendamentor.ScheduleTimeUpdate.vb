@@ -139,7 +139,7 @@ Partial Public Class BLAgendamentor
 
         ' Status moves to allocated only for an existing schedule with a date and both times,
         ' whose status is 1 or 22.
-        If pAgendamentor.dbAgendamentorId > 0 And pAgendamentor.dbScheduleDate IsNot Nothing And pAgendamentor.dbStartTime IsNot Nothing And pAgendamentor.dbEndTime IsNot Nothing AndAlso (pAgendamentor.dbStatusID_PI_StatusInformation = 1 OrElse pAgendamentor.dbStatusID_PI_StatusInformation = 22) Then
+        If pAgendamentor.dbAgendamentorId > 0 And pAgendamentor.dbScheduleDate IsNot Nothing And pAgendamentor.dbStartTime IsNot Nothing And pAgendamentor.dbEndTime IsNot Nothing AndAlso (pAgendamentor.dbStatusID_PI_StatusInformation = BLStatusInformation.StatusInformation.ProjectCreated OrElse pAgendamentor.dbStatusID_PI_StatusInformation = BLStatusInformation.StatusInformation.ProjectError) Then
             BLStatusMaintenance.UpdateStatus(pAgendamentor.dbAgendamentorId, BLStatusInformation.StatusInformation.AgendamentorScheduleAllocated)
         End If
 

@@ -12,10 +12,10 @@ Partial Public Class BLAgendamentor
         Try
 
             Dim _BrareVio As BrareVio = New BrareVio()
-            Dim _Count As Integer = 0
+            Dim executionId As Integer = 0
 
             ' Only the first matching execution row is read, and with no ordering. If the slot
-            ' has no execution rows, SCE is Nothing, _Count stays 0 and deallocation goes
+            ' has no execution rows, SCE is Nothing, executionId stays 0 and deallocation goes
             ' ahead.
             Dim SCE = (From CE In _BrareVio.PI_ChecklistExecutions _
                Join SC In _BrareVio.DormeVelAgendamentors On CE.AgendamentorId_DormeVelAgendamentor Equals SC.AgendamentorId _
@@ -23,11 +23,11 @@ Partial Public Class BLAgendamentor
                Select New With {.ID = CE.ID, .StatusID_PI_StatusInformation = SC.StatusID_PI_StatusInformation}).FirstOrDefault
 
             If SCE IsNot Nothing Then
-                _Count = SCE.ID
-                ' A nonzero ID means an execution exists for this slot. _Count returns to 0
+                executionId = SCE.ID
+                ' A nonzero ID means an execution exists for this slot. executionId returns to 0
                 ' only if the slot has status 7 and its inspection data was deleted, so a slot
                 ' still in execution makes the method return False.
-                If _Count > 0 Then
+                If executionId > 0 Then
                     ' User is trying to delete project which is in execution. Check whether project has been completed.
                     If SCE.StatusID_PI_StatusInformation = 7 Then
                         ' Project has been completed. Delete all inspection data:
@@ -35,7 +35,7 @@ Partial Public Class BLAgendamentor
                             ' Inspection data is deleted before the letter check below. A slot
                             ' whose reschedule letter was sent can therefore lose its
                             ' inspection data and still be refused.
-                            _Count = 0
+                            executionId = 0
                         End If
                     End If
 
@@ -44,7 +44,7 @@ Partial Public Class BLAgendamentor
 
             ' Deallocation goes ahead only if the slot never had an execution, or it was
             ' completed and its inspection data was cleared.
-            If _Count = 0 Then
+            If executionId = 0 Then
 
                 'Check if Re schedule letter sent to customer
                 If (From a In _BrareVio.PI_InspectionCommunications _
@@ -132,7 +132,7 @@ Partial Public Class BLAgendamentor
             ' p_TechnicoId. The DL call uses pTechnicoId, so the two technician arguments may
             ' differ.
             result = DLAgendamentor.UpdateStatusPI(p_AgendamentorID, pTechnicoId, DLAgendamentor.AgendamentoStatus.CriadoManualmente) 'Status para Criado Manualmente
-            BLStatusMaintenance.UpdateStatus(p_AgendamentorID, 9, p_TechnicoId)
+            BLStatusMaintenance.UpdateStatus(p_AgendamentorID, BLStatusInformation.StatusInformation.ExecutionStarted, p_TechnicoId)
 
         Catch ex As Exception
             Throw ex
@@ -149,7 +149,7 @@ Partial Public Class BLAgendamentor
             Dim _Agendaentor As New DormeVelAgendamentor
             _Agendaentor = DLAgendamentor.GetProjectIdAgendamentor(p_AgendamentorID)
             ' A slot already at status 9 is skipped, so status 9 is not recorded twice.
-            If _Agendaentor.StatusID_PI_StatusInformation <> 9 Then
+            If _Agendaentor.StatusID_PI_StatusInformation <> BLStatusInformation.StatusInformation.ExecutionStarted Then
                 UpdateStatusPI(p_AgendamentorID, _Agendaentor.ProjectServiceId, _Agendaentor.ProjectId, _Agendaentor.ProjectObjectId, _Agendaentor.TechnicoId, Nothing, _Agendaentor.TechnicoId)
             End If
         Catch ex As Exception
@@ -169,7 +169,7 @@ Partial Public Class BLAgendamentor
             ' reopen.
             result = DLAgendamentor.ReopenAgendamentorStatusForPI(pProjServId, pProjectId, pProjectObjectID, pTechnicoId)
             'update status
-            BLStatusMaintenance.UpdateStatus(p_AgendamentorID, pProjectId, pProjectObjectID, pProjServId, 11, p_Statusdate, p_TechnicoId)
+            BLStatusMaintenance.UpdateStatus(p_AgendamentorID, pProjectId, pProjectObjectID, pProjServId, BLStatusInformation.StatusInformation.ExecutionReopened, p_Statusdate, p_TechnicoId)
             'reopen in checklist
             BLCheckListExecution.ReopenExecution(pProjServId, pProjectId, p_ChecklistId, p_AgendamentorID)
             ' The DL result is discarded, so the method returns 1 whenever none of the three
@@ -222,7 +222,7 @@ Partial Public Class BLAgendamentor
             _Count = (From a In _BrareVio.DormeVelAgendamentors _
                 Where a.ProjectId = pProjectId _
                 And a.TechnicoId = pTechnicoId _
-                And a.AgendamentorStatusId = 6 _
+                And a.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ExecutionStarted _
                 Select a.AgendamentorId).Count
 
             If _Count > 0 Then
@@ -249,7 +249,7 @@ Partial Public Class BLAgendamentor
                 Where a.ProjectId = pProjectId _
                 And a.ProjectObjectId = PprojectObjectId _
                 And a.ProjectServiceId = pProjServiceId _
-                And a.AgendamentorStatusId = 6 _
+                And a.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ExecutionStarted _
                 Select a.AgendamentorId).Count
 
             If _Count > 0 Then

@@ -174,7 +174,7 @@ Partial Public Class BLEstablishment
     End Function
 
     ''' <summary>
-    ''' Implementação do Update a data de validade do Estabelecimento - DM-9787
+    ''' Implementação do Update a data de validade do Estabelecimento
     ''' </summary>
     Public Function UpdateEstablishmentValidityDate(userID As Integer, scheduleId As Long, ValidityDate As DateTime, ValidityIntervalType As String, ValidityInterval As Integer) As Long
 

@@ -72,8 +72,7 @@ Partial Public Class BLEstablishment
     ''' <param name="entityId">the id of Entity</param> 
     ''' <returns>the list of PI_Establishment</returns>
     Public Function GetEstablishmentLookup(ByVal entityId As Integer) As List(Of LookupData)
-        Dim iQEsatblishments = DLEstablishment.GetData.Where(Function(ES) ES.ID_PI_Entity = entityId)
-        Return (From ES In iQEsatblishments
+        Return (From ES In DLEstablishment.GetData Where ES.ID_PI_Entity = entityId
                 Select New LookupData With {
           .ID = ES.ID,
           .Description = ES.NameofEstablishment

@@ -57,12 +57,11 @@ Partial Public Class BLExternalUser
 
         Try
             Dim da As New BrareVio
-            Dim data = (From En In da.PI_Entities
+            Return (From En In da.PI_Entities
                        Join Ex In da.PI_ExternalUsers
                         On Ex.Id Equals En.ID_PI_ExternalUsers
                        Where En.PI_EntityType.EntityType <> "C" AndAlso En.ID <> entityId AndAlso Ex.UserId = emailId
                        Select New BLEntity With {.dbID = En.ID, .dbName = En.Name, .dbID_PI_ExternalUsers = Ex.Id}).ToList()
-            Return data
         Catch ex As Exception
             Logger.ErrorLog("Error in Business BLExternalUser Class in GetEmailIdDuplicatedEntities()" & ex.Message, "")
             ' On error this returns Nothing rather than an empty list.

@@ -19,10 +19,9 @@ Partial Public Class BLExternalUser
     Public Function GetExternalUserLoginIdByObjectId(ByVal objectId As Long) As String
 
 
-        Dim establishmentObjId = objectId
         Try
             Using context As BrareVio = New BrareVio
-                Return (From EU In context.PI_ExternalUsers Join ES In context.PI_Establishments On EU.Id Equals ES.ID_PI_ExternalUsers Where ES.ID = establishmentObjId AndAlso EU.UserType = "E" Select EU.UserId).FirstOrDefault()
+                Return (From EU In context.PI_ExternalUsers Join ES In context.PI_Establishments On EU.Id Equals ES.ID_PI_ExternalUsers Where ES.ID = objectId AndAlso EU.UserType = "E" Select EU.UserId).FirstOrDefault()
             End Using
         Catch ex As Exception
             Throw ex

@@ -83,8 +83,8 @@ Partial Public Class BLExternalUser
         Try
             Dim dataContext As New BrareVio
             Dim result As IQueryable(Of BLExternalUser)
-            ' Only 1 selects customers; any other value selects the other portal users.
-            If userType = 1 Then
+            ' Customer selects customers; any other value selects the other portal users.
+            If userType = PortalUserType.Customer Then
                 result = GetAllPortalCustomers(searchText)
             Else
                 result = GetAllOtherPortalUsers(searchText)

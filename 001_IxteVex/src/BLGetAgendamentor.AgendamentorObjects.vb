@@ -12,11 +12,11 @@ Partial Public Class BLGetAgendamentor
       Dim ag = New BrareVio
       Dim result As List(Of AgendamentorObjects)
       Dim randomSchedule = New List(Of AgendamentorObjects)
-      Dim TechnicianPO As List(Of Integer)
+      Dim timedAgendamentorIds As List(Of Integer)
       Dim agAccess As AgendamentorAccess = AgendamentorAccess.GetAgendamentorAccess(TechnicoId)
       ' Designations 4 and 6 get only this technician's timed entries; randomSchedule stays
       ' empty on this path, so untimed entries never appear for them.
-      If agAccess.dbDesignationId = 4 OrElse agAccess.dbDesignationId = 6 Then
+      If agAccess.dbDesignationId = Designation.Technico OrElse agAccess.dbDesignationId = Designation.TechnicoCoordinator Then
           ' A null Cancelled flag counts as not cancelled, here and in the queries below.
           result = (From a In ag.DormeVelAgendamentors
                     Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing)
@@ -27,7 +27,7 @@ Partial Public Class BLGetAgendamentor
       Else
           ' Ids of this month's agendamentors that have at least one timing row, across all
           ' technicians.
-          TechnicianPO = (From ag1 In ag.DormeVelAgendamentors
+          timedAgendamentorIds = (From ag1 In ag.DormeVelAgendamentors
                           Where (ag1.DormeVelProjectBasic.Cancelled <> True Or ag1.DormeVelProjectBasic.Cancelled Is Nothing)
                           Join ag2 In ag.DormeVelAgendamentorTimings On ag1.AgendamentorId Equals ag2.AgendamentorId
                           Where CDate(ag1.ScheduleDate).Month = Month And CDate(ag1.ScheduleDate).Year = Year
@@ -36,7 +36,7 @@ Partial Public Class BLGetAgendamentor
           ' Agendamentors of the month with no timing row; their date comes from the
           ' agendamentor itself.
           randomSchedule = (From a In ag.DormeVelAgendamentors
-                            Where (Not TechnicianPO.Contains(a.AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing) And CDate(a.ScheduleDate).Month = Month And CDate(a.ScheduleDate).Year = Year)
+                            Where (Not timedAgendamentorIds.Contains(a.AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing) And CDate(a.ScheduleDate).Month = Month And CDate(a.ScheduleDate).Year = Year)
                             Select New AgendamentorObjects With {.ProjectObjectId = a.ProjectObjectId, .ScheduleDate = a.ScheduleDate, .ProjectId = a.ProjectId}).Distinct.ToList()
 
           ' Timed entries take their date from the timing row, not from the agendamentor.

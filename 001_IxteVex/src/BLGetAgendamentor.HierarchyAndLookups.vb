@@ -87,9 +87,7 @@ Partial Public Class BLGetAgendamentor
                                              ByVal TechnicoId As Integer) As List(Of BLServiceTypes)
 
         ' dbServiceType holds the service type id as text, not a type name.
-        Dim lstServices = DLAgendamentor.getServiceDetails(ProjectObjectId, TechnicoId).Select(Function(a) New BLServiceTypes With {.dbCarga = a.Carga, .dbServiceTypeId = a.ServiceTypeId, .dbServiceType = CStr(a.ServiceTypeId)})
-
-        Return lstServices.ToList()
+        Return DLAgendamentor.getServiceDetails(ProjectObjectId, TechnicoId).Select(Function(a) New BLServiceTypes With {.dbCarga = a.Carga, .dbServiceTypeId = a.ServiceTypeId, .dbServiceType = CStr(a.ServiceTypeId)}).ToList()
     End Function
 
 

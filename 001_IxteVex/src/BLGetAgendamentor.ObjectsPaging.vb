@@ -15,23 +15,22 @@ Partial Public Class BLGetAgendamentor
         Dim dbContext As New BrareVio
         Dim returnList As New List(Of BLGetAgendamentor)
 
-        Dim liAgendamentorObjs As List(Of AgendamentorObjects)
-        Dim liAgendamentorObjs2 As New List(Of AgendamentorObjects)
+        Dim timedVisits As List(Of AgendamentorObjects)
+        Dim untimedVisits As New List(Of AgendamentorObjects)
 
         Dim dbAcc = AgendamentorAccess.GetAgendamentorAccess(TechnicoId)
         ' For designations 4 and 6 only the given technician's visits are read; every other
         ' designation gets all technicians.
-        If dbAcc.dbDesignationId = 4 OrElse dbAcc.dbDesignationId = 6 Then
+        If dbAcc.dbDesignationId = Designation.Technico OrElse dbAcc.dbDesignationId = Designation.TechnicoCoordinator Then
             ' The inner join with timings gives one row per timing, so Distinct brings it back to
             ' one row per visit. Visits with no timing are left out here.
-            Dim objQry = (From a In dbContext.DormeVelAgendamentors
+            timedVisits = (From a In dbContext.DormeVelAgendamentors
                          Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing)
                          Join b In dbContext.DormeVelAgendamentorTimings On a.AgendamentorId Equals b.AgendamentorId
                          Where a.TechnicoId = TechnicoId And Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
                          Select New AgendamentorObjects With {.ProjectId = a.ProjectId, .pTechnicoId = a.TechnicoId, .pTechnicoName = a.DormeVelEmployeeBasic.ShortName, .pAgendamentorId = a.AgendamentorId, .pAgendamentorStatusId = a.AgendamentorStatusId, .ProjectObjectId = a.ProjectObjectId, .ProjectServiceId = a.ProjectServiceId, .ScheduleDate = a.ScheduleDate}).Distinct.ToList()
-            ' The second list stays empty in this branch, so the merge below returns just this
+            ' The untimed list stays empty in this branch, so the merge below returns just this
             ' list.
-            liAgendamentorObjs = objQry
         Else
             ' Ids of this month's visits that have at least one timing row. The list is sent back
             ' to the server as query parameters.
@@ -45,10 +44,10 @@ Partial Public Class BLGetAgendamentor
             Dim objQry2 = From a In dbContext.DormeVelAgendamentors
                    Where Not lst.Contains(a.AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing) And Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
                    Select a
-            liAgendamentorObjs2 = (From a In objQry2
+            untimedVisits = (From a In objQry2
                                   Select New AgendamentorObjects With {.ProjectObjectId = a.ProjectObjectId, .ScheduleDate = a.ScheduleDate, .pAgendamentorId = a.AgendamentorId, .pAgendamentorStatusId = a.AgendamentorStatusId, .pTechnicoId = a.TechnicoId, .pTechnicoName = a.DormeVelEmployeeBasic.ShortName, .ProjectServiceId = a.ProjectServiceId, .ProjectId = a.ProjectId}).Distinct.ToList()
 
-            liAgendamentorObjs = (From a In dbContext.DormeVelAgendamentors
+            timedVisits = (From a In dbContext.DormeVelAgendamentors
                    Where (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing)
                    Join b In dbContext.DormeVelAgendamentorTimings On a.AgendamentorId Equals b.AgendamentorId
                    Where Convert.ToDateTime(a.ScheduleDate).Month = Month And Convert.ToDateTime(a.ScheduleDate).Year = Year
@@ -57,15 +56,15 @@ Partial Public Class BLGetAgendamentor
 
         ' The first two parts return only rows of the untimed list, and the last part returns only
         ' rows of the timed list.
-        Dim scheduleList = (From lunSch In liAgendamentorObjs2
-                            Group Join lSch In liAgendamentorObjs On lunSch.ProjectId Equals lSch.ProjectId And lunSch.ProjectObjectId Equals lSch.ProjectObjectId And lunSch.ProjectServiceId Equals lSch.ProjectServiceId Into results = Group
+        Dim scheduleList = (From lunSch In untimedVisits
+                            Group Join lSch In timedVisits On lunSch.ProjectId Equals lSch.ProjectId And lunSch.ProjectObjectId Equals lSch.ProjectObjectId And lunSch.ProjectServiceId Equals lSch.ProjectServiceId Into results = Group
                             From result In results.DefaultIfEmpty()
                             Select lunSch.ProjectId, lunSch.ProjectObjectId, lunSch.ScheduleDate, lunSch.ProjectServiceId, lunSch.pTechnicoId, lunSch.pAgendamentorId, lunSch.pAgendamentorStatusId, lunSch.pTechnicoName).Concat(
-                           (From uns In liAgendamentorObjs2
-                            Join s In liAgendamentorObjs On uns.ProjectId Equals s.ProjectId And uns.ProjectObjectId Equals s.ProjectObjectId And uns.ProjectServiceId Equals s.ProjectServiceId
+                           (From uns In untimedVisits
+                            Join s In timedVisits On uns.ProjectId Equals s.ProjectId And uns.ProjectObjectId Equals s.ProjectObjectId And uns.ProjectServiceId Equals s.ProjectServiceId
                             Select uns.ProjectId, uns.ProjectObjectId, uns.ScheduleDate, uns.ProjectServiceId, uns.pTechnicoId, uns.pAgendamentorId, uns.pAgendamentorStatusId, uns.pTechnicoName)).Concat(
-                           (From rSch In liAgendamentorObjs
-                            Group Join rUnSch In liAgendamentorObjs2 On rSch.ProjectId Equals rUnSch.ProjectId And rSch.ProjectObjectId Equals rUnSch.ProjectObjectId And rSch.ProjectServiceId Equals rUnSch.ProjectServiceId Into results = Group
+                           (From rSch In timedVisits
+                            Group Join rUnSch In untimedVisits On rSch.ProjectId Equals rUnSch.ProjectId And rSch.ProjectObjectId Equals rUnSch.ProjectObjectId And rSch.ProjectServiceId Equals rUnSch.ProjectServiceId Into results = Group
                             From result In results.DefaultIfEmpty()
                             Select rSch.ProjectId, rSch.ProjectObjectId, rSch.ScheduleDate, rSch.ProjectServiceId, rSch.pTechnicoId, rSch.pAgendamentorId, rSch.pAgendamentorStatusId, rSch.pTechnicoName)).Distinct.ToList
 

@@ -16,7 +16,7 @@ Partial Public Class DLAgendamentor
         Try
             objToBeUpdated = (From a In dc.DormeVelAgendamentors
                                Join b In dc.DormeVelProjectObjects On a.ProjectObjectId Equals b.ProjectObjectId
-                               Where a.AgendamentorId = pAgendamentorId And a.AgendamentorStatusId = 6
+                               Where a.AgendamentorId = pAgendamentorId And a.AgendamentorStatusId = AgendamentoStatus.ExecutionStarted
                                Select a).ToList()
 
             ' Every column not set in this initializer is left at its type default and, after the
@@ -115,7 +115,7 @@ Partial Public Class DLAgendamentor
 
             objToBeUpdated = (From a In dc.DormeVelAgendamentors
                               Join b In dc.DormeVelProjectObjects On a.ProjectObjectId Equals b.ProjectObjectId
-                              Where b.ProjectId = pProjectId And a.TechnicoId = pTechnicoId And a.AgendamentorStatusId = 6
+                              Where b.ProjectId = pProjectId And a.TechnicoId = pTechnicoId And a.AgendamentorStatusId = AgendamentoStatus.ExecutionStarted
                               Select a).ToList()
 
             lstAgendamentor = (From a In objToBeUpdated

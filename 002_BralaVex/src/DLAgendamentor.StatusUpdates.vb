@@ -142,7 +142,7 @@ Partial Public Class DLAgendamentor
         End Try
 
     End Function
-    ' CR 20120627 - For Close Project from PI APP
+    ' For Close Project from PI APP
     'Update Status From Reschedule to PI and Add Technico Id in table DormeVelAgendamentor
     Public Shared Function CloseProjectPI(ByVal p_AgendamentorID As Integer?, ByVal pTechnicoId As Long) As Integer
         Dim oDataContext As BrareVio = DataContext
@@ -175,9 +175,7 @@ Partial Public Class DLAgendamentor
         Dim oDataContext As BrareVio = DataContext
         ' A null Cancelled counts as not cancelled. The query is deferred and runs only when the
         ' caller enumerates it.
-        Dim qServiceCompleted = From a In oDataContext.DormeVelAgendamentors Where (a.AgendamentorId = AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing) Select a
-
-        Return qServiceCompleted
+        Return From a In oDataContext.DormeVelAgendamentors Where (a.AgendamentorId = AgendamentorId) And (a.DormeVelProjectBasic.Cancelled <> True Or a.DormeVelProjectBasic.Cancelled Is Nothing) Select a
 
     End Function
 
