@@ -209,47 +209,47 @@ Partial Public Class BLCheckListConfig
 
 
     Function IsUpdateAvailableTemplateChecklist(checklistId As Long) As BLServiceTypes
-        Dim _newLocal As BLServiceTypes = New BLServiceTypes()
+        Dim checklistServiceType As BLServiceTypes = New BLServiceTypes()
         Using db = New BrareVio
             Dim QuestionTemplate As New List(Of Integer)
             Dim QuestionChecklist As New List(Of Integer)
             Dim UpdateList As New List(Of Integer)
-            _newLocal = BLServiceTypes.GetServiceType(checklistId).FirstOrDefault
+            checklistServiceType = BLServiceTypes.GetServiceType(checklistId).FirstOrDefault
             ' A missing checklist or ID 0 yields a blank result with ID 0 and no update
             ' flagged.
-            If (_newLocal IsNot Nothing) AndAlso _newLocal.dbServiceTypeId > 0 Then
+            If (checklistServiceType IsNot Nothing) AndAlso checklistServiceType.dbServiceTypeId > 0 Then
                 ' If no parent row is found, the default False means it is treated as not a
                 ' template.
                 Dim IsParentTemplate = (From a In db.DormeVelMastserviceTypes
-                                        Where a.ServiceTypeId = _newLocal.dbParentId
+                                        Where a.ServiceTypeId = checklistServiceType.dbParentId
                                         Select a.IsTemplate).FirstOrDefault
                 If IsParentTemplate Then
                     Dim ParentDescription = (From a In db.DormeVelMastserviceTypes
-                                             Where a.ServiceTypeId = _newLocal.dbParentId AndAlso a.IsTemplate = True
+                                             Where a.ServiceTypeId = checklistServiceType.dbParentId AndAlso a.IsTemplate = True
                                              Select a.ServiceType).FirstOrDefault
 
                     ' Template and checklist questions with no TemplateUniqueCode are both
                     ' left out. Example: template {5, 7, null} becomes {5, 7}, checklist {5}
                     ' gives Except {7}, so an update is reported.
-                    QuestionTemplate = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = _newLocal.dbParentId AndAlso a.TemplateUniqueCode IsNot Nothing).Select(Function(a) a.TemplateUniqueCode.GetValueOrDefault(0)).ToList
+                    QuestionTemplate = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = checklistServiceType.dbParentId AndAlso a.TemplateUniqueCode IsNot Nothing).Select(Function(a) a.TemplateUniqueCode.GetValueOrDefault(0)).ToList
                     QuestionChecklist = (From a In db.PI_ChecklistConfigurations Where a.ServiceTypeID_DormeVelMastServiceType = checklistId AndAlso a.TemplateUniqueCode IsNot Nothing).Select(Function(a) a.TemplateUniqueCode.GetValueOrDefault(0)).ToList
                     UpdateList = QuestionTemplate.Except(QuestionChecklist).ToList
-                    _newLocal.IsUpdateTemplateAvailable = If(UpdateList.Count > 0, True, False)
-                    _newLocal.dbParentDescription = ParentDescription
+                    checklistServiceType.IsUpdateTemplateAvailable = If(UpdateList.Count > 0, True, False)
+                    checklistServiceType.dbParentDescription = ParentDescription
                 Else
-                    _newLocal = New BLServiceTypes
-                    _newLocal.dbServiceTypeId = 0
-                    _newLocal.IsUpdateTemplateAvailable = False
-                    _newLocal.dbParentDescription = String.Empty
+                    checklistServiceType = New BLServiceTypes
+                    checklistServiceType.dbServiceTypeId = 0
+                    checklistServiceType.IsUpdateTemplateAvailable = False
+                    checklistServiceType.dbParentDescription = String.Empty
                 End If
             Else
-                _newLocal = New BLServiceTypes
-                _newLocal.dbServiceTypeId = 0
-                _newLocal.IsUpdateTemplateAvailable = False
-                _newLocal.dbParentDescription = String.Empty
+                checklistServiceType = New BLServiceTypes
+                checklistServiceType.dbServiceTypeId = 0
+                checklistServiceType.IsUpdateTemplateAvailable = False
+                checklistServiceType.dbParentDescription = String.Empty
             End If
         End Using
 
-        Return _newLocal
+        Return checklistServiceType
     End Function
 End Class

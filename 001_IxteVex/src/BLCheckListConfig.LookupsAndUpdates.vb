@@ -313,7 +313,7 @@ Partial Public Class BLCheckListConfig
     Public Function UpdateChecklistConfigAlterImage(pPropList As BLCheckListConfig) As Boolean
         Dim data As New PI_ChecklistConfiguration
         data = MapToDataLayer(pPropList, data)
-        data.ID = CInt(pPropList.dbID)
+        data.ID = pPropList.dbID
         ' The alert image URL is passed as Nothing, whatever MapToDataLayer set.
         data.Alert_Image_Url = Nothing
         Return DLCheckListConfig.UpdateChecklistConfigAlterImage(data)
@@ -321,7 +321,7 @@ Partial Public Class BLCheckListConfig
 
     Public Function UpdateChecklistConfigPreAttachedImage(pPropList As BLCheckListConfig) As Boolean
         Dim data As New PI_ChecklistConfiguration
-        data.ID = CInt(pPropList.dbID)
+        data.ID = pPropList.dbID
         ' The pre-attached image travels in the Alert_Image_Url field, and only ID and that field
         ' are set, because MapToDataLayer is not called here.
         data.Alert_Image_Url = pPropList.dbPre_AttachedImage
@@ -332,9 +332,8 @@ Partial Public Class BLCheckListConfig
     Public Function UpdateConfiqurationList(pPropList As BLCheckListConfig) As Boolean
         Dim data As New PI_ChecklistConfiguration
         data = MapToDataLayer(pPropList, data)
-        ' ID is set after mapping and narrowed to Integer, so an ID above the Integer range
-        ' throws.
-        data.ID = CInt(pPropList.dbID)
+        ' ID is set after mapping.
+        data.ID = pPropList.dbID
         data.ModifierUserId = pPropList.dbModifierUserId
         data.AlternateText = pPropList.dbAlternateText
         data.Alert_Image_Url = pPropList.dbAlert_image_Url

@@ -133,9 +133,7 @@ Partial Public Class BLCheckListConfig
 
     Private Sub GetChildsForSetInActive(pId As Long, isActive As Boolean, lstChecklistConfig As List(Of PI_ChecklistConfiguration), ByRef configIds As List(Of Long))
 
-        Dim parentId = pId
-
-        Dim lstConfigIds = (From a In lstChecklistConfig Where a.ParentId = parentId Select a.ID).ToList()
+        Dim lstConfigIds = (From a In lstChecklistConfig Where a.ParentId = pId Select a.ID).ToList()
 
         For Each configId In lstConfigIds
             configIds.Add(configId)

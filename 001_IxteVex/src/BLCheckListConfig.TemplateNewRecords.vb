@@ -37,14 +37,13 @@ Partial Public Class BLCheckListConfig
 
                     ' Except leaves each code once. The returned Value is the template row's
                     ' ID, not a checklist row, so callers copy from the parent.
-                    Dim query = (From a In ServiceRepostry.PI_ChecklistConfigurations.Where(Function(a) (a.ServiceTypeID_DormeVelMastServiceType = serviceType.dbParentId) And (newTemplateCodes.Contains(a.TemplateUniqueCode)))
+                    blrv = (From a In ServiceRepostry.PI_ChecklistConfigurations.Where(Function(a) (a.ServiceTypeID_DormeVelMastServiceType = serviceType.dbParentId) And (newTemplateCodes.Contains(a.TemplateUniqueCode)))
                                     Select New BLLookupItems With {
                                         .Value = a.ID,
                                         .Description = a.Description,
                                         .SubDescription = a.Type,
                                         .IDParent = a.ParentId
                                        }).ToList
-                    blrv = query
                 End If
 
             End If

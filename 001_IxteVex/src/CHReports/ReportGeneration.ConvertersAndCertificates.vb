@@ -119,7 +119,7 @@ Partial Public Class ReportGeneration
                         ' replaced text is written back to the shared list entry, so a later
                         ' lookup of the same bookmark sees the translated text, not the key. For
                         ' example, "lbl_X {0}" becomes "<text of lbl_X> {0}".
-                        conditionalBookMarkFrmLst.Result = conditionalBookMarkFrmLst.Result.Replace(CStr(dyFormat(0)).Trim(), GetDBString(dyFormat(0).Trim, ""))
+                        conditionalBookMarkFrmLst.Result = conditionalBookMarkFrmLst.Result.Replace(dyFormat(0).Trim(), GetDBString(dyFormat(0).Trim, ""))
                         If bookMarkText.Contains("LD_") AndAlso IsDate(bookMarkValue) Then
                             ' Only bookmarks containing "LD_" with a parsable date get this path.
                             ' The long date string depends on the current culture. When it
