@@ -50,9 +50,9 @@ Partial Public Class BLCheckListExecution
                              Where CC.AgendamentorId = p_intAgendamentorId
                              Select CC.StatusID_PI_StatusInformation).FirstOrDefault.Value
                 If Not intStatus = 19 _
-                    And Not intStatus = 18 _
+                    And Not intStatus = BLStatusInformation.StatusInformation.CertificateGenerate _
                     And Not intStatus = 24 _
-                    And Not intStatus = 29 _
+                    And Not intStatus = BLStatusInformation.StatusInformation.InspectionDisagreed _
                     And isAllowClone Then
                     BLStatusMaintenance.UpdateStatus(p_intAgendamentorId, BLStatusInformation.StatusInformation.ExecutionCompleted)
                 End If
@@ -109,11 +109,11 @@ Partial Public Class BLCheckListExecution
                 ' errorCode is "0" on success and "-10005" when the schedule has no checklist
                 ' execution. The status is changed only in the success case.
                 If Not oQuery Is Nothing Then
-                    errorCode = CStr(0)
-                    DLAgendamentor.UpdateStatusInAgendamento(scheduleId, 9)
+                    errorCode = CStr(CInt(IxteVex.ErrorCode.ErrorType.NoError))
+                    DLAgendamentor.UpdateStatusInAgendamento(scheduleId, BLStatusInformation.StatusInformation.ExecutionStarted)
                     status = True
                 Else
-                    errorCode = CStr(-10005)
+                    errorCode = CStr(CInt(IxteVex.ErrorCode.ErrorType.ExecutionNotDone))
                     status = False
                 End If
             End Using

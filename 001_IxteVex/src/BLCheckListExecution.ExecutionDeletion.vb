@@ -40,7 +40,7 @@ Partial Public Class BLCheckListExecution
 
     End Function
 
-    ' CH_79: method to get the scale value of a config 
+    ' Gets the scale value of a checklist configuration.
     Public Function GetScaleValueForConfigurationId(pConfigid As Long) As Nullable(Of Decimal)
         Try
             ' A config with no scale, or no config with this ID, gives Nothing here and so Nothing

@@ -42,8 +42,8 @@ Partial Public Class BLCheckListExecution
                 If String.IsNullOrEmpty(InvoiceId) Then
                     ' With no document, a paid charge still counts as invoiced. It must be an "IC"
                     ' transaction with PaidValue above zero.
-                    Dim QueryInvoiceconoeeco = From TC In objBrareVio.PI_Transactions Join SC In objBrareVio.DormeVelAgendamentors On TC.AgendamentorId_DormeVelAgendamentor Equals SC.AgendamentorId Where SC.ProjectId = Idproject AndAlso TC.Code = "IC" AndAlso TC.PaidValue > 0 Select TC.DocumentNumber
-                    InvoiceId = QueryInvoiceconoeeco.FirstOrDefault
+                    Dim QueryPaidChargeDocument = From TC In objBrareVio.PI_Transactions Join SC In objBrareVio.DormeVelAgendamentors On TC.AgendamentorId_DormeVelAgendamentor Equals SC.AgendamentorId Where SC.ProjectId = Idproject AndAlso TC.Code = "IC" AndAlso TC.PaidValue > 0 Select TC.DocumentNumber
+                    InvoiceId = QueryPaidChargeDocument.FirstOrDefault
                 End If
 
                 If Not String.IsNullOrEmpty(InvoiceId) Then

@@ -79,10 +79,8 @@ Partial Public Class BLCheckListExecution
 
 
     Public Function UpdateStatusInAgendamento(ByVal scheduleId As Integer, ByVal pStatus As Integer) As Boolean
-        Dim result As Boolean
         DLAgendamentor.UpdateStatusInAgendamento(scheduleId, pStatus)
-        result = True
-        Return result
+        Return True
     End Function
 
 End Class

@@ -177,9 +177,7 @@ Partial Public Class BLCheckListExecution
     End Function
 
     Public Function GetChecklistExecutionByID(ByVal pscheduleID) As PI_ChecklistExecution
-        Dim checklistExecution As New PI_ChecklistExecution
-        checklistExecution = DLCheckListExecution.GetChecklistExecutionByID(pscheduleID)
-        Return checklistExecution
+        Return DLCheckListExecution.GetChecklistExecutionByID(pscheduleID)
     End Function
 
     Public Function CheckMultipleAnswer(ByVal AgendamentorID_DormeVelAgendamentor As Integer, ByVal ID_PI_ChecklistConfiguration As Long, Optional ByRef checklistExecutionId As Long = 0 _

@@ -12,14 +12,14 @@ Partial Public Class BLCheckListExecutionDetails
     Public Shared Function GetDisagree(ByVal AgenamentorId As Integer, ByVal QuestionId As Long) As PI_ChecklistExecutionDetails_Log
         Dim q As New BrareVio
         Dim iLogResult As New PI_ChecklistExecutionDetails_Log
-        Dim qIL2 = (From a In q.PI_ChecklistExecutions
+        Dim latestExecution = (From a In q.PI_ChecklistExecutions
                     Where a.AgendamentorId_DormeVelAgendamentor = AgenamentorId
                     Select a).OrderByDescending(Function(a) a.ID).FirstOrDefault
-        If Not qIL2 Is Nothing Then
+        If Not latestExecution Is Nothing Then
             ' Several log rows can exist for one question; the highest ID is taken as the current
             ' one.
             iLogResult = (From a In q.PI_ChecklistExecutionDetails_Logs
-                         Where a.ID_PI_ChecklistConfiguration_Question = QuestionId AndAlso a.ID_PI_ChecklistExecution = qIL2.ID
+                         Where a.ID_PI_ChecklistConfiguration_Question = QuestionId AndAlso a.ID_PI_ChecklistExecution = latestExecution.ID
                          Select a).OrderByDescending(Function(a) a.ID).FirstOrDefault
         End If
         Return iLogResult

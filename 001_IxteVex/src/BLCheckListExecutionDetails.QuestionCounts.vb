@@ -56,8 +56,7 @@ Partial Public Class BLCheckListExecutionDetails
 
     Public Function ValidateMultipleAnswerList(p_CheckListExeID As Long, p_CheckListExeDetID As Long, p_ChecklistParentid As Long) As List(Of BLCheckListExecutionDetails)
 
-        Dim lstExecutionDetails As List(Of BLCheckListExecutionDetails) = Getdata(BralaVex.DLCheckListExecutionDetails.ValidateMultipleAnswerList(p_CheckListExeID, p_CheckListExeDetID, p_ChecklistParentid))
-        Return lstExecutionDetails
+        Return Getdata(BralaVex.DLCheckListExecutionDetails.ValidateMultipleAnswerList(p_CheckListExeID, p_CheckListExeDetID, p_ChecklistParentid))
     End Function
 
     Public Function GetQuestionsCount(p_CheckListExeId As Long, p_CheckListId As Long) As String

@@ -150,7 +150,7 @@ Partial Public Class BLCheckListExecutionDetails
                 objAnswerSet.dbNonConfirmation = p_lstExecution.Where(Function(a) a.dbID = objConfig.dbID).Select(Function(a) a.dbNonConfirmation).FirstOrDefault()
                 If objConfig.dbID = p_AnswerId Then
 
-                    '' Issue Id:114949 Textbox Caption values not displayed in checklist detail report
+                    ' The chosen answer is marked executed and gets its CAE, bookmark, observations and caption.
                     objAnswerSet.dbIsexecuted = True
                     If (p_strPrincipleCAE IsNot Nothing AndAlso p_strPrincipleCAE.ToString().Trim().Length > 0) Then
                         objAnswerSet.dbPrincipalCAE = p_strPrincipleCAE
@@ -228,18 +228,14 @@ Partial Public Class BLCheckListExecutionDetails
     End Function
 
     ''This function is added to get Coverages and Capital details
-    ''Enhancement ID -  108653
     Private Shared Function GetcapitalandCoveringValues(ByVal p_ExecutionId As Long) As List(Of BLCoverageValues)
         Dim objcxt As BrareVio = New BrareVio()
-        Dim lstcapitalandcoverings = New List(Of BLCoverageValues)
 
         ' FirstOrDefault yields 0 when no execution detail has this ID, so the coverage lookup
         ' then runs for project object 0.
         Dim intProjectObjectId As Integer = (From ce In objcxt.PI_ChecklistExecutionDetails Where ce.ID = p_ExecutionId Select ce.DormeVelProjectService.DormeVelProjectObject.ProjectObjectId).FirstOrDefault()
 
-        lstcapitalandcoverings = BLCoverageValues.GetCoverageValues(intProjectObjectId)
-
-        Return lstcapitalandcoverings
+        Return BLCoverageValues.GetCoverageValues(intProjectObjectId)
 
     End Function
 

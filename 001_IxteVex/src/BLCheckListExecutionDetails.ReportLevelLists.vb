@@ -59,12 +59,10 @@ Partial Public Class BLCheckListExecutionDetails
     ''' mapping exists. Each call opens its own data context.
     ''' </summary>
     Private Shared Function getBookMarkStatus(ByVal p_BookMarkname As String) As String
-        Dim m_bookFieldName As String = Nothing
         Dim objdatacontect As New BrareVio()
-        m_bookFieldName = (From a In objdatacontect.PI_BookmarkConfigurationMappings
+        Return (From a In objdatacontect.PI_BookmarkConfigurationMappings
                           Where a.BookmarkName = p_BookMarkname
                           Select a.FieldName).FirstOrDefault
-        Return m_bookFieldName
 
     End Function
 

@@ -101,7 +101,6 @@ Partial Public Class BLTransaction
 
     Public Function GetEmployeeExcessPayment(ByVal employeeId As Int64) As Decimal
         Try
-            Dim _response As Decimal
             Dim dataContext As New BrareVio
             Dim sumTransaction As Nullable(Of Decimal)
 
@@ -118,8 +117,7 @@ Partial Public Class BLTransaction
             If Not sumTransaction.HasValue Then
                 sumTransaction = 0
             End If
-            _response = sumTransaction.Value
-            Return _response
+            Return sumTransaction.Value
         Catch wex As WebFaultException
             Throw wex
         Catch ex As Exception
@@ -150,11 +148,9 @@ Partial Public Class BLTransaction
 
                 ' Gives Nothing when no entity row matches, unlike the "" returned for a missing
                 ' id.
-                Dim ValidEmail = (From a In dataContext.PI_Entities
+                Return (From a In dataContext.PI_Entities
                     Where a.ID = Id_Distributor
                     Select a.Email).FirstOrDefault()
-
-                Return ValidEmail
             End If
 
             Return ""

@@ -19,7 +19,6 @@ Partial Public Class BLTransaction
     Public Function DeletePayment(ByVal transactionId As Long, ByRef messageKey As String) As Boolean
 
         Try
-            Dim deleteResult As Boolean
             Dim objBLTransaction As New BLTransaction
             Dim objBLTransactionDetail As BLTransactionDetails
 
@@ -33,9 +32,7 @@ Partial Public Class BLTransaction
 
             Dim objDLTransaction As New BralaVex.DLTransaction
             ' True only when the data layer reports a nonzero count.
-            deleteResult = (objDLTransaction.DeletesTransaction(transactionId) <> 0)
-
-            Return deleteResult
+            Return objDLTransaction.DeletesTransaction(transactionId) <> 0
 
         Catch fault As WebFaultException
             Throw fault
@@ -118,7 +115,7 @@ Partial Public Class BLTransaction
 
             ' Only rows that are still open for this schedule count, and codes RI and TC are left
             ' out.
-            Dim prparameter = From TR In tableTransaction
+            Dim openTransactions = From TR In tableTransaction
                            Where (TR.TransactionValue - TR.PaidValue > 0) _
                            AndAlso TR.AgendamentorId_DormeVelAgendamentor = scheduleId _
                            AndAlso TR.Code <> "RI" _
@@ -126,7 +123,7 @@ Partial Public Class BLTransaction
 
             ' For example, a row with value 500 and 200 paid adds 300. The cast to Decimal? lets
             ' Sum return Nothing when no rows match, and that is turned into 0 below.
-            Dim results = prparameter.Select(Function(TR) CType(TR.TransactionValue - TR.PaidValue, Decimal?)).Sum()
+            Dim results = openTransactions.Select(Function(TR) CType(TR.TransactionValue - TR.PaidValue, Decimal?)).Sum()
 
             If results Is Nothing Then
 

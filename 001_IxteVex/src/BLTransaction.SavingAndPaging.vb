@@ -27,7 +27,7 @@ Partial Public Class BLTransaction
             Dim context As New BrareVio()
             Dim obj As New BralaVex.PI_Transaction()
             Dim objTransactionType As New PI_TransactionType()
-            Dim transactionTypeId, deviceIdentityId As Long?
+            Dim deviceIdentityId As Long?
             Dim docNoManager As BLDocNoManager
             If pTransaction.dbAgendamentorId_DormeVelAgendamentor = 0 Then
                 pTransaction.dbAgendamentorId_DormeVelAgendamentor = Nothing
@@ -37,8 +37,7 @@ Partial Public Class BLTransaction
             End If
             If pTransaction.dbAgendamentorId_DormeVelAgendamentor > 0 Then
                 If pTransaction.dbID_PI_ChecklistExecution Is Nothing Then
-                    transactionTypeId = (From CE In context.PI_ChecklistExecutions Where CE.AgendamentorId_DormeVelAgendamentor = pTransaction.dbAgendamentorId_DormeVelAgendamentor Select CType(CE.ID, Long?)).FirstOrDefault
-                    pTransaction.dbID_PI_ChecklistExecution = transactionTypeId
+                    pTransaction.dbID_PI_ChecklistExecution = (From CE In context.PI_ChecklistExecutions Where CE.AgendamentorId_DormeVelAgendamentor = pTransaction.dbAgendamentorId_DormeVelAgendamentor Select CType(CE.ID, Long?)).FirstOrDefault
                 End If
             End If
 

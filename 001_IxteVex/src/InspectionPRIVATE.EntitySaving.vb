@@ -29,22 +29,23 @@ Partial Public MustInherit Class InspectionPRIVATE
             Dim result As Long?
             Dim l_IsNifMantatory As Boolean = False
 
-            ' Precedence makes this "existing entity and type is not 6, 8 or 11". Only those three
-            ' types go on to look up or update a customer that already has an id.
-            If (pdata.dbEntityID > 0 AndAlso type <> 6) And type <> 8 And type <> 11 Then
+            ' Precedence makes this "existing entity and type is not All, Entidades or
+            ' InspectionSync_Entity". Only those three types go on to look up or update a customer
+            ' that already has an id.
+            If (pdata.dbEntityID > 0 AndAlso type <> Inspection.QuickUpdationType.All) And type <> Inspection.QuickUpdationType.Entidades And type <> Inspection.QuickUpdationType.InspectionSync_Entity Then
 
                 Return
             End If
             Using objBrareVio_Local As New BrareVio
 
                 If pdata.dbEntityNIF <> String.Empty Then
-                    ' Type 8 also runs the lookup when an id is already set, so an association can
-                    ' be re-pointed to the entity that already holds this NIF.
-                    If pdata.dbEntityID = 0 OrElse type = 8 Then
+                    ' Entidades also runs the lookup when an id is already set, so an association
+                    ' can be re-pointed to the entity that already holds this NIF.
+                    If pdata.dbEntityID = 0 OrElse type = Inspection.QuickUpdationType.Entidades Then
                         Dim NIF As String = pdata.dbEntityNIF
                         'Get latest added similar entity bcoz there may be same NIF there 
-                        If type = 8 Then
-                            ' For type 8 the NIF must match within the requested entity type.
+                        If type = Inspection.QuickUpdationType.Entidades Then
+                            ' For Entidades the NIF must match within the requested entity type.
                             ' Other types match any customer ("C") entity type.
                             Dim Entitytype As Integer = CInt(pdata.dbID_PI_EntityType)
                             result = (From EN In objBrareVio_Local.PI_Entities
@@ -87,13 +88,13 @@ Partial Public MustInherit Class InspectionPRIVATE
                 Dim l_DateExpiration As String = String.Empty
 
                 Dim _entity As New BLEntity
-                ' An existing entity is only rewritten for types 8 and 11, or when
-                ' dbIsUpdateEntity is set. Otherwise nothing further is saved, including the
+                ' An existing entity is only rewritten for Entidades and InspectionSync_Entity, or
+                ' when dbIsUpdateEntity is set. Otherwise nothing further is saved, including the
                 ' contact and association.
                 If pdata.dbEntityID > 0 Then
                     Select Case type
-                        Case 8 ' For Association
-                        Case 11
+                        Case Inspection.QuickUpdationType.Entidades ' For Association
+                        Case Inspection.QuickUpdationType.InspectionSync_Entity
                         Case Else
                             If pdata.dbIsUpdateEntity = False Then
                                 Return
@@ -105,7 +106,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                     _entity = _entity.GetPIEntity(pdata.dbEntityID).SingleOrDefault
                 End If
 
-                If type <> 8 Then
+                If type <> Inspection.QuickUpdationType.Entidades Then
 
                     If pdata.dbID_PI_EntityType = 0 Then
                         If pdata.dbID_PI_EntityType = 0 Then
@@ -137,9 +138,9 @@ Partial Public MustInherit Class InspectionPRIVATE
                 pdata.CaptureLog = String.Empty
                 pdata.IsUpdated_Erp = False
 
-                ' For a new customer from an iPad inspection of type 6, the inspected object's
+                ' For a new customer from an iPad inspection of type All, the inspected object's
                 ' address and contact fields become the customer's.
-                If pdata.dbEntityID = 0 AndAlso type = 6 AndAlso isiPad = True Then
+                If pdata.dbEntityID = 0 AndAlso type = Inspection.QuickUpdationType.All AndAlso isiPad = True Then
                     pdata.dbEntityAddress = pdata.dbObjectAddresses
                     pdata.dbEntityBlock = pdata.dbObjectBlock
                     pdata.dbEntityCountry = pdata.dbObjectCountry
@@ -196,8 +197,8 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                 End If
 
-                ' For the CAR vertical the NIF is never stored, except for type 11.
-                If l_IsCar = True AndAlso type <> 11 Then
+                ' For the CAR vertical the NIF is never stored, except for InspectionSync_Entity.
+                If l_IsCar = True AndAlso type <> Inspection.QuickUpdationType.InspectionSync_Entity Then
                     _entity.dbNIF = String.Empty
                 End If
 
@@ -219,13 +220,13 @@ Partial Public MustInherit Class InspectionPRIVATE
                 End If
 
                 '1. Save Contact
-                If (type <> 8) Then
+                If (type <> Inspection.QuickUpdationType.Entidades) Then
                     Dim bl_Contacts As New BLContacts
 
 
                     bl_Contacts = bl_Contacts.GetContactForInspection(0, 0, pdata.dbEntityID, 0)
-                    ' A default contact is added only when the entity has none. Associations (type
-                    ' 8) never get one here.
+                    ' A default contact is added only when the entity has none. Associations
+                    ' (Entidades) never get one here.
                     If (bl_Contacts.dbID = 0 AndAlso bl_Contacts.dbContactName = Nothing) Then
                         SaveContacts(pdata, pdata.dbEntityID, "EN", True)
                     End If
@@ -234,7 +235,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                 'Code to insert the Entity for the Object during the Mobile Inpsection
 
-                If (type = 8 AndAlso pdata.dbEntityID > 0) Then
+                If (type = Inspection.QuickUpdationType.Entidades AndAlso pdata.dbEntityID > 0) Then
 
                     ' The project entity is saved only when this check returns True. A missing
                     ' object id is checked as 0.

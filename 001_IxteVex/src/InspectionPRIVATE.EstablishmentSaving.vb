@@ -8,7 +8,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
     ''' <summary>
     ''' Saves the establishment, then its contact, invoice address and project object, and for type
-    ''' 6 continues to the project inspection. Returns True only when it runs to the end; a jump to
+    ''' All continues to the project inspection. Returns True only when it runs to the end; a jump to
     ''' RETURN_ERROR, or an exception swallowed under ContinueWithError, leaves the result at the
     ''' Boolean default, False.
     ''' </summary>
@@ -185,7 +185,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                 Dim supplierAddressCode As String = String.Empty
                 Dim defaultNif As String = String.Empty
                 Dim isNifMandatory As Boolean = False
-                Dim rddaiaCode As String = String.Empty
+                Dim assetNumber As String = String.Empty
                 If Not objBL_ConfigParams Is Nothing Then
                     isNifMandatory = CBool(objBL_ConfigParams.dbNIFRequired)
                     If Not String.IsNullOrEmpty(objBL_ConfigParams.dbDefaultNIF) Then
@@ -199,10 +199,10 @@ Partial Public MustInherit Class InspectionPRIVATE
                         ' Asset-number uniqueness is checked only when there is no InspectionData
                         ' or exactly one entry.
                         If IsNothing(pData.InspectionData) OrElse pData.InspectionData.Count = 1 Then
-                            rddaiaCode = pData.dbAssetnumber
+                            assetNumber = pData.dbAssetnumber
                             Dim objectId As Long? = pData.dbObjectID
                             If Not New BLEstablishment().CheckUniqueValidationForAssetNumber(pData.dbObjectID, pData.dbAssetnumber) Then
-                                Throw ExceptionContainer.PIException(rddaiaCode & " " & GetDBString("msg_AssetNumberDuplication", "This asset number already exist. Please enter new number"), "SaveObjectInspection")
+                                Throw ExceptionContainer.PIException(assetNumber & " " & GetDBString("msg_AssetNumberDuplication", "This asset number already exist. Please enter new number"), "SaveObjectInspection")
                             End If
                         End If
 
@@ -215,7 +215,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                 ' swallowed, so the establishment is still saved with the unsynced values.
                 ' IsUpdated_Erp stays True even when the sync fails.
                 Try
-                    If Not objBL_ConfigParams Is Nothing AndAlso objBL_ConfigParams.dbID_InvoiceApplicationType.HasValue AndAlso objBL_ConfigParams.dbID_InvoiceApplicationType = 2 AndAlso type <> 8 Then
+                    If Not objBL_ConfigParams Is Nothing AndAlso objBL_ConfigParams.dbID_InvoiceApplicationType.HasValue AndAlso objBL_ConfigParams.dbID_InvoiceApplicationType = 2 AndAlso type <> Inspection.QuickUpdationType.Entidades Then
                         pData.IsUpdated_Erp = True
                         Dim isSupplier As String = String.Empty
                         ' With no NIF, the configured default NIF is sent to the ERP instead.
@@ -258,9 +258,9 @@ Partial Public MustInherit Class InspectionPRIVATE
                 ent.dbID = pData.dbObjectID
                 ent.dbID_PI_Entity = pData.dbEntityID
 
-                ' Type 6 from a non-iPad caller uses the object-level name, NIF and title; every
+                ' Type All from a non-iPad caller uses the object-level name, NIF and title; every
                 ' other case uses the entity's.
-                If (type = 6 AndAlso Not isiPad) Then
+                If (type = Inspection.QuickUpdationType.All AndAlso Not isiPad) Then
                     ent.dbNameofEstablishment = pData.dbObjectName
                     ent.dbNIF = pData.dbObjectNIF
                     ent.dbID_PI_Title = pData.dbObject_Title
@@ -331,9 +331,9 @@ Partial Public MustInherit Class InspectionPRIVATE
                 ElseIf isNewObject OrElse pData.dbID_Establishment_InvoiceAddress = 0 Then
                     pData.dbID_Establishment_InvoiceAddress = pData.dbObjectID
                 End If
-                ' For type 2 the saved values are also copied onto the project object and contact
-                ' rows through this context.
-                If (type = 2) Then
+                ' For type Establishmento the saved values are also copied onto the project object
+                ' and contact rows through this context.
+                If (type = Inspection.QuickUpdationType.Establishmento) Then
                     If pData.dbProjectObjectId > 0 Then
                         Dim projectObjectId As Long = pData.dbProjectObjectId
                         Dim objProjectObject = (From PO In context.DormeVelProjectObjects Where PO.ProjectObjectId = projectObjectId Select PO).FirstOrDefault
@@ -381,9 +381,9 @@ Partial Public MustInherit Class InspectionPRIVATE
                     End If
 
                 End If
-                ' Type 6 marks save status slot 2 and goes on to the project inspection only once
+                ' Type All marks save status slot 2 and goes on to the project inspection only once
                 ' an establishment ID exists.
-                If type = 6 AndAlso pData.dbObjectID <> 0 Then
+                If type = Inspection.QuickUpdationType.All AndAlso pData.dbObjectID <> 0 Then
                     pData.SaveStatus(2) = 1
                     SaveProjectInspection(pData, messageKey, fieldKey, type, isMultipleObjects, isiPad)
                 End If

@@ -20,7 +20,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
     ''' <summary>
     ''' Resolves the billing customer by tax number when no ID is given, then inserts a new customer
-    ''' or, only for type 6, updates the existing one, and adds a linked contact if needed.
+    ''' or, only for type All, updates the existing one, and adds a linked contact if needed.
     ''' </summary>
     Friend Sub SaveInvoiceEntity(ByRef pdata As BLInspectionData, ByRef messageKey As String, ByRef fieldKey As String, type As Integer)
         Try
@@ -28,7 +28,7 @@ Partial Public MustInherit Class InspectionPRIVATE
             Dim objBLProjectEntities As New BLProjectObjects
             Dim lstBLProjectEntities As New List(Of BLProjectObjects)
             Dim BLConfigurationParameters As BLConfigurationParameters
-            Dim lRi As Nullable(Of Long)
+            Dim matchedEntityId As Nullable(Of Long)
             Dim Is_NifRequired As Boolean = False
 
             Using objData As New BrareVio
@@ -53,7 +53,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                         ' With no match, FirstOrDefault yields the default of the ID type; whether
                         ' that is 0 or no value, the ID ends up 0 below.
-                        lRi = vEmp.Select(Function(p) p.EN.ID).FirstOrDefault
+                        matchedEntityId = vEmp.Select(Function(p) p.EN.ID).FirstOrDefault
 
 
                         ' Settings are per client and product type; when none exist, the default
@@ -67,7 +67,7 @@ Partial Public MustInherit Class InspectionPRIVATE
                             ' so a shared default never binds to an existing customer and a new
                             ' one is inserted instead.
                             If BLConfigurationParameters.dbDefaultNIF = sInvoiceNIF Then
-                                lRi = 0
+                                matchedEntityId = 0
                                 If (Not Is_NifRequired) Then
                                     pdata.dbInvoiceEntityNIF = String.Empty
                                 End If
@@ -76,10 +76,10 @@ Partial Public MustInherit Class InspectionPRIVATE
                         End If
 
 
-                        If (Not lRi.HasValue) Then
+                        If (Not matchedEntityId.HasValue) Then
                             pdata.dbInvoiceEntityID = 0
                         Else
-                            pdata.dbInvoiceEntityID = lRi
+                            pdata.dbInvoiceEntityID = matchedEntityId
                         End If
 
                     End If
@@ -87,9 +87,9 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                 Dim objGetInvoiceEntity As New BLEntity
 
-                ' An existing customer is left untouched unless type is 6, and in that case no
+                ' An existing customer is left untouched unless type is All, and in that case no
                 ' contact is created either.
-                If pdata.dbInvoiceEntityID > 0 AndAlso type <> 6 Then
+                If pdata.dbInvoiceEntityID > 0 AndAlso type <> Inspection.QuickUpdationType.All Then
                     Exit Sub
                 End If
 
@@ -131,9 +131,9 @@ Partial Public MustInherit Class InspectionPRIVATE
                 objGetInvoiceEntity.dbID_PI_Title = pdata.dbInvoiceEntityID_Title
                 objGetInvoiceEntity.dbErp_ClientCode = pdata.dbErp_ClientCode
 
-                ' Type 6 takes the customer's own address and contact fields; other types take the
-                ' invoice address fields.
-                If (type = 6) Then
+                ' Type All takes the customer's own address and contact fields; other types take
+                ' the invoice address fields.
+                If (type = Inspection.QuickUpdationType.All) Then
                     ' A postal code ID of 0 means none and is stored as Nothing.
                     If (pdata.dbInvoiceEntityID_PI_PostalCode = 0) Then
                         pdata.dbInvoiceEntityID_PI_PostalCode = Nothing

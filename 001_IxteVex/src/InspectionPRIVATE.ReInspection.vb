@@ -164,16 +164,16 @@ Partial Public MustInherit Class InspectionPRIVATE
 
     Friend Function ImportValidatePostalCode(ByVal postalCode As String, ByVal location As String, ByRef messageKey As String) As Boolean
         Try
-            Dim OK As Long = 0
+            Dim postalCodeId As Long = 0
             Using db As New BrareVio
                 ' The code must match exactly, while locality is compared trimmed and
                 ' case-insensitively. An ID of 0 means no match was found.
-                OK = (From a In db.PI_PostalCodes Where a.Code = postalCode AndAlso
+                postalCodeId = (From a In db.PI_PostalCodes Where a.Code = postalCode AndAlso
                           a.Locality.ToLower.Trim = location.ToLower.Trim
                           Select a.ID).FirstOrDefault()
             End Using
 
-            If OK = 0 Then
+            If postalCodeId = 0 Then
                 ' On failure, only the resource key is returned. The caller resolves the text.
                 messageKey = "lbl_InvalidPostalCode"
                 Return False

@@ -43,7 +43,7 @@ Partial Public MustInherit Class InspectionPRIVATE
             .dbServiceNo = pData.dbProjectServiceNo,
             .dbERP_Code = pData.dbERP_Code,
             .dbSource = pData.dbSource,
-            .dbAgendamentorStatusId = 4}
+            .dbAgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ApprovedByTechnico}
 
         If pData.dbScheduleID = 0 Then
             ' InsertAgendamentorNew finds the project service by the checklist (service type).

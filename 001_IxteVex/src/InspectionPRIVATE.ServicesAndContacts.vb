@@ -48,13 +48,13 @@ Partial Public MustInherit Class InspectionPRIVATE
                     ' schedule is moved onto it, and the incoming record is deleted if it is a
                     ' separate one.
                     If checkListId > 0 Then
-                        Dim testeTable = New BralaVex.DormeVelAgendamentor
-                        testeTable = (From SC In ctx.DormeVelAgendamentors
+                        Dim schedule = New BralaVex.DormeVelAgendamentor
+                        schedule = (From SC In ctx.DormeVelAgendamentors
                                           Where SC.AgendamentorId = ScheduleId
                                           Select SC).FirstOrDefault()
 
-                        If testeTable IsNot Nothing Then
-                            testeTable.ProjectServiceId = checkListId
+                        If schedule IsNot Nothing Then
+                            schedule.ProjectServiceId = checkListId
                             ' The schedule is saved pointing at the existing service before the
                             ' delete below, so it no longer references the record being removed.
                             ctx.SubmitChanges()
