@@ -518,9 +518,7 @@ Public Class BLEntity
                 objBLNotifications.PushNotificationInternalTables(pBLEntity.dbCreatorUserId, "ITCOMERCIALIZADORA")
             End If
 
-            Dim EstablishmentId As Long
-            EstablishmentId = DLEstablishment.InsertEstablishment(objPIEstablishment)
-            Return EstablishmentId
+            Return DLEstablishment.InsertEstablishment(objPIEstablishment)
         Catch ex As Exception
             Logger.ErrorLog("Error in Business BLEntity Class Functionname InsertEstablishment() " & ex.Message, "")
         End Try
@@ -897,10 +895,10 @@ Public Class BLEntity
             Case "dbCode ASC"
                 ' Code ASC/DESC here order by the numeric value, e.g. "9" before "10"; the default
                 ' case below orders by the text, where "10" comes before "9".
-                IQEntity = (From a In IQEntity Select a).OrderBy(Function(a) CInt(Convert.ToInt32(a.Code)))
+                IQEntity = (From a In IQEntity Select a).OrderBy(Function(a) Convert.ToInt32(a.Code))
                 Exit Select
             Case "dbCode DESC"
-                IQEntity = (From a In IQEntity Select a).OrderByDescending(Function(a) CInt(Convert.ToInt32(a.Code)))
+                IQEntity = (From a In IQEntity Select a).OrderByDescending(Function(a) Convert.ToInt32(a.Code))
                 Exit Select
             Case "dbName ASC"
                 IQEntity = (From a In IQEntity Select a).OrderBy(Function(a) a.Name)

@@ -5,7 +5,6 @@ Partial Public Class BLServiceTypes
         ' Only records whose IS_Public is True are kept, so all other service types are left out
         ' of the list.
         Dim serviceTypes = DLServiceType.GetAllServiceTypes().Where(Function(a) a.IS_Public = True)
-        Dim longRoot = New List(Of BLServiceTypes)
         ' Only the fields listed are copied; the rest of each result keeps its default values.
         ' dbisChecked always starts as False, and a null IsTemplate is read as False.
         Return serviceTypes.Select(Function(a) New BLServiceTypes With {
@@ -36,9 +35,7 @@ Partial Public Class BLServiceTypes
                                        .dbIsShowAlternateExe = a.IsShowAlternateExe}).ToList()
     End Function
     Public Shared Function GetMaxServiceId() As Long
-        Dim serviceId = DLServiceType.GetMaxServiceId()
-
-        Return serviceId
+        Return DLServiceType.GetMaxServiceId()
     End Function
     Public Shared Function InsertServiceTypes(entity As BLServiceTypes) As Long
         Dim serv As New DormeVelMastserviceType
@@ -88,8 +85,7 @@ Partial Public Class BLServiceTypes
         serv.ID_PI_BPMDefinition = entity.dbBPMDefinitionId
         serv.IsAllowExecution = entity.dbIsAllowExecution
         serv.IsShowAlternateExe = entity.dbIsShowAlternateExe
-        Dim id = DLServiceType.InsertServiceTypes(serv)
-        Return id
+        Return DLServiceType.InsertServiceTypes(serv)
     End Function
     Public Shared Function UpdateServiceTypes(entity As BLServiceTypes) As Long
         ' A new record object is built from the entity, not loaded, so every field has to be set
@@ -130,9 +126,7 @@ Partial Public Class BLServiceTypes
                                     .IsAllowExecution = entity.dbIsAllowExecution,
                                     .IsShowAlternateExe = entity.dbIsShowAlternateExe
                                     }
-        Dim id = DLServiceType.UpdateServiceTypes(serv)
-
-        Return id
+        Return DLServiceType.UpdateServiceTypes(serv)
     End Function
     Public Shared Function UpdateServices_PIServiceTypeId(entity As Generic.List(Of BLServiceTypes), PIservicetypeID As Integer) As Long
         Dim amsId As Long

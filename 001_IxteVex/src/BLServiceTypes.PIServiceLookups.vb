@@ -34,7 +34,7 @@ Partial Public Class BLServiceTypes
                                                                             .dbShowScore = a.ShowScore,
                                                                             .dbShowResult = a.ShowResult,
                                                                             .dbCriticalCombinationLevel = a.CriticalCombinationLevel,
-                                                                            .dbIsTemplate = CBool(a.IsTemplate.GetValueOrDefault(False)),
+                                                                            .dbIsTemplate = a.IsTemplate.GetValueOrDefault(False),
                                                                            .dbParentId = a.ParentId,
                                                                            .dbIsAllowExecution = a.IsAllowExecution,
                                                                            .dbIsShowAlternateExe = a.IsShowAlternateExe
@@ -47,8 +47,6 @@ Partial Public Class BLServiceTypes
     ''' flagged by whether each has a checklist mapping.
     ''' </summary>
     Public Shared Function GetPI_ServiceTypeWithUncheckedValueId(ByVal PIservicetypeID As Long) As List(Of BLServiceTypes)
-
-        Dim servicemapping As New List(Of BLServiceTypes)
 
         ' Sorting by name happens before the projection, so the checklist-mapping lookup runs
         ' once for each returned record, in name order. ToList runs every lookup here rather
@@ -89,7 +87,7 @@ Partial Public Class BLServiceTypes
                                                                             .dbShowScore = a.ShowScore,
                                                                             .dbShowResult = a.ShowResult,
                                                                             .dbCriticalCombinationLevel = a.CriticalCombinationLevel,
-                                                                            .dbIsTemplate = CBool(a.IsTemplate.GetValueOrDefault(False)),
+                                                                            .dbIsTemplate = a.IsTemplate.GetValueOrDefault(False),
                                                                            .dbParentId = a.ParentId,
                                                                            .dbIsAllowExecution = a.IsAllowExecution,
                                                                            .dbIsShowAlternateExe = a.IsShowAlternateExe

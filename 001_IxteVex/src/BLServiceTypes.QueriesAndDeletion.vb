@@ -84,9 +84,8 @@ Partial Public Class BLServiceTypes
     Public Shared Function GetServiceTypesFormObjectService(ByVal ProjectId As Integer, ByVal ProjectObjectId As Integer, ByVal ProjectServiceId As Integer, ByVal Goid As Integer, ByVal TechnicoId As Integer) As List(Of BLServiceTypes)
         ' Only the id, name and IsCompanyHistory are filled; every other property keeps its
         ' default value.
-        Dim a = From b In DLServiceType.GetServiceTypesFormObjectService(ProjectId, ProjectObjectId, ProjectServiceId, Goid, TechnicoId)
-                Select New BLServiceTypes() With {.dbServiceTypeId = b.ServiceTypeId, .dbIsCompanyHistory = b.IsCompanyHistory, .dbServiceType = b.ServiceType}
-        Return a.ToList()
+        Return (From b In DLServiceType.GetServiceTypesFormObjectService(ProjectId, ProjectObjectId, ProjectServiceId, Goid, TechnicoId)
+                Select New BLServiceTypes() With {.dbServiceTypeId = b.ServiceTypeId, .dbIsCompanyHistory = b.IsCompanyHistory, .dbServiceType = b.ServiceType}).ToList()
     End Function
 
     Public Shared Function GetCarga(serviceTypeid As Long) As Decimal

@@ -74,9 +74,7 @@ Partial Public Class EmailBusiness
             ' $ProjectCode$. Templates for this code must use those tokens.
             _subject = _subject.Replace("$InspectionCode$", If(ProjectCode, String.Empty))
             _subject = _subject.Replace("$ActivityName$", If(ActivityName, String.Empty))
-            ' Convert.ToString returns a String argument unchanged, including null, so the If
-            ' still maps a null start date to empty text.
-            _subject = _subject.Replace("$StartDate$", If(Convert.ToString(StartDate), String.Empty))
+            _subject = _subject.Replace("$StartDate$", If(StartDate, String.Empty))
             _subject = _subject.Replace("$JobSite$", If(EntityName, String.Empty))
             Dim MailBody As String
 
@@ -90,7 +88,7 @@ Partial Public Class EmailBusiness
             MailString.Add(New KeyValuePair(Of String, String)("$ProjectCode$", If(ProjectCode, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ActivityName$", If(ActivityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ChecklistName$", If(ChecklistName, String.Empty)))
-            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(Convert.ToString(StartDate), String.Empty)))
+            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(StartDate, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$WBS$", If(WBS, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$JobSite$", If(EntityName, String.Empty)))
 
@@ -138,7 +136,7 @@ Partial Public Class EmailBusiness
             _subject = _subject.Replace("$WBS$", If(WBS, String.Empty))
             _subject = _subject.Replace("$ProjectCode$", If(ProjectCode, String.Empty))
             _subject = _subject.Replace("$ActivityName$", If(ActivityName, String.Empty))
-            _subject = _subject.Replace("$StartDate$", If(Convert.ToString(StartDate), String.Empty))
+            _subject = _subject.Replace("$StartDate$", If(StartDate, String.Empty))
             _subject = _subject.Replace("$JobSite$", If(EntityName, String.Empty))
             _subject = _subject.Replace("$AuditType$", If(AuditType, String.Empty))
             _subject = _subject.Replace("$Assignee$", If(Assignee, String.Empty))
@@ -148,7 +146,7 @@ Partial Public Class EmailBusiness
             MailString.Add(New KeyValuePair(Of String, String)("$ProjectCode$", If(ProjectCode, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ActivityName$", If(ActivityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ChecklistName$", If(ChecklistName, String.Empty)))
-            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(Convert.ToString(StartDate), String.Empty)))
+            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(StartDate, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$WBS$", If(WBS, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$JobSite$", If(EntityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$AuditType$", If(AuditType, String.Empty)))
@@ -198,7 +196,7 @@ Partial Public Class EmailBusiness
             _subject = _subject.Replace("$WBS$", If(WBS, String.Empty))
             _subject = _subject.Replace("$ProjectCode$", If(ProjectCode, String.Empty))
             _subject = _subject.Replace("$ActivityName$", If(ActivityName, String.Empty))
-            _subject = _subject.Replace("$StartDate$", If(Convert.ToString(StartDate), String.Empty))
+            _subject = _subject.Replace("$StartDate$", If(StartDate, String.Empty))
             _subject = _subject.Replace("$JobSite$", If(EntityName, String.Empty))
             _subject = _subject.Replace("$AuditType$", If(AuditType, String.Empty))
             _subject = _subject.Replace("$Assignee$", If(Assignee, String.Empty))
@@ -210,7 +208,7 @@ Partial Public Class EmailBusiness
             MailString.Add(New KeyValuePair(Of String, String)("$ProjectCode$", If(ProjectCode, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ActivityName$", If(ActivityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ChecklistName$", If(ChecklistName, String.Empty)))
-            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(Convert.ToString(StartDate), String.Empty)))
+            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(StartDate, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$WBS$", If(WBS, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$JobSite$", If(EntityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$AuditType$", If(AuditType, String.Empty)))
@@ -265,7 +263,7 @@ Partial Public Class EmailBusiness
             _subject = _subject.Replace("$ChecklistName$", If(ChecklistName, String.Empty))
             _subject = _subject.Replace("$ProjectCode$", If(ProjectCode, String.Empty))
             _subject = _subject.Replace("$ActivityName$", If(ActivityName, String.Empty))
-            _subject = _subject.Replace("$StartDate$", If(Convert.ToString(StartDate), String.Empty))
+            _subject = _subject.Replace("$StartDate$", If(StartDate, String.Empty))
             _subject = _subject.Replace("$JobSite$", If(EntityName, String.Empty))
             _subject = _subject.Replace("$AuditType$", If(AuditType, String.Empty))
             _subject = _subject.Replace("$Assignee$", If(Assignee, String.Empty))
@@ -275,7 +273,7 @@ Partial Public Class EmailBusiness
             MailString.Add(New KeyValuePair(Of String, String)("$ProjectCode$", If(ProjectCode, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ActivityName$", If(ActivityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ChecklistName$", If(ChecklistName, String.Empty)))
-            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(Convert.ToString(StartDate), String.Empty)))
+            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(StartDate, String.Empty)))
             ' $UrlLink$, $InspectionDetails$ and $NCDetails$ exist only in the e-mail body. The
             ' push variants do not fill them.
             MailString.Add(New KeyValuePair(Of String, String)("$UrlLink$", If(Url, String.Empty)))
@@ -453,7 +451,7 @@ Partial Public Class EmailBusiness
             _subject = _subject.Replace("$ChecklistName$", If(ChecklistName, String.Empty))
             _subject = _subject.Replace("$ProjectCode$", If(ProjectCode, String.Empty))
             _subject = _subject.Replace("$ActivityName$", If(ActivityName, String.Empty))
-            _subject = _subject.Replace("$StartDate$", If(Convert.ToString(StartDate), String.Empty))
+            _subject = _subject.Replace("$StartDate$", If(StartDate, String.Empty))
             _subject = _subject.Replace("$JobSite$", If(EntityName, String.Empty))
             _subject = _subject.Replace("$AuditType$", If(AuditType, String.Empty))
             _subject = _subject.Replace("$Assignee$", If(Assignee, String.Empty))
@@ -462,7 +460,7 @@ Partial Public Class EmailBusiness
             MailString.Add(New KeyValuePair(Of String, String)("$ProjectCode$", If(ProjectCode, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ActivityName$", If(ActivityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$ChecklistName$", If(ChecklistName, String.Empty)))
-            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(Convert.ToString(StartDate), String.Empty)))
+            MailString.Add(New KeyValuePair(Of String, String)("$StartDate$", If(StartDate, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$UrlLink$", If(Url, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$JobSite$", If(EntityName, String.Empty)))
             MailString.Add(New KeyValuePair(Of String, String)("$InspectionDetails$", If(InspectionDetails, String.Empty)))

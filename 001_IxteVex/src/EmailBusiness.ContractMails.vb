@@ -82,7 +82,7 @@ Partial Public Class EmailBusiness
             Dim i As Integer
             ' The CultureSetting value is passed as the first GetMailTemplate argument for every
             ' mail kind.
-            Dim SubString As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
+            Dim cultureSetting As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
             Dim strText As String = String.Empty
 
             Dim objEmailDataSource As New EmailDataSource
@@ -91,7 +91,7 @@ Partial Public Class EmailBusiness
             Dim sans As New SANS
             Dim siteURL As String = System.Configuration.ConfigurationManager.AppSettings("SiteURL")
             Dim clientId As Integer = New BLClients().GetClientID()
-            Dim mailTemplate = GetMailTemplate(SubString, _contractStatusEmailTemplateCode, 0, clientId, 0, "EML")
+            Dim mailTemplate = GetMailTemplate(cultureSetting, _contractStatusEmailTemplateCode, 0, clientId, 0, "EML")
             Dim mailFromAddress As String
             ' A positive client id takes the sender from that client's dbEmailId, which is Nothing
             ' if no client matches. Otherwise the MAIL_FROM app setting is used.
@@ -145,7 +145,7 @@ Partial Public Class EmailBusiness
 
         Try
             Dim i As Integer
-            Dim SubString As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
+            Dim cultureSetting As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
             Dim strText As String = String.Empty
 
             Dim objEmail As New EmailDataSource
@@ -154,7 +154,7 @@ Partial Public Class EmailBusiness
             Dim sans As New SANS
             Dim siteURL As String = System.Configuration.ConfigurationManager.AppSettings("SiteURL")
             Dim clientId As Integer = New BLClients().GetClientID()
-            Dim mailTemplate = GetMailTemplate(SubString, _contractDetailEmailTemplateCode, 0, clientId, 0, "EML")
+            Dim mailTemplate = GetMailTemplate(cultureSetting, _contractDetailEmailTemplateCode, 0, clientId, 0, "EML")
             Dim mailFromAddress As String
             If clientId > 0 Then
                 mailFromAddress = objClients.GetAllClients().Where(Function(a) a.dbClientId = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
@@ -200,13 +200,13 @@ Partial Public Class EmailBusiness
             Dim UserName As Object = pStrUserName
             Dim ActivateLink As Object = randomId
             Dim objEmailBusiness As New BLEmailTemplate()
-            Dim SubString As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
+            Dim cultureSetting As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
             Dim objClients As New BLClients
             Dim sans As New SANS
             Dim siteURL As String = System.Configuration.ConfigurationManager.AppSettings("SiteURL")
 
             Dim clientId As Integer = New BLClients().GetClientID()
-            Dim mailTemplate = GetMailTemplate(SubString, _activationLinkForEntity, 0, clientId, 0, "EML")
+            Dim mailTemplate = GetMailTemplate(cultureSetting, _activationLinkForEntity, 0, clientId, 0, "EML")
             Dim mailFromAddress As String
             If clientId > 0 Then
                 mailFromAddress = objClients.GetAllClients().Where(Function(a) a.dbClientId = clientId).Select(Function(a) a.dbEmailId).FirstOrDefault()
@@ -251,7 +251,7 @@ Partial Public Class EmailBusiness
             Dim Description1 As Object = Description
             Dim Address1 As Object = Address
             Dim Telephone1 As Object = Telephone
-            Dim SubString As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
+            Dim cultureSetting As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
             Dim objClients As New BLClients
             Dim mailFrom As Object = FromMailId
 
@@ -261,7 +261,7 @@ Partial Public Class EmailBusiness
             Dim siteURL As String = System.Configuration.ConfigurationManager.AppSettings("SiteURL")
             ' The template is fetched before recipients are resolved, but a missing template is
             ' only rejected after that lookup.
-            Dim mailTemplate = GetMailTemplate(SubString, _complaints, 0, clientId, 0, "EML")
+            Dim mailTemplate = GetMailTemplate(cultureSetting, _complaints, 0, clientId, 0, "EML")
 
             ' With a client, its contacts of kind "C" become the recipients. Without one, the
             ' MAIL_FROM address receives the complaint.
@@ -316,7 +316,7 @@ Partial Public Class EmailBusiness
             Dim Name1 As Object = Name
             Dim Description1 As Object = Description
             Dim subject1 As String = Subject
-            Dim SubString As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
+            Dim cultureSetting As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
             Dim objClients As New BLClients
             Dim mailFrom As Object = FromMailId
 
@@ -325,7 +325,7 @@ Partial Public Class EmailBusiness
 
             Dim sans As New SANS
             Dim siteURL As String = System.Configuration.ConfigurationManager.AppSettings("SiteURL")
-            Dim mailTemplate = GetMailTemplate(SubString, _SendMailForSupport, 0, clientId, 0, "EML")
+            Dim mailTemplate = GetMailTemplate(cultureSetting, _SendMailForSupport, 0, clientId, 0, "EML")
             ' With a client, EmailTo is filled from its "C" contacts. Without one, the caller's
             ' EmailTo is replaced by MAIL_FROM.
             If clientId > 0 Then
@@ -370,7 +370,7 @@ Partial Public Class EmailBusiness
 
 
             Dim obj As New BrareVio
-            Dim SubString As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
+            Dim cultureSetting As String = System.Configuration.ConfigurationManager.AppSettings("CultureSetting")
             Dim objClients As New BLClients
             Dim mailFrom As Object
 
@@ -380,7 +380,7 @@ Partial Public Class EmailBusiness
             Dim sans As New SANS
             Dim siteURL As String = System.Configuration.ConfigurationManager.AppSettings("SiteURL")
 
-            Dim mailTemplate = GetMailTemplate(SubString, _SendMailForBPM, 0, clientId, 0, "EML")
+            Dim mailTemplate = GetMailTemplate(cultureSetting, _SendMailForBPM, 0, clientId, 0, "EML")
             ' The sender is always the MAIL_FROM setting, whatever the client. The CC is the
             ' caller's EmailCC as given.
             mailFrom = System.Configuration.ConfigurationManager.AppSettings("MAIL_FROM")

@@ -13,7 +13,7 @@ Partial Public Class EmailBusiness
 
     ''' <summary>
     ''' Reads the client and service type from the first certificate's execution only, so the list
-    ''' must hold at least one item. If no project matches, CLS stays the default instance created
+    ''' must hold at least one item. If no project matches, configParams stays the default instance created
     ''' above and is passed on unchanged.
     ''' </summary>
     Function SendCertificateEmail(lstCertificate As List(Of BLCertificateGeneration), Optional Client_Id As Integer = 0, Optional languageId As Integer = 0) As Boolean
@@ -21,7 +21,7 @@ Partial Public Class EmailBusiness
         '26/12/2016
         Dim ClientID As Integer = 0
         Dim PI_ServiceTypeID As Integer = 0
-        Dim CLS As New BLConfigurationParameters
+        Dim configParams As New BLConfigurationParameters
         Using db As New BrareVio
             Dim lst = (From CE In db.PI_ChecklistExecutions
                               Join PB In db.DormeVelProjectBasics
@@ -34,7 +34,7 @@ Partial Public Class EmailBusiness
             If lst IsNot Nothing Then
                 ClientID = lst.ClientId
                 PI_ServiceTypeID = lst.PIServiceTypeID
-                CLS = CLS.GetConfigurationParameters(ClientID, 0, PI_ServiceTypeID, 0)
+                configParams = configParams.GetConfigurationParameters(ClientID, 0, PI_ServiceTypeID, 0)
 
             End If
 
@@ -42,7 +42,7 @@ Partial Public Class EmailBusiness
         End Using
 
         ' A Nothing result from GetConfigurationParameters is treated as portal disabled.
-        If If(CLS Is Nothing, False, CLS.dbEnableClientPortal) Then
+        If If(configParams Is Nothing, False, configParams.dbEnableClientPortal) Then
 
             CertificationSendClientPortalMail(lstCertificate, Client_Id, languageId)
 
@@ -50,7 +50,7 @@ Partial Public Class EmailBusiness
             Return True
         End If
 
-        Return CertificationSendMail(lstCertificate, CLS, Client_Id, languageId)
+        Return CertificationSendMail(lstCertificate, configParams, Client_Id, languageId)
 
     End Function
 
@@ -90,7 +90,7 @@ Partial Public Class EmailBusiness
             End If
 
             '26/10/2016
-            Dim ESStabblishmentNumber = (From ES In db.PI_Establishments
+            Dim establishmentAssetNumber = (From ES In db.PI_Establishments
                                      Where ES.ID = lstCertificate.dbEstablishmentID
                                      Select ES.AssetNumber).FirstOrDefault()
 
@@ -138,7 +138,7 @@ Partial Public Class EmailBusiness
                 End If
 
                 If strEmailSubject.Contains("$AssetNumber$") Then
-                    strEmailSubject = strEmailSubject.Replace("$AssetNumber$", ESStabblishmentNumber)
+                    strEmailSubject = strEmailSubject.Replace("$AssetNumber$", establishmentAssetNumber)
                 End If
             End If
 
@@ -167,7 +167,7 @@ Partial Public Class EmailBusiness
                 tags.Add(New KeyValuePair(Of String, String)("$SendDate$", If(GetCurrentDateTime(Date.MinValue, 0).ToShortDateString, String.Empty)))
                 tags.Add(New KeyValuePair(Of String, String)("$ScheduleCode$", If(lstCertificate.dbScheduleNumber, String.Empty)))
 
-                tags.Add(New KeyValuePair(Of String, String)("$AssetNumber$", If(ESStabblishmentNumber, String.Empty)))
+                tags.Add(New KeyValuePair(Of String, String)("$AssetNumber$", If(establishmentAssetNumber, String.Empty)))
                 tags.Add(New KeyValuePair(Of String, String)("$ClientCode$", If(strClientCode, String.Empty).Trim))
                 ' This is the numeric languageId argument as text, for example "0" when the
                 ' argument is omitted.

@@ -91,12 +91,10 @@ Partial Public Class EmailBusiness
     ''' at the very end of the string, so a trailing newline also fails.
     ''' </summary>
     Private Function IsEmailAddressValid(ByVal email As String) As Boolean
-        Dim validEmail As Boolean
         Dim rx As New Regex("^[\w!#$%&'*+\-/=?\^_`{|}~]+(\.[\w!#$%&'*+\-/=?\^_`{|}~]+)*@((([\-\w]+\.)+[a-zA-Z]{2,})|(([0-9]{1,3}\.){3}[0-9]{1,3}))\z")
         ' Regex.Match throws ArgumentNullException when email is Nothing, and nothing here
         ' catches it.
-        validEmail = rx.Match(email).Success
-        Return validEmail
+        Return rx.Match(email).Success
     End Function
 #Region "DefaultTemplate"
 

@@ -78,9 +78,7 @@ Partial Public Class EmailBusiness
             _subject = _subject.Replace("$WBS$", If(WBS, String.Empty))
             _subject = _subject.Replace("$ProjectCode$", If(ProjectCode, String.Empty))
             _subject = _subject.Replace("$ActivityName$", If(ActivityName, String.Empty))
-            ' Convert.ToString on a String returns the same reference, so a Nothing StartDate
-            ' still reaches the If fallback and becomes empty.
-            _subject = _subject.Replace("$StartDate$", If(Convert.ToString(StartDate), String.Empty))
+            _subject = _subject.Replace("$StartDate$", If(StartDate, String.Empty))
             Dim _mailBobyContent As String
 
 
@@ -90,7 +88,7 @@ Partial Public Class EmailBusiness
             messageContent.Add(New KeyValuePair(Of String, String)("$ProjectCode$", If(ProjectCode, String.Empty)))
             messageContent.Add(New KeyValuePair(Of String, String)("$ActivityName$", If(ActivityName, String.Empty)))
             messageContent.Add(New KeyValuePair(Of String, String)("$ChecklistName$", If(ChecklistName, String.Empty)))
-            messageContent.Add(New KeyValuePair(Of String, String)("$StartDate$", If(Convert.ToString(StartDate), String.Empty)))
+            messageContent.Add(New KeyValuePair(Of String, String)("$StartDate$", If(StartDate, String.Empty)))
             messageContent.Add(New KeyValuePair(Of String, String)("$WBS$", If(WBS, String.Empty)))
             ' $InspectionDetails$ is only in the body list, so the token stays as written if a
             ' subject uses it.
@@ -705,10 +703,7 @@ Partial Public Class EmailBusiness
             ' The subject goes through ReplaceTextValue with the same list, so a token added for
             ' the body is filled in the subject too.
             _subject = ReplaceTextValue(messageContent, (_subject))
-            ' Despite its name, _mailSubject holds the filled body. Index 0 stays the body, as in
-            ' the other builders.
-            Dim _mailSubject = _mailBobyContent.ToString()
-            MessagaeArray(0) = _mailSubject
+            MessagaeArray(0) = _mailBobyContent
             MessagaeArray(1) = _subject
             Return MessagaeArray
         Catch ex As WebFaultException(Of ExceptionContainer)

@@ -25,8 +25,6 @@ Partial Public Class EmailBusiness
     Private _SendTaskWorkflowCreation As Object
     Private _SendNotificationForTaskWorkflowStaus As Object
 
-    'Email Events:
-    '1.	Escalate Complaint: 
     Public Function SendEscalationNotificationMail(ByVal clientId As Integer, ByVal EmailTo As String, ByVal EmailCC As String, ProjectCode As String, ProjectStatus As String, ChecklistId As Integer, ProductID As Integer, lqEmailTemplate As PI_EmailTemplate, ByVal UserName As String, ByVal DueDate As String, ByVal TaskName As String, ByVal isEscalation As Boolean, ByVal AllocatorUserName As String, ByVal CreatedDate As String) As Long
         Dim sendSuccess As Long = 0
 
@@ -150,8 +148,7 @@ Partial Public Class EmailBusiness
             tokens.Add(New KeyValuePair(Of String, String)("$DocumentDetails$", If(Descrption, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$FileName$", If(FileName, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$UserName$", If(UserName, String.Empty)))
-            Dim templateBody = Me.ReplaceTextValue(tokens, EmailBody)
-            strMessage = templateBody.ToString()
+            strMessage = Me.ReplaceTextValue(tokens, EmailBody)
             sendSuccess = objSantz.SendMailWithLog(MailFrom, MailTo, MailCC, String.Empty, MailSubject, strMessage, 0, Nothing, "", 0, "", Nothing)
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
@@ -207,8 +204,7 @@ Partial Public Class EmailBusiness
             tokens.Add(New KeyValuePair(Of String, String)("$UserName$", If(UserName, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$CreatedDate$", If(CreatedDate, String.Empty)))
 
-            Dim templateBody = Me.ReplaceTextValue(tokens, EmailBody)
-            strMessage = templateBody.ToString()
+            strMessage = Me.ReplaceTextValue(tokens, EmailBody)
             ' The body goes first and the subject second. Callers read the array by position, so
             ' this order must not change.
             arrString(0) = strMessage
@@ -330,8 +326,7 @@ Partial Public Class EmailBusiness
             ' $ComplaintID$.
             tokens.Add(New KeyValuePair(Of String, String)("$ComplaintID$", If(ComplaintId.ToString, String.Empty)))
 
-            Dim templateBody = Me.ReplaceTextValue(tokens, EmailBody)
-            strMessage = templateBody.ToString()
+            strMessage = Me.ReplaceTextValue(tokens, EmailBody)
             result = objSantz.SendMailWithLog(MailFrom, MailTo, MailCC, String.Empty, MailSubject, strMessage, 0, Nothing, "", 0, "", Nothing)
         Catch wex As WebFaultException(Of ExceptionContainer)
             Throw wex
@@ -344,8 +339,6 @@ Partial Public Class EmailBusiness
         Return result
     End Function
 
-    'Email Events:
-    '9.	TaskWorkflow Creation:
     Public Function SendTaskWorkflowCreationNotification(ByVal clientId As Integer, ProjectCode As String, ChecklistId As Integer, ProductID As Integer, ChecklistName As String, ByVal UserName As String, ByVal TaskName As String, ByVal DueDate As String, ByVal WBS As String, ByVal Initiator As String, ByVal Responsible As String) As String()
         Try
             Dim linqContext As BrareVio = New BrareVio()
@@ -390,8 +383,7 @@ Partial Public Class EmailBusiness
             tokens.Add(New KeyValuePair(Of String, String)("$TaskName$", If(TaskName, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$Initiator$", If(Initiator, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$Responsible$", If(Responsible, String.Empty)))
-            Dim templateBody = Me.ReplaceTextValue(tokens, EmailBody)
-            strMessage = templateBody.ToString()
+            strMessage = Me.ReplaceTextValue(tokens, EmailBody)
             arrString(0) = strMessage
             arrString(1) = MailSubject
             Return arrString
@@ -402,8 +394,6 @@ Partial Public Class EmailBusiness
         End Try
     End Function
 
-    'Email Events:
-    '11.	NotificationForTaskWorkflowStaus:
     Public Function SendTaskWorkflowStatusNotification(ByVal clientId As Integer, ProjectCode As String, ChecklistId As Integer, ProductID As Integer, ByVal TaskName As String, ByVal CompletedDate As String, ByVal WBS As String, ByVal Status As String) As String()
         Try
             Dim linqContext As BrareVio = New BrareVio()
@@ -444,8 +434,7 @@ Partial Public Class EmailBusiness
             tokens.Add(New KeyValuePair(Of String, String)("$CompletedDate$", If(CompletedDate, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$TaskName$", If(TaskName, String.Empty)))
             tokens.Add(New KeyValuePair(Of String, String)("$Status$", If(Status, String.Empty)))
-            Dim templateBody = Me.ReplaceTextValue(tokens, EmailBody)
-            strMessage = templateBody.ToString()
+            strMessage = Me.ReplaceTextValue(tokens, EmailBody)
             arrString(0) = strMessage
             arrString(1) = MailSubject
             Return arrString

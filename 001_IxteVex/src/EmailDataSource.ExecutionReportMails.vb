@@ -46,7 +46,7 @@ Partial Public Class EmailDataSource
                 Return 0
             End If
             Dim recipients = mailTo.Split(New Char() {","c, ";"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(a) a.Trim().ToLower())
-            Return If(recipients.Contains(portalUser.Email.Trim().ToLower()), CLng(portalUser.Id), 0)
+            Return If(recipients.Contains(portalUser.Email.Trim().ToLower()), portalUser.Id, 0)
         End Using
     End Function
 

@@ -28,8 +28,8 @@ Partial Public Class InspectionImportPRIVATE
         Try
             ''Initialize the Data
             Dim Inspection As New Business.Inspection
-            Dim loldEntityID As Integer?
-            Dim loldpostalcode As Integer?
+            Dim titleId As Integer?
+            Dim regionId As Integer?
             Dim loldRegionID As Integer?
             Dim llEntityId As Long?
             Dim loEstablishment As BLEstablishment
@@ -39,13 +39,13 @@ Partial Public Class InspectionImportPRIVATE
 
             ''Define
             ''Title
-            loldEntityID = (From TI In dc.PI_Titles Where TI.Description.ToLower.Trim = row("Title").ToString.ToLower.Trim Select TI.ID).FirstOrDefault
-            Logger.TraceLog("Title Id = " & loldEntityID.ToString)
+            titleId = (From TI In dc.PI_Titles Where TI.Description.ToLower.Trim = row("Title").ToString.ToLower.Trim Select TI.ID).FirstOrDefault
+            Logger.TraceLog("Title Id = " & titleId.ToString)
 
             ' When no title matches, the query yields 0, and the title ID is stored as
             ' Nothing. The raw title text is still kept below.
-            If (loldEntityID > 0) Then
-                pData.dbEntityID_Title = loldEntityID
+            If (titleId > 0) Then
+                pData.dbEntityID_Title = titleId
             Else
                 pData.dbEntityID_Title = Nothing
             End If
@@ -54,22 +54,22 @@ Partial Public Class InspectionImportPRIVATE
 
             ''Location
             ' get the Postal Code 
-            loldpostalcode = (From PC In dc.PI_PostalCodes Where _
+            regionId = (From PC In dc.PI_PostalCodes Where _
                                 PC.Code.ToLower.Trim = Convert.ToString(row("postalCode")).Trim.ToLower AndAlso _
                                 PC.Locality.ToLower.Trim = Convert.ToString(row("Location")).Trim.ToLower) _
                                 .Select(Function(a) a.RegionId_DormeVelMastRegions).FirstOrDefault
             ' Check if the Selected Postal Code has RegionID
-            If loldpostalcode Is Nothing OrElse loldpostalcode = 0 Then
+            If regionId Is Nothing OrElse regionId = 0 Then
                 ' get the Region table to set the PostalCode RegionId to avoid the error.
-                loldpostalcode = (From RG In dc.DormeVelMastRegions Where _
+                regionId = (From RG In dc.DormeVelMastRegions Where _
                                               RG.Description.ToLower.Trim = Convert.ToString(row("County")).Trim.ToLower) _
                                               .Select(Function(a) a.RegionId).FirstOrDefault
             End If
             ' If found is Still Null then get the first Region ID from the table
-            If loldpostalcode Is Nothing OrElse loldpostalcode = 0 Then
+            If regionId Is Nothing OrElse regionId = 0 Then
                 ' Last fallback: any region row, so the region is non-zero whenever the region
                 ' table has rows. The order is whatever the database returns.
-                loldpostalcode = (From RG In dc.DormeVelMastRegions Select RG) _
+                regionId = (From RG In dc.DormeVelMastRegions Select RG) _
                                   .Select(Function(a) a.RegionId).FirstOrDefault
             End If
 
@@ -92,7 +92,7 @@ Partial Public Class InspectionImportPRIVATE
                 pData.dbEntityBlock = Convert.ToString(row("Block")).Trim
                 pData.dbEntityPostalCode = Convert.ToString(row("postalCode")).Trim
                 pData.dbEntityLocation = Convert.ToString(row("Location")).Trim
-                pData.dbEntityRegionId_DormeVelMastRegions = loldpostalcode
+                pData.dbEntityRegionId_DormeVelMastRegions = regionId
                 pData.dbEntityTelephone = Convert.ToString(row("phone")).Trim
                 pData.dbEntityEmail = Convert.ToString(row("Email")).Trim
                 ' The County column is stored as the entity country.
@@ -188,7 +188,7 @@ Partial Public Class InspectionImportPRIVATE
             pData.dbObjectFloor = row("Floor").ToString.Trim
             pData.dbObjectBlock = row("Block").ToString.Trim
             pData.dbObjectLocation = row("Location").ToString.Trim
-            pData.dbObjectRegionId = loldpostalcode
+            pData.dbObjectRegionId = regionId
             pData.dbObjectPostalCode = row("postalCode").ToString.Trim
             pData.dbCUIId = row("CUIId").ToString.Trim
             pData.dbObjectTelephone = row("phone").ToString.Trim

@@ -32,15 +32,15 @@ Partial Public Class InspectionImportPRIVATE
 
 
             objSaveInspection = New Inspection
-            Dim lInvoice As Integer? = (From TI In dc.PI_Titles _
+            Dim invoiceTitleId As Integer? = (From TI In dc.PI_Titles _
                                       Where TI.Description.ToLower().Trim() = row("InvoiceTitle").ToString.ToLower().Trim() _
                                                               Select TI.ID).FirstOrDefault()
-            Logger.TraceLog(String.Concat("Invoice Title Id = ", lInvoice.ToString()), "")
+            Logger.TraceLog(String.Concat("Invoice Title Id = ", invoiceTitleId.ToString()), "")
 
-            ' A missing title leaves lInvoice at 0 or Nothing, and both fail this test. An
+            ' A missing title leaves invoiceTitleId at 0 or Nothing, and both fail this test. An
             ' invalid title only sets messageKey and the import of the row carries on.
-            If (lInvoice > 0) Then
-                pData.dbInvoiceEntityID_Title = lInvoice
+            If (invoiceTitleId > 0) Then
+                pData.dbInvoiceEntityID_Title = invoiceTitleId
 
             Else
                 pData.dbInvoiceEntityID_Title = Nothing
