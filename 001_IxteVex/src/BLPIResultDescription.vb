@@ -193,7 +193,7 @@ Public Class BLPIResultDescription : Inherits BaseBusiness
             productresultdetail.CreationDate = ParamProductResult.dbCreationDate
             productresultdetail.CreatorUserId = ParamProductResult.dbCreateUserId
 
-            'CH51: Validity Date validation replacement
+            'Validity Date validation replacement
             productresultdetail.EnableValidityDate = ParamProductResult.dbEnableValidityDate
             productresultdetail.MandatoryValidityDate = ParamProductResult.dbMandatoryValidityDate
             productresultdetail.RemoveValidityDateFromObject = ParamProductResult.dbRemoveValidityDateFromObject
@@ -234,7 +234,7 @@ Public Class BLPIResultDescription : Inherits BaseBusiness
             productresultdetail.ModifiedDate = ParamProductResult.dbModifiedDate
             productresultdetail.ModifierUserId = ParamProductResult.dbModifiedUserId
 
-            'CH51: Validity Date validation replacement
+            'Validity Date validation replacement
             productresultdetail.EnableValidityDate = ParamProductResult.dbEnableValidityDate
             productresultdetail.MandatoryValidityDate = ParamProductResult.dbMandatoryValidityDate
             productresultdetail.RemoveValidityDateFromObject = ParamProductResult.dbRemoveValidityDateFromObject

@@ -838,7 +838,7 @@ Partial Public Class BLProjectsList
                 scheduleCount = POQuery.Distinct.Select(Function(a) a.PO.AgendamentorId).Count
                 ' An object schedule counts as used when its status is ExecutionCompleted or when
                 ' it has a ClosedDate. Either condition alone is enough.
-                ProjectObjectUsedCount = POQuery.Where(Function(a) a.PO.StatusID_PI_StatusInformation = CType(CType(BLStatusInformation.StatusInformation.ExecutionCompleted, Integer?), Integer?) Or a.PO.ClosedDate.HasValue).Distinct.Select(Function(a) a.PO.AgendamentorId).Count
+                ProjectObjectUsedCount = POQuery.Where(Function(a) a.PO.StatusID_PI_StatusInformation = CType(BLStatusInformation.StatusInformation.ExecutionCompleted, Integer?) Or a.PO.ClosedDate.HasValue).Distinct.Select(Function(a) a.PO.AgendamentorId).Count
                 Return True
             End Using
         Catch ex As Exception
@@ -859,7 +859,7 @@ Partial Public Class BLProjectsList
                 scheduleCount = PO.Distinct.Select(Function(a) a.AgendamentorId).Count
                 ' Processed uses the same rule as in GetCountProject: status ExecutionCompleted or
                 ' a ClosedDate that is set.
-                ProjectProcessedCount = PO.Where(Function(a) a.StatusID_PI_StatusInformation = CType(CType(BLStatusInformation.StatusInformation.ExecutionCompleted, Integer?), Integer?) Or a.ClosedDate.HasValue).Distinct().Select(Function(a) a.AgendamentorId).Count
+                ProjectProcessedCount = PO.Where(Function(a) a.StatusID_PI_StatusInformation = CType(BLStatusInformation.StatusInformation.ExecutionCompleted, Integer?) Or a.ClosedDate.HasValue).Distinct().Select(Function(a) a.AgendamentorId).Count
                 Return True
             End Using
         Catch ex As Exception

@@ -30,7 +30,7 @@ Partial Public Class BLReportGeneration
                 End If
             End If
             If formatType <= 0 Then
-                errorCode = -10007
+                errorCode = CInt(IxteVex.ErrorCode.ErrorType.DefaultReportTypeIsMissing)
                 Throw ExceptionContainer.PIException(GetDBString("lblReportTemplateMissing", "Default Format Type is Missing"), "GenerateReport")
             End If
 

@@ -92,7 +92,7 @@ Public Class BLScale
     Public Shared Function InsertScale(ByVal entity As BLScale) As Long
         Dim Scale As New PI_TblMastScale
 
-        '*** PI 8494 Save the ScaleId4
+        '*** Save the ScaleId4
 
         With Scale
             .ScaleId = entity.dbScaleId
@@ -110,7 +110,7 @@ Public Class BLScale
     Public Shared Function UpdateScale(ByVal entity As BLScale) As Long
         Dim Scale As New PI_TblMastScale
 
-        '*** PI 8494 Save the ScaleId4
+        '*** Save the ScaleId4
 
         With Scale
             .ScaleId = entity.dbScaleId

@@ -1919,7 +1919,7 @@ Namespace CH
 #Region "Projects, objects and schedules"
 
         ''' <summary>The statuses of a cancelled schedule or project (as BLDynamicMobileList counts them).</summary>
-        Private Shared ReadOnly CancelledStatuses As Integer() = {16, 20, 21}
+        Private Shared ReadOnly CancelledStatuses As Integer() = {BLStatusInformation.StatusInformation.ProjectCancelled, BLStatusInformation.StatusInformation.ProcessosCancelled, BLStatusInformation.StatusInformation.ScheduleCancelled}
 
         ''' <summary>The values of the dynamic attributes of a project object, by attribute name.</summary>
         Private Shared Function ProjectObjectValues(ByVal projectObjectId As Long) As Dictionary(Of String, Object)
