@@ -2,7 +2,7 @@ Imports IxteVex
 Imports Xunit
 
 ''' <summary>
-''' The business layer (001_IxteVex) over the data layer and the SQL Server stand-in (connection
+''' The business layer (IxteVex) over the data layer and the SQL Server stand-in (connection
 ''' string "BralaVex.My.MySettings.ConnectionString", started by DatabaseFixture).
 ''' </summary>
 <Collection("Database")>

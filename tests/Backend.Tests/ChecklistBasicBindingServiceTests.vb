@@ -1,4 +1,4 @@
-' The inspection app's SOAP service (003_CH CH.ChecklistBasicBinding, /CH/ChecklistBasicBinding.svc) over the
+' The inspection app's SOAP service (CH.ChecklistBasicBinding, /CH/ChecklistBasicBinding.svc) over the
 ' business layer and the SQL Server stand-in: login (a SOAP call over HTTP, as App.exe serves it), lookups, schedules,
 ' answering and completing a checklist, photos and signatures, results and statistics, certificates, payments.
 Imports System.Data.SqlClient

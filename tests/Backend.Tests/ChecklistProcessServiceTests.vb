@@ -1,4 +1,4 @@
-' The portal's checklist service (003_CH TELTATRA.ChecklistProcess, /TELTATRA/ChecklistProcess.svc) over the business
+' The portal's checklist service (TELTATRA.ChecklistProcess, /TELTATRA/ChecklistProcess.svc) over the business
 ' layer and the SQL Server stand-in: configuring a checklist tree, its sort order, executing it (through SOAP over
 ' HTTP, as App.exe serves it), observation columns, the technician's projects, images, defects and execution results.
 Imports System.Data.SqlClient

@@ -1,4 +1,4 @@
-' The portal's configuration lists and file transfer (003_CH CH.Configuration at /CH/Configuration.svc and
+' The portal's configuration lists and file transfer (CH.Configuration at /CH/Configuration.svc and
 ' CH.FileTransfer at /CH/FileTransfer.svc) over the business layer and the SQL Server stand-in: request types (through
 ' SOAP over HTTP, as App.exe serves them), postal codes, document numbers, email templates, the entity and object
 ' popups, the quarterly objective imports, and files uploaded, synchronized and downloaded (through SOAP).

@@ -6,7 +6,7 @@ Imports System.ServiceModel.Description
 Imports Xunit
 
 ''' <summary>
-''' The service contracts compiled into App (003_CH) and the types their operations carry: PI.Entity's
+''' The service contracts compiled into App (CH/src) and the types their operations carry: PI.Entity's
 ''' (lib/PI.Entity), PI.Business.BaseFilters and the other types written for them, and the business layer's.
 ''' </summary>
 Public Class ContractTypesTests

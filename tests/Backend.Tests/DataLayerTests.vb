@@ -2,7 +2,7 @@ Imports BralaVex
 Imports Xunit
 
 ''' <summary>
-''' The data layer (002_BralaVex): the LINQ to SQL model and the row numbering helper, no database.
+''' The data layer (BralaVex): the LINQ to SQL model and the row numbering helper, no database.
 ''' </summary>
 Public Class DataLayerTests
 

@@ -1,7 +1,7 @@
 ' The database for the tests: PostgreSQL (stubs/SqlServer/start-db.sh, a fresh database "bralavex_test") and the
 ' SQL Server stand-in in front of it (stubs/SqlServer/bin/SqlServerStandIn.exe), started once for the whole test run
 ' and stopped when it ends. The stand-in creates the tables from BralaVex's mappings and applies
-' 002_BralaVex/Database/*.sql. Its port is the one in the connection string
+' BralaVex/Database/*.sql. Its port is the one in the connection string
 ' "BralaVex.My.MySettings.ConnectionString" of the test configuration (else 14331).
 ' Use: <Collection("Database")> on the test class and a constructor parameter As DatabaseFixture, or
 ' TestDatabase.ConnectionString from anywhere.

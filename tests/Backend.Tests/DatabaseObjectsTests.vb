@@ -1,4 +1,4 @@
-' The database objects of 002_BralaVex/Database (procedures, functions and views written for PostgreSQL) through the
+' The database objects of BralaVex/Database (procedures, functions and views written for PostgreSQL) through the
 ' SQL Server stand-in, called as the program calls them: through the data layer's own methods where 002 has the
 ' caller; for callers in 001 (DocNoManagerMaster, BLInvoiceReport, BLInvoiceReceipt, not compiled yet) with the same
 ' SqlCommand shape as that caller (command type, parameter types, OUTPUT parameters, DataTable/DataSet, the

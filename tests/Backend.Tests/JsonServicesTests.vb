@@ -1,4 +1,4 @@
-' The JSON services of 003_CH: the mobile app's V1 service (CH.ProInspectorJsonV1), the task manager
+' The JSON services of App: the mobile app's V1 service (CH.ProInspectorJsonV1), the task manager
 ' (CH.TaskManagerService), customer feedback (CH.Feedback) and the integration service (CH.Transactions), over the
 ' business and data layers and the SQL Server stand-in.
 Imports System.Data.SqlClient

@@ -1,4 +1,4 @@
-' The mobile app's JSON service (003_CH CH.ProInspectorJson), the operations of ProInspectorJson.MasterDataOperations.vb, over the
+' The mobile app's JSON service (CH.ProInspectorJson), the operations of ProInspectorJson.MasterDataOperations.vb, over the
 ' business layer and the SQL Server stand-in: entities, objects and attribute families, projects and schedules,
 ' contacts, task workflow, assets, lookups and internal tables, notifications, an invoice address through a
 ' JSON POST as App.exe serves it, and the clients of mivoMex work orders.

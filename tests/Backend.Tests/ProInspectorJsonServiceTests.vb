@@ -1,4 +1,4 @@
-' The mobile app's JSON service (003_CH CH.ProInspectorJson, /CH/ProInspectorJson.svc), the operations of
+' The mobile app's JSON service (CH.ProInspectorJson, /CH/ProInspectorJson.svc), the operations of
 ' ProInspectorJson.vb, over the business layer and the SQL Server stand-in: login and passwords, the technician's
 ' schedule lists, answers through a JSON POST as App.exe serves it, completing, publishing and invoicing an inspection, mails,
 ' settings and lookups, notifications.

@@ -1,4 +1,4 @@
-' Schedules and the job runner (001_IxteVex) over the data layer and the SQL Server stand-in: the
+' Schedules and the job runner (IxteVex) over the data layer and the SQL Server stand-in: the
 ' jobs App.exe starts once a minute (BLJobProcess.GetJobSchedule, BLBackupHistory.ExecuteBackup,
 ' BLCurrentAccountSynch.ERPCurrentAccountSynch) and the app's schedule list.
 Imports System.Data.SqlClient

@@ -8,7 +8,7 @@ Imports System.Text
 Imports Xunit
 
 Namespace WcfTest
-    ' Contracts and services of the same shapes as 003_CH's, found and hosted by the start (CH.Program).
+    ' Contracts and services of the same shapes as App's, found and hosted by the start (CH.Program).
 
     <DataContract()>
     Public Class Establishment
@@ -111,7 +111,7 @@ Namespace WcfTest
 End Namespace
 
 ''' <summary>
-''' WCF on Mono (stubs/MonoWcf and the start in 003_CH): wrapped JSON and SOAP answer as .NET would.
+''' WCF on Mono (stubs/MonoWcf and the start in CH/src): wrapped JSON and SOAP answer as .NET would.
 ''' </summary>
 ' In the Database collection so that its fixture reads the configuration first: Mono's configuration, first
 ' read on two threads at once (a test and an HttpListener's), can come up empty.

@@ -1,7 +1,7 @@
 Imports IxteVex
 
 Namespace CH
-    ' The job runner nothing else starts: BLJobProcess.GetJobSchedule (001_IxteVex/src/BLJobProcess.vb)
+    ' The job runner nothing else starts: BLJobProcess.GetJobSchedule (IxteVex/src/BLJobProcess.vb)
     ' queues the schedules that are due and processes the queued jobs; BLBackupHistory.ExecuteBackup makes
     ' the requested backups; BLCurrentAccountSynch.ERPCurrentAccountSynch (technician 0: all) syncs the ERP
     ' current accounts. Each runs at start and then once a minute, the time the schedule cache lasts; one
