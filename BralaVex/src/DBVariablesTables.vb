@@ -741,7 +741,7 @@ Public Class DormeVelMastParameter
                     ' Zero is the placeholder for no element. Because the association has
                     ' DeleteOnNull set, LINQ to SQL deletes a parameter whose element is set
                     ' to Nothing on SubmitChanges instead of saving it with key 0.
-                    Me._ElementId = CType(0, Integer)
+                    Me._ElementId = 0
                 End If
                 Me.SendPropertyChanged("DormeVelMastElement")
             End If

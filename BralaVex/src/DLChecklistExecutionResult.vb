@@ -34,20 +34,20 @@ Public Class DLChecklistExecutionResult
     ''' </summary>
     Public Shared Function DeleteChecklistExecutionResult(ByVal p_intChecklistExecutionid As Long) As Boolean
        
-        Dim object1 As PI_ChecklistExecutionResult
+        Dim executionResult As PI_ChecklistExecutionResult
 
         Dim _Context As New BrareVio
         If p_intChecklistExecutionid > 0 Then
-            object1 = (From a In _Context.PI_ChecklistExecutionResults
+            executionResult = (From a In _Context.PI_ChecklistExecutionResults
                       Where a.ID_PI_ChecklistExecution = p_intChecklistExecutionid
                       Select a).FirstOrDefault
         Else
-            object1 = (From a In _Context.PI_ChecklistExecutionResults
+            executionResult = (From a In _Context.PI_ChecklistExecutionResults
                      Where a.ID_PI_ChecklistExecution = p_intChecklistExecutionid
                      Select a).FirstOrDefault
         End If
-        If object1 IsNot Nothing Then
-            _Context.PI_ChecklistExecutionResults.DeleteOnSubmit(object1)
+        If executionResult IsNot Nothing Then
+            _Context.PI_ChecklistExecutionResults.DeleteOnSubmit(executionResult)
             _Context.SubmitChanges()
         End If
 

@@ -34,17 +34,17 @@ Public Class DLContacts
     End Function
 
     Public Shared Function UpdateContact(ByVal pContact As PI_Contact) As Int64
-        Dim macca As BrareVio = New BrareVio
-        Dim macci As PI_Contact = (From a In GetContact(pContact.ParentID, pContact.Type, pContact.ID)).FirstOrDefault
-        If macci IsNot Nothing Then
+        Dim db As BrareVio = New BrareVio
+        Dim existingContact As PI_Contact = (From a In GetContact(pContact.ParentID, pContact.Type, pContact.ID)).FirstOrDefault
+        If existingContact IsNot Nothing Then
             ' Carry over the stored creation fields so the update keeps them whatever the incoming
             ' entity holds.
-            pContact.CreatedUserId = macci.CreatedUserId
-            pContact.CreationDate = macci.CreationDate
+            pContact.CreatedUserId = existingContact.CreatedUserId
+            pContact.CreationDate = existingContact.CreationDate
             ' The stored row serves as the original values, so only columns that differ from it
             ' are written. If no row matched, nothing is saved but the ID is still returned.
-            macca.PI_Contacts.Attach(pContact, macci)
-            macca.SubmitChanges()
+            db.PI_Contacts.Attach(pContact, existingContact)
+            db.SubmitChanges()
         End If
         Return pContact.ID
     End Function

@@ -57,10 +57,10 @@ Public Class DLCorrectiveActions
         Dim dc As BrareVio = DataContext
         ' The stored row fetched by id serves as the original values for Attach, so
         ' SubmitChanges writes only the columns in which pCorrectiveActions differs from it.
-        Dim bv As PI_TblCorrectiveActions = GetCorrectiveActionsStatus(pCorrectiveActions.Id).FirstOrDefault()
-        dc.PI_TblCorrectiveActions.Attach(pCorrectiveActions, bv)
+        Dim original As PI_TblCorrectiveActions = GetCorrectiveActionsStatus(pCorrectiveActions.Id).FirstOrDefault()
+        dc.PI_TblCorrectiveActions.Attach(pCorrectiveActions, original)
         dc.SubmitChanges()
-        Return bv.Id
+        Return original.Id
     End Function
 
     Public Shared Function GetCorrectiveActionsStatus(ByVal CorrectiveActionsStatusId As Long) As IQueryable(Of PI_TblCorrectiveActions)

@@ -107,7 +107,6 @@ Public Class DLCurrency : Inherits BaseData
 
     End Function
 
-    'User Story 9951: Sprint 22.7: Rollback 6484
     Public Shared Function CheckDependency(ByVal CurrencyID As Long) As Integer
         Dim result As Integer
         ' A nonzero count means client records still use this currency. DeleteCurrency does not

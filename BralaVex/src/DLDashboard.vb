@@ -28,7 +28,7 @@ Public Class DLDashboard
         Dim AllProject As New Integer
         ' Distinct so a project with several services counts once. A null ProjectId is counted
         ' as project 0.
-        AllProject = (From a In DataContext.DormeVelAgendamentors Where (a.TechnicoId = EmployeeId) And a.AgendamentorStatusId = 4 Select a.ProjectId.GetValueOrDefault(0)).Distinct.Count
+        AllProject = (From a In DataContext.DormeVelAgendamentors Where (a.TechnicoId = EmployeeId) And a.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ApprovedByTechnico Select a.ProjectId.GetValueOrDefault(0)).Distinct.Count
         returnList.Add(AllProject)
 
 
@@ -74,7 +74,7 @@ Public Class DLDashboard
         Dim DataContext = BaseData.DataContext(enterpriseId)
         ' Values other than 1 and 3 fall through to the overdue list.
         If ProjectStatus = 1 Then
-            projectList = From a In DataContext.DormeVelAgendamentors Where (a.TechnicoId = EmployeeId) And (a.AgendamentorStatusId = 4) Select a
+            projectList = From a In DataContext.DormeVelAgendamentors Where (a.TechnicoId = EmployeeId) And (a.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ApprovedByTechnico) Select a
 
         ElseIf ProjectStatus = 3 Then
             ' Same date window as the near-due count.

@@ -97,25 +97,25 @@ Public Class DLDiagnosticoObsColumns
     ''' </summary>
     Public Shared Function CheckReferObsColumns(ByVal pDiagonosticId As Integer) As Long
         Dim dtb = DataContext
-        Dim goof_ParamId As String = (From a In dtb.DormeVelMastDiagnosticos Where a.DiagnosticoID = pDiagonosticId Select a.ParameterId).FirstOrDefault
+        Dim diagnosticParamId As String = (From a In dtb.DormeVelMastDiagnosticos Where a.DiagnosticoID = pDiagonosticId Select a.ParameterId).FirstOrDefault
         Dim lstQueryColumns = (From a In dtb.DormeVelMastDiagnosticoObsColumns
                      Where a.DiagnosticoID = pDiagonosticId
                                  Select New With {.Count =
                                           (From b In dtb.DormeVelServiceExecutions
-                                  Where b.DiagnosticoId = a.DiagnosticoID And b.ParameterId = CDbl(goof_ParamId) And
+                                  Where b.DiagnosticoId = a.DiagnosticoID And b.ParameterId = CDbl(diagnosticParamId) And
                                  (From c In dtb.DormeVelServiceObservations Where c.CodeServiceExecution = b.Code And c.IDObservationMaster = a.IDObservationColumns).Count > 0).Count
                                    }).ToList
 
 
-        Dim lstV As Integer = 0
+        Dim totalCount As Integer = 0
         For Each p In lstQueryColumns
-            If lstV = 0 Then
-                lstV = p.Count
+            If totalCount = 0 Then
+                totalCount = p.Count
             Else
-                lstV = lstV + p.Count
+                totalCount = totalCount + p.Count
             End If
 
         Next
-        Return lstV
+        Return totalCount
     End Function
 End Class

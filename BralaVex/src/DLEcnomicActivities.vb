@@ -132,9 +132,9 @@ Public Class DLEcnomicActivities
         Try
             Dim dc As New BrareVio()
 
-            Dim MafeesDetails = From a In dc.PI_EconomicActivities Where a.Code = Code Select a
+            Dim economicActivities = From a In dc.PI_EconomicActivities Where a.Code = Code Select a
 
-            Return MafeesDetails.FirstOrDefault()
+            Return economicActivities.FirstOrDefault()
         Catch ex As Exception
             Throw ex
         End Try

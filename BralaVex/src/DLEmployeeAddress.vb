@@ -12,9 +12,9 @@ Public Class DLEmployeeAddress
         ' employees sort together with the latest first.
         Return From a In DataContext.DormeVelEmployeeAddresses
                Select a
-               Order By CType(If(a.DormeVelEmployeeBasic.ModifiedDate.HasValue,
+               Order By If(a.DormeVelEmployeeBasic.ModifiedDate.HasValue,
                                     a.DormeVelEmployeeBasic.ModifiedDate.Value,
-                                    a.DormeVelEmployeeBasic.CreationDate), Nullable(Of DateTime)) Descending
+                                    a.DormeVelEmployeeBasic.CreationDate) Descending
 
     End Function
 

@@ -272,8 +272,8 @@ Public Class DLEmployeeBasics : Inherits BaseData
         Dim lstIds As New List(Of Integer)()
         lstIds.Add(1)
         lstIds.Add(2)
-        lstIds.Add(4)
-        lstIds.Add(6)
+        lstIds.Add(DLAgendamentor.AgendamentoStatus.ApprovedByTechnico)
+        lstIds.Add(DLAgendamentor.AgendamentoStatus.ExecutionStarted)
 
         Dim result = From c In DB.DormeVelAgendamentors
                      Join d In DB.DormeVelAgendamentorTimings

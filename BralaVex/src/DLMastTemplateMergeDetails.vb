@@ -63,9 +63,9 @@ Public Class DLMastTemplateMergeDetails
     ''' </summary>
     Public Shared Function InsertTemplateMergeDetails(ByVal entityTemplateDet As List(Of DormeVelMastTemplateMergeDetail)) As Int32
 
-        Dim dtdtm As New BrareVio
-        dtdtm.DormeVelMastTemplateMergeDetails.InsertAllOnSubmit(entityTemplateDet)
-        dtdtm.SubmitChanges()
+        Dim ctx As New BrareVio
+        ctx.DormeVelMastTemplateMergeDetails.InsertAllOnSubmit(entityTemplateDet)
+        ctx.SubmitChanges()
 
         Return entityTemplateDet.Count
     End Function

@@ -58,8 +58,8 @@ Public Class DLObjectInspectionHistory
         Using con As New BrareVio
             With con.PI_ObjectInspectionHistories
                 ' First throws when no record has this ID.
-                Dim Http = (From a In .Where(Function(a) a.ID = Id)).First
-                Http.Active = False
+                Dim inspectionHistory = (From a In .Where(Function(a) a.ID = Id)).First
+                inspectionHistory.Active = False
             End With
             con.SubmitChanges()
         End Using

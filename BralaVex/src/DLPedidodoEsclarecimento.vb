@@ -13,7 +13,7 @@ Public Class DLPedidodoEsclarecimento : Inherits BaseData
 
         ' The trailing hyphen keeps id 12 from matching "EML09-123-". IndexOf is a substring test,
         ' so the code may appear anywhere in AlertCode.
-        objEmailAlert = (From a In context.WELMERIAAlerts Where ((DirectCast(a.AlertCode, String).IndexOf(DirectCast(String.Concat("EML09-", pPeID.ToString(), "-"), String)) > -1) OrElse (DirectCast(a.AlertCode, String).IndexOf(DirectCast(String.Concat("EML11-", pPeID.ToString(), "-"), String)) > -1))).ToList()
+        objEmailAlert = (From a In context.WELMERIAAlerts Where ((a.AlertCode.IndexOf(String.Concat("EML09-", pPeID.ToString(), "-")) > -1) OrElse (a.AlertCode.IndexOf(String.Concat("EML11-", pPeID.ToString(), "-")) > -1))).ToList()
 
         ' The copies carry every column as read, so Status is the only value that differs from the
         ' database.

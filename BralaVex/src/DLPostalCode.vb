@@ -114,22 +114,22 @@ Public Class DLPostalCode
     ''' </summary>
     ''' <returns># of row duplicates</returns>
     Public Shared Function CheckDuplicationForPostalCode(ByVal code As String, ByVal locality As String, ByVal ParamId As Integer) As Integer
-        Dim test As Integer
+        Dim duplicateCount As Integer
         ' ID 0 means a new record, so every match counts. Otherwise the record itself is
         ' excluded, so saving it unchanged gives 0. Comparison ignores case.
         If ParamId = 0 Then
-            test = (From a In DataContext.PI_PostalCodes
+            duplicateCount = (From a In DataContext.PI_PostalCodes
                     Where a.Code.ToLower = code.ToLower
                     Where a.Locality.ToLower = locality.ToLower
                    ).Count
-        Else : test = (From a In DataContext.PI_PostalCodes
+        Else : duplicateCount = (From a In DataContext.PI_PostalCodes
                     Where a.Code.ToLower = code.ToLower
                     Where a.Locality.ToLower = locality.ToLower
                     Where a.ID <> ParamId
                    ).Count
 
         End If
-        Return test
+        Return duplicateCount
 
     End Function
 

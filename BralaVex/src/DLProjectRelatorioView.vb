@@ -44,10 +44,10 @@ Public Class DLProjectRelatorioView
             DataContext.SubmitChanges()
 
 
-            Dim ldg = (From d In DataContext.DormeVelProjectSubReports _
+            Dim subReports = (From d In DataContext.DormeVelProjectSubReports _
               Where d.ProjectRelatorioId = oldrelid Select d).ToList
 
-            DataContext.DormeVelProjectSubReports.DeleteAllOnSubmit(ldg)
+            DataContext.DormeVelProjectSubReports.DeleteAllOnSubmit(subReports)
             DataContext.SubmitChanges()
             tran.Commit()
             Return Nothing

@@ -50,12 +50,12 @@ Public Class DLRegions
 
     Public Shared Function GetRegion(ByVal regionid As Int64) As IQueryable(Of DormeVelMastRegion)
 
-        Dim mget = From a In DataContext.DormeVelMastRegions
+        Dim query = From a In DataContext.DormeVelMastRegions
                  Where a.RegionId = regionid
                  Select a
 
 
-        Return mget
+        Return query
 
     End Function
     ''' <summary>

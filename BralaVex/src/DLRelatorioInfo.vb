@@ -98,11 +98,11 @@ Public Class DLRelatorioInfo
     ''' Any marker row with this id counts, whatever its report type.
     ''' </summary>
     Public Shared Function IsReportInProgress(ByVal pReportId As Integer) As Boolean
-        Dim p_reulst As Integer
-        p_reulst = (From a In DataContext.IsReportInProcesses
+        Dim inProcessCount As Integer
+        inProcessCount = (From a In DataContext.IsReportInProcesses
                           Where a.ReprotID = pReportId).Count
 
-        If (p_reulst > 0) Then
+        If (inProcessCount > 0) Then
             Return True
         Else
             Return False
