@@ -413,11 +413,11 @@ Namespace SqlServerStandIn
                             End If
                         Next
                     ElseIf retType = "refcursor" Then
-                        Dim names2 As New List(Of Object)
+                        Dim cursorNames As New List(Of Object)
                         Using rd = cmd.ExecuteReader()
-                            While rd.Read() : names2.Add(rd.GetValue(0)) : End While
+                            While rd.Read() : cursorNames.Add(rd.GetValue(0)) : End While
                         End Using
-                        For Each c In names2
+                        For Each c In cursorNames
                             FetchCursor(c)
                         Next
                     ElseIf retType = "void" Then

@@ -143,7 +143,7 @@ Namespace CH
                     Dim schedule As New BLAgendamentor With {.dbProjectId = parent.ProjectId.GetValueOrDefault(), .dbProjectObjectId = parent.ProjectObjectId,
                         .dbProjectServiceId = parent.ProjectServiceId, .dbTechnicoId = parent.TechnicoId, .dbScheduleDate = BaseBusiness.GetCurrentDateTime(Date.MinValue, 0),
                         .dbAgendamentorStatusId = parent.AgendamentorStatusId, .dbCreatedUserId = userID, .dbReferenceNumber = parent.Code}
-                    id = CInt(BLAgendamentor.InsertAgendamentorNew(schedule, message, code))
+                    id = BLAgendamentor.InsertAgendamentorNew(schedule, message, code)
                     If id <= 0 Then Throw ExceptionContainer.PIException(message, "SavesubAgendamentor")
                 End If
                 Dim row = db.DormeVelAgendamentors.Single(Function(a) a.AgendamentorId = id)
