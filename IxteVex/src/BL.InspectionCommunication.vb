@@ -158,7 +158,7 @@ Public Class BLInspectionCommunication
                 .ID_PI_Establishment = i.dbID_PI_Establishment,
                 .DisplayFileName = i.dbDisplayFileName
             }).ToList()
-        If mailTypeId = 2 Then
+        If mailTypeId = BLMailType.MailTypes.ScheduledChanged Then
             'As the Scheduled changed If new insert create new Id so get old id and update first then insert
             For Each item As PI_InspectionCommunication In lstInspectionCommunication
                 ' For mail type 2, each row takes the ID of the latest schedule-changed record

@@ -47,7 +47,7 @@ Public Class BLAdHocExeImages
         strFileName = String.Format("{0}_{1}.png", InsertedID, pImageDetails.dbID_PI_AdHocExecution)
         ' Bytes are cleared before the follow-up update, so that update saves the row without
         ' uploading the file a second time.
-        If objFile.UploadFile(pImageDetails.dbFileBytes, strFileName, 3) <> 0 Then
+        If objFile.UploadFile(pImageDetails.dbFileBytes, strFileName, BLFile.FileType.ExecutionImages) <> 0 Then
             pImageDetails.dbID = InsertedID
             pImageDetails.dbFileBytes = Nothing
             UpdateAdHocExecutionImage(pImageDetails)
@@ -71,7 +71,7 @@ Public Class BLAdHocExeImages
             Dim strFileName As String = String.Format("{0}_{1}.png", pImageDetails.dbID, intFileID)
             ' With no bytes, only the row is updated and the stored file is left as it is.
             If pImageDetails.dbFileBytes IsNot Nothing Then
-                objFile.UploadFile(pImageDetails.dbFileBytes, strFileName, 3)
+                objFile.UploadFile(pImageDetails.dbFileBytes, strFileName, BLFile.FileType.ExecutionImages)
 
             End If
             Return pImageDetails.dbID
@@ -97,7 +97,7 @@ Public Class BLAdHocExeImages
         If bDeleted Then
 
             For Each objImage As BLAdHocExeImages In lstAdHocExecutionImage
-                Call objFile.DeleteFile(String.Format("{0}_{1}.png", objImage.dbID, objImage.dbID_PI_AdHocExecution), 0, 3)
+                Call objFile.DeleteFile(String.Format("{0}_{1}.png", objImage.dbID, objImage.dbID_PI_AdHocExecution), 0, BLFile.FileType.ExecutionImages)
             Next
         End If
 

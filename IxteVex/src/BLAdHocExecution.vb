@@ -89,7 +89,7 @@ Public Class BLAdHocExecution
             For Each objAdHocImages As BLAdHocExeImages In AdHocImages
                 ' File names follow the image naming rule "{imageID}_{executionID}.png", so image 12
                 ' of run 5 is "12_5.png".
-                Call objFile.DeleteFile(String.Format("{0}_{1}.png", objAdHocImages.dbID, objAdHocImages.dbID_PI_AdHocExecution), 0, 3)
+                Call objFile.DeleteFile(String.Format("{0}_{1}.png", objAdHocImages.dbID, objAdHocImages.dbID_PI_AdHocExecution), 0, BLFile.FileType.ExecutionImages)
             Next
         End If
         Return bDealeted

@@ -97,7 +97,6 @@ Partial Public Class BLAgendamentor
     Private _dbID_EmployeeBasic_Salesman As Nullable(Of Integer)
 
     Private _dbID_Establishment_InvoiceAddress As Nullable(Of Long)
-    'MR-012
     Private _dbSource As String
     Private _dbCancelledReason As String
     Private _dbPostalCode As String
@@ -588,7 +587,6 @@ Partial Public Class BLAgendamentor
         End Set
     End Property
 
-        'MR-012
     <DataMember()> _
    Public Property dbSource() As String
         Get

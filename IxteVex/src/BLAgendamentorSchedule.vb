@@ -163,7 +163,7 @@ Public Class BLAgendamentorSchedule
                         ' The cursor moves to the booking's end; on the first day it is pulled
                         ' forward to the requested time when that is later.
                         L_NewStartDateTime = agendamentorTiming.EndTime
-                        If (isFirstIterrative AndAlso (CType(scheduleDate, Date).TimeOfDay >= CType(L_NewStartDateTime, Date).TimeOfDay)) Then
+                        If (isFirstIterrative AndAlso (scheduleDate.TimeOfDay >= L_NewStartDateTime.TimeOfDay)) Then
                             L_NewStartDateTime = scheduleDate
                         End If
                     Next
@@ -202,9 +202,9 @@ Public Class BLAgendamentorSchedule
             Else
                 dtSchedule = New BLAgendamentorSchedule()
                 Dim defaultStartTime2 As Date = defaultStartTime
-                ' lunchHours2 starts as the day's net work hours and serves as the capacity of
+                ' availableHours starts as the day's net work hours and serves as the capacity of
                 ' this free day.
-                Dim lunchHours2 As Double = workHours
+                Dim availableHours As Double = workHours
                 ' defaultStartTime carries only a time on the zero date, so ToOADate returns the
                 ' fraction of a day, e.g. 08:00 gives 0.3333, which lands the start at 08:00 of
                 ' scheduleDate. A time on any real date would add years instead.
@@ -220,7 +220,7 @@ Public Class BLAgendamentorSchedule
                         If CheckDatesOccursInLunchIntervals(defaultStartTime, dtLastDate, lunchStartTime, lunchEndTime) Then
                             newLunchHours -= lunchHours
                         End If
-                        lunchHours2 -= newLunchHours
+                        availableHours -= newLunchHours
                         dtSchedule.dbStartTime = scheduleDate
                         defaultStartTime2 = New Date(defaultStartTime.Year, defaultStartTime.Month, defaultStartTime.Day, scheduleDate.Hour, scheduleDate.Minute, defaultStartTime.Second)
                     End If
@@ -231,7 +231,7 @@ Public Class BLAgendamentorSchedule
                 End If
                 ' Load above capacity fills the day to the default end. Otherwise the slot ends
                 ' carga hours after the start, plus lunch if it is crossed.
-                If carga > lunchHours2 Then
+                If carga > availableHours Then
                     dtSchedule.dbEndTime = scheduleDate.Date.AddDays(defaultEndTime.ToOADate())
                 Else
                     dtSchedule.dbEndTime = scheduleDate.Date.AddDays(defaultStartTime2.ToOADate()).AddHours(carga)
@@ -242,7 +242,7 @@ Public Class BLAgendamentorSchedule
                 End If
                 ' The whole capacity is subtracted even when less was used; a result at or below
                 ' zero ends the search.
-                carga -= lunchHours2
+                carga -= availableHours
 
                 dtScheduleDateList.Add(dtSchedule)
             End If
@@ -279,13 +279,13 @@ Public Class BLAgendamentorSchedule
         ' GetScheduleDate relies on this when it calls ToOADate. A missing setup value becomes
         ' midnight.
         Dim defaultStartTime As Date = Nothing
-        defaultStartTime = defaultStartTime.Add(CDate(iqSetupTimings.Starttime.GetValueOrDefault).TimeOfDay)
+        defaultStartTime = defaultStartTime.Add(iqSetupTimings.Starttime.GetValueOrDefault.TimeOfDay)
         Dim defaultEndTime As Date = Nothing
-        defaultEndTime = defaultEndTime.Add(CDate(iqSetupTimings.Endtime.GetValueOrDefault).TimeOfDay)
+        defaultEndTime = defaultEndTime.Add(iqSetupTimings.Endtime.GetValueOrDefault.TimeOfDay)
         Dim lunchStartTime As Date = Nothing
-        lunchStartTime = lunchStartTime.Add(CDate(iqSetupTimings.LunchStartTime.GetValueOrDefault).TimeOfDay)
+        lunchStartTime = lunchStartTime.Add(iqSetupTimings.LunchStartTime.GetValueOrDefault.TimeOfDay)
         Dim lunchEndTime As Date = Nothing
-        lunchEndTime = lunchEndTime.Add(CDate(iqSetupTimings.LunchEndTime.GetValueOrDefault).TimeOfDay)
+        lunchEndTime = lunchEndTime.Add(iqSetupTimings.LunchEndTime.GetValueOrDefault.TimeOfDay)
         dtScheduleDateList = New List(Of BLAgendamentorSchedule)
 
         GetScheduleDate(ScheduleDate, Carga, iqAgendamentotTiming, defaultStartTime, defaultEndTime, lunchStartTime, lunchEndTime, True)
@@ -323,13 +323,13 @@ Public Class BLAgendamentorSchedule
         Dim iqSetupTimings = BLSetup.GetQuery().Select(Function(a) a).FirstOrDefault()
 
         Dim defaultStartTime As Date = Nothing
-        defaultStartTime = defaultStartTime.Add(CDate(iqSetupTimings.Starttime.GetValueOrDefault).TimeOfDay)
+        defaultStartTime = defaultStartTime.Add(iqSetupTimings.Starttime.GetValueOrDefault.TimeOfDay)
         Dim defaultEndTime As Date = Nothing
-        defaultEndTime = defaultEndTime.Add(CDate(iqSetupTimings.Endtime.GetValueOrDefault).TimeOfDay)
+        defaultEndTime = defaultEndTime.Add(iqSetupTimings.Endtime.GetValueOrDefault.TimeOfDay)
         Dim lunchStartTime As Date = Nothing
-        lunchStartTime = lunchStartTime.Add(CDate(iqSetupTimings.LunchStartTime.GetValueOrDefault).TimeOfDay)
+        lunchStartTime = lunchStartTime.Add(iqSetupTimings.LunchStartTime.GetValueOrDefault.TimeOfDay)
         Dim lunchEndTime As Date = Nothing
-        lunchEndTime = lunchEndTime.Add(CDate(iqSetupTimings.LunchEndTime.GetValueOrDefault).TimeOfDay)
+        lunchEndTime = lunchEndTime.Add(iqSetupTimings.LunchEndTime.GetValueOrDefault.TimeOfDay)
         dtScheduleDateList = New List(Of BLAgendamentorSchedule)
         '-------------- Logic for the calculation of carga for the selected Date------------------------------------------------
         If (p_AgendamentorID > 0) And (iqAgendamentotTiming.Count > 0) Then
@@ -408,7 +408,7 @@ Public Class BLAgendamentorSchedule
         End If
 
         For Each agendamentorSchedule In dtScheduleDateList
-            agendamentorSchedule.dbHours = WorkingHours(CDate(agendamentorSchedule.dbStartTime.GetValueOrDefault(GetCurrentDateTime(Date.MinValue, 0))), CDate(agendamentorSchedule.dbEndTime.GetValueOrDefault(GetCurrentDateTime(Date.MinValue, 0))))
+            agendamentorSchedule.dbHours = WorkingHours(agendamentorSchedule.dbStartTime.GetValueOrDefault(GetCurrentDateTime(Date.MinValue, 0)), agendamentorSchedule.dbEndTime.GetValueOrDefault(GetCurrentDateTime(Date.MinValue, 0)))
         Next
         ' Sorted by end time so pages follow chronological order. Paging is zero-based: pageIndex
         ' 2 with pageSize 10 returns items 20 to 29. recordCount is the total after the filter and

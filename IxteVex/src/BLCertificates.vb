@@ -197,23 +197,23 @@ Imports WELMERIA.Utilities
     Private Function convertBusinessToData(ByVal certificate As BLCertificates) As PI_Certificate
         ' dbCertificateFileUrl is not written back to the row.
         Dim pCertificate As New PI_Certificate With {
-            .ID = CType(certificate.dbID, Long),
-            .ID_PI_ChecklistExecution = CType(certificate.dbID_PI_ChecklistExecution, Long),
+            .ID = certificate.dbID,
+            .ID_PI_ChecklistExecution = certificate.dbID_PI_ChecklistExecution,
             .EmployeeId_DormeVelEmployeeBasics_Approved = CType(certificate.dbEmployeeId_DormeVelEmployeeBasics_Approved, Integer?),
-            .CertificateFile = CType(certificate.dbCertificateFile, String),
-            .DocNumber = CType(certificate.dbDocNumber, String),
-            .VersionNumber = CType(certificate.dbVersionNumber, String),
+            .CertificateFile = certificate.dbCertificateFile,
+            .DocNumber = certificate.dbDocNumber,
+            .VersionNumber = certificate.dbVersionNumber,
             .IsManualSignature = certificate.dbIsManualSignature,
             .ApprovedDate = certificate.dbApprovedDate,
             .OriginalPrinted = certificate.dbOriginalPrinted,
             .EmailSentOn = certificate.dbEmailSentOn,
             .PrintedOn = certificate.dbPrintedOn,
             .IsActive = certificate.dbIsActive,
-            .CreatedUserId = CType(certificate.dbCreatedUserId, Integer),
-            .CreatedDate = CType(certificate.dbCreatedDate, Date),
+            .CreatedUserId = certificate.dbCreatedUserId,
+            .CreatedDate = certificate.dbCreatedDate,
             .ModifiedUserId = certificate.dbModifiedUserId,
             .ModifiedDate = certificate.dbModifiedDate,
-            .DisplayFileName = CType(certificate.dbDisplayFileName, String)
+            .DisplayFileName = certificate.dbDisplayFileName
         }
         Return pCertificate
     End Function

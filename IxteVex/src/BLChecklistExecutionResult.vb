@@ -665,10 +665,9 @@ Public Property dbID_PI_PassCutoffConfiguration() As Long
 
         If Not oDLResult Is Nothing Then
 
-            ' Compares against the number 0, not ProductType.G1 by name. Whichever ProductType
-            ' member has value 0 takes this branch. Any type other than that one and G2 gets a new
-            ' object whose averages stay at Double.MaxValue and whose labels stay Nothing.
-            If PreviewOption = 0 Then ' G1 Average
+            ' Any type other than G1 and G2 gets a new object whose averages stay at
+            ' Double.MaxValue and whose labels stay Nothing.
+            If PreviewOption = ProductType.G1 Then ' G1 Average
                 oBLResult.dbavgTf = CDbl(oDLResult.avgTf.GetValueOrDefault(0))
                 oBLResult.dbavgTg = CDbl(oDLResult.avgTg.GetValueOrDefault(0))
                 oBLResult.dbavgTit = CDbl(oDLResult.avgTIT.GetValueOrDefault(0))

@@ -257,12 +257,12 @@ Public Property dbIsSelected() As Boolean
         ' floor of 1. It therefore always lies between 1 and 4.
         lb.dbAccidentLevel = Convert.ToByte(IIf(intLerms + intAlerms + dbTit + dbTim = 0, 1, intLerms + intAlerms + dbTit + dbTim))
 
-        Dim casm = DLCheckListExecutionDetails.GetExecutionDetailsdata(0, 0, 0, CheckListExecutionId, Nothing, Nothing, Nothing)
+        Dim executionDetails = DLCheckListExecutionDetails.GetExecutionDetailsdata(0, 0, 0, CheckListExecutionId, Nothing, Nothing, Nothing)
         ' This filter must stay identical to the one in the sum below, so that the count and
         ' the sum cover the same rows.
-        Dim scalecount As Integer = casm.Where(Function(a) a.Scale IsNot Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).Count
+        Dim scalecount As Integer = executionDetails.Where(Function(a) a.Scale IsNot Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).Count
         Dim scalesum As Decimal = 0.0
-        scalesum = (casm.Where(Function(a) a.Scale IsNot Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).ToList.Select(Function(a) Convert.ToDecimal(a.Scale.GetValueOrDefault(0))).Sum())
+        scalesum = (executionDetails.Where(Function(a) a.Scale IsNot Nothing And a.Scale >= 0 And a.PI_ChecklistConfiguration IsNot Nothing).ToList.Select(Function(a) Convert.ToDecimal(a.Scale.GetValueOrDefault(0))).Sum())
         If scalesum > 0 And scalecount > 0 Then
             lb.dbRiskLevel = scalesum / scalecount
             ' Ties round away from zero. For example, scales 2 and 3 give 2.5, which becomes

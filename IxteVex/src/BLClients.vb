@@ -225,14 +225,14 @@ Public Class BLClients
     Private _dbPhone As String
     Private _dbFax As String
     Private _dbEmailId As String
-    Private _dbClientTypeId As Nullable(Of Integer) = CInt(Integer.MaxValue)
-    Private _dbClientProfileId As Nullable(Of Integer) = CInt(Integer.MaxValue)
+    Private _dbClientTypeId As Nullable(Of Integer) = Integer.MaxValue
+    Private _dbClientProfileId As Nullable(Of Integer) = Integer.MaxValue
     Private _dbDescription As String
     Private _dbID_Languages As Nullable(Of Long)
-    Private _dbCreatorUserId As Nullable(Of Integer) = CInt(Integer.MaxValue)
-    Private _dbCreationDate As Nullable(Of DateTime) = CDate(Date.MaxValue)
-    Private _dbModifierUserId As Nullable(Of Integer) = CInt(Integer.MaxValue)
-    Private _dbModifiedDate As Nullable(Of DateTime) = CDate(Date.MaxValue)
+    Private _dbCreatorUserId As Nullable(Of Integer) = Integer.MaxValue
+    Private _dbCreationDate As Nullable(Of DateTime) = Date.MaxValue
+    Private _dbModifierUserId As Nullable(Of Integer) = Integer.MaxValue
+    Private _dbModifiedDate As Nullable(Of DateTime) = Date.MaxValue
     Private _dbObservations As String
     Private _dbURL As String
     Private _dbID_PI_Currency As Nullable(Of Long)

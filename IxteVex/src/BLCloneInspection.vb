@@ -187,14 +187,14 @@ Public Class BLCloneInspection
                             ' The stored image name is split on "_" and the first two parts are
                             ' replaced. For example, "10_55_a_b_c" with new schedule 20 and new
                             ' detail 77 becomes "20_77_a_b_c". A name with fewer than four parts
-                            ' makes temp(3) throw, and the outer Catch then ends the rest of the
+                            ' makes nameParts(3) throw, and the outer Catch then ends the rest of the
                             ' copy.
-                            Dim temp() As String = name.Split("_")
+                            Dim nameParts() As String = name.Split("_")
                             Dim ImageName As String
-                            If temp.Length = 5 Then
-                                ImageName = Convert.ToString(AgendaMentorID_New) & "_" & Convert.ToString(ChecklistExecutionDetailsId) & "_" & temp(2) & "_" & temp(3) & "_" & temp(4)
+                            If nameParts.Length = 5 Then
+                                ImageName = Convert.ToString(AgendaMentorID_New) & "_" & Convert.ToString(ChecklistExecutionDetailsId) & "_" & nameParts(2) & "_" & nameParts(3) & "_" & nameParts(4)
                             Else
-                                ImageName = Convert.ToString(AgendaMentorID_New) & "_" & Convert.ToString(ChecklistExecutionDetailsId) & "_" & temp(2) & "_" & temp(3)
+                                ImageName = Convert.ToString(AgendaMentorID_New) & "_" & Convert.ToString(ChecklistExecutionDetailsId) & "_" & nameParts(2) & "_" & nameParts(3)
                             End If
 
 

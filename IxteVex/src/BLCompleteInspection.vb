@@ -100,14 +100,14 @@ Public Class BLCompleteInspection
 
             If isPaymentsRegistration = True Then
 
-                If enableCustomInvoice = True AndAlso invoiceApplicationId = 1 AndAlso transactionCode = "IC" Then
+                If enableCustomInvoice = True AndAlso invoiceApplicationId = BLClientParameters.InvoiceType.KEY_INVOICE AndAlso transactionCode = "IC" Then
                     BLAccountsDocument = BLAccountsDocument.GetCreditInvoiceData_RENRORO(technicianId, companyId, isCompanyInvoice,
                                                                                       idEstablishment_InvoiceAddress, productDescription, documentNumber, 
                                                                                       transactionCode, documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)
                 End If
 
                 ' For type 2, a missing appCode throws even when transactionCode is not "IC".
-                If enableCustomInvoice = True AndAlso invoiceApplicationId = 2 Then
+                If enableCustomInvoice = True AndAlso invoiceApplicationId = BLClientParameters.InvoiceType.CUSTOM_INVOICE Then
                     If appCode Is Nothing OrElse String.IsNullOrEmpty(appCode) Then
                         Throw ExceptionContainer.PIException(GetDBString("lbl_InvoiceApplicationConfiguration",
                                                                              "Please configure Custom invoice service type in back office's client parameter"), "Invoice")
@@ -127,7 +127,7 @@ Public Class BLCompleteInspection
                     End If
 
                 End If
-                If enableCustomInvoice = True AndAlso invoiceApplicationId = 3 AndAlso transactionCode = "IC" Then
+                If enableCustomInvoice = True AndAlso invoiceApplicationId = BLClientParameters.InvoiceType.TEST_INVOICE AndAlso transactionCode = "IC" Then
                     BLAccountsDocument = BLAccountsDocument.GetTestCreditInvoiceData(technicianId, companyId, isCompanyInvoice,
                                                                                      idEstablishment_InvoiceAddress, transactionCode, productDescription,
                                                                                      documentNumber, documentType, price, vatPercent, transactionDesc, errorCode, objBLClientParameters, objBLConfiguationParameter)

@@ -684,19 +684,19 @@ Public Class BLConfigurationParameters
     Public Function GetPostalCodeManadatory(productId As Integer) As Boolean
         ' The client is always taken from the first setup row, never from the caller. Only the
         ' product can vary.
-        Dim _bool As Boolean?
+        Dim postalCodeMandatory As Boolean?
         Dim clientId As Integer
         Using _dataContext As New BrareVio
             ' If there are several setup rows, only the first one returned is used, with no
             ' ordering applied.
             clientId = (From a In _dataContext.DormeVelMastSetups Select a.ClientID_DormeVelClientBasic).FirstOrDefault
-            _bool = (From a In _dataContext.PI_ProductSettings
+            postalCodeMandatory = (From a In _dataContext.PI_ProductSettings
                          Where a.ClientID_DormeVelClientBasic = clientId AndAlso a.PIServiceTypeId_PI_tblMasterserviceType = productId
                          Select a.PostalCodeManadatory).FirstOrDefault
         End Using
 
         ' A missing settings row or a null column both give False.
-        Return _bool.GetValueOrDefault(False)
+        Return postalCodeMandatory.GetValueOrDefault(False)
     End Function
 
 #End Region

@@ -285,8 +285,8 @@ Public Class BLCountry
     ''' </summary>
     Public Function GetCountryByCountry(country As String) As BLCountry
         Dim db = New BrareVio
-        Dim le = From a In db.DormeVelMastCountries Where a.Description.ToLower() = country.ToLower().Trim Select New BLCountry With {.dbCountryId = a.CountryId, .dbDescription = a.Description}
-        Return le.FirstOrDefault
+        Dim countryQuery = From a In db.DormeVelMastCountries Where a.Description.ToLower() = country.ToLower().Trim Select New BLCountry With {.dbCountryId = a.CountryId, .dbDescription = a.Description}
+        Return countryQuery.FirstOrDefault
     End Function
 
     ''' <summary>

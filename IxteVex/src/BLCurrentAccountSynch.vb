@@ -77,7 +77,7 @@ Public Class BLCurrentAccountSynch
                                     ' Only services whose configuration is application type 2,
                                     ' uses the JDE invoice code and has a current-account URL are
                                     ' synchronised.
-                                    If objERPConfigParameters.dbID_InvoiceApplicationType = 2 Then
+                                    If objERPConfigParameters.dbID_InvoiceApplicationType = BLClientParameters.InvoiceType.CUSTOM_INVOICE Then
                                         If objERPConfigParameters.dbInvoice_AppCode.ToUpper().Trim() = BLCompleteInspection.CustomInvoice.JDE.ToString() Then
                                             If Not (String.IsNullOrEmpty(objERPConfigParameters.dbERP_CurrentAccount_URL)) Then
                                                 Dim objTransactionType As PI_TransactionType = New PI_TransactionType()

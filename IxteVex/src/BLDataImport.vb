@@ -84,7 +84,6 @@ Partial Public Class InspectionImportPRIVATE
     Latitude = 63
     Longitude = 64
 
-    'RP-627
     Brand = 65
     Model = 66
 

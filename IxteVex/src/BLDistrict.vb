@@ -110,7 +110,7 @@ Public Class BLDistrict
     Public Function SaveDistrict(ByVal entity As BLDistrict, ByRef messageKey As String) As Int64
         Dim dataObeController As New DLDistrict
         Dim objdistrict As New PI_District
-        Dim a As Int64
+        Dim districtId As Int64
 
 
         ' Description, ID and country all go to the check; any non-zero count skips the write and
@@ -128,7 +128,7 @@ Public Class BLDistrict
                 objdistrict.CreationDate = Now
                 objdistrict.Description = entity.dbDescription
                 objdistrict.CountryId_DormeVelMastCountry = entity.dbCountryId_DormeVelMastCountry
-                a = dataObeController.Insertdistrict(objdistrict)
+                districtId = dataObeController.Insertdistrict(objdistrict)
             Else
                 messageKey = "Updated"
                 objdistrict.ID = entity.dbDistrictID
@@ -136,14 +136,14 @@ Public Class BLDistrict
                 objdistrict.ModifiedDate = Now
                 objdistrict.Description = entity.dbDescription
                 objdistrict.CountryId_DormeVelMastCountry = entity.dbCountryId_DormeVelMastCountry
-                a = dataObeController.UpdateDistrict(objdistrict)
+                districtId = dataObeController.UpdateDistrict(objdistrict)
             End If
         Else
             messageKey = "Duplicated"
         End If
         ' 0 when the district was a duplicate; otherwise whatever the data layer returned for the
         ' insert or update.
-        Return a
+        Return districtId
 
     End Function
 

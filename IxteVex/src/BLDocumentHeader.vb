@@ -639,7 +639,7 @@ Public Class BLDocumentHeader
                         strInvoiceApplication_Code = blConfigurationParameters.dbInvoice_AppCode
                         ' Type 2 also needs an application code. If the code is missing, the whole
                         ' batch ends in the same way as above.
-                        If (iInvoiceApplication_Type = 2) Then
+                        If (iInvoiceApplication_Type = BLClientParameters.InvoiceType.CUSTOM_INVOICE) Then
                             If (strInvoiceApplication_Code Is Nothing OrElse String.IsNullOrEmpty(strInvoiceApplication_Code)) Then
                                 Logger.TraceLog("Invoice Application Code didn't configure in Product Settings", "Generate Pending Invoice")
                                 Exit Sub

@@ -104,8 +104,8 @@ Public Property dbmodidiedDate() As Nullable(Of Date)
     Public Function CheckDupliacteDocumentlist(ByVal str As String, ByVal id As String) As Boolean
         Dim _count As Integer = Nothing
         Dim datacontext As New BrareVio
-        Dim aaa As New Guid
-        If Guid.TryParse(id, aaa) Then
+        Dim parsedId As New Guid
+        If Guid.TryParse(id, parsedId) Then
             _count = (From data In datacontext.PI_Documents Let name = data.Name Where name = str And data.ID <> Guid.Parse(id) Select data).Count()
         Else
             _count = (From data In datacontext.PI_Documents Let name = data.Name Where name = str Select data).Count()

@@ -21,9 +21,9 @@ Public Class BLDynamicMobileList
 
         If StatusField <> 0 And StatusField > 0 Then
             Select Case StatusField
-                Case 16, 20, 21
+                Case BLStatusInformation.StatusInformation.ProjectCancelled, BLStatusInformation.StatusInformation.ProcessosCancelled, BLStatusInformation.StatusInformation.ScheduleCancelled
                     strWhereFilter &= " AND PB.StatusID_PI_StatusInformation in(16,20,21) "
-                Case 1, 3
+                Case BLStatusInformation.StatusInformation.ProjectCreated, BLStatusInformation.StatusInformation.ObjectCreated
                     strWhereFilter &= " AND PB.StatusID_PI_StatusInformation IN(1,3) "
                 Case Else
                     strWhereFilter &= " AND PB.StatusID_PI_StatusInformation = " & StatusField.ToString

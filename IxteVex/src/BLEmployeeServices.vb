@@ -88,7 +88,7 @@ Public Class BLEmployeeServices
     Public Function GetEmployeeService(EmployeeId As Integer) As List(Of BLEmployeeServices)
 
         ' Comparing as Integer? means rows whose EmployeeId is null never match.
-        Dim LinqQuery = From a In GetQuery() Where CType(a.EmployeeId, Integer?) = EmployeeId Select a
+        Dim LinqQuery = From a In GetQuery() Where a.EmployeeId = EmployeeId Select a
 
 
         Return GetData(LinqQuery).ToList

@@ -90,9 +90,9 @@ Public Class BLEnterprise
         Dim enterpriseUserList = new List(Of BLEnterprise)
         
         ' Only these enterprise ids are kept. An empty list gives an empty result.
-        Dim listername = (From a In BralaVex.DLUserEnterprise.GetUserEnterpriseByUser (userId) Select a.EnterpriseId).ToList()
+        Dim userEnterpriseIds = (From a In BralaVex.DLUserEnterprise.GetUserEnterpriseByUser (userId) Select a.EnterpriseId).ToList()
         
-        Return (From a In BralaVex.DLEnterprise.GetEnterprise() Where listername.Contains(a.Id) Select new BLEnterprise() with {
+        Return (From a In BralaVex.DLEnterprise.GetEnterprise() Where userEnterpriseIds.Contains(a.Id) Select new BLEnterprise() with {
                 .Id = a.Id,
                 .HeaderImage = a.HeaderImage,
                 .EnterpriseName = a.EnterpriseName,

@@ -120,15 +120,15 @@ Public Class BLEquipmentType
     ''' <param name="recordCount">recordCount</param>
     ''' <returns>datas</returns>
     Public Function GetPagingEquipment(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterCondition As String) As List(Of BLEquipmentType)
-        recordCount = CInt(DLEquipmentType.GetData().Count)
+        recordCount = DLEquipmentType.GetData().Count
         Dim datas As List(Of BLEquipmentType)
         Dim Id = pageIndex * pageSize
         If filterCondition = String.Empty Then
             datas = GetReadOnlyData(DLEquipmentType.GetData().Skip((Id)).Take(pageSize)).ToList
-            recordCount = CInt(DLEquipmentType.GetData().Count)
+            recordCount = DLEquipmentType.GetData().Count
         Else
             datas = GetReadOnlyData(DLEquipmentType.GetData()).Where(filterCondition).Skip((Id)).Take(pageSize).ToList
-            recordCount = CInt(GetReadOnlyData(DLEquipmentType.GetData()).Where(filterCondition).Count)
+            recordCount = GetReadOnlyData(DLEquipmentType.GetData()).Where(filterCondition).Count
         End If
 
         Return datas

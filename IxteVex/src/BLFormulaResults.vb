@@ -190,16 +190,16 @@ Public Class BLFormulaResults
     ''' </summary>
     Public Function InsertFormulaResult(lstformulaResults As BLFormulaResults) As Integer
 
-        Dim use As Integer
+        Dim headerId As Integer
         Dim formulaResultsHeader As New PI_FormulaResultsHeader
         Dim dlFormulaResultsHeader As New DLFormulaResults
         Dim formulaResultsDetailsDL As New DLFormulaResultsDetails
         MapToLinqEntity(lstformulaResults, formulaResultsHeader)
         If lstformulaResults.dbID > 0 Then
-            use = dlFormulaResultsHeader.UpdateFormulaResultsHeader(formulaResultsHeader)
+            headerId = dlFormulaResultsHeader.UpdateFormulaResultsHeader(formulaResultsHeader)
             Return CInt(lstformulaResults.dbID)
         Else
-            use = dlFormulaResultsHeader.InsertFormulaResultsHeader(formulaResultsHeader)
+            headerId = dlFormulaResultsHeader.InsertFormulaResultsHeader(formulaResultsHeader)
         End If
         ' After an insert, the id returned is the highest header id for the same formula, read
         ' back after the write, not a value returned by the insert.
@@ -396,45 +396,45 @@ Public Class BLFormulaResults
         Try
             ' Only the first parameter set is used. An empty list gives Nothing here, which
             ' ends in the logged error path.
-            Dim formulaparameters2 As BLFormulaParameters = formulaParameters.FirstOrDefault
+            Dim parameterSet As BLFormulaParameters = formulaParameters.FirstOrDefault
             ' With a question id, the stored question configuration replaces the expression,
             ' thresholds and formula sent by the caller. CompareValueTo keeps the caller's
             ' value when the configuration has none.
-            If formulaparameters2.QuestionID <> Nothing Then
-                resultAnswerConfig = resultAnswerConfig.GetChecklistConfigurationData(formulaparameters2.QuestionID)
-                formulaparameters2.Expression = resultAnswerConfig.dbExpression
-                formulaparameters2.CompareValueFrom = resultAnswerConfig.dbCompareValueFrom.Value
+            If parameterSet.QuestionID <> Nothing Then
+                resultAnswerConfig = resultAnswerConfig.GetChecklistConfigurationData(parameterSet.QuestionID)
+                parameterSet.Expression = resultAnswerConfig.dbExpression
+                parameterSet.CompareValueFrom = resultAnswerConfig.dbCompareValueFrom.Value
                 If resultAnswerConfig.dbCompareValueTo IsNot Nothing Then
-                    formulaparameters2.CompareValueTo = resultAnswerConfig.dbCompareValueTo.Value
+                    parameterSet.CompareValueTo = resultAnswerConfig.dbCompareValueTo.Value
                 End If
 
-                formulaparameters2.FormulaID = resultAnswerConfig.dbID_PI_FormulaHeader.Value
+                parameterSet.FormulaID = resultAnswerConfig.dbID_PI_FormulaHeader.Value
             End If
             If Save Then
                 ' On a Long, "<> Nothing" means nonzero. An earlier result for the same
                 ' execution detail is deleted before the new one is inserted, so a resubmitted
                 ' answer leaves one result. If the insert then fails, the earlier one is
                 ' already gone.
-                If formulaparameters2.ExecutionDetailsId <> Nothing Then
+                If parameterSet.ExecutionDetailsId <> Nothing Then
                     Dim formulaResultsId As Long?
                     Using db As New BrareVio
                         formulaResultsId = db.PI_ChecklistExecutionDetails.
-                                        Where(Function(a) a.ID = formulaparameters2.ExecutionDetailsId).
+                                        Where(Function(a) a.ID = parameterSet.ExecutionDetailsId).
                                         Select(Function(a) a.ID_PI_FormulaResultsHeader).FirstOrDefault()
                     End Using
                     If formulaResultsId.HasValue Then
                         DeleteFormulaResults(formulaResultsId.Value)
                     End If
                 End If
-                formulaResultsHeaderId = InsertFormulaResults(formulaParameterValues, formulaparameters2.FormulaID, userId)
+                formulaResultsHeaderId = InsertFormulaResults(formulaParameterValues, parameterSet.FormulaID, userId)
             End If
             ' The result is evaluated again from the same inputs. Without Save,
             ' formulaResultsHeaderId stays 0.
-            Dim result As Decimal = CalculateFormula(formulaParameterValues, formulaparameters2.FormulaID)
+            Dim result As Decimal = CalculateFormula(formulaParameterValues, parameterSet.FormulaID)
             formulaResultValue = result
             ' A true comparison selects the positive follow-up, a false one selects the
             ' negative follow-up.
-            If EvaluateFormulaResult(formulaparameters2, result) Then
+            If EvaluateFormulaResult(parameterSet, result) Then
                 rulesConfig = rulesConfig.GetChecklistConfigurationData(resultAnswerConfig.dbID_PI_ChecklistConfiguration_Positive.Value)
             Else
                 rulesConfig = rulesConfig.GetChecklistConfigurationData(resultAnswerConfig.dbID_PI_ChecklistConfiguration_Negative.Value)
@@ -444,9 +444,9 @@ Public Class BLFormulaResults
 
                 Dim ID As Long = 0
                 ' The schedule status is updated before the execution row is saved.
-                BLAgendamentor.UpdateStatusPI_IPad(formulaparameters2.ScheduleId)
-                Dim executionDetailsId As Long = ecBL.SaveExecution(formulaparameters2.ScheduleId, userId, rulesConfig.dbID, 0.0, "", 0, "", formulaResultsHeaderId, ID, "",
-                                             formulaparameters2.Longitude, formulaparameters2.Latitude, 0, 0, 0, "", 0, True, 0, "", 0, False, False, "", 0, "", "", 0, Nothing)
+                BLAgendamentor.UpdateStatusPI_IPad(parameterSet.ScheduleId)
+                Dim executionDetailsId As Long = ecBL.SaveExecution(parameterSet.ScheduleId, userId, rulesConfig.dbID, 0.0, "", 0, "", formulaResultsHeaderId, ID, "",
+                                             parameterSet.Longitude, parameterSet.Latitude, 0, 0, 0, "", 0, True, 0, "", 0, False, False, "", 0, "", "", 0, Nothing)
                 rulesConfig.dbID_ChecklistExecutionDetails = executionDetailsId
                 rulesConfig.dbID_PI_FormulaResultsHeader = formulaResultsHeaderId
                 ' The result and header id are written onto the execution detail row only when

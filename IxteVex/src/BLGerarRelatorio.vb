@@ -59,7 +59,7 @@ Public Class BLGerarRelatorio
                                Select CLE.ID).FirstOrDefault()
         End Using
         If checkListExecId = 0 Then
-            ErrorCode = -10005
+            ErrorCode = CInt(IxteVex.ErrorCode.ErrorType.ExecutionNotDone)
             Return 0
         End If
         Return DLGerarRelatorio.InsertTblReportGeneration(CInt(checkListExecId), pTechniqId, pRelatorioTemplateId, pRelatorioTemplateVersionId, pFileName, FormatType, pFileName)

@@ -15,14 +15,14 @@ Public Class BLImportCheckList
 
     Public Function ConvertExcelintodatatable(ByVal strFilepath As String, ByVal strFilename As String, ByVal strFileExtn As String, ByVal checklistValue As Integer, ByVal createdUserId As Integer, ByRef XLSheetCol As Integer) As List(Of BLCheckListConfig)
         Dim dt As New DataTable
-        Dim Temp As String
+        Dim strFullFilePath As String
         ' Plain concatenation, so strFilepath must end with a separator and strFileExtn must
         ' include the dot, e.g. "C:\in\" & "List" & ".xlsx". The log goes beside it as
         ' "C:\in\List.txt".
-        Temp = strFilepath & strFilename & strFileExtn
+        strFullFilePath = strFilepath & strFilename & strFileExtn
         ' Read before the log is opened and outside the Try, so a failure here reaches the caller
         ' with no log written.
-        dt = GetData(Temp)
+        dt = GetData(strFullFilePath)
         Dim strLogFile As String
         Dim ssw As System.IO.StreamWriter
         Dim dccontext As New BrareVio

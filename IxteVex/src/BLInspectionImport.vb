@@ -805,7 +805,7 @@ JumpNext1:
                                                                 BLStatusMaintenance.UpdateStatus(objInspectionData.dbScheduleID, BLStatusInformation.StatusInformation.ProjectError)
                                                             Else
                                                                 Dim objStatusMaintenance As New BLStatusMaintenance
-                                                                objStatusMaintenance.UpdateStatusInformation(objInspectionData.dbProjectObjectId, BLStatusInformation.StatusInformation.ObjectCreated, 2)
+                                                                objStatusMaintenance.UpdateStatusInformation(objInspectionData.dbProjectObjectId, BLStatusInformation.StatusInformation.ObjectCreated, BLStatusInformation.UpdateLevelType.ProjectObject)
                                                             End If
                                                         End If
                                                     Else

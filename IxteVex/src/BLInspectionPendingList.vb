@@ -440,7 +440,7 @@ Partial Public Class BLInspectionPendingList
         Try
             Dim currentDate As String = Convert.ToString(GetCurrentDateTime(DateTime.MinValue, 0))
             Dim htmlpath As String = String.Empty
-            Dim Temp As String
+            Dim pdfFilePath As String
             Dim lstPdfInString As New List(Of String)
             Dim pdfObj As New WelmeriaPDFGenerate
             Dim checklistObj As New BLCheckListExecution
@@ -448,12 +448,12 @@ Partial Public Class BLInspectionPendingList
 
             '' Repeat PDF generation for all income Checklist executions
             For Each item In lstCertificate
-                Temp = ReportGenerationforInspectionpending(RelatorioTemplateID, item.dbChecklistExecutionID, errcode)
-                If Temp <> String.Empty Then
+                pdfFilePath = ReportGenerationforInspectionpending(RelatorioTemplateID, item.dbChecklistExecutionID, errcode)
+                If pdfFilePath <> String.Empty Then
                     'PDF is created
                     'Upload this file in Project Documnet for THAT project with Type as Desktop SW Generated.
                     errcode = String.Empty
-                    AttachDocumentsProjects(item, Temp, errcode)
+                    AttachDocumentsProjects(item, pdfFilePath, errcode)
                     If errcode <> String.Empty Then
                         errMessage &= item.dbEntityName & ": " & errcode & " ; "
                         Continue For
@@ -464,9 +464,9 @@ Partial Public Class BLInspectionPendingList
                     checklistObj.UpdateChecklistExecutionPendingNotifiedDate(item.dbChecklistExecutionID)
                     If IsEmail Then
                         Dim mailobj As New EmailBusiness
-                        mailobj.PendingNotificationSendMail(item, Temp, ClientId, languageId)
+                        mailobj.PendingNotificationSendMail(item, pdfFilePath, ClientId, languageId)
                     Else
-                        lstPdfInString.Add(Temp)
+                        lstPdfInString.Add(pdfFilePath)
                     End If
                 Else
                     errMessage &= item.dbEntityName & ": " & errcode & " ; "
@@ -513,7 +513,7 @@ Partial Public Class BLInspectionPendingList
             End Using
             If RelatorioTemplateObj Is Nothing Then
                 Logger.TraceLog("Notification Template Mapping not available in Table", "")
-                errcode = CStr(-10012)
+                errcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.NotificationTemplateMissing))
                 Throw ExceptionContainer.PIException(GetDBString("msg_NotificationTemplateMissing", "Please configure the Notification template file"), "ReportGenerationforInspectionpending")
             End If
 
@@ -527,7 +527,7 @@ Partial Public Class BLInspectionPendingList
             filepath &= "_" & Convert.ToString(templateVersionId) & ".dotx"
             If Not File.Exists(filepath) Then
                 Logger.TraceLog("Notification Printing Template not found for the Notification Generation", "")
-                errcode = CStr(-10012)
+                errcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.NotificationTemplateMissing))
                 Throw ExceptionContainer.PIException(GetDBString("msg_NotificationTemplateMissing", "Please configure the Notification template file"), "ReportGenerationforInspectionpending")
             End If
 
@@ -556,11 +556,11 @@ Partial Public Class BLInspectionPendingList
                 If reportobj.Generate(bookmarkSpecific) Then
                     pdfFilename = destRelatorioFilepath.ToLower.Replace(".docx", ".pdf")
                 Else
-                    errcode = CStr(-10013)
+                    errcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.ErrorInGenerating_Notification))
                     pdfFilename = ""
                 End If
             Catch
-                errcode = CStr(-10013)
+                errcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.ErrorInGenerating_Notification))
                 pdfFilename = ""
             End Try
 
@@ -594,7 +594,7 @@ Partial Public Class BLInspectionPendingList
             End If
 
         Catch ex As Exception
-            errcode = CStr(-10013)
+            errcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.ErrorInGenerating_Notification))
         End Try
     End Sub
 

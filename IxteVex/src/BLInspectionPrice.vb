@@ -169,11 +169,11 @@ Public Class BLInspectionPrice
             recordCount = iqResources.Count()
             Return GetReadOnlyData(iqResources.Skip(skipCount).Take(pageSize)).ToList()
         Else
-            Dim tmp = GetReadOnlyData(iqResources).Where(filterCondition).Skip(skipCount).Take(pageSize).ToList()
+            Dim pagedPrices = GetReadOnlyData(iqResources).Where(filterCondition).Skip(skipCount).Take(pageSize).ToList()
 
             recordCount = GetData(iqResources).Where(filterCondition).Count
 
-            Return tmp
+            Return pagedPrices
 
         End If
 

@@ -278,7 +278,7 @@ Public Class BLInspectionReports
     End Function
 
     Private Function AddLevelToDataTable(ByVal level As BLInspectionReports) As ExportInspectionReport
-        Dim ter As ExportInspectionReport
+        Dim exportRow As ExportInspectionReport
         Try
             Dim ScheduleDate As String = String.Empty
             Dim InspectionDate As String = String.Empty
@@ -298,11 +298,11 @@ Public Class BLInspectionReports
                 InspectionTime = level.InspectionDateFilter.Value.ToString("HH:mm")
             End If
 
-            ter = New ExportInspectionReport() With {.AgenCode = level.AgenCode, .AssetNumber = level.AssetNumber, .InspectionType = level.InspectionType, .Natureza = level.Natureza, .ScheduleDate = ScheduleDate, .ScheduleTime = ScheduleTime, .StartDate = InspectionDate, .InspectionTime = InspectionTime, .Resultvalue = level.Resultvalue, .Inspector = level.Inspector, .RequerenteNome = level.RequerenteNome, .dbAddressResult = level.dbAddressResult + ", " + level.dbAddressLocalidade, .Email = level.Email, .Telefone = level.Telefone, .ExpirationDate = level.ExpirationDate, .ObjectRegion = level.ObjectRegion, .DistributorName = level.DistributorName, .CertificateNumber = level.CertificateNumber, .Price = CStr(level.Price), .Product = level.Product, .Checklist = level.Checklist, .StateInspection = level.StateInspection, .CameraName = level.CameraName, .dbInvoiceAddress = level.dbInvoiceAddress + ", " + level.dbInvoiceLocalidate, .CountyHall = level.CountyHall, .HouseRegion = level.HouseRegion, .SupplierNo = level.SupplierNo, .ServiceNo = level.ServiceNo, .CuiId = level.CuiId, .ConsumerNo = level.ConsumerNo}
+            exportRow = New ExportInspectionReport() With {.AgenCode = level.AgenCode, .AssetNumber = level.AssetNumber, .InspectionType = level.InspectionType, .Natureza = level.Natureza, .ScheduleDate = ScheduleDate, .ScheduleTime = ScheduleTime, .StartDate = InspectionDate, .InspectionTime = InspectionTime, .Resultvalue = level.Resultvalue, .Inspector = level.Inspector, .RequerenteNome = level.RequerenteNome, .dbAddressResult = level.dbAddressResult + ", " + level.dbAddressLocalidade, .Email = level.Email, .Telefone = level.Telefone, .ExpirationDate = level.ExpirationDate, .ObjectRegion = level.ObjectRegion, .DistributorName = level.DistributorName, .CertificateNumber = level.CertificateNumber, .Price = CStr(level.Price), .Product = level.Product, .Checklist = level.Checklist, .StateInspection = level.StateInspection, .CameraName = level.CameraName, .dbInvoiceAddress = level.dbInvoiceAddress + ", " + level.dbInvoiceLocalidate, .CountyHall = level.CountyHall, .HouseRegion = level.HouseRegion, .SupplierNo = level.SupplierNo, .ServiceNo = level.ServiceNo, .CuiId = level.CuiId, .ConsumerNo = level.ConsumerNo}
         Catch ex As Exception
             Throw ex
         End Try
-        Return ter
+        Return exportRow
     End Function
 
 
@@ -320,10 +320,10 @@ Public Class BLInspectionReports
             inspectionReportList = inspectionReportList.Where(Function(a) (a.Product_Id = ID_Product))
         End If
         If ID_Status <> Nothing And ID_Status > 0 Then
-            If ID_Status = 16 Then
-                inspectionReportList = inspectionReportList.Where(Function(a) (a.Status_Id = ID_Status Or a.Status_Id = 20 Or a.Status_Id = 21))
-            ElseIf ID_Status = 1 Then
-                inspectionReportList = inspectionReportList.Where(Function(a) (a.Status_Id = ID_Status Or a.Status_Id = 3))
+            If ID_Status = BLStatusInformation.StatusInformation.ProjectCancelled Then
+                inspectionReportList = inspectionReportList.Where(Function(a) (a.Status_Id = ID_Status Or a.Status_Id = BLStatusInformation.StatusInformation.ProcessosCancelled Or a.Status_Id = BLStatusInformation.StatusInformation.ScheduleCancelled))
+            ElseIf ID_Status = BLStatusInformation.StatusInformation.ProjectCreated Then
+                inspectionReportList = inspectionReportList.Where(Function(a) (a.Status_Id = ID_Status Or a.Status_Id = BLStatusInformation.StatusInformation.ObjectCreated))
             Else
                 inspectionReportList = inspectionReportList.Where(Function(a) (a.Status_Id = ID_Status))
             End If

@@ -124,7 +124,7 @@ Partial Public Class BLInvoiceReceipt
             If templateParameter.TemplateId <> 0 OrElse templateParameter.TemplateId = "" Then
                 Using _objContext As New BrareVio
                     ' FirstOrDefault yields Nothing when no template row matches.
-                    defaultBookMarkValue = (From RT In _objContext.DormeVelRelatorioTemplates Where RT.RelatorioTemplateId = CType(templateParameter.TemplateId, Long) Select bookMarkValue = RT.DefaultBookMarkValue).FirstOrDefault()
+                    defaultBookMarkValue = (From RT In _objContext.DormeVelRelatorioTemplates Where RT.RelatorioTemplateId = templateParameter.TemplateId Select bookMarkValue = RT.DefaultBookMarkValue).FirstOrDefault()
                 End Using
             End If
 

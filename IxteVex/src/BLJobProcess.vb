@@ -774,7 +774,7 @@ Partial Public Class BLJobProcess
             ' IsNumeric guards the comparison, since comparing non-numeric text with -10008
             ' would throw. The code -10008 raises the mandatory-question error instead of
             ' returning a path.
-            If (IsNumeric(result) AndAlso result = -10008) Then
+            If (IsNumeric(result) AndAlso result = CInt(IxteVex.ErrorCode.ErrorType.MandatoryQuestion_NotExecute)) Then
                 Throw ExceptionContainer.PIException(GetDBString("lbl_RequiredMandatoryQuestionReportGeneration", "Required Mandatory Question Execution for Report Generation"), "GenerateReport")
             Else
                 FileLocation = GetFileFilePath(FileLocation)

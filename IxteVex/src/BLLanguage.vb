@@ -142,8 +142,8 @@ Public Class BLLanguage
   ''' </summary>
   Public Function UpdateLanguage(entity As BLLanguage) As Long
     Dim obBlLanguage As New Data.Language
-    Dim entityDog As New BLLanguage
-    entityDog = GetLanguage(entity.dbID)
+    Dim storedLanguage As New BLLanguage
+    storedLanguage = GetLanguage(entity.dbID)
     obBlLanguage.ID = entity.dbID
     obBlLanguage.Code = entity.dbCode
     obBlLanguage.ERPCode = entity.dbERPCode
@@ -152,8 +152,8 @@ Public Class BLLanguage
     ' As on insert, an empty dbIsDefault throws here.
     obBlLanguage.IsDefault = entity.dbIsDefault.Value
     obBlLanguage.IsActive = entity.dbIsActive
-    obBlLanguage.CREATIONDATE = entityDog.dbCREATIONDATE
-    obBlLanguage.CREATEDUSER = entityDog.dbCREATEDUSER
+    obBlLanguage.CREATIONDATE = storedLanguage.dbCREATIONDATE
+    obBlLanguage.CREATEDUSER = storedLanguage.dbCREATEDUSER
     obBlLanguage.MODIFIEDUSER = entity.dbMODIFIEDUSER
     obBlLanguage.MODIFIEDDATE = entity.dbMODIFIEDDATE
 

@@ -211,7 +211,7 @@ Partial Public Class BLLetterMailing
         Dim PRServiceId As Nullable(Of Long)
         Try
             Using dc As New BrareVio
-                Dim mailTypeDetail = (From MT In dc.PI_MailTypes Where MT.ID = mailTypeId Select New With {.ID = CInt(MT.ID), .EmailTemplateCode = MT.EmailTemplateCode}).FirstOrDefault
+                Dim mailTypeDetail = (From MT In dc.PI_MailTypes Where MT.ID = mailTypeId Select New With {.ID = MT.ID, .EmailTemplateCode = MT.EmailTemplateCode}).FirstOrDefault
                 If mailTypeDetail Is Nothing OrElse mailTypeDetail.ID < 0 OrElse String.IsNullOrEmpty(mailTypeDetail.EmailTemplateCode) Then
                     Throw ExceptionContainer.PIException(GetDBString("msg_InspectionLetterTemplateMissing", "Please configure the letter template"), "GenerateLetter")
                 End If
@@ -273,7 +273,7 @@ Partial Public Class BLLetterMailing
         Try
             Dim entityId As Integer = 0
             Using dc As New BrareVio
-                Dim mailTypeDetail = (From MT In dc.PI_MailTypes Join ET In dc.PI_EmailTemplates On MT.ID Equals ET.ID_PI_MailType Where MT.ID = mailTypeId Select New With {.ID = CInt(MT.ID), .EmailTemplateCode = MT.EmailTemplateCode}).FirstOrDefault
+                Dim mailTypeDetail = (From MT In dc.PI_MailTypes Join ET In dc.PI_EmailTemplates On MT.ID Equals ET.ID_PI_MailType Where MT.ID = mailTypeId Select New With {.ID = MT.ID, .EmailTemplateCode = MT.EmailTemplateCode}).FirstOrDefault
                 If mailTypeDetail Is Nothing OrElse mailTypeDetail.ID < 0 OrElse String.IsNullOrEmpty(mailTypeDetail.EmailTemplateCode) Then
                     Throw ExceptionContainer.PIException(GetDBString("msg_EmailTemplateMissing", "Please configure the Email template"), "GenerateLetter")
                 End If
@@ -337,7 +337,7 @@ Partial Public Class BLLetterMailing
             Dim letterFilePath As String
             Using dc As New BrareVio
                 Dim isValid = (From RT In dc.DormeVelRelatorioTemplates Where RT.RelatorioTemplateId = reportTemplateId Select RT.AttachReport.GetValueOrDefault(False)).FirstOrDefault
-                Dim mailTypeDetail = (From MT In dc.PI_MailTypes Where MT.ID = mailTypeId Select New With {.ID = CInt(MT.ID), .EmailTemplateCode = MT.EmailTemplateCode}).FirstOrDefault
+                Dim mailTypeDetail = (From MT In dc.PI_MailTypes Where MT.ID = mailTypeId Select New With {.ID = MT.ID, .EmailTemplateCode = MT.EmailTemplateCode}).FirstOrDefault
                 If mailTypeDetail Is Nothing OrElse mailTypeDetail.ID < 0 OrElse String.IsNullOrEmpty(mailTypeDetail.EmailTemplateCode) Then
                     Throw ExceptionContainer.PIException(GetDBString("msg_EmailTemplateMissing", "Please configure the Email template"), "GenerateLetter")
                 End If

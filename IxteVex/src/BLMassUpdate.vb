@@ -183,7 +183,7 @@ Public Class BLMassUpdate
         ' never be null. A null Region, Country or CodigoPostal joins as an empty string, for
         ' example "North, , 4000".
         Dim selectQuery = From dr In GetInspectionList(pageIndex, pageSize, recordCount, CInt(productId), startDate, endDate, type, searchText)
-                          Select New BLProjectsList With {.dbPIServiceTypeID = CInt(dr.Field(Of Integer)("PIServiceTypeID")),
+                          Select New BLProjectsList With {.dbPIServiceTypeID = dr.Field(Of Integer)("PIServiceTypeID"),
                                                           .Refrencia = dr.Field(Of String)("Code"),
                                                           .dbAssetNumber = dr.Field(Of String)("AssetNumber"),
                                                           .RequerenteNome = dr.Field(Of String)("ObjectName"),
@@ -197,8 +197,8 @@ Public Class BLMassUpdate
                                                           .ScheduleDate = dr.Field(Of DateTime?)("ScheduleDate"),
                                                           .InspectionDate = dr.Field(Of DateTime?)("InspectionDate"),
                                                           .ScheduleStatus = dr.Field(Of String)("Status"),
-                                                          .ScheduleID = CInt(dr.Field(Of Int32)("AgendamentorId")),
-                                                          .StatusID = CInt(dr.Field(Of Int32)("StatusID"))
+                                                          .ScheduleID = dr.Field(Of Int32)("AgendamentorId"),
+                                                          .StatusID = dr.Field(Of Int32)("StatusID")
                                                          }
         Return selectQuery.ToList
 

@@ -235,7 +235,7 @@ Public Class BLNotifications
             ' DateTime.MinValue (year 1) means no date filter. Only the date parts are
             ' compared, and both ends are inclusive. A row created late on dateTo therefore
             ' still matches.
-            If Convert.ToInt32(dateFrom.Year) > 1 Then
+            If dateFrom.Year > 1 Then
                 notifications = notifications.Where(Function(a) a.CreationDate.Date >= dateFrom.Date AndAlso a.CreationDate.Date <= dateTo.Date)
             End If
             If Not String.IsNullOrEmpty(Status) Then

@@ -114,7 +114,7 @@ Public Class BLObjectBrand
         ' code, so the data layer must find the row from those.
         If duplicationCount = 0 Then
             messageKey = "Added"
-            objPIObjectBrand.CreatedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectBrand.CreatedUserId = data.dbCreatorUserID
             objPIObjectBrand.CreatedDate = Now()
             objPIObjectBrand.Description = data.dbDescription
             objPIObjectBrand.Code = data.dbCode
@@ -122,7 +122,7 @@ Public Class BLObjectBrand
         Else
             messageKey = "Updated"
             ' The modifying user is taken from dbCreatorUserID; dbModifiedUserId is not read here.
-            objPIObjectBrand.ModifiedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectBrand.ModifiedUserId = data.dbCreatorUserID
             objPIObjectBrand.ModifiedDate = Now()
             objPIObjectBrand.Description = data.dbDescription
             objPIObjectBrand.Code = data.dbCode
@@ -144,7 +144,7 @@ Public Class BLObjectBrand
 
         If data.dbID = 0 Then
             messageKey = "Added"
-            objPIObjectBrand.CreatedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectBrand.CreatedUserId = data.dbCreatorUserID
             objPIObjectBrand.CreatedDate = Now()
             objPIObjectBrand.Description = data.dbDescription
             objPIObjectBrand.Code = data.dbCode
@@ -152,7 +152,7 @@ Public Class BLObjectBrand
         Else
             messageKey = "Updated"
             ' As in SaveBrand, dbCreatorUserID supplies the modifying user.
-            objPIObjectBrand.ModifiedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectBrand.ModifiedUserId = data.dbCreatorUserID
             objPIObjectBrand.ModifiedDate = Now()
             objPIObjectBrand.Description = data.dbDescription
             objPIObjectBrand.Code = data.dbCode

@@ -111,7 +111,7 @@ Public Class BLObjectModel
         'check code dupplication
         duplicationCount = objDLObjectBrand.CheckDuplicationForBrand(data.dbDescription)
         If duplicationCount = 0 Then
-            objPIObjectBrand.CreatedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectBrand.CreatedUserId = data.dbCreatorUserID
             objPIObjectBrand.CreatedDate = Now()
             objPIObjectBrand.Description = data.dbDescription
             objPIObjectBrand.Code = data.dbCode
@@ -119,7 +119,7 @@ Public Class BLObjectModel
             RowID = objDLObjectBrand.InsertBrand(objPIObjectBrand)
         Else
             ' The modifying user comes from dbCreatorUserID; dbModifiedUserId is not read.
-            objPIObjectBrand.ModifiedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectBrand.ModifiedUserId = data.dbCreatorUserID
             objPIObjectBrand.ModifiedDate = Now()
             objPIObjectBrand.Description = data.dbDescription
             objPIObjectBrand.Code = data.dbCode
@@ -141,7 +141,7 @@ Public Class BLObjectModel
             ' ID is zero on this path; it is set anyway so both branches pass a fully filled
             ' object.
             objPIObjectModel.ID = data.dbID
-            objPIObjectModel.CreatedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectModel.CreatedUserId = data.dbCreatorUserID
             objPIObjectModel.CreatedDate = Now()
             objPIObjectModel.Description = data.dbDescription
             objPIObjectModel.Code = data.dbCode
@@ -149,7 +149,7 @@ Public Class BLObjectModel
         Else
             objPIObjectModel.ID = data.dbID
             ' As in the other save methods, dbCreatorUserID supplies the modifying user.
-            objPIObjectModel.ModifiedUserId = CInt(data.dbCreatorUserID)
+            objPIObjectModel.ModifiedUserId = data.dbCreatorUserID
             objPIObjectModel.ModifiedDate = Now()
             objPIObjectModel.Description = data.dbDescription
             objPIObjectModel.Code = data.dbCode

@@ -108,7 +108,7 @@ Public Class BLPaymentTerm
             ' a match can cross field boundaries. A description of "Net" with 30 invoice days
             ' matches "net 30". An empty dbInvoiceDays adds an empty string.
             listPaymentTerm = (From x In listPaymentTerm
-                       Where (CStr(x.dbPICode.ToLower & " " & _
+                       Where ((x.dbPICode.ToLower & " " & _
                                       x.dbERPCode.ToLower & " " & _
                                       x.dbINTCode.ToLower & " " & _
                                       x.dbDescription.ToLower) & " " & _

@@ -490,9 +490,9 @@ Public Class BLPostalCode
     End Function
     Public Function GetAllDDEmployee(ByVal searchText As String, ByVal existingRecordCount As Integer, ByVal pageSize As Integer, ByRef dataCount As Integer) As List(Of PostalcodeIpad)
         Dim db As New BrareVio
-        Dim Emploeeyy = db.DormeVelEmployeeBasics
+        Dim employees = db.DormeVelEmployeeBasics
         ' Only employees who are both technicians and active are offered.
-        Dim qr = (From PO In Emploeeyy Where (PO.IsTecnico = True) _
+        Dim qr = (From PO In employees Where (PO.IsTecnico = True) _
                                              AndAlso (PO.IsActive = True)).AsQueryable
         If Not (String.IsNullOrEmpty(searchText)) Then
             qr = qr.Where(Function(A) A.EmployeeName.Contains(searchText))

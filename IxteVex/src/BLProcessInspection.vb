@@ -713,14 +713,14 @@ Imports System.Runtime.Serialization
     End Function
     ''' <summary>
     ''' Follows detail → project service → project object. If no detail matches, FirstOrDefault
-    ''' gives Nothing, which CInt turns into 0.
+    ''' gives 0.
     ''' </summary>
     Private Shared Function GetcapitalandCoveringValues(ByVal p_ExecutionId As Long) As List(Of BLCoverageValues)
         Dim objBralaVex As New BrareVio
         Dim objlst As New List(Of BLCoverageValues)
-        Dim lsllt = (From a In objBralaVex.PI_ChecklistExecutionDetails Where a.ID = p_ExecutionId Select a.DormeVelProjectService.DormeVelProjectObject.ProjectObjectId).FirstOrDefault
+        Dim objectId = (From a In objBralaVex.PI_ChecklistExecutionDetails Where a.ID = p_ExecutionId Select a.DormeVelProjectService.DormeVelProjectObject.ProjectObjectId).FirstOrDefault
 
-        Return BLCoverageValues.GetCoverageValues(CInt(lsllt))
+        Return BLCoverageValues.GetCoverageValues(objectId)
     End Function
     ''' <summary>
     ''' Returns header columns in a fixed order. First come the headers already used in the

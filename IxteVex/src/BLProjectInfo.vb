@@ -22,7 +22,7 @@ Public Class BLProjectInfo
         Dim db As New BrareVio
         Dim result = From a In db.DormeVelProjectObjects
                      Join b In db.DormeVelAgendamentors On a.ProjectObjectId Equals b.ProjectObjectId
-                     Where a.ProjectId = pProjectid And b.AgendamentorStatusId = 6 And b.TechnicoId = pTechnicoId
+                     Where a.ProjectId = pProjectid And b.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ExecutionStarted And b.TechnicoId = pTechnicoId
                      Select a.ProjectObjectId, a.ParentId Distinct
 
         Dim parents = From parent In db.DormeVelProjectObjects
@@ -34,7 +34,7 @@ Public Class BLProjectInfo
 
         Dim result1 = From a In db.DormeVelProjectObjects
                       Join b In db.DormeVelAgendamentors On a.ProjectObjectId Equals b.ProjectObjectId
-                      Where a.ProjectId = pProjectid And b.TechnicoId = pTechnicoId And b.AgendamentorStatusId = 6
+                      Where a.ProjectId = pProjectid And b.TechnicoId = pTechnicoId And b.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ExecutionStarted
                       Select a.ProjectObjectId, a.ObjectName, a.ParentId Distinct
 
         ' Children under a "P" parent carry the parent's type "P", not their own.
@@ -57,7 +57,7 @@ Public Class BLProjectInfo
         ' No project filter here; the project is checked on the parent below.
         Dim result = From a In db.DormeVelProjectObjects
                      Join b In db.DormeVelAgendamentors On a.ProjectObjectId Equals b.ProjectObjectId
-                     Where b.TechnicoId = pTechnicoId And b.AgendamentorStatusId = 6
+                     Where b.TechnicoId = pTechnicoId And b.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ExecutionStarted
                      Select a.ParentId, a.ProjectObjectId, a.ObjectName Distinct
 
         ' dbGoObjectType is left unset in these results.

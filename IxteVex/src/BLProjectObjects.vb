@@ -749,7 +749,7 @@ Public Class BLProjectObjects
                  .EmailId = o.dbEmailId,
                  .Phone = o.dbPhone,
                  .EstablishmentID = o.dbEstablishmentId,
-                 .StatusID_PI_StatusInformation = 3,
+                 .StatusID_PI_StatusInformation = BLStatusInformation.StatusInformation.ObjectCreated,
                  .RowNo = oBLProjectObjects.GetProjectObjectMaxRowNoByParentId(o.dbProjectId) + 1,
                  .Code = oProjects.GetProjectCodebyProjectID(o.dbProjectId) & "-" & String.Format("{0:00}", .RowNo),
                  .ID_PI_Entity_Distributor = o.dbID_PI_Entity_Distributor,
@@ -783,7 +783,7 @@ Public Class BLProjectObjects
             ' One project lookup runs per inserted object. The history start date is the
             ' project's start date.
             Dim StartDate As Date = (From a In dc.DormeVelProjectBasics Where a.ProjectId = lstProjectObjects(p).ProjectId Select ProjectStartDate = a.StartDate).FirstOrDefault()
-            BLStatusHistory.InsertStatusHistory(Nothing, lstProjectObjects(p).ProjectId, lstProjectObjects(p).ProjectObjectId, 0, 3, StartDate, Nothing, Date.MinValue, 0)
+            BLStatusHistory.InsertStatusHistory(Nothing, lstProjectObjects(p).ProjectId, lstProjectObjects(p).ProjectObjectId, 0, BLStatusInformation.StatusInformation.ObjectCreated, StartDate, Nothing, Date.MinValue, 0)
         Next
 
         Return True
@@ -851,7 +851,7 @@ Public Class BLProjectObjects
 
             ' New objects always start in status 3, matching the history row written after the
             ' insert.
-            oProjectObject.StatusID_PI_StatusInformation = 3
+            oProjectObject.StatusID_PI_StatusInformation = BLStatusInformation.StatusInformation.ObjectCreated
 
             lstProjectObjects.Add(oProjectObject)
 
@@ -861,7 +861,7 @@ Public Class BLProjectObjects
         ' for history and attributes come from it.
         lstProjectObjects = DLProjectObjects.InsertObjects(lstProjectObjects)
         For intProject = 0 To lstProjectObjects.Count - 1
-            BLStatusHistory.InsertStatusHistory(Nothing, lstProjectObjects(intProject).ProjectId, lstProjectObjects(intProject).ProjectObjectId, 0, 3, Nothing, Nothing, Date.MinValue, 0)
+            BLStatusHistory.InsertStatusHistory(Nothing, lstProjectObjects(intProject).ProjectId, lstProjectObjects(intProject).ProjectObjectId, 0, BLStatusInformation.StatusInformation.ObjectCreated, Nothing, Nothing, Date.MinValue, 0)
         Next
 
         ' Every attribute is copied onto every inserted object, so 3 objects and 4 attributes
@@ -1038,9 +1038,9 @@ Public Class BLProjectObjects
             Dim intResult As Integer = DLProjectObjects.DeleteProjectObjects(ProjectObjectId)
             If intResult > 0 Then
                 For Each itm As BLProjectServices In lstprojectservice
-                    BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, itm.dbProjectServiceId, 6, Nothing, Nothing, Date.MinValue, 0)
+                    BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, itm.dbProjectServiceId, BLStatusInformation.StatusInformation.ServiceDeallocated, Nothing, Nothing, Date.MinValue, 0)
                 Next
-                BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, 0, 4, Nothing, Nothing, Date.MinValue, 0)
+                BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, 0, BLStatusInformation.StatusInformation.ObjectDeleted, Nothing, Nothing, Date.MinValue, 0)
             End If
             Return intResult
         End If
@@ -1071,9 +1071,9 @@ Public Class BLProjectObjects
                 Dim intResult As Integer = DLProjectObjects.DeleteProjectObjects(ProjectObjectId)
                 If intResult > 0 Then
                     For Each itm As BLProjectServices In lstprojectservice
-                        BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, itm.dbProjectServiceId, 6, Nothing, Nothing, Date.MinValue, 0)
+                        BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, itm.dbProjectServiceId, BLStatusInformation.StatusInformation.ServiceDeallocated, Nothing, Nothing, Date.MinValue, 0)
                     Next
-                    BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, 0, 4, Nothing, Nothing, Date.MinValue, 0)
+                    BLStatusHistory.InsertStatusHistory(Nothing, intProjectId, ProjectObjectId, 0, BLStatusInformation.StatusInformation.ObjectDeleted, Nothing, Nothing, Date.MinValue, 0)
                 End If
 
                 'delete the parent object when it has no children left
@@ -1106,7 +1106,7 @@ Public Class BLProjectObjects
 
         Dim intResult As Long = DLProjectObjects.DeleteProjectObjectServices(ProjectServiceId)
         If intResult > 0 Then
-            BLStatusHistory.InsertStatusHistory(Nothing, projectId, projectObjectId, ProjectServiceId, 6, Nothing, Nothing, Date.MinValue, 0)
+            BLStatusHistory.InsertStatusHistory(Nothing, projectId, projectObjectId, ProjectServiceId, BLStatusInformation.StatusInformation.ServiceDeallocated, Nothing, Nothing, Date.MinValue, 0)
         End If
         Return CInt(intResult)
 
@@ -1152,7 +1152,7 @@ Public Class BLProjectObjects
         ' empty list rather than an address without a country name.
         Return (From a In dbContext.DormeVelProjectObjects
                  Join b In dbContext.DormeVelMastCountries
-                 On a.CountryId Equals CInt(b.CountryId)
+                 On a.CountryId Equals b.CountryId
                  Where a.ProjectObjectId = ProjectobjectId
                  Select New BLProjectObjects With {.dbAddress = a.Address, .dbLocalidade = a.Localidade, .dbCodigoPostal = a.CodigoPostal, .dbCountryName = a.DormeVelMastCountry.Description}).ToList()
     End Function

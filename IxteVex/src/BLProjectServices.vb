@@ -161,7 +161,7 @@ Public Class BLProjectServices
         ' This must follow the insert, because res is passed as the project service id of the
         ' history entry. It also reads the DormeVelProjectObject association from the inserted
         ' entity.
-        BLStatusHistory.InsertStatusHistory(Nothing, varProjectService.DormeVelProjectObject.ProjectId, varProjectService.ProjectObjectId, res, 5, varProjectService.DormeVelProjectObject.StartDate, 0, DateTime.MinValue, 0)
+        BLStatusHistory.InsertStatusHistory(Nothing, varProjectService.DormeVelProjectObject.ProjectId, varProjectService.ProjectObjectId, res, BLStatusInformation.StatusInformation.ServiceAllocated, varProjectService.DormeVelProjectObject.StartDate, 0, DateTime.MinValue, 0)
         Return res
     End Function
     Public Shared Function CheckDuplicationForProjectServiceType(ByVal ServiceTypeId As Integer, ByVal ProjectObjectId As Integer) As Integer
@@ -309,7 +309,7 @@ Public Class BLProjectServices
             ' This reads ProjectServiceId and the DormeVelProjectObject association from the
             ' inserted entities, so it must run after the bulk insert. Nothing is passed as the
             ' date here, whereas the single insert passes the project object's StartDate.
-            BLStatusHistory.InsertStatusHistory(Nothing, varProjectService(i).DormeVelProjectObject.ProjectId, varProjectService(i).ProjectObjectId, varProjectService(i).ProjectServiceId, 5, Nothing, Nothing, DateTime.MinValue, 0)
+            BLStatusHistory.InsertStatusHistory(Nothing, varProjectService(i).DormeVelProjectObject.ProjectId, varProjectService(i).ProjectObjectId, varProjectService(i).ProjectServiceId, BLStatusInformation.StatusInformation.ServiceAllocated, Nothing, Nothing, DateTime.MinValue, 0)
         Next
         Return res
     End Function

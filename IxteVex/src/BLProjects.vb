@@ -729,7 +729,7 @@ Imports System.Runtime.Serialization
         Dim listofRelatorioType As List(Of DormeVelProjectRelatarioType)
         Try
             Dim objTblProjects As New DormeVelProjectBasic()
-            entity.dbStatusID_PI_StatusInformation = 1 'By default New is Added for NEW Project
+            entity.dbStatusID_PI_StatusInformation = BLStatusInformation.StatusInformation.ProjectCreated 'By default New is Added for NEW Project
             MapToLinqEntity(entity, objTblProjects)
             listofRelatorioType = lstRelatorioType.Select(Function(a) New DormeVelProjectRelatarioType With {.ProjectId = a.dbProjectId, .RelatorioTypeId = a.dbRelatorioTypeId, .ProjectRelatarioTypeId = a.dbProjectRelatarioTypeId}).ToList()
             Return DLProjects.InsertProjects(objTblProjects, listofRelatorioType)
@@ -882,10 +882,10 @@ Imports System.Runtime.Serialization
 
 
         If result > 0 AndAlso IsNothing(CH_PIServiceID) = False Then
-            BLStatusHistory.DeleteInStatusHistoryForObjects(ProjectId, 0, 0, 17)
+            BLStatusHistory.DeleteInStatusHistoryForObjects(ProjectId, 0, 0, BLStatusInformation.StatusInformation.ProjectReopened)
             Dim lngID As Integer?
 
-            BLStatusHistory.InsertStatusHistory(lngID, ProjectId, 0, 0, 16, Nothing, Nothing, Date.MinValue, CH_PIServiceID)
+            BLStatusHistory.InsertStatusHistory(lngID, ProjectId, 0, 0, BLStatusInformation.StatusInformation.ProjectCancelled, Nothing, Nothing, Date.MinValue, CH_PIServiceID)
         End If
         'ObjectIdtype and Historydescription is "CAN" for cancellation service in tblprojectbasic
         UpdateProjectEndDate(ProjectId, "CAN")
@@ -905,10 +905,10 @@ Imports System.Runtime.Serialization
 
 
         If result > 0 AndAlso IsNothing(CH_PIServiceID) = False Then
-            BLStatusHistory.DeleteInStatusHistoryForObjects(ProjectId, 0, 0, 16)
+            BLStatusHistory.DeleteInStatusHistoryForObjects(ProjectId, 0, 0, BLStatusInformation.StatusInformation.ProjectCancelled)
             Dim lngID As Integer?
 
-            BLStatusHistory.InsertStatusHistory(lngID, ProjectId, 0, 0, 17, Nothing, Nothing, Date.MinValue, CH_PIServiceID)
+            BLStatusHistory.InsertStatusHistory(lngID, ProjectId, 0, 0, BLStatusInformation.StatusInformation.ProjectReopened, Nothing, Nothing, Date.MinValue, CH_PIServiceID)
         End If
         'ObjectIdtype and Historydescription is "OPN" for Reopen Project
         UpdateProjectEndDate(ProjectId, "OPN")
@@ -943,8 +943,8 @@ Imports System.Runtime.Serialization
         Dim dataContext As New BrareVio
         Dim table As Table(Of DormeVelEmployeeBasic) = dataContext.DormeVelEmployeeBasics
         Dim result = table.Where(Function(a) Not a.TechnicoTypeId.HasValue _
-                                OrElse (a.TechnicoTypeId = CInt(Convert.ToInt32(TechnicoType.Co_Ordinator)) OrElse a.TechnicoTypeId = CInt(Convert.ToInt32(TechnicoType.Specialist)) _
-                                OrElse a.TechnicoTypeId = CInt(Convert.ToInt32(TechnicoType.Tipo_de_Técnico)) OrElse a.TechnicoTypeId = CInt(Convert.ToInt32(TechnicoType.test_tipo_techno))) _
+                                OrElse (a.TechnicoTypeId = Convert.ToInt32(TechnicoType.Co_Ordinator) OrElse a.TechnicoTypeId = Convert.ToInt32(TechnicoType.Specialist) _
+                                OrElse a.TechnicoTypeId = Convert.ToInt32(TechnicoType.Tipo_de_Técnico) OrElse a.TechnicoTypeId = Convert.ToInt32(TechnicoType.test_tipo_techno)) _
                                 OrElse False).Select(Function(a) a).Distinct().OrderBy(Function(a) a.EmployeeName)
         Dim list As List(Of BLProjects) = result.Select(Function(a) New BLProjects With {
                                               .dbGestorCommercialId = a.EmployeeId, .dbGastorName = a.EmployeeName, .dbGestorCommercialId2 = a.EmployeeId, .dbGastorName2 = a.EmployeeName

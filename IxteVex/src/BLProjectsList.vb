@@ -330,7 +330,7 @@ Partial Public Class BLProjectsList
             ' together with the String.Empty initialiser below the getter returns "" rather than
             ' Nothing.
             If value = Nothing Then
-                _dbDoorno = CStr("")
+                _dbDoorno = ""
             Else
                 _dbDoorno = value
             End If
@@ -345,7 +345,7 @@ Partial Public Class BLProjectsList
             ' Same rule as dbDoorno: Nothing and "" are both stored as "", so callers can
             ' concatenate or compare the floor without a null check.
             If value = Nothing Then
-                _dbFloor = CStr("")
+                _dbFloor = ""
             Else
                 _dbFloor = value
             End If
@@ -359,7 +359,7 @@ Partial Public Class BLProjectsList
         Set(ByVal value As String)
             ' Same rule as dbDoorno: Nothing and "" are both stored as "".
             If value = Nothing Then
-                _dbBlock = CStr("")
+                _dbBlock = ""
             Else
                 _dbBlock = value
             End If

@@ -120,24 +120,24 @@ Public Class BLRegions
 
     Public Function GetRegionsBySelection(ByVal searchText As String, ByVal existingRecordCount As Integer, ByVal pageSize As Integer, ByRef dataCount As Integer) As List(Of BLRegions)
 
-        Dim iqualCons As IQueryable(Of BralaVex.DormeVelMastRegion)
+        Dim iqRegions As IQueryable(Of BralaVex.DormeVelMastRegion)
         Dim dcConnection As New BralaVex.BrareVio
-        Dim nvs As String = searchText
+        Dim searchPrefix As String = searchText
 
-        If String.IsNullOrEmpty(nvs) = True Then
-            iqualCons = BralaVex.DLRegions.GetAllRegions
+        If String.IsNullOrEmpty(searchPrefix) = True Then
+            iqRegions = BralaVex.DLRegions.GetAllRegions
         Else
-            iqualCons = BralaVex.DLRegions.GetAllRegions.Where(Function(a) a.Description.StartsWith(nvs))
+            iqRegions = BralaVex.DLRegions.GetAllRegions.Where(Function(a) a.Description.StartsWith(searchPrefix))
         End If
-        dataCount = iqualCons.Count
+        dataCount = iqRegions.Count
 
         If existingRecordCount <= 0 Then
-            iqualCons = iqualCons.Take(pageSize)
+            iqRegions = iqRegions.Take(pageSize)
         Else
-            iqualCons = iqualCons.Skip(existingRecordCount).Take(pageSize)
+            iqRegions = iqRegions.Skip(existingRecordCount).Take(pageSize)
         End If
 
-        Return (From Rg In iqualCons
+        Return (From Rg In iqRegions
                      Select New BLRegions With {.dbRegionId = Rg.RegionId,
                                                    .dbDescription = Rg.Description, _
                                                    .dbColorCode = Rg.ColorCode}).ToList

@@ -341,7 +341,7 @@ Partial Public Class BLReportGeneration
 
                 ' A -10008 result does not stop the batch. That report's schedule code is appended
                 ' with a trailing comma, and the remaining reports still go on.
-                If Not String.IsNullOrEmpty(errorcode) AndAlso errorcode = -10008 Then
+                If Not String.IsNullOrEmpty(errorcode) AndAlso errorcode = CInt(IxteVex.ErrorCode.ErrorType.MandatoryQuestion_NotExecute) Then
                     strRptException.Append(rep.ScheduleCode.ToString & ",")
                     errorcode = strRptException.ToString()
                 Else
@@ -609,7 +609,7 @@ Partial Public Class BLReportGeneration
                 End If
             Else
                 ' -10007 means no format type could be resolved, even from the schedule.
-                errorCode = -10007 'Default Format Type is Missing
+                errorCode = CInt(IxteVex.ErrorCode.ErrorType.DefaultReportTypeIsMissing) 'Default Format Type is Missing
                 Throw ExceptionContainer.PIException(GetDBString("lblReportTemplateMissing", "Default Format Type is Missing"), "GenerateReport")
             End If
         Catch ex As WebFaultException(Of ExceptionContainer)

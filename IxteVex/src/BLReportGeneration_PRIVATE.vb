@@ -137,7 +137,7 @@ Public MustInherit Class BLReportGeneration_PRIVATE
 
                 Else
 
-                    errorcode = CStr(-10006)
+                    errorcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.DefaultTemplateMissing))
 
                 End If
 
@@ -166,7 +166,7 @@ Public MustInherit Class BLReportGeneration_PRIVATE
 
         Else
 
-            errorcode = CStr(-10005)
+            errorcode = CStr(CInt(IxteVex.ErrorCode.ErrorType.ExecutionNotDone))
 
         End If
 

@@ -776,7 +776,7 @@ Public Class BLReportMappingNew
                         .EntityNIF = a.EntityNIF,
                         .EntityOtherCompany = a.EntityOtherCompany,
                         .ObjectSeniority = a.ObjectSeniority,
-                        .NoOfEmployees = CType(a.NoOfEmployees, Integer?).GetValueOrDefault,
+                        .NoOfEmployees = a.NoOfEmployees.GetValueOrDefault,
                         .DateOfPolicy = a.DateOfPolicy,
                         .AgendamentorData = a.AgendamentorData,
                         .AgendamentorTecnico = a.AgendamentorTecnico,

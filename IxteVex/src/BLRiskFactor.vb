@@ -6,7 +6,7 @@ Public Class BLRiskFactor
     Inherits BaseBusiness
 
     '=========================================================================
-    '== Begin : code added for INC0046665-Provide editable fields in the review text
+    '== Begin : code added to provide editable fields in the review text
     'Description:-  Adding methods for risk factor option
 
     <DataMember()> _
@@ -171,7 +171,7 @@ Public Class BLRiskFactor
                                  .dbDescription = l_c.Description
                                })
     End Function
-    '== End : code added for INC0046665-Provide editable fields in the review text
+    '== End : code added to provide editable fields in the review text
     '=========================================================================
 
     Private _dbID As Long

@@ -6,7 +6,7 @@ Imports BralaVex
 Public Class BLScale
     Inherits BaseBusiness
     '=========================================================================
-    '== Begin : code added for INC0013841-Display formulation value & risk factors choice
+    '== Begin : code added to display formulation value & risk factors choice
     'Description:-  Adding methods for Scale options of Factor & Risk factor
 
 #Region "Properties"
@@ -193,7 +193,7 @@ Public Class BLScale
     End Function
 #End Region
 
-    '== End : code added for INC0013841-Display formulation value & risk factors choice
+    '== End : code added to display formulation value & risk factors choice
     '=========================================================================
     Private _dbScaleId As Long = 0
     Private _dbScale As Nullable(Of Decimal) = 0

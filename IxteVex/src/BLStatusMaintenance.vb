@@ -43,7 +43,7 @@ Public Class BLStatusMaintenance
         If BralaVex.DLStatusMaintenance.AllEstablismentsClosedForProject(ProjectId) = True Then
             ' The project-level history entry carries 0 for object and service, since it belongs
             ' to no single service.
-            UpdateStatus(Nothing, ProjectId, 0, 0, 15, Nothing, Nothing)
+            UpdateStatus(Nothing, ProjectId, 0, 0, BLStatusInformation.StatusInformation.ProjectCompleted, Nothing, Nothing)
             Return BralaVex.DLStatusMaintenance.UpdateProjectEnddate(ProjectId)
         End If
         Return False
@@ -85,7 +85,7 @@ Public Class BLStatusMaintenance
         Dim ProjectObjectId = objCheckListExecution.DormeVelProjectService.DormeVelProjectObject.ProjectObjectId
         Dim ProjServiceId = objCheckListExecution.DormeVelProjectService.ProjectServiceId
         ' The creator of the execution is recorded as the technician in history.
-        UpdateStatus(p_AgendamentorId, ProjectId, ProjectObjectId, ProjServiceId, 12, Nothing, objCheckListExecution.CreatorUserId)
+        UpdateStatus(p_AgendamentorId, ProjectId, ProjectObjectId, ProjServiceId, BLStatusInformation.StatusInformation.ReportGenerationCreated, Nothing, objCheckListExecution.CreatorUserId)
         Return True
     End Function
 #End Region
@@ -203,7 +203,7 @@ Public Class BLStatusMaintenance
                                          PB.ProjectId Equals PO.ProjectId Join PS In _DBContext.DormeVelProjectServices On PO.ProjectObjectId Equals _
                                          PS.ProjectObjectId).AsQueryable
             Dim agendamentors As List(Of BralaVex.DormeVelAgendamentor)
-            If updateType = 1 Then
+            If updateType = BLStatusInformation.UpdateLevelType.Project Then
                 ' update Project Status
                 projectId = pId
                 Dim statusMaintenance = New BralaVex.DLStatusMaintenance()
@@ -233,7 +233,7 @@ Public Class BLStatusMaintenance
                         BLStatusHistory.InsertStatusHistory(agendamentorId, projectId, projectObjectId, projectServiceId, pStatusId, GetCurrentDateTime, technicoId, Nothing, Nothing)
                     End If
                 Next
-            ElseIf updateType = 2 Then
+            ElseIf updateType = BLStatusInformation.UpdateLevelType.ProjectObject Then
                 'update Object Level
                 projectObjectId = pId
                 ' get project details
@@ -260,7 +260,7 @@ Public Class BLStatusMaintenance
                         BLStatusHistory.InsertStatusHistory(agendamentorId, projectId, projectObjectId, projectServiceId, pStatusId, GetCurrentDateTime, technicoId, Nothing, Nothing)
                     End If
                 Next
-            ElseIf updateType = 3 Then
+            ElseIf updateType = BLStatusInformation.UpdateLevelType.Schedule Then
                 'Update Agendamentor level
                 agendamentorId = pId
                 Dim schdeuleAgendam = (From AG In _DBContext.DormeVelAgendamentors Where AG.AgendamentorId = agendamentorId).ToList
@@ -467,7 +467,7 @@ Public Class BLStatusMaintenance
                     End If
                 End If
                 ' The cancel status is written whether or not the mails were sent.
-                UpdateStatusInformation(pAgendamentorId, 21, 3)
+                UpdateStatusInformation(pAgendamentorId, BLStatusInformation.StatusInformation.ScheduleCancelled, BLStatusInformation.UpdateLevelType.Schedule)
                 Return True
             End If
             Return False

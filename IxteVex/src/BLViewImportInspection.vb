@@ -108,7 +108,7 @@ Public Class BLViewImportInspection
                 Dim dc As New BrareVio
                 Dim intDataCount As Integer = 0
                 Dim table As New DataTable()
-                Dim itx As New BLInspectionData
+                Dim inspectionData As New BLInspectionData
                 Dim DataQuickInspection As New QuickInspection
                 Dim objLog As InspectionLogging
                 Dim objConfig As New BLConfigurationParameters
@@ -163,12 +163,12 @@ Public Class BLViewImportInspection
                                 ' A fresh object per row keeps IDs from the previous row out of
                                 ' this one. The four IDs start at 0 and are filled only from an
                                 ' existing schedule.
-                                itx = New BLInspectionData()
+                                inspectionData = New BLInspectionData()
 
-                                itx.dbProjectId = 0
-                                itx.dbProjectObjectId = 0
-                                itx.dbProjectServiceId = 0
-                                itx.dbScheduleID = 0
+                                inspectionData.dbProjectId = 0
+                                inspectionData.dbProjectObjectId = 0
+                                inspectionData.dbProjectServiceId = 0
+                                inspectionData.dbScheduleID = 0
                                 blnValid = True
 
                                 ' The match is by substring of the schedule Code, so the first
@@ -176,10 +176,10 @@ Public Class BLViewImportInspection
                                 Dim checkWorkOrder = (From a In dc.DormeVelAgendamentors Where a.Code.Contains(dr("ReferenceId").ToString())).FirstOrDefault()
                                 If checkWorkOrder IsNot Nothing Then
 
-                                    itx.dbProjectId = checkWorkOrder.ProjectId
-                                    itx.dbProjectObjectId = checkWorkOrder.ProjectObjectId
-                                    itx.dbProjectServiceId = checkWorkOrder.ProjectServiceId
-                                    itx.dbScheduleID = checkWorkOrder.AgendamentorId
+                                    inspectionData.dbProjectId = checkWorkOrder.ProjectId
+                                    inspectionData.dbProjectObjectId = checkWorkOrder.ProjectObjectId
+                                    inspectionData.dbProjectServiceId = checkWorkOrder.ProjectServiceId
+                                    inspectionData.dbScheduleID = checkWorkOrder.AgendamentorId
                                     ' Only rows whose work order already has a schedule are
                                     ' date-checked here. A known work order dated before today is
                                     ' skipped.
@@ -191,9 +191,9 @@ Public Class BLViewImportInspection
                                     If checkWorkOrder.StatusID_PI_StatusInformation = StatusList.Cancelled Then
                                         blnValid = False
                                     ElseIf dr("Anulada").ToString().Trim() = "1" Then
-                                        If itx.dbProjectObjectId > 0 AndAlso itx.dbProjectId <> 0 Then
-                                            objStatus.UpdateStatusInformation(itx.dbProjectId, StatusList.Cancelled, 1)
-                                            objStatus.UpdateCancelledProjectobjects(itx.dbProjectObjectId, "Inspection canceled by MIVOMEX application")
+                                        If inspectionData.dbProjectObjectId > 0 AndAlso inspectionData.dbProjectId <> 0 Then
+                                            objStatus.UpdateStatusInformation(inspectionData.dbProjectId, StatusList.Cancelled, 1)
+                                            objStatus.UpdateCancelledProjectobjects(inspectionData.dbProjectObjectId, "Inspection canceled by MIVOMEX application")
                                             blnValid = False
                                         End If
                                     End If
@@ -222,16 +222,16 @@ Public Class BLViewImportInspection
 
 
                                     'Product and Servicetype
-                                    Dim itu As Integer? = Nothing
-                                    Dim itv As Long
-                                    Dim itw As Long? = Nothing
-                                    itv = 0
+                                    Dim productTypeId As Integer? = Nothing
+                                    Dim IdProduct As Long
+                                    Dim workOrderId As Long? = Nothing
+                                    IdProduct = 0
                                     IdChecklist = 0
                                     'Check if the Inspector Is not Null first we get the Idproduct by Model first if not found then we get with Brand Default true
-                                    itv = GetIdProduct(dr("Brand").ToString().ToLower().Trim(), dr("Model").ToString().ToLower().Trim(), dr("Inspector").ToString().ToLower().Trim(), dr("ScheduleDateTime").ToString(), IdChecklist)
-                                    ' itv 0 means no checklist rule matched. In that case the
+                                    IdProduct = GetIdProduct(dr("Brand").ToString().ToLower().Trim(), dr("Model").ToString().ToLower().Trim(), dr("Inspector").ToString().ToLower().Trim(), dr("ScheduleDateTime").ToString(), IdChecklist)
+                                    ' IdProduct 0 means no checklist rule matched. In that case the
                                     ' first default product and its active "Q" checklist are used.
-                                    If itv = 0 Then
+                                    If IdProduct = 0 Then
 
                                         Dim lst = dc.PI_TblMasterServiceTypes.Where(Function(PR) PR.Default = True)
 
@@ -239,24 +239,24 @@ Public Class BLViewImportInspection
                                                          Select PR.PIServiceTypeId, PR.ProductCode).FirstOrDefault
 
                                         If lstProduct IsNot Nothing Then
-                                            itu = lstProduct.PIServiceTypeId
+                                            productTypeId = lstProduct.PIServiceTypeId
                                             strProductCode = lstProduct.ProductCode
                                         End If
 
-                                        Logger.TraceLog("Product Type Id = " & itu.ToString, "")
+                                        Logger.TraceLog("Product Type Id = " & productTypeId.ToString, "")
 
 
                                         Dim objChecklist = From CL In dc.DormeVelMastserviceTypes Join CC In dc.PI_ChecklistConfigurations On CL.ServiceTypeId Equals CC.DormeVelMastserviceType.ServiceTypeId
-                                                           Where CC.Type = "Q" AndAlso CL.PIServiceTypeId = itu AndAlso CL.Active = True
+                                                           Where CC.Type = "Q" AndAlso CL.PIServiceTypeId = productTypeId AndAlso CL.Active = True
 
                                         IdChecklist = objChecklist.Select(Function(a) a.CL.ServiceTypeId).FirstOrDefault
                                         Logger.TraceLog("Checklist Id = " & IdChecklist.ToString, "")
                                     Else
 
-                                        itu = itv
+                                        productTypeId = IdProduct
                                         'Product ShortName
 
-                                        strProductCode = (From PR In dc.PI_TblMasterServiceTypes Where PR.PIServiceTypeId = itv Select PR.ProductCode).FirstOrDefault()
+                                        strProductCode = (From PR In dc.PI_TblMasterServiceTypes Where PR.PIServiceTypeId = IdProduct Select PR.ProductCode).FirstOrDefault()
 
                                     End If
 
@@ -350,77 +350,77 @@ Public Class BLViewImportInspection
 
                                     'Start Code For Get WorkOrderid
                                     If Not String.IsNullOrEmpty(dr("InternalNumber")) Then
-                                        itw = Convert.ToInt64(dr("InternalNumber"))
-                                        Logger.TraceLog("workOrder Id = " & itw.ToString, "")
+                                        workOrderId = Convert.ToInt64(dr("InternalNumber"))
+                                        Logger.TraceLog("workOrder Id = " & workOrderId.ToString, "")
                                     End If
 
-                                    itx.dbID_PI_EntityType = IntEntityType.Value
-                                    itx.dbCreatorUserId = IntUserId.Value
-                                    itx.dbCountryId_DormeVelMastCountry = IntCountryId
-                                    itx.dbProjectRequestTypeID = longInspectionTypeId
-                                    itx.dbObjectNaturezaId = longLegalNatureId
-                                    itx.dbProjectProductTypeID = itu
-                                    itx.dbServiceTypeID = IdChecklist
-                                    itx.dbTechnicalAssignedID = IdInspector
-                                    itx.dbProjectID_PI_GasType = IdServiceKM
-                                    itx.dbObjectID_PI_EconomicActivities = longBrandId
-                                    itx.dbObjectRegionId = longRegionId
-                                    itx.dbProjectShortName = strProductCode
-                                    itx.dbProjectID_PI_Entity_Distributor = IdWorkShop
-                                    itx.ValidatePostalcode = objConfig.GetPostalCodeManadatory(CInt(itu.GetValueOrDefault()))
-                                    itx.dbProjectSupplierNo = Convert.ToString(dr("ReferenceId")).Trim()
+                                    inspectionData.dbID_PI_EntityType = IntEntityType.Value
+                                    inspectionData.dbCreatorUserId = IntUserId.Value
+                                    inspectionData.dbCountryId_DormeVelMastCountry = IntCountryId
+                                    inspectionData.dbProjectRequestTypeID = longInspectionTypeId
+                                    inspectionData.dbObjectNaturezaId = longLegalNatureId
+                                    inspectionData.dbProjectProductTypeID = productTypeId
+                                    inspectionData.dbServiceTypeID = IdChecklist
+                                    inspectionData.dbTechnicalAssignedID = IdInspector
+                                    inspectionData.dbProjectID_PI_GasType = IdServiceKM
+                                    inspectionData.dbObjectID_PI_EconomicActivities = longBrandId
+                                    inspectionData.dbObjectRegionId = longRegionId
+                                    inspectionData.dbProjectShortName = strProductCode
+                                    inspectionData.dbProjectID_PI_Entity_Distributor = IdWorkShop
+                                    inspectionData.ValidatePostalcode = objConfig.GetPostalCodeManadatory(productTypeId.GetValueOrDefault())
+                                    inspectionData.dbProjectSupplierNo = Convert.ToString(dr("ReferenceId")).Trim()
                                     ' The ERP code carries the work order number, and that is what
                                     ' the duplicate check matches on.
-                                    itx.dbERP_Code = If(itw.HasValue, CStr(itw.Value), Nothing)
+                                    inspectionData.dbERP_Code = If(workOrderId.HasValue, CStr(workOrderId.Value), Nothing)
                                     Dim lstSetup As New List(Of BLSetup)
                                     lstSetup = BLSetup.GetSetupData()
                                     ' The client always comes from the first setup row. An empty
                                     ' setup list throws outside the per-row Try and ends the
                                     ' import.
-                                    itx.dbClientID = lstSetup(0).dbClientID_DormeVelClientBasic
+                                    inspectionData.dbClientID = lstSetup(0).dbClientID_DormeVelClientBasic
                                     Dim blnExist As Boolean = False
                                     ' The duplicate check runs only for positive work order
                                     ' numbers, compared as text against ERP_Code.
-                                    If itw.GetValueOrDefault > 0 Then
-                                        Dim objAgendamentor = From a In dc.DormeVelAgendamentors Where a.ERP_Code = itw.ToString
+                                    If workOrderId.GetValueOrDefault > 0 Then
+                                        Dim objAgendamentor = From a In dc.DormeVelAgendamentors Where a.ERP_Code = workOrderId.ToString
                                         If objAgendamentor.FirstOrDefault() IsNot Nothing Then
                                             blnExist = True
                                         End If
                                     End If
                                     Try
                                         'Validate the All the Required Data Available or Not
-                                        If ValidateRequiredFields(itx, dr) AndAlso blnExist = False Then
+                                        If ValidateRequiredFields(inspectionData, dr) AndAlso blnExist = False Then
 
                                             'Check the Entity Record Available Or NOt
                                             'If Not Available then create New Entity other wise Update Existing Entity.'
-                                            InsertOrUpdateEntity(itx, dr, strMessage, strFieldName)
+                                            InsertOrUpdateEntity(inspectionData, dr, strMessage, strFieldName)
 
 
-                                            InsertOrUpdateEstablishment(itx, dr, strMessage, strFieldName)
+                                            InsertOrUpdateEstablishment(inspectionData, dr, strMessage, strFieldName)
 
 
                                             'Call Function To Create Project.
-                                            CreateProject(itx, dr, strMessage, strFieldName)
+                                            CreateProject(inspectionData, dr, strMessage, strFieldName)
 
 
                                             'Call Function To Create Schedule
-                                            CreateSchedule(itx, dr, strMessage, strFieldName)
+                                            CreateSchedule(inspectionData, dr, strMessage, strFieldName)
                                             objLog = New InspectionLogging
 
                                             ' Logs against the schedule when its ID is set,
                                             ' otherwise against the project when both project IDs
                                             ' are set.
-                                            If itx.dbScheduleID > 0 Then
+                                            If inspectionData.dbScheduleID > 0 Then
                                                 Dim scheduleCode As String = String.Empty
-                                                Dim objcode = (From a In dc.DormeVelAgendamentors Where a.AgendamentorId = itx.dbScheduleID)
+                                                Dim objcode = (From a In dc.DormeVelAgendamentors Where a.AgendamentorId = inspectionData.dbScheduleID)
                                                 scheduleCode = objcode.Select(Function(a) a.Code).FirstOrDefault
 
                                                 objLog.CaptureLog = ("Schedule Created with out inspector. Inspection Code : " & scheduleCode)
-                                                objLog.SaveInspectionLog(CType(itx.dbProjectId, Integer?), CType(itx.dbProjectObjectId, Integer?), CType(itx.dbScheduleID, Integer?), False)
+                                                objLog.SaveInspectionLog(CType(inspectionData.dbProjectId, Integer?), CType(inspectionData.dbProjectObjectId, Integer?), CType(inspectionData.dbScheduleID, Integer?), False)
 
-                                            ElseIf itx.dbProjectId > 0 AndAlso itx.dbProjectObjectId > 0 Then
-                                                objLog.CaptureLog = ("No Schedule Date \ Could Not Create Schedule. Project Code : " & itx.dbProjectObjectCode)
-                                                objLog.SaveInspectionLog(CType(itx.dbProjectId, Integer?), CType(itx.dbProjectObjectId, Integer?), CType(itx.dbScheduleID, Integer?), False)
+                                            ElseIf inspectionData.dbProjectId > 0 AndAlso inspectionData.dbProjectObjectId > 0 Then
+                                                objLog.CaptureLog = ("No Schedule Date \ Could Not Create Schedule. Project Code : " & inspectionData.dbProjectObjectCode)
+                                                objLog.SaveInspectionLog(CType(inspectionData.dbProjectId, Integer?), CType(inspectionData.dbProjectObjectId, Integer?), CType(inspectionData.dbScheduleID, Integer?), False)
 
                                             End If
 
@@ -429,11 +429,11 @@ Public Class BLViewImportInspection
                                             ' consulted, and each step logs its own failure.
                                             intDataCount = intDataCount + 1
 
-                                            Logger.TraceLog("Inspection Created Sucessfully in Business BLViewImportInspection Class in CreateInspection() Create Count - " & intDataCount.ToString + "  Project Code - " & itx.dbProjectCode + " Plate Number - " & itx.dbObjectName + " -" + strMessage + "-" + strFieldName, "")
+                                            Logger.TraceLog("Inspection Created Sucessfully in Business BLViewImportInspection Class in CreateInspection() Create Count - " & intDataCount.ToString + "  Project Code - " & inspectionData.dbProjectCode + " Plate Number - " & inspectionData.dbObjectName + " -" + strMessage + "-" + strFieldName, "")
 
 
                                         ElseIf blnExist Then
-                                            Logger.TraceLog("Record already exists for workorder id=" & itw.GetValueOrDefault, "")
+                                            Logger.TraceLog("Record already exists for workorder id=" & workOrderId.GetValueOrDefault, "")
                                         Else
 
                                             Logger.TraceLog("Missing some Required filed Data in Business BLViewImportInspection Class in CreateInspection()", "")
@@ -441,7 +441,7 @@ Public Class BLViewImportInspection
                                     Catch ex As Exception
                                         ' A failure in one row is logged and the loop continues
                                         ' with the next row.
-                                        Logger.ErrorLog("While Create Project Code = " + itx.dbProjectCode + " Error in Business BLViewImportInspection Class in CreateInspection() " + ex.Message, "")
+                                        Logger.ErrorLog("While Create Project Code = " + inspectionData.dbProjectCode + " Error in Business BLViewImportInspection Class in CreateInspection() " + ex.Message, "")
                                     End Try
                                 End If
 
@@ -712,16 +712,16 @@ Public Class BLViewImportInspection
     ''' <remarks></remarks>
     Private Function CreateProject(ByRef pData As BLInspectionData, row As DataRow, ByRef messageKey As String, ByRef fieldKey As String) As Boolean
         Try
-            Dim itv As Integer
+            Dim productTypeId As Integer
             Dim dc As New BrareVio
             Dim objInspection As New Inspection
 
             'get Project Price
-            itv = pData.dbProjectProductTypeID.Value
+            productTypeId = pData.dbProjectProductTypeID.Value
 
             ' ValidateRequiredFields rejected a missing or zero product ID before this call.
             Dim Price = (From PR In dc.PI_TblMasterServiceTypes _
-                        Where PR.PIServiceTypeId = itv _
+                        Where PR.PIServiceTypeId = productTypeId _
                         Select PR.UnitPrice).FirstOrDefault()
 
             ' Workshop creation returns 0 on failure. That 0 is sent as no distributor rather than

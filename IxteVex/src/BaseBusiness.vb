@@ -35,22 +35,22 @@ Public MustInherit Class BaseBusiness
     ''' CreateSpecificCulture throws if CultureSetting is missing or unknown.
     ''' </summary>
     Public Sub New()
-        Dim c As String
-        Dim d As String
+        Dim cultureSetting As String
+        Dim datePattern As String
 
         Dim objculture As System.Globalization.CultureInfo
-        c = System.Configuration.ConfigurationManager.AppSettings.Get("CultureSetting")
-        d = System.Configuration.ConfigurationManager.AppSettings.Get("DateFormat")
-        objculture = System.Globalization.CultureInfo.CreateSpecificCulture(c)
+        cultureSetting = System.Configuration.ConfigurationManager.AppSettings.Get("CultureSetting")
+        datePattern = System.Configuration.ConfigurationManager.AppSettings.Get("DateFormat")
+        objculture = System.Globalization.CultureInfo.CreateSpecificCulture(cultureSetting)
 
         System.Threading.Thread.CurrentThread.CurrentCulture = objculture
         System.Threading.Thread.CurrentThread.CurrentUICulture = objculture
 
         'Formatting for Date
-        System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.ShortDatePattern = d
+        System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.ShortDatePattern = datePattern
         ' Both thread cultures point to the same culture object, so these pattern and separator
         ' settings apply to both.
-        System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern = d
+        System.Threading.Thread.CurrentThread.CurrentUICulture.DateTimeFormat.ShortDatePattern = datePattern
         System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.DateSeparator = "/"
     End Sub
 
@@ -322,7 +322,7 @@ Public MustInherit Class BaseBusiness
         Dim actural_file_location = Me.CONFIG_SITE_PATH.ToString.ToLower
         replaceFrom = filePath.ToLower.Replace(file_Location.ToLower, "")
         strURL = replaceFrom.Replace("\", "/")
-        Dim completeurl As String = CStr(actural_file_location & strURL).ToUpper()
+        Dim completeurl As String = (actural_file_location & strURL).ToUpper()
         Logger.TraceLog(completeurl, String.Empty)
         Return completeurl
     End Function

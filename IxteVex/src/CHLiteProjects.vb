@@ -711,7 +711,7 @@ Partial Public Class CHLiteProjects
         Dim objDBBasics As New BrareVio
         Dim findResults As IQueryable(Of DormeVelAgendamentor) = (From p In objDBBasics.DormeVelAgendamentors
                                                                 Where (p.TechnicoId = pTechnicoId) And (p.ProjectId = pProjectid))
-        If (findResults.Where(Function(a) a.AgendamentorStatusId = 4).ToList().Count > 0) Then
+        If (findResults.Where(Function(a) a.AgendamentorStatusId = DLAgendamentor.AgendamentoStatus.ApprovedByTechnico).ToList().Count > 0) Then
             DLAgendamentor.UpdateStatus(pProjectid, pTechnicoId)
         End If
         Return Nothing

@@ -130,21 +130,21 @@ Public Class DocNoManagerMaster
                                                                                                                                     .dbModifiedDate = a.Field(Of DateTime?)("ModifiedDate")}).ToList()
 
                     If objDocNoManagerChilds.Count > 0 Then
-                        For Each tmp In objDocNoManagerChilds
+                        For Each docNoChild In objDocNoManagerChilds
                             ' For the dynamic (D) parts, EntityId and ObjectID are stored on the
                             ' matching child. GetDocumentNoBasedInput later reads dbEntityId and
                             ' dbObjectId from the child, not from these arguments.
-                            If EmployeeId > 0 AndAlso String.Equals("EmployeeCode", tmp.dbValue) AndAlso String.Equals("D", tmp.dbValueType) Then
+                            If EmployeeId > 0 AndAlso String.Equals("EmployeeCode", docNoChild.dbValue) AndAlso String.Equals("D", docNoChild.dbValueType) Then
                                 Dim objemp As New BLEmployeeBasics
                                 code = (From a In objemp.GetEmployeeDetails(EmployeeId) Select a).FirstOrDefault.dbShortName
-                            ElseIf String.Equals("ERPCode", tmp.dbValue) AndAlso String.Equals("D", tmp.dbValueType) AndAlso EntityId > 0 Then
+                            ElseIf String.Equals("ERPCode", docNoChild.dbValue) AndAlso String.Equals("D", docNoChild.dbValueType) AndAlso EntityId > 0 Then
                                 Dim objEntityBusiness As New BLEntityERPCode
                                 code = objEntityBusiness.GetEntityDetails(EntityId)
-                                tmp.dbEntityId = Convert.ToInt32(EntityId)
-                            ElseIf String.Equals("ObjectCode", tmp.dbValue) AndAlso String.Equals("D", tmp.dbValueType) AndAlso ObjectID > 0 Then
+                                docNoChild.dbEntityId = Convert.ToInt32(EntityId)
+                            ElseIf String.Equals("ObjectCode", docNoChild.dbValue) AndAlso String.Equals("D", docNoChild.dbValueType) AndAlso ObjectID > 0 Then
                                 Dim objEntityBusiness As New BLEntityERPCode
                                 code = objEntityBusiness.GetObjectDetails(ObjectID)
-                                tmp.dbObjectId = Convert.ToInt64(ObjectID)
+                                docNoChild.dbObjectId = Convert.ToInt64(ObjectID)
                             End If
                             If code Is Nothing Then
                                 code = String.Empty
@@ -487,7 +487,7 @@ Public Class DocNoManagerMaster
                 strSQL = "udp_GetAllDocNoProductMappingByDocNoId"
                 Dim cmd As New SqlClient.SqlCommand(strSQL, odl.m_dbConnection)
                 cmd.CommandType = CommandType.StoredProcedure
-                cmd.Parameters.Add("@DocumentId", SqlDbType.Int).Value = Convert.ToInt32(documentId)
+                cmd.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
                 dt = odl.ExecuteCommand(cmd)
             End If
             If dt.Rows.Count > 0 Then
@@ -512,17 +512,17 @@ Public Class DocNoManagerMaster
         Dim docId As Long = 0
         ' One command runs per mapping. A mapping is skipped when OpenConnection returns False.
         Try
-            For Each tmp In productList
+            For Each productMap In productList
                 If odl.OpenConnection Then
                     strSQL = "udp_UpdateDocumentProductMapping"
                     Dim cmd As New SqlClient.SqlCommand(strSQL, odl.m_dbConnection)
                     cmd.CommandType = CommandType.StoredProcedure
-                    cmd.Parameters.AddWithValue("@ID", tmp.dbId)
-                    cmd.Parameters.AddWithValue("@DocumentId", tmp.dbID_DOCNOMANAGER)
-                    cmd.Parameters.AddWithValue("@ProductId", tmp.dbPISERVICETYPEID_PI_TBLMASTERSERVICETYPE)
+                    cmd.Parameters.AddWithValue("@ID", productMap.dbId)
+                    cmd.Parameters.AddWithValue("@DocumentId", productMap.dbID_DOCNOMANAGER)
+                    cmd.Parameters.AddWithValue("@ProductId", productMap.dbPISERVICETYPEID_PI_TBLMASTERSERVICETYPE)
                     ' dbInsert is passed as @IsInsert together with the id. Renewal sets it True
                     ' with Id 0.
-                    cmd.Parameters.AddWithValue("@IsInsert", tmp.dbInsert)
+                    cmd.Parameters.AddWithValue("@IsInsert", productMap.dbInsert)
                     cmd.ExecuteNonQuery()
                 End If
             Next
@@ -682,7 +682,7 @@ Public Class DocNoManagerMaster
                             documentNumber = "XXXX"
                         ElseIf Not test AndAlso objData.dbObjectId > 0 Then
                             Dim objEntityBusiness As New BLEntityERPCode
-                            documentNumber = objEntityBusiness.GetObjectDetails(Convert.ToInt64(objData.dbObjectId))
+                            documentNumber = objEntityBusiness.GetObjectDetails(objData.dbObjectId)
                         End If
                     ElseIf UCase(doctype.Trim()) = "PROJECT" OrElse UCase(doctype.Trim()) = "CONTRACT" OrElse UCase(doctype.Trim()) = "LICENSE" Then
                         documentNumber = String.Format("{0:0000}", rn)
@@ -765,7 +765,7 @@ Public Class DocNoManagerMaster
                 strSQL = "udp_GetDocNoManagerMaster"
                 Dim cmd As New SqlClient.SqlCommand(strSQL, odl.m_dbConnection)
                 cmd.CommandType = CommandType.StoredProcedure
-                cmd.Parameters.Add("@DocumentId", SqlDbType.Int).Value = Convert.ToInt32(id)
+                cmd.Parameters.Add("@DocumentId", SqlDbType.Int).Value = id
                 dt = odl.ExecuteCommand(cmd)
                 If dt.Rows.Count > 0 Then
                     objDocNoManagerMaster = (From a In dt Select New DocNoManagerMaster With {

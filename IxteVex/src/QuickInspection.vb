@@ -229,7 +229,7 @@ Partial Public Class QuickInspection
             Dim Password As String
             Dim PasswordEncrypt As String
             BLEmployeeBasics = New BLEmployeeBasics
-            BLEmployeeBasics = BLEmployeeBasics.GetData(From a In GetQuery() Where a.EmployeeId = CLng(UserId) Select a).SingleOrDefault()
+            BLEmployeeBasics = BLEmployeeBasics.GetData(From a In GetQuery() Where a.EmployeeId = UserId Select a).SingleOrDefault()
             Password = gerar_letra()
             PasswordEncrypt = Encrypt.cryptData(Password, IIf(IsDBNull(BLEmployeeBasics.dbEmployeeId), 0, BLEmployeeBasics.dbEmployeeId), BLEmployeeBasics.dbUserName, "")
             BLEmployeeBasics.dbEmployeeId = UserId
@@ -410,7 +410,7 @@ Partial Public Class QuickInspection
     End Function
 
     Private Shared Function GetProjectObjectId(ByVal pProjectId As Long, ByVal pObjectId As Long) As Integer
-        Dim projectObjectDetails = (From a In DLProjectObjects.GetData() Where CBool(a.ProjectId = pProjectId) AndAlso a.EstablishmentID = pObjectId Select a)
+        Dim projectObjectDetails = (From a In DLProjectObjects.GetData() Where (a.ProjectId = pProjectId) AndAlso a.EstablishmentID = pObjectId Select a)
         If projectObjectDetails.Count > 0 Then
             Return projectObjectDetails.FirstOrDefault().ProjectObjectId
         Else

@@ -555,7 +555,7 @@ Public Class QuickProcess
                 Agendamentor.dbProjectServiceId = pChecklistId
                 ' Status 7 is used for schedules made here; feedback and mobile bookings use
                 ' 4.
-                Agendamentor.dbAgendamentorStatusId = 7
+                Agendamentor.dbAgendamentorStatusId = DLAgendamentor.AgendamentoStatus.CriadoManualmente
                 Agendamentor.dbCreatedUserId = loginUserId
                 Agendamentor.dbIs_AdHoc = adHoc
                 Agendamentor.dbIs_Primary = IsPrimary
@@ -652,7 +652,7 @@ Public Class QuickProcess
             BLProjectObjects.InsertProjectObjectsEstablishment(New List(Of BLProjectObjects) From {projectobj})
             ' The insert does not hand back the id, so the list is read again and the child
             ' object for this establishment is picked out.
-            ProjectObjectList_ = CType(BLProjectObjects.GetProjectObjectForProjectId(projectId), List(Of BLProjectObjects))
+            ProjectObjectList_ = BLProjectObjects.GetProjectObjectForProjectId(projectId)
 
             ProjectObjectId = (From np In ProjectObjectList_
                                 Where np.dbEstablishmentId = EstablishmentId AndAlso np.dbParentId IsNot Nothing).Select(Function(np) np.dbProjectObjectId).FirstOrDefault
@@ -715,7 +715,7 @@ Public Class QuickProcess
                     projectobj.dbStatusID_PI_StatusInformation = Nothing
                 End If
                 BLProjectObjects.InsertProjectObjectsEstablishment(New List(Of BLProjectObjects) From {projectobj})
-                ProjectObjectList_ = CType(BLProjectObjects.GetProjectObjectForProjectId(projectId), List(Of BLProjectObjects))
+                ProjectObjectList_ = BLProjectObjects.GetProjectObjectForProjectId(projectId)
 
                 ProjectObjectId1 = (From np In ProjectObjectList_
                                     Where np.dbEstablishmentId = EstablishmentId AndAlso np.dbParentId IsNot Nothing).Select(Function(np) np.dbProjectObjectId).FirstOrDefault
@@ -776,7 +776,7 @@ Public Class QuickProcess
             ' order in it follows that culture. Seconds of pStartTime are dropped: a start of
             ' 09:45:30 gives that day at 09:45.
             Dim start_time As Date = pScheduleDate.Date & " " & Format(pStartTime, "HH:mm")
-            _ProjectObjects = CType(BLProjectObjects.GetProjectObjectForProjectId(CType(ProjectId, Integer)), List(Of BLProjectObjects))
+            _ProjectObjects = BLProjectObjects.GetProjectObjectForProjectId(CType(ProjectId, Integer))
 
             _ProjectObjects = (From A In _ProjectObjects
                                   Where A.dbEstablishmentId = EstablishmentId).Select(Function(A) A).ToList()
@@ -822,7 +822,7 @@ Public Class QuickProcess
                     ' establishment is, the object is found or created for that establishment;
                     ' otherwise the establishment id is read back from the object.
                     If quickSchedule.dbProjectObjectId = 0 AndAlso quickSchedule.dbEstablishmentID > 0 Then
-                        lstProjectObject = CType(BLProjectObjects.GetProjectObjectForProjectId(quickSchedule.dbProjectId), List(Of BLProjectObjects))
+                        lstProjectObject = BLProjectObjects.GetProjectObjectForProjectId(quickSchedule.dbProjectId)
                         lstProjectObject = (From A In lstProjectObject
                                          Where A.dbEstablishmentId = quickSchedule.dbEstablishmentID).Select(Function(A) A).ToList()
                         If lstProjectObject.Count = 0 Then
@@ -984,7 +984,7 @@ Public Class QuickProcess
             pAgndamentor.dbProjectServiceId = pCheckListId
             ' The date goes through a short date string in the current culture, which drops
             ' the time part.
-            pAgndamentor.dbScheduleDate = Convert.ToDateTime(pScheduleDate).ToShortDateString
+            pAgndamentor.dbScheduleDate = pScheduleDate.ToShortDateString
             pAgndamentor.dbReferenceNumber = ReferenceNumber
 
             ' The logged-in user is booked as the technician.

@@ -308,30 +308,30 @@ Namespace CHReports
             Dim PeBL As New List(Of BLPEReport)
             Dim dc As New BrareVio
 
-            Dim aas = dc.DormeVelPedidodoEsclarecimentos.AsQueryable
+            Dim requests = dc.DormeVelPedidodoEsclarecimentos.AsQueryable
             ' Both 0 and Integer.MaxValue mean no client filter. A null id makes the comparison
             ' Nothing, which If treats as False, so no filter is applied either.
             If (filter.Clientid <> Integer.MaxValue) Then
                 If (filter.Clientid <> 0) Then
-                    aas = aas.Where(Function(a) a.DormeVelProjectBasic.DormeVelClientBasic.ClientID = filter.Clientid)
+                    requests = requests.Where(Function(a) a.DormeVelProjectBasic.DormeVelClientBasic.ClientID = filter.Clientid)
                 End If
             End If
 
             If (filter.Commercialid <> 0) Then
                 If (filter.Commercialid <> Integer.MaxValue) Then
-                    aas = aas.Where(Function(a) a.GestroCommertialID = filter.Commercialid)
+                    requests = requests.Where(Function(a) a.GestroCommertialID = filter.Commercialid)
                 End If
             End If
 
             ' Both 0 and Integer.MaxValue mean no project filter.
             If (filter.Projectid <> 0 AndAlso filter.Projectid <> Integer.MaxValue) Then
-                aas = aas.Where(Function(a) a.ProjectID = filter.Projectid)
+                requests = requests.Where(Function(a) a.ProjectID = filter.Projectid)
             End If
             If (filter.Technicoid <> 0) Then
                 If (filter.Technicoid <> Integer.MaxValue) Then
                     ' A technician matches whether assigned as the main technician or in either
                     ' extra slot.
-                    aas = aas.Where(Function(a) a.TechnicoId = filter.Technicoid Or a.TechnicoAssign1Id = filter.Technicoid Or a.TechnicoAssign2Id = filter.Technicoid)
+                    requests = requests.Where(Function(a) a.TechnicoId = filter.Technicoid Or a.TechnicoAssign1Id = filter.Technicoid Or a.TechnicoAssign2Id = filter.Technicoid)
                 End If
             End If
 
@@ -339,22 +339,22 @@ Namespace CHReports
             ' set, and each adds its own range. A null FromDate or ToDate leaves that bound open.
             If (filter.DateOrder = True) Then
                 If (filter.FromDate <> Date.MinValue AndAlso filter.FromDate <> Date.MaxValue) Then
-                    aas = aas.Where(Function(a) a.PEDate >= filter.FromDate)
+                    requests = requests.Where(Function(a) a.PEDate >= filter.FromDate)
                 End If
 
                 If (filter.ToDate <> Date.MinValue AndAlso filter.ToDate <> Date.MaxValue) Then
-                    aas = aas.Where(Function(a) a.PEDate <= filter.ToDate)
+                    requests = requests.Where(Function(a) a.PEDate <= filter.ToDate)
                 End If
             End If
             If (filter.ResponseDate = True) Then
                 If (filter.FromDate <> Date.MinValue AndAlso filter.FromDate <> Date.MaxValue) Then
                     ' A request matches when any of its three allocation dates falls on or after
                     ' FromDate.
-                    aas = aas.Where(Function(a) a.AllocationDate >= filter.FromDate Or a.AllocationDate1 >= filter.FromDate Or a.AllocationDate2 >= filter.FromDate)
+                    requests = requests.Where(Function(a) a.AllocationDate >= filter.FromDate Or a.AllocationDate1 >= filter.FromDate Or a.AllocationDate2 >= filter.FromDate)
                 End If
 
                 If (filter.ToDate <> Date.MinValue AndAlso filter.ToDate <> Date.MaxValue) Then
-                    aas = aas.Where(Function(a) a.AllocationDate <= filter.ToDate Or a.AllocationDate1 <= filter.ToDate Or a.AllocationDate2 <= filter.ToDate)
+                    requests = requests.Where(Function(a) a.AllocationDate <= filter.ToDate Or a.AllocationDate1 <= filter.ToDate Or a.AllocationDate2 <= filter.ToDate)
                 End If
             End If
 
@@ -362,19 +362,19 @@ Namespace CHReports
                 If (filter.FromDate <> Date.MinValue AndAlso filter.FromDate <> Date.MaxValue) Then
                     ' A request matches when any of its three completion dates falls on or after
                     ' FromDate.
-                    aas = aas.Where(Function(a) a.TechnicoCompletionDate >= filter.FromDate Or a.TechnicoCompletionDate1 >= filter.FromDate Or a.TechnicoCompletionDate2 >= filter.FromDate)
+                    requests = requests.Where(Function(a) a.TechnicoCompletionDate >= filter.FromDate Or a.TechnicoCompletionDate1 >= filter.FromDate Or a.TechnicoCompletionDate2 >= filter.FromDate)
                 End If
 
                 If (filter.ToDate <> Date.MinValue AndAlso filter.ToDate <> Date.MaxValue) Then
-                    aas = aas.Where(Function(a) a.TechnicoCompletionDate <= filter.ToDate Or a.TechnicoCompletionDate1 <= filter.ToDate Or a.TechnicoCompletionDate2 <= filter.ToDate)
+                    requests = requests.Where(Function(a) a.TechnicoCompletionDate <= filter.ToDate Or a.TechnicoCompletionDate1 <= filter.ToDate Or a.TechnicoCompletionDate2 <= filter.ToDate)
                 End If
             End If
 
             ' Enumerating the query runs it against the database. Each request is expanded into
             ' one row per filled technician slot.
-            For Each itm2 In aas
+            For Each itm2 In requests
                 ' A null commercial id becomes 0, which the name lookup answers with Nothing.
-                Dim abc As Integer? = If(itm2.GestroCommertialID, 0)
+                Dim commercialEmployeeId As Integer? = If(itm2.GestroCommertialID, 0)
 
                 ' HasValue compared with Nothing is a comparison with False, so this is true only
                 ' when the slot holds an id. The same applies to the other two slots.
@@ -389,7 +389,7 @@ Namespace CHReports
                     PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
                     PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate
-                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
+                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(commercialEmployeeId)
                     ' The same employee lookup serves both the commercial manager and the
                     ' technician.
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(itm2.TechnicoId)
@@ -406,7 +406,7 @@ Namespace CHReports
                     PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate1
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
                     PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate1
-                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
+                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(commercialEmployeeId)
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(itm2.TechnicoAssign1Id)
                     PeBL.LastOrDefault().ReportId = itm2.ProjectRelatorioId
                     PeBL.LastOrDefault().ReportStatus = itm2.PEStatusId
@@ -419,7 +419,7 @@ Namespace CHReports
                     PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate2
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
                     PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate2
-                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
+                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(commercialEmployeeId)
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(itm2.TechnicoAssign2Id)
                     PeBL.LastOrDefault().ReportId = itm2.ProjectRelatorioId
                     PeBL.LastOrDefault().ReportStatus = itm2.PEStatusId
@@ -435,7 +435,7 @@ Namespace CHReports
                     PeBL.LastOrDefault().AllocatedDate = itm2.AllocationDate2
                     PeBL.LastOrDefault().GCProcessDate = itm2.GCProcessDate
                     PeBL.LastOrDefault().TechnicoCompletedDate = itm2.TechnicoCompletionDate2
-                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(abc)
+                    PeBL.LastOrDefault().CommercialName = BLPEReport.GetCommercailaEmployeename(commercialEmployeeId)
                     PeBL.LastOrDefault().TechnicoName = BLPEReport.GetCommercailaEmployeename(0)
                     PeBL.LastOrDefault().ReportId = itm2.ProjectRelatorioId
                     PeBL.LastOrDefault().ReportStatus = itm2.PEStatusId
