@@ -347,7 +347,7 @@ Public Class DormeVelRelatorioSubTemplate
 					value.DormeVelRelatorioSubTemplates.Add(Me)
 					Me._ServiceTypeId = value.ServiceTypeId
 				Else
-					Me._ServiceTypeId = CType(0,Integer)
+					Me._ServiceTypeId = 0
 				End If
 				Me.SendPropertyChanged("DormeVelMastserviceType")
 			End If

@@ -352,7 +352,7 @@ Public Class PI_CED_TagValue
 					' keys of the other references.
 					Me._ProjectID = value.ProjectId
 				Else
-					Me._ProjectID = CType(0,Integer)
+					Me._ProjectID = 0
 				End If
 				Me.SendPropertyChanged("DormeVelProjectBasic")
 			End If

@@ -301,8 +301,7 @@ Public Class BLCheckListExeImages
         Try
             Dim encoder As New System.Text.UTF8Encoding()
             Dim utf8Decode As System.Text.Decoder = encoder.GetDecoder()
-            Dim decodedBytes = Convert.FromBase64String(data)
-            Return decodedBytes
+            Return Convert.FromBase64String(data)
         Catch e As Exception
             Throw New Exception("Error in base64Decode" & e.Message)
         End Try

@@ -358,7 +358,7 @@ Public Class BLLookupItems
             Dim dbTable1 = db.DormeVelMastserviceTypes
             Dim dbTable2 = db.PI_ChecklistConfigurations
 
-            Dim joinActions = From a In dbTable1 Join b In dbTable2 On a.ServiceTypeId Equals b.DormeVelMastserviceType.ServiceTypeId Where CType(b.Type, String) = "Q" And a.Active = True And a.IsTemplate.GetValueOrDefault(False) = False
+            Dim joinActions = From a In dbTable1 Join b In dbTable2 On a.ServiceTypeId Equals b.DormeVelMastserviceType.ServiceTypeId Where b.Type = "Q" And a.Active = True And a.IsTemplate.GetValueOrDefault(False) = False
             result = joinActions.Select(Function(a) New BLLookupItems() With {.Description = a.a.ServiceType, .IDParent = CType(CType(a.a.PIServiceTypeId, Integer), Long), .Value = CType(a.a.ServiceTypeId, Long)}).Distinct().ToList()
         End If
         End Using
