@@ -8,7 +8,7 @@ Partial Public Class DLAgendamentor
 
     ''' <summary>
     ''' Returns how many rows matched, not how many changed; zero matches submits nothing. Only rows
-    ''' with status above 6 for this project object and service are reset.
+    ''' with status above 6 for this project object and service are reset, to ExecutionStarted (6).
     ''' </summary>
     Public Shared Function ReopenAgendamentorStatusForPI(ByVal pProjServiceId As Long, ByVal pProjectId As Long, ByVal pProjectObjectID As Integer, ByVal pTechnicoId As Long) As Integer
         Dim oDataContext As BrareVio = DataContext
@@ -25,17 +25,12 @@ Partial Public Class DLAgendamentor
 
 
             oAgendamentor = oAgendamentors.ToList
-            ' Each stub carries only key, service and object. After Refresh with
-            ' KeepCurrentValues, every other column keeps its default value and differs from the
-            ' stored one, so SubmitChanges writes those defaults over the row.
-            oAgendamentorsUpdate = (From a In oAgendamentor Select New DormeVelAgendamentor With {.AgendamentorId = a.AgendamentorId, .ProjectServiceId = a.ProjectServiceId, .ProjectObjectId = a.ProjectObjectId}).ToList
-
-
-            With DataContext
-                .DormeVelAgendamentors.AttachAll(oAgendamentorsUpdate)
-                .Refresh(RefreshMode.KeepCurrentValues, .DormeVelAgendamentors)
-                .SubmitChanges()
-            End With
+            ' The loaded rows change in place, so only the status and the modifier are written.
+            For Each a In oAgendamentor
+                a.AgendamentorStatusId = AgendamentoStatus.ExecutionStarted
+                a.ModifiedUserId = pTechnicoId
+            Next
+            oDataContext.SubmitChanges()
 
             Return oAgendamentor.Count()
         Catch ex As Exception

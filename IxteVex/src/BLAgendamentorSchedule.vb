@@ -13,10 +13,10 @@ Public Class BLAgendamentorSchedule
 #Region "---------------------------Properties-----------------------------------"
 
     ''' <summary>
-    ''' Shared by all calls. Each public finder replaces it before a search and GetScheduleDate
-    ''' appends to it, so its content belongs to the most recent search.
+    ''' One per thread, so requests served side by side keep their own. Each public finder
+    ''' replaces it before a search and GetScheduleDate appends to it.
     ''' </summary>
-    Private Shared dtScheduleDateList As New List(Of BLAgendamentorSchedule)
+    <ThreadStatic()> Private Shared dtScheduleDateList As List(Of BLAgendamentorSchedule)
 
     <DataMember()> _
     Public Property dbStartTime() As Nullable(Of DateTime)
@@ -225,26 +225,30 @@ Public Class BLAgendamentorSchedule
                         defaultStartTime2 = New Date(defaultStartTime.Year, defaultStartTime.Month, defaultStartTime.Day, scheduleDate.Hour, scheduleDate.Minute, defaultStartTime.Second)
                     End If
                 End If
-                Dim isDateOccursInLunchInvtervals2 As Boolean = False
-                If CheckDatesOccursInLunchIntervals(dtSchedule.dbStartTime.Value, dtSchedule.dbStartTime.Value.AddHours(carga), lunchStartTime, lunchEndTime) Then
-                    isDateOccursInLunchInvtervals2 = True
-                End If
-                ' Load above capacity fills the day to the default end. Otherwise the slot ends
-                ' carga hours after the start, plus lunch if it is crossed.
-                If carga > availableHours Then
-                    dtSchedule.dbEndTime = scheduleDate.Date.AddDays(defaultEndTime.ToOADate())
-                Else
-                    dtSchedule.dbEndTime = scheduleDate.Date.AddDays(defaultStartTime2.ToOADate()).AddHours(carga)
-                    If isDateOccursInLunchInvtervals2 Then
-
-                        dtSchedule.dbEndTime = dtSchedule.dbEndTime.Value.AddHours(lunchHours)
+                ' A request at or after the day's end leaves no capacity: that day gets no slot and the
+                ' whole load moves on to the next day.
+                If availableHours > 0 Then
+                    Dim isDateOccursInLunchInvtervals2 As Boolean = False
+                    If CheckDatesOccursInLunchIntervals(dtSchedule.dbStartTime.Value, dtSchedule.dbStartTime.Value.AddHours(carga), lunchStartTime, lunchEndTime) Then
+                        isDateOccursInLunchInvtervals2 = True
                     End If
-                End If
-                ' The whole capacity is subtracted even when less was used; a result at or below
-                ' zero ends the search.
-                carga -= availableHours
+                    ' Load above capacity fills the day to the default end. Otherwise the slot ends
+                    ' carga hours after the start, plus lunch if it is crossed.
+                    If carga > availableHours Then
+                        dtSchedule.dbEndTime = scheduleDate.Date.AddDays(defaultEndTime.ToOADate())
+                    Else
+                        dtSchedule.dbEndTime = scheduleDate.Date.AddDays(defaultStartTime2.ToOADate()).AddHours(carga)
+                        If isDateOccursInLunchInvtervals2 Then
 
-                dtScheduleDateList.Add(dtSchedule)
+                            dtSchedule.dbEndTime = dtSchedule.dbEndTime.Value.AddHours(lunchHours)
+                        End If
+                    End If
+                    ' The whole capacity is subtracted even when less was used; a result at or below
+                    ' zero ends the search.
+                    carga -= availableHours
+
+                    dtScheduleDateList.Add(dtSchedule)
+                End If
             End If
 
             ' Friday moves past Saturday and Sunday to Monday. The weekend check applies only to
@@ -269,7 +273,7 @@ Public Class BLAgendamentorSchedule
 
     ''' <summary>
     ''' Requires at least one setup row; without one iqSetupTimings is Nothing and the lines below
-    ''' throw. Returns the shared list, one entry per slot, across as many weekdays as Carga needs.
+    ''' throw. Returns the thread's list, one entry per slot, across as many weekdays as Carga needs.
     ''' </summary>
     Public Shared Function getStartDate(ByVal technicoId As Integer, ByVal ScheduleDate As DateTime, ByVal Carga As Double) As List(Of BLAgendamentorSchedule)
         Dim iqAgendamentotTiming As List(Of DormeVelAgendamentorTiming) = DLAgendamentor.getAgendamentorTimingDate(technicoId, ScheduleDate.Date).ToList()

@@ -183,7 +183,7 @@ Public Class BLCompleteInspection
 
             End Using
             objBLClientParameters = objBLClientParameters.GetClientParameters()
-            If isTicketPrinting <> 0 Then
+            If isTicketPrinting <> 0 AndAlso executionID.HasValue Then
                 Dim objSPFTReportGeneration As New SPFTReportGeneration
                 objSPFTReportGeneration = objSPFTReportGeneration.GenerateSPFTReprot(executionID)
                 BLCompleteInspection.TicketPrinting = New List(Of SPFTReportGeneration)
@@ -193,7 +193,9 @@ Public Class BLCompleteInspection
             ' The caller's Windows identity is captured on the request thread, so the
             ' background sender can impersonate it.
             Dim currentIdentity As WindowsIdentity = WindowsIdentity.GetCurrent
-            If isPDFReportEmail <> 0 OrElse isDistributorEmail <> 0 Then
+            ' The mails need the active execution; without one they are skipped, as the distributor
+            ' update below is.
+            If (isPDFReportEmail <> 0 OrElse isDistributorEmail <> 0) AndAlso executionID.HasValue Then
                 Dim objInspectionReportSendMail_IPad As New dlcInspectionReportSendMail_IPad(AddressOf InspectionReportEmailSend)
                 ' Fire-and-forget: there is no callback and no state. Exceptions raised in
                 ' InspectionReportEmailSend never reach this method or its caller.

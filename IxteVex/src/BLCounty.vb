@@ -233,7 +233,7 @@ Public Property dbDistrictID() As Int32
                 lst = lstFilteredCounties.Select(Function(a) a).OrderBy(Function(a) a.dbDescription).ToList()
         End Select
 
-        Return lst.Skip((pageIndex)).Take(pageSize).ToList()
+        Return lst.Skip(StartRowIndex).Take(pageSize).ToList()
     End Function
 
 #End Region

@@ -238,7 +238,7 @@ Public Class BLDistrict
                      Select a Order By a.dbDescription Ascending).ToList
         End Select
 
-        Return list.Skip(pageIndex).Take(pageSize).ToList
+        Return list.Skip(pageIndex * pageSize).Take(pageSize).ToList
 
     End Function
 End Class

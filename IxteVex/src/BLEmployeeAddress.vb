@@ -136,8 +136,7 @@ Public Class BLEmployeeAddress
     Public Overloads Function GetEmployeeAddress(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterContition As String) As List(Of BLEmployeeAddress)
         Dim queryEmployeeAddress As IQueryable(Of DormeVelEmployeeAddress) = GetQuery()
         ' A Nothing filter also compares equal to String.Empty in Visual Basic, so it takes the
-        ' unfiltered branch. There, every row is returned and pageIndex and pageSize are not
-        ' applied.
+        ' unfiltered branch.
         If filterContition <> String.Empty Then
             ' The filter is a Dynamic LINQ expression applied to the projected BLEmployeeAddress
             ' rows, so it must use the db* property names, such as "dbIsActive = true". The count
@@ -146,7 +145,7 @@ Public Class BLEmployeeAddress
             Return (From p In GetData(queryEmployeeAddress).Where(filterContition) Select p).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         Else
             recordCount = GetData(queryEmployeeAddress).Count
-            Return (From p In GetData(queryEmployeeAddress) Select p).ToList()
+            Return (From p In GetData(queryEmployeeAddress) Select p).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         End If
     End Function
 

@@ -61,11 +61,12 @@ Partial Public Class BLEstablishment
 
             Return returnId
         Catch ex As Exception
-            ' Only errors whose message contains "Dependency" are rethrown. Any other exception is
-            ' swallowed and the function returns 0.
+            ' Errors whose message contains "Dependency" become the dependency message; any other
+            ' exception is rethrown as it is.
             If ex.Message.Contains("Dependency") Then
                 Throw ExceptionContainer.PIException(GetDBString("Msg_DependencyRecords", "Dependency records found.. Unable to delete"), "DeleteEstablishment")
             End If
+            Throw ex
         End Try
     End Function
 

@@ -332,7 +332,7 @@ Public Class BLNotifications
                 ElseIf Templatecode = "SCUD" Then
                     Message = BaseBusiness.GetDBString("lblNotifyScheduleUpdate", "Schedule Changed")
                 ElseIf Templatecode = "SCRM" Then
-                    Message = BaseBusiness.GetDBString("lblNotifyScheduleUpdate", "Cancelada agenda Detalhes")
+                    Message = BaseBusiness.GetDBString("lblNotifyScheduleCancel", "Cancelada agenda Detalhes")
                 End If
                 mpi.Devicetoken = GetDeviceIdForUser(EmployeeId)
 

@@ -306,7 +306,7 @@ Public Property dbID_PI_lookupvalues() As Long?
 
             messageKey = "Added"
             MapToLinqEntity(entity, linqEntity)
-            lstEntityObjectDocuments = entityObjectDocuments.Where(Function(odk) odk.dbProjectObjectDocumentId = Nothing Or odk.dbProjectObjectDocumentId = 0 Or odk.dbProjectObjectDocumentId = Integer.MaxValue).Select(Function(odl) New DormeVelProjectObjectDocument With {.ProjectObjectDocumentId = odl.dbProjectObjectDocumentId, .ProjectDocumentId = odl.dbProjectDocumentId, .ProjectObjectId = odl.EstablishmentId_PI_Establishment}).ToList
+            lstEntityObjectDocuments = entityObjectDocuments.Where(Function(odk) odk.dbProjectObjectDocumentId = Nothing Or odk.dbProjectObjectDocumentId = 0 Or odk.dbProjectObjectDocumentId = Integer.MaxValue).Select(Function(odl) New DormeVelProjectObjectDocument With {.ProjectObjectDocumentId = odl.dbProjectObjectDocumentId, .ProjectDocumentId = odl.dbProjectDocumentId, .ProjectObjectId = odl.dbProjectObjectId}).ToList
             Dim result = DLprojectDocuments.InsertAllProjectDocument(linqEntity, lstEntityObjectDocuments)
             Return result
         Else

@@ -243,11 +243,11 @@ Partial Public Class BLTransaction
                 loEstablishmentData = loInvoice.GetClientInformationById(idEstablishment_InvoiceAddress)
                 loDocumentHeader.dbClientNIF = loDocument.ClientNIF  'Invoice Client NIF
                 loDocumentHeader.dbErp_ClientName = loDocument.ClientName 'Invoice Client Name
-                loDocumentHeader.dbClientAddress = loDocument.ClientName
+                loDocumentHeader.dbClientAddress = loDocument.ClientAddress
                 loDocumentHeader.dbLocation = loDocument.ClientLocation
                 loDocumentHeader.dbPostalCode = loDocument.ClientPostalCode
                 ' Phone, email and ERP codes come from the invoice address establishment, while
-                ' NIF, name, location and postal code come from the document.
+                ' NIF, name, address, location and postal code come from the document.
                 loDocumentHeader.dbTelephone = loEstablishmentData.dbTelephone 'Invoice Client Phone
                 loDocumentHeader.dbEmail = loEstablishmentData.dbEMail
                 loDocumentHeader.dbErp_AddressCode = loEstablishmentData.dbErp_AddressCode

@@ -6,12 +6,12 @@ Imports System.Data.SqlClient
 Partial Public Class BLTransaction
     Inherits BaseBusiness
     ''' <summary>
-    ''' Shared, so one value serves every instance and thread in the AppDomain, and nothing here
-    ''' synchronizes access to it. DataContractSerializer skips shared fields, so it never travels
-    ''' with a record. It starts at 0, not Nothing, and the constructor does not reset it. It is
+    ''' Shared by every instance, one value per thread, so requests served side by side keep their
+    ''' own total; each listing sets it before it adds to it. DataContractSerializer skips shared
+    ''' fields, so it never travels with a record. The constructor does not reset it. It is
     ''' separate from the per-instance Runningtot and RunningTotCal.
     ''' </summary>
-    Public Shared RunningTotal As Decimal? = 0
+    <ThreadStatic()> Public Shared RunningTotal As Decimal? = 0
     ''' <summary>
     ''' DataContractSerializer does not run this constructor when it deserializes. A received record
     ''' therefore keeps Nothing in dbDocumentNumber, and in any other member missing from the

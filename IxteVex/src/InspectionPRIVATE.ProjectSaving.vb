@@ -158,6 +158,7 @@ Partial Public MustInherit Class InspectionPRIVATE
 
                 End If
             End If
+            Return pData.dbProjectId
 
         Catch ex As WebFaultException(Of ExceptionContainer)
             ' Web faults are rethrown without logging; other errors are logged first.

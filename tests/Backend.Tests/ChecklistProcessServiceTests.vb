@@ -62,6 +62,29 @@ Public Class ChecklistProcessServiceTests
     End Function
 
     <Fact>
+    Public Sub Reopen_PutsAClosedScheduleBackToStarted_AndKeepsItsData()
+        Dim c = Code()
+        Dim technician = NewTechnician()
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'G3')", c)
+        Dim schedule = NewSchedule(c, product, NewChecklist(c, product), technician)
+        For Each status In {6, 7}
+            Scalar("INSERT INTO DormeVelMastAgendamentorStatus (AgendamentorStatusId, Description) SELECT @p0, 'Estado' WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastAgendamentorStatus WHERE AgendamentorStatusId = @p0)", status)
+        Next
+        Scalar("INSERT INTO PI_StatusInformation (ID, Description) SELECT 11, 'Reaberto' WHERE NOT EXISTS (SELECT 1 FROM PI_StatusInformation WHERE ID = 11)")
+        Scalar("UPDATE DormeVelAgendamentor SET AgendamentorStatusId = 7 WHERE AgendamentorId = @p0", schedule)
+        Dim projectId = CInt(Scalar("SELECT ProjectId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule))
+        Dim objectId = CInt(Scalar("SELECT ProjectObjectId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule))
+        Dim serviceId = CInt(Scalar("SELECT ProjectServiceId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule))
+
+        Assert.Equal(1, service.ReopenAgendamentorStatusForPI(schedule, serviceId, projectId, objectId, technician, 0))
+
+        Assert.Equal(6, CInt(Scalar("SELECT AgendamentorStatusId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+        Assert.Equal(c, CStr(Scalar("SELECT Code FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+        Assert.Equal(Date.Today, CDate(Scalar("SELECT ScheduleDate FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+        Assert.Equal(technician, CInt(Scalar("SELECT TechnicoId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+    End Sub
+
+    <Fact>
     Public Sub Configuration_InsertsUpdatesAndReadsTheChecklistTree()
         Dim checklist = NewChecklist(Code())
         Dim level = AddNode(checklist, 0, "L"c, "Extintores")

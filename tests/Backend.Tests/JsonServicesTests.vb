@@ -197,6 +197,16 @@ Public Class JsonServicesTests
         Assert.Equal("Porto", entity.Location)
     End Sub
 
+    <Fact>
+    Public Sub Transactions_InvoiceDataWithoutADate_IsStoredWithoutOne()
+        Dim number = Code("V")
+        Dim response = New CH.Transactions().UpdateInvoiceData(New List(Of IxteVex.InvoiceData) From {
+            New IxteVex.InvoiceData With {.ERP_Invoice_Number = number, .ProInspectorInvoiceId = 1, .InvoiceDate = Nothing, .GrossAmount = 10, .TaxAmount = 2, .TaxableAmount = 8}})
+
+        Assert.True(response.Status, response.Message)
+        Assert.Equal(DBNull.Value, Scalar("SELECT InvoiceDate FROM PI_Erp_InvoiceData WHERE ERP_Invoice_Number = @p0", number))
+    End Sub
+
     ''' <summary>An execution of the checklist on the schedule with one detail, the answer; the detail's id.</summary>
     Private Function NewDetail(s As Seed, schedule As Integer, answer As Long) As Integer
         Dim execution = Insert("INSERT INTO PI_ChecklistExecution (ProjectServiceID_DormeVelProjectServices, ProjectID_DormeVelProjectBasics, ServiceTypeID_DormeVelMastServiceType, AgendamentorId_DormeVelAgendamentor, IsArchive) " &

@@ -194,6 +194,21 @@ Public Class ProInspectorJsonServiceTests
     End Sub
 
     <Fact>
+    Public Sub PublishResult_OfAScheduleWithoutAnExecution_SkipsTheReportMail()
+        Dim yes, no As Long
+        Dim technician = NewTechnician()
+        Dim schedule = NewSchedule(technician, Date.Today, yes, no)
+        Insert("INSERT INTO DormeVelMastSetup (ClientID_DormeVelClientBasic) SELECT MIN(ClientID) FROM DormeVelClientBasic WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastSetup WHERE ClientID_DormeVelClientBasic IS NOT NULL)")
+        Scalar("UPDATE DormeVelClientBasic SET APIIntegrationRequired = 0 WHERE APIIntegrationRequired IS NULL AND ClientID IN (SELECT ClientID_DormeVelClientBasic FROM DormeVelMastSetup)")
+        Dim messageKey As String = String.Empty, errorCode As String = String.Empty
+
+        Dim result = service.PublishInspectionResult(technician, schedule, 1, 1, 0, "", "cliente@localhost", "", 0, "", 0, "", "", messageKey, errorCode)
+
+        Assert.Null(result.TicketPrinting)
+        Assert.Equal("", messageKey)
+    End Sub
+
+    <Fact>
     Public Sub GenerateInvoice_IssuesThePublishedSchedulesInvoice_ThroughKeyInvoice()
         Dim yes, no As Long
         Dim technician = NewTechnician()

@@ -17,7 +17,7 @@ Namespace CH
             Return SetUserPassword(userId, clientId, VerticalId, newPassword, languageId, False, userName, emailId)
         End Function
 
-        Public Function GetEnterprise(pUserId) As List(Of Lookup) Implements CH.ServiceContract.IProInspectorJson.GetEnterprise
+        Public Function GetEnterprise(pUserId As Int32) As List(Of Lookup) Implements CH.ServiceContract.IProInspectorJson.GetEnterprise
             ' The enterprises the user belongs to.
             Dim userId As Integer = CInt(pUserId)
             Using db As New BralaVex.BrareVio()
@@ -27,7 +27,7 @@ Namespace CH
             End Using
         End Function
 
-        Public Function GetPasswordExpiry(pUserId) As Boolean Implements CH.ServiceContract.IProInspectorJson.GetPasswordExpiry
+        Public Function GetPasswordExpiry(pUserId As Int32) As Boolean Implements CH.ServiceContract.IProInspectorJson.GetPasswordExpiry
             ' True when the user's password is older than the client's periodic expiry (PI_EnterpriseSettings, in days;
             ' 0: passwords never expire). The age runs from the last change kept in the password history, else from
             ' when the user was created.
@@ -43,7 +43,7 @@ Namespace CH
             End Using
         End Function
 
-        Public Function GetVertical(pEnterpriseId) As List(Of Lookup) Implements CH.ServiceContract.IProInspectorJson.GetVertical
+        Public Function GetVertical(pEnterpriseId As Int32) As List(Of Lookup) Implements CH.ServiceContract.IProInspectorJson.GetVertical
             ' The verticals the client (enterprise) works in, by their descriptions (BUSINESSVERTICALS and Verticals).
             Dim clientId As Integer = CInt(pEnterpriseId)
             Dim verticals = New BLTranslation().GetVerticals()

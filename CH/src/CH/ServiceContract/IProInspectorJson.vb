@@ -1315,14 +1315,14 @@ BodyStyle:=WebMessageBodyStyle.Wrapped)>
                                    Method:="GET",
                                    ResponseFormat:=WebMessageFormat.Json,
                                    BodyStyle:=WebMessageBodyStyle.Wrapped)>
-        Function GetEnterprise(pUserId) As List(Of Lookup)
+        Function GetEnterprise(pUserId As Int32) As List(Of Lookup)
 
         <OperationContract>
         <WebInvoke(UriTemplate:="GetPasswordExpiry?pUserId={pUserId}",
                                 Method:="GET",
                                 ResponseFormat:=WebMessageFormat.Json,
                                 BodyStyle:=WebMessageBodyStyle.Wrapped)>
-        Function GetPasswordExpiry(pUserId) As Boolean
+        Function GetPasswordExpiry(pUserId As Int32) As Boolean
 
 
         <OperationContract>
@@ -1330,7 +1330,7 @@ BodyStyle:=WebMessageBodyStyle.Wrapped)>
                                   Method:="GET",
                                   ResponseFormat:=WebMessageFormat.Json,
                                   BodyStyle:=WebMessageBodyStyle.Wrapped)>
-        Function GetVertical(pEnterpriseId) As List(Of Lookup)
+        Function GetVertical(pEnterpriseId As Int32) As List(Of Lookup)
 
         <OperationContract>
         <WebInvoke(UriTemplate:="GetLookUpDataItem?lookUpId={lookUpId}",
