@@ -13,7 +13,6 @@ Partial Public Class DLAgendamentor
     Public Shared Function ReopenAgendamentorStatusForPI(ByVal pProjServiceId As Long, ByVal pProjectId As Long, ByVal pProjectObjectID As Integer, ByVal pTechnicoId As Long) As Integer
         Dim oDataContext As BrareVio = DataContext
         Dim oAgendamentor As New List(Of DormeVelAgendamentor)
-        Dim oAgendamentorsUpdate As New List(Of DormeVelAgendamentor)
 
         Try
 

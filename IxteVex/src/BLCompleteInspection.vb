@@ -183,7 +183,10 @@ Public Class BLCompleteInspection
 
             End Using
             objBLClientParameters = objBLClientParameters.GetClientParameters()
-            If isTicketPrinting <> 0 AndAlso executionID.HasValue Then
+            ' Without an active execution there is no ticket to print, no report to mail and no
+            ' distributor visit to record.
+            If Not executionID.HasValue Then Return BLCompleteInspection
+            If isTicketPrinting <> 0 Then
                 Dim objSPFTReportGeneration As New SPFTReportGeneration
                 objSPFTReportGeneration = objSPFTReportGeneration.GenerateSPFTReprot(executionID)
                 BLCompleteInspection.TicketPrinting = New List(Of SPFTReportGeneration)
@@ -193,9 +196,7 @@ Public Class BLCompleteInspection
             ' The caller's Windows identity is captured on the request thread, so the
             ' background sender can impersonate it.
             Dim currentIdentity As WindowsIdentity = WindowsIdentity.GetCurrent
-            ' The mails need the active execution; without one they are skipped, as the distributor
-            ' update below is.
-            If (isPDFReportEmail <> 0 OrElse isDistributorEmail <> 0) AndAlso executionID.HasValue Then
+            If isPDFReportEmail <> 0 OrElse isDistributorEmail <> 0 Then
                 Dim objInspectionReportSendMail_IPad As New dlcInspectionReportSendMail_IPad(AddressOf InspectionReportEmailSend)
                 ' Fire-and-forget: there is no callback and no state. Exceptions raised in
                 ' InspectionReportEmailSend never reach this method or its caller.
@@ -211,10 +212,7 @@ Public Class BLCompleteInspection
                     messageKey = messageKey & "\nmsg_DistributorEmailSentSuccessfully"
                 End If
             End If
-            ' Distributor visit data is written only when an active execution exists.
-            If executionID Is Nothing = False Then
-                UpdateDistributorEmailSendTime(executionID, isDistributorpresent, isDistributorEmail)
-            End If
+            UpdateDistributorEmailSendTime(executionID, isDistributorpresent, isDistributorEmail)
             Return BLCompleteInspection
         Catch ex As WebFaultException(Of ExceptionContainer)
             Throw ex

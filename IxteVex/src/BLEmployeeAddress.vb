@@ -134,19 +134,9 @@ Public Class BLEmployeeAddress
 #End Region
 #Region "Methods"
     Public Overloads Function GetEmployeeAddress(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterContition As String) As List(Of BLEmployeeAddress)
-        Dim queryEmployeeAddress As IQueryable(Of DormeVelEmployeeAddress) = GetQuery()
-        ' A Nothing filter also compares equal to String.Empty in Visual Basic, so it takes the
-        ' unfiltered branch.
-        If filterContition <> String.Empty Then
-            ' The filter is a Dynamic LINQ expression applied to the projected BLEmployeeAddress
-            ' rows, so it must use the db* property names, such as "dbIsActive = true". The count
-            ' runs as its own query before the page query.
-            recordCount = GetData(queryEmployeeAddress).Where(filterContition).Count
-            Return (From p In GetData(queryEmployeeAddress).Where(filterContition) Select p).Skip(pageIndex * pageSize).Take(pageSize).ToList()
-        Else
-            recordCount = GetData(queryEmployeeAddress).Count
-            Return (From p In GetData(queryEmployeeAddress) Select p).Skip(pageIndex * pageSize).Take(pageSize).ToList()
-        End If
+        ' The same page of the same query (GetQuery is DLEmployeeAddress.GetEmployeeAddress); the filter
+        ' is a Dynamic LINQ expression over the db* property names, such as "dbIsActive = true".
+        Return GetEmployeeAddressPagingData(pageIndex, pageSize, recordCount, filterContition)
     End Function
 
     Public Function GetEmployeeAddressPagingData(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterCondition As String) As List(Of BLEmployeeAddress)

@@ -191,11 +191,9 @@ Partial Public Class BLEstablishment
     ''' <param name="pProjectID">pProjectID</param>
     ''' <returns> list of BLEstablishment</returns>
     Public Function GetEstablishmentByProjectID(ByVal pProjectID As Int64) As List(Of BLEstablishment)
-        Dim oDLDatacontext As New BrareVio
-        Dim iQEstablishmentID As Int64?
-        ' The establishment of the project's first object (GoObjectType "O"), 0 when it has none.
-        iQEstablishmentID = (From b In oDLDatacontext.DormeVelProjectObjects Where b.ProjectId = pProjectID And b.GoObjectType = "O" Select b.EstablishmentID).FirstOrDefault()
-        Return GetEstablishment(iQEstablishmentID.GetValueOrDefault())
+        ' The establishment of one of the project's objects (GoObjectType "O"), as the paging above lists
+        ' them; an empty list when none has one.
+        Return GetData(DLEstablishment.GetEstablishmentProjectsObjects(pProjectID).Take(1)).ToList()
     End Function
 #End Region
     Public Shared Function GetPagingAssetNumberPopUp(ByVal pageIndex As Integer, ByVal pageSize As Integer, ByRef recordCount As Integer, ByVal filterCondition As String) As List(Of BLEstablishment)

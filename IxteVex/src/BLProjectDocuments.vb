@@ -297,18 +297,13 @@ Public Property dbID_PI_lookupvalues() As Long?
     ''' reports which branch ran.
     ''' </summary>
     Public Shared Function InsertAllProjectDocumentData(ByVal entity As BLProjectDocuments, ByVal entityObjectDocuments As List(Of BLProjectObjectDocuments), ByRef messageKey As String) As Int64
-        Dim linqEntity = New DormeVelProjectDocument()
-        Dim lstEntityObjectDocuments As New List(Of DormeVelProjectObjectDocument)
         ' The establishment id is narrowed from Long? to Integer?. A value outside Integer range,
         ' including the Long.MaxValue default, throws OverflowException before anything is
         ' checked.
         If CheckDuplicationDescription(entity.dbDescription, entity.dbProjectId, entity.dbProjectObjectId, entity.dbProjectDocumentId, CType(entity.dbEstablishmentId_PI_Establishment, Integer?)) = 0 Then
 
             messageKey = "Added"
-            MapToLinqEntity(entity, linqEntity)
-            lstEntityObjectDocuments = entityObjectDocuments.Where(Function(odk) odk.dbProjectObjectDocumentId = Nothing Or odk.dbProjectObjectDocumentId = 0 Or odk.dbProjectObjectDocumentId = Integer.MaxValue).Select(Function(odl) New DormeVelProjectObjectDocument With {.ProjectObjectDocumentId = odl.dbProjectObjectDocumentId, .ProjectDocumentId = odl.dbProjectDocumentId, .ProjectObjectId = odl.dbProjectObjectId}).ToList
-            Dim result = DLprojectDocuments.InsertAllProjectDocument(linqEntity, lstEntityObjectDocuments)
-            Return result
+            Return InsertAllProjectDocument(entity, entityObjectDocuments)
         Else
             ' On a duplicate nothing is written, and the incoming id is returned unchanged so the
             ' caller keeps its current record.

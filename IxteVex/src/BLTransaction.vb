@@ -11,7 +11,7 @@ Partial Public Class BLTransaction
     ''' fields, so it never travels with a record. The constructor does not reset it. It is
     ''' separate from the per-instance Runningtot and RunningTotCal.
     ''' </summary>
-    <ThreadStatic()> Public Shared RunningTotal As Decimal? = 0
+    <ThreadStatic()> Public Shared RunningTotal As Decimal?
     ''' <summary>
     ''' DataContractSerializer does not run this constructor when it deserializes. A received record
     ''' therefore keeps Nothing in dbDocumentNumber, and in any other member missing from the

@@ -19,10 +19,9 @@ Namespace CH
 
         Public Function GetEnterprise(pUserId As Int32) As List(Of Lookup) Implements CH.ServiceContract.IProInspectorJson.GetEnterprise
             ' The enterprises the user belongs to.
-            Dim userId As Integer = CInt(pUserId)
             Using db As New BralaVex.BrareVio()
                 Return (From eu In db.EnterpriseUsers Join e In db.Enterprises On eu.EnterpriseId Equals e.Id
-                        Where eu.EmployeeId = userId Order By e.EnterpriseName
+                        Where eu.EmployeeId = pUserId Order By e.EnterpriseName
                         Select New Lookup With {.Value = e.Id, .Description = e.EnterpriseName, .SubDescription = e.Description}).ToList()
             End Using
         End Function
@@ -31,24 +30,22 @@ Namespace CH
             ' True when the user's password is older than the client's periodic expiry (PI_EnterpriseSettings, in days;
             ' 0: passwords never expire). The age runs from the last change kept in the password history, else from
             ' when the user was created.
-            Dim userId As Integer = CInt(pUserId)
             Dim clientId As Integer = SetupClientId()
             Using db As New BralaVex.BrareVio()
                 Dim days As Integer = db.PI_EnterpriseSettings.Where(Function(a) a.ClientID_DormeVelClientBasic = clientId).Select(Function(a) a.PasswordPeriodicexpiry).FirstOrDefault()
                 If days <= 0 Then Return False
-                Dim changed As Date? = db.PI_PasswordHistories.Where(Function(a) a.EmployeeId_DormeVelEmployeeBasics = userId AndAlso Not a.IsExternalUser.GetValueOrDefault()).
+                Dim changed As Date? = db.PI_PasswordHistories.Where(Function(a) a.EmployeeId_DormeVelEmployeeBasics = pUserId AndAlso Not a.IsExternalUser.GetValueOrDefault()).
                     OrderByDescending(Function(a) a.CreationDate).Select(Function(a) a.CreationDate).FirstOrDefault()
-                If Not changed.HasValue Then changed = db.DormeVelEmployeeBasics.Where(Function(a) a.EmployeeId = userId).Select(Function(a) a.CreationDate).FirstOrDefault()
+                If Not changed.HasValue Then changed = db.DormeVelEmployeeBasics.Where(Function(a) a.EmployeeId = pUserId).Select(Function(a) a.CreationDate).FirstOrDefault()
                 Return changed.HasValue AndAlso changed.Value.Date.AddDays(days) <= Date.Today
             End Using
         End Function
 
         Public Function GetVertical(pEnterpriseId As Int32) As List(Of Lookup) Implements CH.ServiceContract.IProInspectorJson.GetVertical
             ' The verticals the client (enterprise) works in, by their descriptions (BUSINESSVERTICALS and Verticals).
-            Dim clientId As Integer = CInt(pEnterpriseId)
             Dim verticals = New BLTranslation().GetVerticals()
             Using db As New BralaVex.BrareVio()
-                Dim ids = db.BUSINESSVERTICALs.Where(Function(a) a.ID_CLIENTBASIC = clientId AndAlso a.IsActive.GetValueOrDefault(True)).Select(Function(a) a.ID_VERTICALS).ToList()
+                Dim ids = db.BUSINESSVERTICALs.Where(Function(a) a.ID_CLIENTBASIC = pEnterpriseId AndAlso a.IsActive.GetValueOrDefault(True)).Select(Function(a) a.ID_VERTICALS).ToList()
                 Return verticals.Where(Function(v) ids.Contains(v.ID)).
                     Select(Function(v) New Lookup With {.Value = v.ID, .Description = v.Description, .SubDescription = v.Code, .IsDefault = v.IsDefault}).ToList()
             End Using
