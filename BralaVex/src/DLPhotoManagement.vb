@@ -119,32 +119,23 @@ Public Class DLPhotoManagement
 
     Public Shared Function InsertPhotoNamesWeb(ByVal PhotoManagement As List(Of DormeVelPhotoManagement))
         Dim db As BrareVio = DataContext
-        Dim lPhotoManagementId As Integer
-        Dim lPhotoGeneratedName As String
         Try
             Dim lMaxId = GetMaxId()
             lMaxId = lMaxId + 1
-            lPhotoManagementId = DLServiceConfig.GetRowNumber(lMaxId)
-            ' Name is ID_Agendamentor_Element_ServiceExecution_ProjectService_Zona_originalPath,
-            ' e.g. 15, 3, 7, 42, 9, 2, "a.jpg" gives "15_3_7_42_9_2_a.jpg". An empty list throws
-            ' here.
-            lPhotoGeneratedName = lPhotoManagementId.ToString + "_" + PhotoManagement(0).AgendamentorId.ToString + "_" + PhotoManagement(0).ElementId.ToString + "_" + PhotoManagement(0).ServiceExecutionId.ToString + "_" + PhotoManagement(0).ProjectServiceId.ToString + "_" + PhotoManagement(0).ZonaId.ToString + "_" + PhotoManagement(0).PhotoAttachmentPath.ToString
-            ' Every inserted row gets its own ID and generated name, built from its own item; the
-            ' first row uses the ID and name above.
+            ' Every inserted row gets its own ID and generated name, built from its own item:
+            ' ID_Agendamentor_Element_ServiceExecution_ProjectService_Zona_originalPath, e.g. 15, 3,
+            ' 7, 42, 9, 2, "a.jpg" gives "15_3_7_42_9_2_a.jpg". The first row's ID is returned, so an
+            ' empty list throws.
             Dim lRows As New List(Of DormeVelPhotoManagement)
-            For i As Integer = 0 To PhotoManagement.Count - 1
-                Dim a As DormeVelPhotoManagement = PhotoManagement(i)
-                Dim lRowId As Integer = lPhotoManagementId
-                If i > 0 Then
-                    lRowId = DLServiceConfig.GetRowNumber(lMaxId)
-                    lPhotoGeneratedName = lRowId.ToString + "_" + a.AgendamentorId.ToString + "_" + a.ElementId.ToString + "_" + a.ServiceExecutionId.ToString + "_" + a.ProjectServiceId.ToString + "_" + a.ZonaId.ToString + "_" + a.PhotoAttachmentPath.ToString
-                End If
+            For Each a As DormeVelPhotoManagement In PhotoManagement
+                Dim lRowId As Integer = DLServiceConfig.GetRowNumber(lMaxId)
+                Dim lPhotoGeneratedName As String = lRowId.ToString + "_" + a.AgendamentorId.ToString + "_" + a.ElementId.ToString + "_" + a.ServiceExecutionId.ToString + "_" + a.ProjectServiceId.ToString + "_" + a.ZonaId.ToString + "_" + a.PhotoAttachmentPath.ToString
                 lRows.Add(New DormeVelPhotoManagement With {.PhotoAttachmentPath = lPhotoGeneratedName, .ServiceExecutionId = a.ServiceExecutionId, .PhotoManagementId = lRowId, .ZonaId = a.ZonaId, .AgendamentorId = a.AgendamentorId, .ElementId = a.ElementId, .ProjectServiceId = a.ProjectServiceId})
             Next
             PhotoManagement = lRows
             db.DormeVelPhotoManagements.InsertAllOnSubmit(PhotoManagement)
             db.SubmitChanges()
-            Return lPhotoManagementId
+            Return lRows(0).PhotoManagementId
         Catch ex As Exception
             Throw ex
         End Try

@@ -16,7 +16,6 @@ Public Class DLProductSettings
                 ' them.
                 pData.CreatorUserId = currentData.CreatorUserId
                 pData.CreationDate = currentData.CreationDate
-                pData.ModifierUserId = pData.ModifierUserId
                 pData.ModifiedDate = GetCurrentDateTime()
                 ' The stored row as original lets SubmitChanges write only changed columns.
                 db.PI_ProductSettings.Attach(pData, currentData)

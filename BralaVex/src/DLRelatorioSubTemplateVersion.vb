@@ -134,10 +134,7 @@ Public Class DLRelatorioSubTemplateVersion
     End Function
 
     Public Shared Function GetSubTemplateVersionId(ByVal SubTemplateId As Integer) As Integer
-        Dim pMaxId = (From a In DataContext.DormeVelRelatorioSubTemplateVersions
-                      Where a.RelatorioSubTemplateId = SubTemplateId
-                      Select CType(a.RelatorioSubTemplateVersionId, Integer?)).Max.GetValueOrDefault
-        Return pMaxId
+        Return GetMaximum(DataContext, SubTemplateId)
     End Function
     Public Shared Function GetDocumentSubVersion(ByVal pRelatorioSubTemplateVersionId As Integer) As IQueryable(Of DormeVelRelatorioSubTemplateVersion)
         Dim pLastId = From a In DataContext.DormeVelRelatorioSubTemplateVersions

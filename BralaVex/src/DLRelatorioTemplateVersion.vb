@@ -118,19 +118,12 @@ Public Class DLRelatorioTemplateVersion
         Return TemplateId
     End Function
     Public Shared Function GetMainTemplateVersionId(ByVal MainTemplateId As Integer) As Integer
-        Dim dc = DataContext
-        Dim TemplateVersion As Nullable(Of Integer)
         ' Zero or a negative id gives the highest version id across all templates.
         If MainTemplateId > 0 Then
-            TemplateVersion = (From a In dc.DormeVelRelatorioTemplateVersions _
-                                       Where a.RelatorioTemplateId = MainTemplateId _
-                                       Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max
+            Return GetMaximum(DataContext, MainTemplateId)
         Else
-            TemplateVersion = (From a In dc.DormeVelRelatorioTemplateVersions _
-                                          Select CType(a.RelatorioTemplateVersionId, Nullable(Of Integer))).Max
+            Return GetMainTemplateMaximum()
         End If
-
-        Return TemplateVersion.GetValueOrDefault()
     End Function
     Public Shared Function GetDocumentMainVersion(ByVal pRelatorioTemplateVersionId As Integer) As IQueryable(Of DormeVelRelatorioTemplateVersion)
         ' Only versions whose template has TemplateType "R" are returned.

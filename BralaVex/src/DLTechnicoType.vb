@@ -25,7 +25,6 @@ Public Class DLTechnicoType
         Catch ex As Exception
             Throw
         End Try
-        Return 0
     End Function
 #End Region
 

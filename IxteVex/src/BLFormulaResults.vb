@@ -190,16 +190,15 @@ Public Class BLFormulaResults
     ''' </summary>
     Public Function InsertFormulaResult(lstformulaResults As BLFormulaResults) As Integer
 
-        Dim headerId As Integer
         Dim formulaResultsHeader As New PI_FormulaResultsHeader
         Dim dlFormulaResultsHeader As New DLFormulaResults
         Dim formulaResultsDetailsDL As New DLFormulaResultsDetails
         MapToLinqEntity(lstformulaResults, formulaResultsHeader)
         If lstformulaResults.dbID > 0 Then
-            headerId = dlFormulaResultsHeader.UpdateFormulaResultsHeader(formulaResultsHeader)
+            dlFormulaResultsHeader.UpdateFormulaResultsHeader(formulaResultsHeader)
             Return CInt(lstformulaResults.dbID)
         Else
-            headerId = dlFormulaResultsHeader.InsertFormulaResultsHeader(formulaResultsHeader)
+            dlFormulaResultsHeader.InsertFormulaResultsHeader(formulaResultsHeader)
         End If
         ' After an insert, the id returned is the highest header id for the same formula, read
         ' back after the write, not a value returned by the insert.

@@ -24,8 +24,7 @@ Partial Public Class BLGetAgendamentor
         ' A row whose ObjectName is null counts as not found here.
         If Not (lstObject2 Is Nothing) Then
 
-            If DataContext.DormeVelProjectObjects.FirstOrDefault(Function(b) _
-                                                                b.ProjectObjectId = ObjectId).ParentId.HasValue Then
+            If lstObject2.ParentId.HasValue Then
 
                 lstObject1 = DataContext.DormeVelProjectObjects.FirstOrDefault(Function(c) _
                                                                                 c.ProjectObjectId = lstObject2.ParentId)
