@@ -141,21 +141,19 @@ Partial Public Class DLAgendamentor
     Public Shared Function CloseProjectPI(ByVal p_AgendamentorID As Integer?, ByVal pTechnicoId As Long) As Integer
         Dim oDataContext As BrareVio = DataContext
         Dim oAgendamentor As New List(Of DormeVelAgendamentor)
-        Dim oAgendamentorUpdate As New List(Of DormeVelAgendamentor)
 
         Try
             ' Only rescheduled rows (status 6) are picked up, so other rows with this id are left
             ' alone.
             oAgendamentor = (From a In oDataContext.DormeVelAgendamentors _
                             Where a.AgendamentorId = p_AgendamentorID And a.AgendamentorStatusId = 6).ToList
-            ' Only id and ScheduleDate are copied. Refresh with KeepCurrentValues makes the
-            ' remaining columns' defaults count as changes.
-            oAgendamentorUpdate = (From a In oAgendamentor Select New DormeVelAgendamentor With {.AgendamentorId = a.AgendamentorId, .ScheduleDate = a.ScheduleDate}).ToList
-            With DataContext
-                .DormeVelAgendamentors.AttachAll(oAgendamentorUpdate)
-                .Refresh(RefreshMode.KeepCurrentValues, .DormeVelAgendamentors)
-                .SubmitChanges()
-            End With
+            ' The loaded rows change in place, so only the status, Completed (9), and the modifier
+            ' are written.
+            For Each a In oAgendamentor
+                a.AgendamentorStatusId = 9
+                a.ModifiedUserId = pTechnicoId
+            Next
+            oDataContext.SubmitChanges()
 
             Return oAgendamentor.Count
         Catch ex As Exception

@@ -137,11 +137,14 @@ Public Class DLGerarRelatorio
                 _ReportToAttacch.FormatType = Formattype
 
                 _ReportToAttacch.IsDefault = False
+                _ReportToAttacch.VersionNumber = _Report.VersionNumber
+                _ReportToAttacch.ProjectId_DormeVelProjectBasics = _Report.ProjectId_DormeVelProjectBasics
+                _ReportToAttacch.FileID = _Report.FileID
 
                 ' Attach compares _ReportToAttacch with the stored _Report and writes every column
-                ' that differs. Any column not assigned above, such as VersionNumber or the
-                ' project link, is saved as its default value, so copy a field across first if it
-                ' must survive.
+                ' that differs. VersionNumber, the project link and FileID are copied from the
+                ' stored row above so they survive; any column not assigned is saved as its
+                ' default value.
                 DataContext.PI_ReportGenerations.Attach(_ReportToAttacch, _Report)
 
                 DataContext.SubmitChanges()
@@ -277,7 +280,9 @@ Public Class DLGerarRelatorio
             Else
                 Dim lastVersion As String
                 Dim _ReportToAttacch As New PI_ReportGeneration
-                Dim _Report As PI_ReportGeneration = GetData.Where(Function(a) a.ID = ReportGenerationId).FirstOrDefault
+                ' _Report is the stored row, read in its own context (a default row may have no
+                ' VersionNumber, so GetData would not find it), for the copies below.
+                Dim _Report As PI_ReportGeneration = New BrareVio().PI_ReportGenerations.Where(Function(a) a.ID = ReportGenerationId).FirstOrDefault
 
                 _ReportToAttacch.ID = ReportGenerationId
                 _ReportToAttacch.ID_PI_ChecklistExecution = checkListExecId
@@ -310,6 +315,8 @@ Public Class DLGerarRelatorio
                 _ReportToAttacch.FormatType = Formattype
 
                 _ReportToAttacch.IsDefault = True
+                _ReportToAttacch.ProjectId_DormeVelProjectBasics = _Report.ProjectId_DormeVelProjectBasics
+                _ReportToAttacch.FileID = _Report.FileID
 
                 DataContext.PI_ReportGenerations.Attach(_ReportToAttacch, _Report)
 

@@ -44,7 +44,7 @@ Public Class DLInspectionImportDetails
         currentDataCtx.Connection.Open()
         ' The line is matched by its import ID, not its own ID, and only the first match is
         ' deleted.
-        Dim currentData = GetData().Where(Function(c) c.ID_PI_INSP_IMPORT = pID).FirstOrDefault()
+        Dim currentData = currentDataCtx.PI_INSP_IMPORT_DETAILs.Where(Function(c) c.ID_PI_INSP_IMPORT = CLng(pID)).FirstOrDefault()
         currentDataCtx.PI_INSP_IMPORT_DETAILs.DeleteOnSubmit(currentData)
         currentDataCtx.SubmitChanges()
         ' Returns True whenever SubmitChanges completes, because a failed submit raises an

@@ -24,8 +24,8 @@ Public Class DLMassUpdate : Inherits BaseData
             ' id or Nothing keeps the stored one.
             If inspectionData.TechnicoId IsNot Nothing And inspectionData.TechnicoId > 0 Then _CHinspectionCatalog.TechnicoId = inspectionData.TechnicoId
             If inspectionData.ID_PI_RequestType IsNot Nothing And inspectionData.ID_PI_RequestType > 0 Then _CHinspectionCatalog.ID_PI_RequestType = inspectionData.ID_PI_RequestType
-            ' InspectionType is copied with no check, unlike the fields above.
-            _CHinspectionCatalog.InspectionType = inspectionData.InspectionType
+            ' A Nothing InspectionType keeps the stored R/N flag.
+            If inspectionData.InspectionType IsNot Nothing Then _CHinspectionCatalog.InspectionType = inspectionData.InspectionType
 
             _DataContext.SubmitChanges()
 

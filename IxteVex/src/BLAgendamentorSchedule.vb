@@ -123,12 +123,10 @@ Public Class BLAgendamentorSchedule
                     For Each agendamentorTiming In currentDayAgendamentList
                         dtSchedule = New BLAgendamentorSchedule()
                         Dim IsDateOccursInLunchInvtervals As Boolean = False
-                        ' CInt rounds the gap to whole hours with banker's rounding, so 1.5
-                        ' becomes 2 and 2.5 becomes 2, and a 30-minute gap becomes 0 and is
-                        ' skipped.
-                        Dim timeDifference As Integer = CInt(GetTimeDifferenceForSameDate(agendamentorTiming.StartTime, L_NewStartDateTime))
-                        ' A gap that contains lunch is worth lunchHours less; the result is
-                        ' rounded back into the Integer.
+                        ' The gap is kept in fractional hours, so 1.5 stays 1.5 and a
+                        ' 30-minute gap counts as 0.5.
+                        Dim timeDifference As Double = GetTimeDifferenceForSameDate(agendamentorTiming.StartTime, L_NewStartDateTime)
+                        ' A gap that contains lunch is worth lunchHours less.
                         If CheckDatesOccursInLunchIntervals(L_NewStartDateTime, agendamentorTiming.StartTime, lunchStartTime, lunchEndTime) Then
                             timeDifference -= lunchHours
                             IsDateOccursInLunchInvtervals = True
@@ -171,7 +169,7 @@ Public Class BLAgendamentorSchedule
                     ' and end 17:00 give 3 hours. With carga 5 the slot ends at 17:00 and 2 hours
                     ' carry to the next day.
                     If carga > 0 Then
-                        Dim timeDifference As Integer = CInt(GetTimeDifferenceForSameDate(defaultEndTime, L_NewStartDateTime))
+                        Dim timeDifference As Double = GetTimeDifferenceForSameDate(defaultEndTime, L_NewStartDateTime)
                         Dim L_endSchedule As DateTime
                         Dim IsDateOccursInLunchInvtervals As Boolean = False
                         If carga < timeDifference Then
@@ -370,7 +368,7 @@ Public Class BLAgendamentorSchedule
                 End If
             End If
             P_IsDateFlag = False
-            iqAgendamentotTiming = (From b In iqAgendamentotTiming Where b.DormeVelAgendamentor.ProjectId = p_Projectid And b.DormeVelAgendamentor.ProjectObjectId = p_ProjectObjectId And b.DormeVelAgendamentor.ProjectServiceId = p_ChecklistId).ToList()
+            iqAgendamentotTiming = (From b In newAgendamentorTiming Where b.DormeVelAgendamentor.ProjectId = p_Projectid And b.DormeVelAgendamentor.ProjectObjectId = p_ProjectObjectId And b.DormeVelAgendamentor.ProjectServiceId = p_ChecklistId).ToList()
             For Each iqsch In newAgendamentorTiming
                 If (From a In dtScheduleDateList
                     Where (a.dbStartTime.Value.Date = iqsch.StartTime.Value.Date _

@@ -1091,10 +1091,6 @@ Partial Public Class BLCertificateGeneration
         Using dc As New BralaVex.BrareVio
         Dim InpectionCustomerList As IQueryable(Of BLCertificateGeneration)
         Dim InspectionApprovedList As IQueryable(Of BLCertificateGeneration)
-        ' Lists are fetched only when filterContition is empty. With any filter text, nothing
-        ' is queried, recordCount is left as the caller passed it, and only an empty list goes
-        ' on to the sort.
-        If filterContition = String.Empty Then
             ' userType works the same way as in GetDistributorInspectionApprovedListEXcel: 0
             ' merges both lists, 1 is customer only and 2 is distributor only. Any other value
             ' leaves the list empty.
@@ -1111,8 +1107,13 @@ Partial Public Class BLCertificateGeneration
                 recordCount = (GetDistributorInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, Entity_Id, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.Count
                 InspectionApprovedSortList = (GetDistributorInspectionApprovedList(dc, InspectionFromDate, InspectionToDate, Entity_Id, userType, strSearchType, Result, ID_Status, id_ExternalUser)).Distinct.ToList
             End If
-        End If
         End Using
+        ' A non-empty filterContition is a Dynamic LINQ condition over the loaded items, as in
+        ' GetChecklistReportList; recordCount is then the number of items that pass it.
+        If filterContition <> String.Empty Then
+            InspectionApprovedSortList = InspectionApprovedSortList.AsQueryable().Where(filterContition).ToList()
+            recordCount = InspectionApprovedSortList.Count
+        End If
         ' The keys are the strings "<name> ASC" or "<name> DESC", matched exactly and
         ' case-sensitively. Any other value, including Nothing, falls to execution ID descending.
         Select Case Sorting

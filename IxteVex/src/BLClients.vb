@@ -426,7 +426,7 @@ Public Class BLClients
             listOfClients = BLClients.GetData(query).Where(filterContition).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         Else
             recordCount = BLClients.GetData(query).Count()
-            listOfClients = BLClients.GetData(query).ToList()
+            listOfClients = BLClients.GetData(query).Skip(pageIndex * pageSize).Take(pageSize).ToList()
         End If
         Return listOfClients
     End Function

@@ -457,7 +457,7 @@ Public Class BLDocumentHeader
             Dim strInvoiceApplication_Code As String = String.Empty
             Dim iLastClientID, iServicesTypID As Integer
             Dim blAccountsDocument As BLAccountsDocument = New BLAccountsDocument()
-            Dim bSuccess As Boolean = False
+            Dim bSuccess As Boolean?
             Dim inspLog As InspectionLogging = New InspectionLogging
             Dim iServiceTypeId, iClientId, iProjectID, iProjectObjectId As Integer
 
@@ -503,13 +503,14 @@ Public Class BLDocumentHeader
                             If (blConfigurationParameters.dbID_InvoiceApplicationType.HasValue) Then
                                 iInvoiceApplication_Type = blConfigurationParameters.dbID_InvoiceApplicationType
                             End If
-                            strInvoiceApplication_Code = blConfigurationParameters.dbInvoice_AppCode
+                            strInvoiceApplication_Code = If(blConfigurationParameters.dbInvoice_AppCode, String.Empty)
                         End If
                     End If
 
                     ' Payments registration is read only when invoicing is enabled. With invoicing
                     ' off, the header is passed over without an inspection log entry.
                     If (If(bInvoiceRegister = True, blConfigurationParameters.dbPaymentsRegistration, False)) Then
+                        bSuccess = Nothing
                         If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
                             If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
                                 ' Credit invoices are skipped on the internal path. SGS and BVR
@@ -523,7 +524,7 @@ Public Class BLDocumentHeader
                         If iInvoiceApplication_Type = BLClientParameters.InvoiceType.CUSTOM_INVOICE Then
                             ' The configured code is upper-cased and trimmed before it is compared
                             ' with the enum name, so " sgs " matches SGS. A code that matches none
-                            ' of the three names calls no generator and leaves bSuccess as it was.
+                            ' of the three names calls no generator and the header is passed over.
                             If strInvoiceApplication_Code.ToUpper.Trim = BLCompleteInspection.CustomInvoice.SGS.ToString Then
                                 If (blDocHeader.dbIsCreditInvoice = False) Then
                                     bSuccess = blAccountsDocument.InvoiceGeneration_SGS(blDocHeader, blClientParameters, blConfigurationParameters)
@@ -539,6 +540,7 @@ Public Class BLDocumentHeader
                             End If
                         End If
 
+                        If Not bSuccess.HasValue Then Continue For
                         If bSuccess Then
                             inspLog.CaptureLog = "Inspection Id: " & blDocHeader.dbAgendamentorId_DormeVelAgendamentor & " Invoice Generation success"
                         Else
@@ -590,7 +592,7 @@ Public Class BLDocumentHeader
 
             Dim iLastClientID As Integer = 0, iServicesTypID As Integer = 0
             Dim blAccountsDocument As BLAccountsDocument = New BLAccountsDocument()
-            Dim bSuccess As Boolean = False
+            Dim bSuccess As Boolean?
             Dim inspLog As InspectionLogging = New InspectionLogging
             Dim iServiceTypeId, iClientId, iProjectID, iProjectObjectId As Integer
 
@@ -649,6 +651,7 @@ Public Class BLDocumentHeader
                 End If
 
                 If (If(bInvoiceRegister = True, blConfigurationParameters.dbPaymentsRegistration, False)) Then
+                    bSuccess = Nothing
                     If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
                         If iInvoiceApplication_Type = BLClientParameters.InvoiceType.KEY_INVOICE Then
                             If (blDocHeader.dbIsCreditInvoice = False) Then
@@ -671,6 +674,7 @@ Public Class BLDocumentHeader
                         End If
                     End If
 
+                    If Not bSuccess.HasValue Then Continue For
                     If bSuccess Then
                         inspLog.CaptureLog = "Inspection Id: " & blDocHeader.dbAgendamentorId_DormeVelAgendamentor & " Invoice Generation success by Batch generation"
                     Else

@@ -918,7 +918,7 @@ JumpNext1:
 
                 Next
                 If Error_Count > 0 Then
-                    objInspectionImport.dbFileStatus = FileStatus.Processing
+                    objInspectionImport.dbFileStatus = FileStatus.ImportWarning
                 Else
                     objInspectionImport.dbFileStatus = FileStatus.ImportSuccess
                 End If

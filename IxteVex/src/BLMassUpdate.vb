@@ -97,16 +97,15 @@ Public Class BLMassUpdate
     End Property
 
     ''' <summary>
-    ''' Not nullable, so every update writes InspectionType as "R" or "N", even when the caller
-    ''' meant to change something else.
+    ''' Nothing keeps the stored InspectionType; True writes "R" and False writes "N".
     ''' </summary>
-    Private _Reinspection As Boolean
+    Private _Reinspection As Boolean?
     <DataMember()> _
-    Public Property Reinspection() As Boolean
+    Public Property Reinspection() As Boolean?
         Get
             Return _Reinspection
         End Get
-        Set(ByVal value As Boolean)
+        Set(ByVal value As Boolean?)
             _Reinspection = value
         End Set
     End Property
@@ -140,10 +139,11 @@ Public Class BLMassUpdate
             End If
 
             ' InspectionType on the entity holds the R/N flag; the numeric type id goes into
-            ' ID_PI_RequestType.
+            ' ID_PI_RequestType. With no flag given, InspectionType stays Nothing and the stored
+            ' one is kept.
             If ObjData.Reinspection = True Then
                 objSchedule.InspectionType = "R"
-            Else
+            ElseIf ObjData.Reinspection = False Then
                 objSchedule.InspectionType = "N"
                
             End If

@@ -367,12 +367,12 @@ Public Property dbID_PI_lookupvalues() As Long?
         Return GetViewData(ProjectDocumentId, Projectid)
     End Function
     ''' <summary>
-    ''' Throws InvalidOperationException for any row whose ProjectId or ProjectObjectId is null,
-    ''' because .Value is read on both.
+    ''' Throws InvalidOperationException for any row whose ProjectObjectId is null, because
+    ''' .Value is read on it.
     ''' </summary>
     Public Shared Function GetValueForLoadingTreeview(ByVal ProjectDocumentId As Integer, ByVal Projectid As Integer) As List(Of BLProjectObjectDocuments)
         Dim lstprojectdocuments As List(Of BLProjectDocuments) = GetProjectDocumentForLevel(ProjectDocumentId, Projectid)
-        Return lstprojectdocuments.Select(Function(a) New BLProjectObjectDocuments With {.dbProjectDocumentId = a.dbProjectId.Value, .dbProjectObjectId = a.dbProjectObjectId.Value}).ToList
+        Return lstprojectdocuments.Select(Function(a) New BLProjectObjectDocuments With {.dbProjectDocumentId = a.dbProjectDocumentId, .dbProjectObjectId = a.dbProjectObjectId.Value}).ToList
     End Function
     ''' <summary>
     ''' Row shape used for the level view: ids, level, path, description, report flag and bookmark

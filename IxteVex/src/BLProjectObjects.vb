@@ -701,27 +701,26 @@ Public Class BLProjectObjects
         Dim dc As New BrareVio
         Dim oBLProjectObjects As New BLProjectObjects
         Dim oProjects As New BLProjects
-        Dim existingProjectObjectes As New List(Of Integer)
+        Dim existingProjectObjectes As New List(Of BLProjectObjects)
 
         ' A match is an existing row with the same ProjectId, ObjectName and GoObjectType. The
         ' name compared is the caller's dbObjectName, while the stored name comes from the
         ' establishment below. One count query runs per item.
         For Each item As BLProjectObjects In lstProjectObjectEstablishment
             If dc.DormeVelProjectObjects.Where(Function(a) a.ProjectId = item.dbProjectId And a.ObjectName = item.dbObjectName And a.GoObjectType = item.dbGoObjectType).Count > 0 Then
-                existingProjectObjectes.Add(item.dbProjectObjectId)
+                existingProjectObjectes.Add(item)
             End If
         Next
 
-        ' RowNo is read from the database before anything in this batch is inserted, so items
-        ' of the same project in one call get the same RowNo and Code. The Code line reads
-        ' .RowNo, so RowNo must stay assigned before Code in this initializer. Example: an
-        ' existing maximum of 7 gives RowNo 8 and Code "<project code>-08". {0:00} only pads,
+        ' RowNo is read from the database before anything in this batch is inserted, so each
+        ' item adds the count of earlier kept items of the same project in this call. The Code
+        ' line reads .RowNo, so RowNo must stay assigned before Code in this initializer. Example:
+        ' an existing maximum of 7 gives RowNo 8 and Code "<project code>-08". {0:00} only pads,
         ' so 123 stays "123". A failed maximum lookup returns -1, which gives RowNo 0 and
         ' "-00". GetProjectObjectName takes an Integer, so an item whose dbEstablishmentId is
-        ' Nothing throws on conversion. Items whose dbProjectObjectId was collected above are
-        ' dropped. Every incoming item that shares that id with a matched one is dropped too.
+        ' Nothing throws on conversion. Only the items matched above are dropped.
         lstProjectObjects = (From o As BLProjectObjects In lstProjectObjectEstablishment
-                                  Where Not existingProjectObjectes.Contains(o.dbProjectObjectId)
+                                  Where Not existingProjectObjectes.Contains(o)
                                   Select New DormeVelProjectObject With
                 {.ProjectObjectId = o.dbProjectObjectId,
                  .ProjectId = o.dbProjectId,
@@ -750,7 +749,7 @@ Public Class BLProjectObjects
                  .Phone = o.dbPhone,
                  .EstablishmentID = o.dbEstablishmentId,
                  .StatusID_PI_StatusInformation = BLStatusInformation.StatusInformation.ObjectCreated,
-                 .RowNo = oBLProjectObjects.GetProjectObjectMaxRowNoByParentId(o.dbProjectId) + 1,
+                 .RowNo = oBLProjectObjects.GetProjectObjectMaxRowNoByParentId(o.dbProjectId) + 1 + lstProjectObjectEstablishment.TakeWhile(Function(x) x IsNot o).Count(Function(x) x.dbProjectId = o.dbProjectId AndAlso Not existingProjectObjectes.Contains(x)),
                  .Code = oProjects.GetProjectCodebyProjectID(o.dbProjectId) & "-" & String.Format("{0:00}", .RowNo),
                  .ID_PI_Entity_Distributor = o.dbID_PI_Entity_Distributor,
                  .ID_Establishment_InvoiceAddress = o.dbID_Establishment_InvoiceAddress,
@@ -808,9 +807,9 @@ Public Class BLProjectObjects
         For intProject = 0 To entityProject.Count - 1
             Dim oProjectObject As New DormeVelProjectObject
             ' The caller's items are changed: dbRowNo and dbCode are written back into
-            ' entityProject. The maximum is read before the bulk insert below, so items for
-            ' the same project in one call all get the same RowNo.
-            entityProject(intProject).dbRowNo = oBLProjectObjects.GetProjectObjectMaxRowNoByParentId(entityProject(intProject).dbProjectId) + 1
+            ' entityProject. The maximum is read before the bulk insert below, so earlier items
+            ' for the same project in this call are added to it.
+            entityProject(intProject).dbRowNo = oBLProjectObjects.GetProjectObjectMaxRowNoByParentId(entityProject(intProject).dbProjectId) + 1 + entityProject.Take(intProject).Count(Function(x) x.dbProjectId = entityProject(intProject).dbProjectId)
 
             ' Example: project code "ABC" and RowNo 5 give "ABC-05".
             entityProject(intProject).dbCode = oBLProjects.GetProjectCodebyProjectID(entityProject(intProject).dbProjectId) & "-" & String.Format("{0:00}", entityProject(intProject).dbRowNo)

@@ -304,7 +304,7 @@ Public Class BLProjectServices
                                                                                                                         .ServiceId = a.dbServiceId,
                                                                                                                         .StatusID_PI_StatusInformation = 3}).ToList()
         Dim res As Int64
-        BralaVex.DLProjectServices.InsertAllProjectServices(varProjectService)
+        res = BralaVex.DLProjectServices.InsertAllProjectServices(varProjectService)
         For i As Int32 = 0 To varProjectService.Count - 1
             ' This reads ProjectServiceId and the DormeVelProjectObject association from the
             ' inserted entities, so it must run after the bulk insert. Nothing is passed as the

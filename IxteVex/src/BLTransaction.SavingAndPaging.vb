@@ -67,7 +67,7 @@ Partial Public Class BLTransaction
             obj.ID_PI_PaymentMethod = pTransaction.dbID_PI_PaymentMethod
             obj.PaymentMethodReference = pTransaction.dbPaymentMethodReference
             obj.ReceivedFileName = pTransaction.dbReceivedFileName
-            deviceIdentityId = (From a In context.PI_DeviceInfos Where a.DeviceID = pTransaction.DeviceUDID Select a.ID).FirstOrDefault
+            deviceIdentityId = (From a In context.PI_DeviceInfos Where a.DeviceID = pTransaction.DeviceUDID Select CType(a.ID, Long?)).FirstOrDefault
             docNoManager = New BLDocNoManager
             If obj.ID = 0 Then
                 If objTransactionType.ID_DocNoManager.HasValue Then
@@ -79,7 +79,7 @@ Partial Public Class BLTransaction
                             Dim objAG = (From AG In context.DormeVelAgendamentors Join PB In context.DormeVelProjectBasics On AG.ProjectId Equals PB.ProjectId Where (AG.AgendamentorId = pTransaction.dbAgendamentorId_DormeVelAgendamentor) Select PB.CreationDate, AG.ScheduleDate, PB.PIServiceTypeID).FirstOrDefault
                             If objAG IsNot Nothing Then
                                 If (objAG.CreationDate.HasValue AndAlso objAG.ScheduleDate.HasValue) Then
-                                    obj.DocumentNumber = docNoManager.GetDocumentNoBasedOnYear(docType, 0, objAG.CreationDate.Value, objAG.ScheduleDate.Value, objAG.PIServiceTypeID.Value, Nothing, Nothing)
+                                    obj.DocumentNumber = docNoManager.GetDocumentNoBasedOnYear(docType, 0, objAG.CreationDate.Value, objAG.ScheduleDate.Value, objAG.PIServiceTypeID.GetValueOrDefault(0), Nothing, Nothing)
                                 End If
                             End If
                         Else

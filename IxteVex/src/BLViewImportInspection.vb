@@ -171,9 +171,9 @@ Public Class BLViewImportInspection
                                 inspectionData.dbScheduleID = 0
                                 blnValid = True
 
-                                ' The match is by substring of the schedule Code, so the first
-                                ' schedule whose code contains the ReferenceId is taken.
-                                Dim checkWorkOrder = (From a In dc.DormeVelAgendamentors Where a.Code.Contains(dr("ReferenceId").ToString())).FirstOrDefault()
+                                ' The match is by the project code, which an import sets to the
+                                ' ReferenceId, so the first schedule of that project is taken.
+                                Dim checkWorkOrder = (From a In dc.DormeVelAgendamentors Where a.DormeVelProjectBasic.ProjectCode = dr("ReferenceId").ToString().Trim()).FirstOrDefault()
                                 If checkWorkOrder IsNot Nothing Then
 
                                     inspectionData.dbProjectId = checkWorkOrder.ProjectId

@@ -8,4 +8,5 @@ Public NotInheritable Class FileStatus
     Public Const ImportFileFormatInvalid As String = "Invalid"
     Public Const Processing As String = "Processing"
     Public Const ImportSuccess As String = "Success"
+    Public Const ImportWarning As String = "Warning"
 End Class

@@ -416,10 +416,8 @@ Public Class InvoiceData
                         ' gross amount.
                         Dim transaction As New BLTransaction
                         transaction = transaction.GetTransactionByEmployee(dlerp.ProInspectorInvoiceId.Value, 0)
-                        If Not transaction Is Nothing Then
-                            ' GrossAmount must have a value here. A null raises an exception,
-                            ' which ends the pass in the catch and leaves this row and all
-                            ' later rows for the next call.
+                        ' A row without a GrossAmount leaves the transaction's value as it is.
+                        If Not transaction Is Nothing AndAlso dlerp.GrossAmount.HasValue Then
                             transaction.dbTransactionValue = dlerp.GrossAmount.Value
                             transaction.dbID = transaction.SaveOrUpdateTransacrions(transaction, exportLog)
                         End If

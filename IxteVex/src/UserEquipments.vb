@@ -300,7 +300,7 @@ Public Class UserEquipments
         End If
         ' Failures are logged and then rethrown, so callers still see the exception.
         Try
-            objDataUserEquipments.SaveOrUpdate(objUserEquipments)
+            Return objDataUserEquipments.SaveOrUpdate(objUserEquipments)
         Catch ex As Exception
             Logger.ErrorLog(ex)
             Throw ex

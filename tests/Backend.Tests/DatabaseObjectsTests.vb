@@ -319,4 +319,59 @@ Public Class DatabaseObjectsTests
         Assert.Equal(CByte(104), columns.Single(Function(c) c.ColumnName = "IsTaxadeUrgencia").ColumnType)
         Assert.False(columns.Any(Function(c) c.ColumnName.EndsWith("Id")))
     End Sub
+
+    <Fact>
+    Public Sub CloseProjectPI_CompletesARescheduledSlot_AndKeepsItsData()
+        Dim code = Unique("S")
+        Dim schedule = NewSchedule(code)
+        For Each status In {6, 9}
+            Scalar("INSERT INTO DormeVelMastAgendamentorStatus (AgendamentorStatusId, Description) SELECT @p0, 'Estado' WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastAgendamentorStatus WHERE AgendamentorStatusId = @p0)", status)
+        Next
+        Scalar("UPDATE DormeVelAgendamentor SET AgendamentorStatusId = 6 WHERE AgendamentorId = @p0", schedule)
+
+        Assert.Equal(1, DLAgendamentor.CloseProjectPI(schedule, 77))
+
+        Assert.Equal(9, CInt(Scalar("SELECT AgendamentorStatusId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+        Assert.Equal(77, CInt(Scalar("SELECT ModifiedUserId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+        Assert.Equal(code, CStr(Scalar("SELECT Code FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+        Assert.Equal(100D, CDec(Scalar("SELECT Price FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", schedule)))
+    End Sub
+
+    <Fact>
+    Public Sub InsertTblReportGeneration_ReusingAVersionedRow_KeepsVersionAndProject()
+        Dim projectId, executionId As Integer
+        NewSchedule(Unique("R"), projectId, executionId)
+        Dim report = Insert("INSERT INTO PI_ReportGeneration (ID_PI_ChecklistExecution, ProjectId_DormeVelProjectBasics, IsDefault, VersionNumber, FileID, ReportFile) " &
+                            "VALUES (@p0, @p1, 0, '2', 'F1', 'old.docx')", executionId, projectId)
+
+        Assert.Equal(report, DLGerarRelatorio.InsertTblReportGeneration(executionId, 1, 0, 0, "novo", 1, "new.docx"))
+
+        Assert.Equal("new.docx", CStr(Scalar("SELECT ReportFile FROM PI_ReportGeneration WHERE ID = @p0", report)))
+        Assert.Equal("2", CStr(Scalar("SELECT VersionNumber FROM PI_ReportGeneration WHERE ID = @p0", report)))
+        Assert.Equal(projectId, CInt(Scalar("SELECT ProjectId_DormeVelProjectBasics FROM PI_ReportGeneration WHERE ID = @p0", report)))
+        Assert.Equal("F1", CStr(Scalar("SELECT FileID FROM PI_ReportGeneration WHERE ID = @p0", report)))
+    End Sub
+
+    <Fact>
+    Public Sub InsertTblReportGenerationDefault_UpdatesADefaultRowWithoutVersion()
+        Dim projectId, executionId As Integer
+        NewSchedule(Unique("D"), projectId, executionId)
+        Dim report = Insert("INSERT INTO PI_ReportGeneration (ID_PI_ChecklistExecution, ProjectId_DormeVelProjectBasics, ReportFile) VALUES (@p0, @p1, 'mail.docx')", executionId, projectId)
+
+        Assert.Equal(report, DLGerarRelatorio.InsertTblReportGenerationDefault(executionId, 1, 0, 0, "def", 1, "def.docx"))
+
+        Assert.Equal("def.docx", CStr(Scalar("SELECT ReportFile FROM PI_ReportGeneration WHERE ID = @p0", report)))
+        Assert.True(CBool(Scalar("SELECT IsDefault FROM PI_ReportGeneration WHERE ID = @p0", report)))
+        Assert.Equal(projectId, CInt(Scalar("SELECT ProjectId_DormeVelProjectBasics FROM PI_ReportGeneration WHERE ID = @p0", report)))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteInspectionImportDetails_DeletesTheImportsDetail()
+        Dim import = Insert("INSERT INTO PI_INSP_IMPORT (FileCode, FileName, FileStatus, CreatedUserId, CreatedDate) VALUES (@p0, 'import.xlsx', 'OK', 1, GETDATE())", Unique("I"))
+        Insert("INSERT INTO PI_INSP_IMPORT_DETAILS (ID_PI_INSP_IMPORT, RecordStatus) VALUES (@p0, 'OK')", import)
+
+        Assert.True(New IxteVex.BLInspectionImportDetails().DeleteInspectionImportDetails(import))
+
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM PI_INSP_IMPORT_DETAILS WHERE ID_PI_INSP_IMPORT = @p0", import)))
+    End Sub
 End Class

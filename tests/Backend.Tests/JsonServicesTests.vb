@@ -311,4 +311,30 @@ Public Class JsonServicesTests
         Assert.Contains("Almeida " & s.Code, found)
     End Sub
 
+    <Fact>
+    Public Sub Transactions_InvoiceDataWithoutAGrossAmount_DoesNotStopTheRowsAfterIt()
+        Dim schedules = {NewSchedule(Code("G")).Schedule, NewSchedule(Code("G")).Schedule}
+        Dim typeId = Insert("INSERT INTO PI_TransactionType (Code, Description, AccountSign, CreatedUserId) VALUES ('Q3', 'Fatura ERP', -1, 1)")
+        Dim employee = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, EmailId, RelGestAccess, IsTecnico) VALUES ('Conta corrente', 'contacorrente@localhost', 0, 1)")
+        Dim charges = schedules.Select(Function(schedule)
+                                           Insert("INSERT INTO PI_DocumentHeader (AgendamentorId_DormeVelAgendamentor, InspectionCode, Removed, CreatedUserId, CreatedDate, PrintCount, IsCreditInvoice, PostingStatus) " &
+                                                  "VALUES (@p0, @p1, 0, 1, GETDATE(), 0, 0, 'F')", schedule, Code("H"))
+                                           Return Insert("INSERT INTO PI_Transaction (ID_PI_TransactionType, EmployeeId_ch_tblemployeebasics, Description, AccountSign, Code, TransactionValue, PaidValue, DocumentNumber, AgendamentorId_DormeVelAgendamentor) " &
+                                                         "VALUES (@p0, @p1, 'Inspecao', -1, 'Q3', 40, 0, @p2, @p3)", typeId, employee, Code("D"), schedule)
+                                       End Function).ToArray()
+
+        ' The first row has no gross amount; the pass that applies them runs after the reply.
+        Dim response = New CH.Transactions().UpdateInvoiceData(New List(Of IxteVex.InvoiceData) From {
+            New IxteVex.InvoiceData With {.ERP_Invoice_Number = Code("V"), .ProInspectorInvoiceId = schedules(0), .TaxAmount = 2, .TaxableAmount = 8},
+            New IxteVex.InvoiceData With {.ERP_Invoice_Number = Code("V"), .ProInspectorInvoiceId = schedules(1), .GrossAmount = 49.2D, .TaxAmount = 9.2D, .TaxableAmount = 40}})
+        Assert.True(response.Status, response.Message)
+        For i = 1 To 40
+            If CDec(Scalar("SELECT TransactionValue FROM PI_Transaction WHERE ID = @p0", charges(1))) <> 40D Then Exit For
+            Threading.Thread.Sleep(250)
+        Next
+
+        Assert.Equal(49.2D, CDec(Scalar("SELECT TransactionValue FROM PI_Transaction WHERE ID = @p0", charges(1))))
+        Assert.Equal(40D, CDec(Scalar("SELECT TransactionValue FROM PI_Transaction WHERE ID = @p0", charges(0))))
+    End Sub
+
 End Class

@@ -402,4 +402,40 @@ Public Class ProInspectorJsonServiceTests
         Assert.True(CBool(Scalar("SELECT Is_AdHoc FROM DormeVelAgendamentor WHERE ProjectObjectId = (SELECT ProjectObjectId FROM DormeVelAgendamentor WHERE AgendamentorId = @p0) AND AgendamentorId <> @p0", schedule)))
     End Sub
 
+    ''' <summary>A schedule's pending invoice header (a credit invoice or not), its product invoiced through the application type given, with no application code.</summary>
+    Private Function PendingHeader(applicationType As Integer, credit As Boolean) As Integer
+        Dim yes, no As Long
+        Dim schedule = NewSchedule(NewTechnician(), Date.Today, yes, no)
+        Scalar("INSERT INTO DormeVelMastSetup (ClientID_DormeVelClientBasic) SELECT MIN(ClientID) FROM DormeVelClientBasic WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastSetup WHERE ClientID_DormeVelClientBasic IS NOT NULL)")
+        Scalar("UPDATE DormeVelClientBasic SET APIIntegrationRequired = 0 WHERE APIIntegrationRequired IS NULL AND ClientID IN (SELECT ClientID_DormeVelClientBasic FROM DormeVelMastSetup)")
+        Scalar("INSERT INTO PI_ProductSettings (ClientID_DormeVelClientBasic, PIServiceTypeId_PI_tblMasterserviceType, PaymentsRegistration, EnableInvoice, ID_InvoiceApplicationType, CreatorUserId, CreationDate) " &
+               "SELECT PB.ClientId, PB.PIServiceTypeID, 1, 1, @p1, 1, GETDATE() FROM DormeVelProjectBasics PB JOIN DormeVelAgendamentor AG ON AG.ProjectId = PB.ProjectId WHERE AG.AgendamentorId = @p0", schedule, applicationType)
+        Insert("INSERT INTO PI_DocumentHeader (AgendamentorId_DormeVelAgendamentor, InspectionCode, Removed, CreatedUserId, CreatedDate, PrintCount, IsCreditInvoice, PostingStatus) " &
+               "VALUES (@p0, @p1, 0, 1, GETDATE(), 0, @p2, 'F')", schedule, Code(), credit)
+        Return schedule
+    End Function
+
+    <Fact>
+    Public Sub PendingInvoices_ACreditInvoiceOrAnApplicationWithoutACode_ArePassedOver()
+        ' A credit invoice through KeyInvoice (1); an invoice through an external application (2) whose code is not set.
+        For Each pending In {PendingHeader(1, True), PendingHeader(2, False)}
+            Assert.True(New BLDocumentHeader().GeneratePendingInvoiceList(New String() {CStr(pending)}))
+            Assert.Equal("F", CStr(Scalar("SELECT PostingStatus FROM PI_DocumentHeader WHERE AgendamentorId_DormeVelAgendamentor = @p0", pending)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CompleteSettings_OfferTheDistributorMail_ByTheProductsOwnSetting()
+        Dim yes, no As Long
+        Dim schedule = NewSchedule(NewTechnician(), Date.Today, yes, no)
+        ' The product mails the distributor; the client sends no PDF report.
+        Scalar("INSERT INTO PI_ProductSettings (ClientID_DormeVelClientBasic, PIServiceTypeId_PI_tblMasterserviceType, SendEmailDistributor, CreatorUserId, CreationDate) " &
+               "SELECT PB.ClientId, PB.PIServiceTypeID, 1, 1, GETDATE() FROM DormeVelProjectBasics PB JOIN DormeVelAgendamentor AG ON AG.ProjectId = PB.ProjectId WHERE AG.AgendamentorId = @p0", schedule)
+
+        Dim settings = service.InspectionCompleteSettings(schedule)
+
+        Assert.True(settings.Single(Function(a) a.ActionType = "DistributorEmail").Visible)
+        Assert.False(settings.Single(Function(a) a.ActionType = "PDFReportEmail").Visible)
+    End Sub
+
 End Class

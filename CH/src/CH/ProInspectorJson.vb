@@ -841,7 +841,7 @@ Namespace CH
             Return New List(Of BLInspectionCompleteSettings) From {
                 setting("TicketPrinting", If(defaults Is Nothing, Nothing, defaults.MobileTicketPrinting)),
                 setting("PDFReportEmail", If(defaults Is Nothing, Nothing, defaults.SendPDFReportEmail)),
-                setting("DistributorEmail", If(defaults Is Nothing, Nothing, defaults.SendEmailDistributor)),
+                setting("DistributorEmail", If(config Is Nothing, Nothing, config.dbSendEmailDistributor)),
                 setting("Invoice", invoicing)}
         End Function
 

@@ -254,9 +254,10 @@ Namespace CHReports
                 ' Web faults are passed on to the WCF caller.
                 Throw ex
             Catch ex As Exception
-                ' Any other exception is only logged. Data sources assigned before the failure
-                ' keep their new values, and the ones after it keep their previous values.
+                ' Any other exception is logged and passed on, so the caller does not build a
+                ' report from data sources that were only partly replaced.
                 Logger.ErrorLog(ex.Message, String.Empty)
+                Throw ex
             End Try
 
         End Sub
