@@ -292,8 +292,8 @@ Public Class BusinessSlipsTests
         Scalar("UPDATE DormeVelMastSetup SET StartTime = '2000-01-01 08:00', EndTime = '2000-01-01 17:00', LunchStartTime = '2000-01-01 12:00', LunchEndTime = '2000-01-01 13:00'")
         Dim agenda = NewScheduleWithoutProduct("Gap")
         Dim checklist = Insert("INSERT INTO DormeVelMastserviceType (ServiceType, Carga, IsAdminAccess, Is_SystemResponse, IS_Public) VALUES ('Gap', 0, 0, 0, 0)")
-        Scalar("INSERT INTO DormeVelProjectServices (ProjectObjectId, ServiceId, IsRelatorio, PracticeSchedule) SELECT ProjectObjectId, @p1, 0, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", agenda, checklist)
-        Scalar("UPDATE DormeVelAgendamentor SET TechnicoId = @p1, ProjectServiceId = (SELECT MAX(ProjectServiceId) FROM DormeVelProjectServices) WHERE AgendamentorId = @p0", agenda, technician)
+        Dim service = Insert("INSERT INTO DormeVelProjectServices (ProjectObjectId, ServiceId, IsRelatorio, PracticeSchedule) SELECT ProjectObjectId, @p1, 0, 0 FROM DormeVelAgendamentor WHERE AgendamentorId = @p0", agenda, checklist)
+        Scalar("UPDATE DormeVelAgendamentor SET TechnicoId = @p1, ProjectServiceId = @p2 WHERE AgendamentorId = @p0", agenda, technician, service)
         Scalar("INSERT INTO DormeVelAgendamentorTimings (AgendamentorId, ScheduleDate, StartTime, EndTime) VALUES (@p0, @p1, @p2, @p3)", agenda, day, day.AddHours(fromHour), day.AddHours(toHour))
         Using db As New BrareVio
             Return db.DormeVelAgendamentors.Single(Function(a) a.AgendamentorId = agenda)
