@@ -273,13 +273,14 @@ Partial Public Class DLAgendamentor
             timingContext.StartTime = startTime
             bralaVex.SubmitChanges()
 
-            ' The timing that ends last gets the new end. With a single timing this is the same
-            ' row, so that row gets both times. Timings in between are left unchanged.
+            ' The timing that ends last gets the new end and keeps its own day. With a single
+            ' timing this is the same row, so that row gets both times. Timings in between are
+            ' left unchanged.
             Dim timingEndContext = (From a In bralaVex.DormeVelAgendamentorTimings
              Where a.AgendamentorId = scheduleId
              Order By a.EndTime Descending
              Select a).FirstOrDefault()
-            timingEndContext.ScheduleDate = startTime
+            timingEndContext.ScheduleDate = timingEndContext.StartTime
             timingEndContext.EndTime = endTime
 
             bralaVex.SubmitChanges()

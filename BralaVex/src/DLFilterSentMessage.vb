@@ -53,7 +53,7 @@ Public Class DLFilterSentMessage : Inherits BaseData
         If (IsToUser Or IsSubject Or IsMessage) Then
             dc = dc.Where(Function(a) If(IsToUser = True, a.ToPerson.Contains(SearchText), False) Or
                If(IsSubject = True, a.subject.Contains(SearchText), False) Or
-               If(IsMessage = True, a.MessageStatus.Contains(SearchText), False))
+               If(IsMessage = True, a.Message.Contains(SearchText), False))
         End If
 
         ' The sender filter applies after the optional ones. Rows keep only GroupId, so Distinct

@@ -19,7 +19,8 @@ Public Class DLGerarRelatorio
         DataContext.Connection.Open()
 
         Try
-            ' Recriamos o objeto de contexto
+            ' Recriamos o objeto de contexto, fechando antes a conexão do primeiro
+            DataContext.Connection.Close()
             DataContext = New BrareVio
 
             ' The returned ID is the value filled in on pGerarRelatorio by SubmitChanges.

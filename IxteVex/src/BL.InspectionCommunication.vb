@@ -23,7 +23,7 @@ Public Class BLInspectionCommunication
         BO_IMMEDIATE = 5 'Bo(Immediate inspection)
         BO_DISTRIBUTOR_SCHEDULE = 6 'Bo(Distributor Invitation)
         BO_INSPECTOR_SCHEDULE = 7
-        BO_INSPECTOR_SCHEDULE_CANCEL = 7
+        BO_INSPECTOR_SCHEDULE_CANCEL = 8
     End Enum
 #Region "Declarations"
     ''' <summary>

@@ -137,7 +137,7 @@ Partial Public Class BLAgendamentor
             Dim emailDataSource As EmailDataSource = New EmailDataSource()
             emailDataSource = mailSupport.GetMailDataSource(pAgendamentorsId, emailTemplate, CInt(technicoId), reportCommunicationId, pLoginUserid, "", True)
             Dim BlCommun As New BLInspectionCommunication
-            BlCommun.SaveInspectionCommunicationFromOthers(pLoginUserid, pAgendamentorsId, "", Nothing, "T", "", reportCommunicationId, "", "L", Nothing, BLInspectionCommunication.NotificationFrom.BO_INSPECTOR_SCHEDULE.ToString(), "E")
+            BlCommun.SaveInspectionCommunicationFromOthers(pLoginUserid, pAgendamentorsId, "", Nothing, "T", "", reportCommunicationId, "", "L", Nothing, BLInspectionCommunication.NotificationFrom.BO_INSPECTOR_SCHEDULE_CANCEL.ToString(), "E")
             If blNotification.ScheduleNotificationAlert() AndAlso blNotification.ScheduleNotificationAlert() Then
                 Try
                     blNotification.PushNotification(pAgendamentorsId, If(PropAgendDet.TechnicoId, 0), pLoginUserid, "SCRM", emailDataSource.MailBody)

@@ -120,6 +120,10 @@ Public Class BLAgendamentorSchedule
                 ' next day.
                 If currentDayAgendamentList.Sum(Function(a) GetTimeDifferenceForSameDate(a.EndTime, a.StartTime)) < workHours + lunchHours Then
                     Dim L_NewStartDateTime As Date = New Date(scheduleDate.Year, scheduleDate.Month, scheduleDate.Day, defaultStartTime.Hour, defaultStartTime.Minute, 0)
+                    ' On the first day the cursor starts no earlier than the requested time.
+                    If (isFirstIterrative AndAlso (scheduleDate.TimeOfDay >= L_NewStartDateTime.TimeOfDay)) Then
+                        L_NewStartDateTime = scheduleDate
+                    End If
                     For Each agendamentorTiming In currentDayAgendamentList
                         dtSchedule = New BLAgendamentorSchedule()
                         Dim IsDateOccursInLunchInvtervals As Boolean = False
@@ -351,10 +355,9 @@ Public Class BLAgendamentorSchedule
                 P_IsDateFlag = False
                 ' A clash means the same date, with the slot's start or end inside a booking,
                 ' compared as zero-padded "HH:mm" strings with inclusive bounds. A slot that
-                ' encloses a booking without either end inside it does not count. Only the loaded
-                ' bookings are tested; the other-technician list only decides whether the test
-                ' runs.
-                For Each iqsch In newAgendamentorTiming
+                ' encloses a booking without either end inside it does not count. The other
+                ' technicians' bookings of this item are the ones tested.
+                For Each iqsch In iqAgendamentotTimingByProject
                     If (From a In dtScheduleDateList
                         Where (a.dbStartTime.Value.Date = iqsch.StartTime.Value.Date _
                                 And ((Format(a.dbStartTime.Value, "HH:mm") >= Format(iqsch.StartTime.Value, "HH:mm") And Format(a.dbStartTime.Value, "HH:mm") <= Format(iqsch.EndTime.Value, "HH:mm")) Or _
@@ -553,6 +556,7 @@ Public Class BLAgendamentorSchedule
                 BLDateCalculation.UpdateStartDateAndEndDate(pAgendamentorId)
                 BLDateCalculation.UpdateObjectEndDate(context.DormeVelAgendamentors.Where(Function(a) a.AgendamentorId = pAgendamentorId).Select(Function(b) b.ProjectObjectId).FirstOrDefault)
             End If
+            Return True
         Catch ex As Exception
             Throw ex
         End Try

@@ -516,7 +516,7 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
         Return item
     End Function
 
-    Public Function GetEntity(ByVal clientId As Integer) As BLEntity
+    Public Function GetEntity(ByVal clientId As Integer, ByVal entityId As Integer) As BLEntity
         Try
             Dim objMivoMexIntegration = GetMivoMexIntegrationSettings(clientId)
             Dim service As MELTENEXIntegration = New MELTENEXIntegration(GetUserHeader(objMivoMexIntegration), objMivoMexIntegration.dbWebServiceUrl)
@@ -525,10 +525,10 @@ Partial Public Class BLICarIntegration : Inherits BaseBusiness
             Dim addressIndex As Integer
             Dim message As String = String.Empty
 
-            ' clientId is used twice: it selects the settings row and it is sent to the
-            ' service as the customer number. On a Nothing result, message carries the
-            ' service's reason into the exception below.
-            client = service.GetCliente(clientId, message)
+            ' clientId selects the settings row and entityId is the customer number sent to
+            ' the service. On a Nothing result, message carries the service's reason into the
+            ' exception below.
+            client = service.GetCliente(entityId, message)
 
             If Not client Is Nothing Then
 

@@ -891,7 +891,8 @@ Public Class BLProjectObjects
         Next
 
         lstProjectObjectAttributes = DLProjectObjectAttributes.InsertProjectObjectAttributeValue(lstProjectObjectAttributes)
-
+        ' The id of the last object inserted, 0 when there was none.
+        Return lstProjectObjects.Select(Function(o) CLng(o.ProjectObjectId)).LastOrDefault()
     End Function
     ''' <summary>
     ''' The project object with the fields an edit reads and writes back (see
@@ -1240,6 +1241,7 @@ Public Class BLProjectObjects
                 DLProjectServices.UpdateProjectServices(projectservice.dbProjectServiceId, Convert.ToInt32(projectservice.dbCarga.Value), projectservice.dbIsRelatorio, 0)
             Next
         End If
+        Return True
     End Function
     ''' <summary>
     ''' Takes the first object of the project and returns the id of its first child, or 0 when

@@ -45,6 +45,8 @@ Public Class DocNoManagerMaster
 #End Region
 
     Private _projectCreatedDate As Date? = Nothing
+    ' One number at a time: the running number is read and saved back under this lock.
+    Private Shared ReadOnly DocumentNumberLock As New Object
     Private _projectScheduledDate As Date? = Nothing
 
 
@@ -56,6 +58,7 @@ Public Class DocNoManagerMaster
         ' dates. An expired auto-renewing scheme is renewed first. The running-number part is
         ' incremented and stored on every call. The result is the concatenated parts; LICENSE
         ' numbers also get a client and month prefix.
+        SyncLock DocumentNumberLock
         Try
             Dim objDocNoManagerMaster As New DocNoManagerMaster
             Dim documentNumber As String = String.Empty
@@ -348,6 +351,7 @@ Public Class DocNoManagerMaster
             WELMERIA.Utilities.Logger.ErrorLog("Error in Business DocNoManagerMaster Class in GetDocumentNoBasedOnYear() " & ex.Message, "")
             Throw ex
         End Try
+        End SyncLock
     End Function
 
     ''' <summary>

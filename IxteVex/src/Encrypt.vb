@@ -39,7 +39,7 @@ Public Class Encrypt
         End If
         For i = 1 To Len(encryptedString)
             If Mid(encryptedString, i, 1) <> Chr(255) Then
-                encryptedOutput = encryptedOutput + Chr(Mid(encryptedString, i, 1) + xKeyVal + i)
+                encryptedOutput = encryptedOutput + Chr((Mid(encryptedString, i, 1) + xKeyVal + i) Mod 256)
             Else
                 encryptedOutput = encryptedOutput + Chr(255)
             End If

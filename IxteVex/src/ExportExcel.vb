@@ -392,8 +392,11 @@ Public Class ExportExcel
             Dim Worksheet As ExcelWorksheet = pck.Workbook.Worksheets.Add(sheetName)
 
             ' LoadFromDataTable with True writes the column names into row 1, so the bold range
-            ' below covers exactly those names.
+            ' below covers exactly those names. The given headings then replace them by position.
             Worksheet.Cells("A1").LoadFromDataTable(dtData, True, OfficeOpenXml.Table.TableStyles.None)
+            For headingIndex As Integer = 0 To listHeading.Count - 1
+                Worksheet.Cells(1, headingIndex + 1).Value = listHeading(headingIndex)
+            Next
             Using oRange As ExcelRange = Worksheet.Cells(1, 1, 1, dtData.Columns.Count)
                 oRange.Style.Font.Bold = True
                 oRange.AutoFitColumns()

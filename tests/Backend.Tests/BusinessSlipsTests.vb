@@ -328,6 +328,52 @@ Public Class BusinessSlipsTests
     End Sub
 
     <Fact>
+    Public Sub ScheduleSlotsPaging_ClashingWithAnotherTechniciansBookingOfTheItem_SayItExists()
+        Dim technician = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, EmailId, RelGestAccess, IsTecnico) VALUES ('Tecnico da tarde', 'tarde@localhost', 0, 1)")
+        Dim other = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, EmailId, RelGestAccess, IsTecnico) VALUES ('Outro tecnico', 'outro@localhost', 0, 1)")
+        ' Monday 2030-01-28: the technician is busy 15:00 to 16:00 elsewhere; the other one has the item 09:00 to 11:00.
+        ScheduleDay(technician, New Date(2030, 1, 28), 15, 16)
+        Dim booked = ScheduleDay(other, New Date(2030, 1, 28), 9, 11)
+        Dim count As Integer, exists As Boolean, otherTechnician As Boolean
+
+        ' The new agenda's slot 08:00 to 10:00 ends inside the other technician's booking.
+        BLAgendamentorSchedule.getStartDatePaging(0, technician, New Date(2030, 1, 28, 8, 0, 0), 2, 0, 10, count, Nothing, booked.ProjectId, booked.ProjectObjectId, booked.ProjectServiceId, exists, False, otherTechnician)
+
+        Assert.True(otherTechnician)
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleSlots_AskedAtTenOnADayBookedFromTwo_StartAtTen()
+        Dim technician = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, EmailId, RelGestAccess, IsTecnico) VALUES ('Tecnico das duas', 'duas@localhost', 0, 1)")
+        ' Monday 2030-02-04: the only booking is 14:00 to 15:00.
+        ScheduleDay(technician, New Date(2030, 2, 4), 14, 15)
+
+        Dim slots = BLAgendamentorSchedule.getStartDate(technician, New Date(2030, 2, 4, 10, 0, 0), 1)
+
+        Assert.Equal(New Date(2030, 2, 4, 10, 0, 0), slots(0).dbStartTime.Value)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAgendamentor_ReturnsTrue()
+        Dim agenda = NewScheduleWithoutProduct("Save")
+        Dim slot As New BLAgendamentorSchedule With {.dbStartTime = New Date(2030, 2, 5, 9, 0, 0), .dbEndTime = New Date(2030, 2, 5, 10, 0, 0)}
+
+        Assert.True(BLAgendamentorSchedule.SaveAgendamentor(New List(Of BLAgendamentorSchedule) From {slot}, agenda, Nothing, 1))
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleTimeUpdate_OfAnAgendaOnTwoDays_KeepsTheLastTimingOnItsDay()
+        Dim technician = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, EmailId, RelGestAccess, IsTecnico) VALUES ('Tecnico de dois dias', 'doisdias@localhost', 0, 1)")
+        ' Monday 2030-02-11 09:00 to 11:00 and Tuesday 2030-02-12 09:00 to 11:00.
+        Dim agenda = ScheduleDay(technician, New Date(2030, 2, 11), 9, 11).AgendamentorId
+        Dim tuesday = Insert("INSERT INTO DormeVelAgendamentorTimings (AgendamentorId, ScheduleDate, StartTime, EndTime) VALUES (@p0, '2030-02-12', '2030-02-12 09:00', '2030-02-12 11:00')", agenda)
+
+        Call New BLAgendamentor().UpdateScheduleTime(agenda, New Date(2030, 2, 11, 8, 0, 0), New Date(2030, 2, 12, 12, 0, 0))
+
+        Assert.Equal(New Date(2030, 2, 12), CDate(Scalar("SELECT ScheduleDate FROM DormeVelAgendamentorTimings WHERE AgendamentorTimingsId = @p0", tuesday)).Date)
+    End Sub
+
+    <Fact>
     Public Sub ApprovedInspectionsPaging_WithAFilter_CountsWhatPassesIt()
         Dim count As Integer = -1
 

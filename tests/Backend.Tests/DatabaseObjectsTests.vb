@@ -1,6 +1,6 @@
 ' The database objects of BralaVex/Database (procedures, functions and views written for PostgreSQL) through the
 ' SQL Server stand-in, called as the program calls them: through the data layer's own methods where 002 has the
-' caller; for callers in 001 (DocNoManagerMaster, BLInvoiceReport, BLInvoiceReceipt, not compiled yet) with the same
+' caller; for callers in 001 (DocNoManagerMaster, BLInvoiceReport, BLInvoiceReceipt) with the same
 ' SqlCommand shape as that caller (command type, parameter types, OUTPUT parameters, DataTable/DataSet, the
 ' columns and types it reads).
 Imports System.Data.SqlClient
@@ -373,5 +373,25 @@ Public Class DatabaseObjectsTests
         Assert.True(New IxteVex.BLInspectionImportDetails().DeleteInspectionImportDetails(import))
 
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM PI_INSP_IMPORT_DETAILS WHERE ID_PI_INSP_IMPORT = @p0", import)))
+    End Sub
+
+    <Fact>
+    Public Sub GetDocumentNumberBasedonYear_CalledFromManyThreadsAtOnce_GivesDistinctNumbers()
+        Dim client = NewClient()
+        Dim scheme = Insert("INSERT INTO DocNoManager (DocumentType, ClientID_DormeVelClientBasic, ValidFrom, ValidTo, IsAutoRenewal, IsActive) VALUES ('REPORT', @p0, @p1, @p2, 0, 1)", client, Date.Today.AddDays(-1), Date.Today.AddDays(1))
+        Scalar("INSERT INTO DocNoManagerDetails (Id_DocNoManagerMaster, ValueType, Value, StartNo, RunningNumber, SortOrder) VALUES (@p0, 'T', 'R-', 0, 0, 1), (@p0, 'D', 'RunningNumber', 100, 0, 2)", scheme)
+        Dim numbers As New Concurrent.ConcurrentBag(Of String)
+        Dim calls = Enumerable.Range(0, 8).Select(Function(i) Task.Factory.StartNew(
+            Sub()
+                Dim master As New IxteVex.DocNoManagerMaster
+                For n = 1 To 3
+                    numbers.Add(master.GetDocumentNumberBasedonYear("REPORT", 0, Date.Today, Date.Today, 0, client))
+                Next
+            End Sub, TaskCreationOptions.LongRunning)).ToArray()
+        Task.WaitAll(calls)
+
+        Assert.Equal(24, numbers.Count)
+        Assert.Equal(24, numbers.Distinct().Count())
+        Assert.Equal(124L, CLng(Scalar("SELECT RunningNumber FROM DocNoManagerDetails WHERE Id_DocNoManagerMaster = @p0 AND Value = 'RunningNumber'", scheme)))
     End Sub
 End Class

@@ -59,4 +59,28 @@ Public Class IxteVexMembersTests
         Assert.Empty(New BLTransaction().GetTransactionDataHistory(otherEmployeeId, payment))
     End Sub
 
+    ' A password long enough that its encrypted characters pass code 255, for any key the encryption draws.
+    <Fact>
+    Public Sub PasswordChange_APasswordOfThirtyCharacters_IsSetAndOpensTheLogin()
+        Scalar("INSERT INTO DormeVelEmployeeBasics (EmployeeId, EmployeeName, UserName, EmailId, RelGestAccess, IsTecnico, IsActive, MaximumCarga) " &
+               "VALUES (9700, 'LongPassword', 'LongPassword', 'longo@localhost', 0, 1, 1, 0)")
+        Dim password As String = "muito comprida para entrar no"
+        Dim service As New CH.ProInspectorJson()
+        Assert.Equal(password, service.ReGeneratePassword(9700, 0, 0, password, 0))
+        Assert.True(service.ValidateLogin("LongPassword", password).IsValid)
+        Assert.False(service.ValidateLogin("LongPassword", "muito comprida para entrar na").IsValid)
+    End Sub
+
+    <Fact>
+    Public Sub SentMessages_SearchedInTheMessageText_FindTheMessageWhoseTextHasIt()
+        Dim sender As Integer = AddInspector()
+        Dim recipient As Integer = AddInspector()
+        Insert("INSERT INTO DormeVelTranInternalMessages (GroupId, Subject, Message, MessageTime, SenderId, IsSenderDelete) VALUES (9701, 'Visita', 'Levar o extintor de reserva', GETDATE(), @p0, 0)", sender)
+        Insert("INSERT INTO DormeVelTranGroupMembers (GroupId, EmployeeId, MessageStatus, IsMessageRead, IsReceiverDelete) VALUES (9701, @p0, 'N', 0, 0)", recipient)
+
+        Dim found As List(Of BLFilterInternalMessage) = New BLFilterSentMessage().FilteredSentMessage(False, False, True, 0, 0, "0", "extintor", sender)
+        Assert.Equal(9701, found.Single().dbGroupId.Value)
+        Assert.Empty(New BLFilterSentMessage().FilteredSentMessage(False, False, True, 0, 0, "0", "relatorio", sender))
+    End Sub
+
 End Class

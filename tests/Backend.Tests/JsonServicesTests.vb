@@ -337,4 +337,16 @@ Public Class JsonServicesTests
         Assert.Equal(40D, CDec(Scalar("SELECT TransactionValue FROM PI_Transaction WHERE ID = @p0", charges(0))))
     End Sub
 
+    <Fact>
+    Public Sub GetDocumentDetails_OnePage_ReturnsTheCountOfAllMatchingDocuments()
+        Dim name = Code("Doc")
+        For i = 1 To 3
+            Scalar("INSERT INTO PI_Documents (ID, Name, Description, FileName, PublicAccess, CreationDate) VALUES (@p0, @p1, 'Manual', 'manual.pdf', 1, GETDATE())", Guid.NewGuid(), name & i)
+        Next
+        Dim count As Long
+        Dim page = New CH.ProInspectorJson().GetDocumentDetails(0, "dbName.StartsWith(""" & name & """)", 0, 2, "", count)
+        Assert.Equal(2, page.Count)
+        Assert.Equal(3L, count)
+    End Sub
+
 End Class

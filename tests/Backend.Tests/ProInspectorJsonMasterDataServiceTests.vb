@@ -281,4 +281,29 @@ Public Class ProInspectorJsonMasterDataServiceTests
         Assert.Equal(String.Empty, message)
     End Sub
 
+    ' The entity read from mivoMex is the customer asked for (502), not the tenant's id (9500) taken as a customer number.
+    <Fact>
+    Public Sub MivoMexEntity_IsTheCustomerAskedFor_NotTheTenant()
+        Const client = 9500
+        Scalar("INSERT INTO DormeVelClientBasic (ClientId, ClientName) VALUES (@p0, 'Oficina')", client)
+        Insert("INSERT INTO PI_MivoMexIntegration (ClientID_DormeVelClientBasic, IsMivoMexIntegration, WebServiceUrl, UserName, Password, CreatedDate, CreatedUser) " &
+               "VALUES (@p0, 1, 'http://127.0.0.1/meltenex', 'oficina', 'segredo', GETDATE(), 1)", client)
+        Dim entity = New BLICarIntegration().GetEntity(client, 502)
+        Assert.Equal("Joao Costa|500100300", entity.dbName & "|" & entity.dbNIF)
+    End Sub
+
+    ' A new project object's id is what the insert answers, and a global edit of it answers True.
+    <Fact>
+    Public Sub ProjectObjects_TheInsertAnswersTheNewId_AndAGlobalEditAnswersTrue()
+        Dim c = Code()
+        Scalar("INSERT INTO DormeVelMastSetup (ReportTollerance) SELECT 15 WHERE NOT EXISTS (SELECT 1 FROM DormeVelMastSetup)")
+        Scalar("INSERT INTO PI_StatusInformation (ID, Description) SELECT 3, 'ObjectCreated' WHERE NOT EXISTS (SELECT 1 FROM PI_StatusInformation WHERE ID = 3)")
+        Dim project = Insert("INSERT INTO DormeVelProjectBasics (ProjectName, ProjectShortName, ProjectCode, IsTaxadeUrgencia, IsTraducao, IsRelatorioProjectLevel, IsDeleted) VALUES (@p0, @p0, @p0, 0, 0, 0, 0)", c)
+        Dim newId = BLProjectObjects.InsertProjectObjects(New List(Of BLProjectObjects) From {New BLProjectObjects With {.dbProjectId = project, .dbObjectName = c, .dbGoObjectType = "O"}}, New List(Of BLProjectObjectAttributes))
+        Assert.Equal(CLng(Scalar("SELECT MAX(ProjectObjectId) FROM DormeVelProjectObjects WHERE ProjectId = @p0", project)), newId)
+        Dim edit As New BLProjectObjects With {.dbProjectObjectId = CInt(newId), .dbObjectName = c & "B", .dbNaturezaId = 0, .dbTypologiaId = 0, .dbRelatorioTypeId = 0}
+        Assert.True(BLProjectObjects.UpdateProjectObjectGlobalEdit(New List(Of BLProjectObjects) From {edit}, Nothing))
+        Assert.Equal(c & "B", Scalar("SELECT ObjectName FROM DormeVelProjectObjects WHERE ProjectObjectId = @p0", newId))
+    End Sub
+
 End Class

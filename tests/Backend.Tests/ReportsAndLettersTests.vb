@@ -146,4 +146,18 @@ Public Class ReportsAndLettersTests
         Assert.Equal(failedId, rows.Single().dbScheduleID)
     End Sub
 
+    <Fact>
+    Public Sub ExcelExport_WithHeadings_WritesTheHeadingsAboveTheData()
+        Dim data As New DataTable()
+        data.Columns.Add("dbCode")
+        data.Columns.Add("dbEstablishment")
+        data.Rows.Add("AG-1", "Loja Lisboa")
+        Using package = New ExportExcel().ExportToExcelFromDataTableWithHeading("Inspecoes", data, New List(Of String) From {"Código", "Estabelecimento"})
+            Dim sheet = package.Workbook.Worksheets("Inspecoes")
+            Assert.Equal("Código", sheet.Cells("A1").Text)
+            Assert.Equal("Estabelecimento", sheet.Cells("B1").Text)
+            Assert.Equal("AG-1", sheet.Cells("A2").Text)
+        End Using
+    End Sub
+
 End Class

@@ -195,4 +195,26 @@ Public Class SchedulesJobsTests
         Assert.True(File.Exists(done.dbFilePath), done.dbFilePath)
     End Sub
 
+    ' Handing a schedule to another technician mails the old one a cancellation and the new one the schedule.
+    <Fact>
+    Public Sub ScheduleReassigned_RecordsTheOldTechniciansCancellation_AndTheNewTechniciansSchedule()
+        EnsureStatusAndMailType()
+        Dim code = "C" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim product = Insert("INSERT INTO PI_TblMasterServiceType (ProductCode, Description, PIServiceGroup) VALUES (@p0, @p0, 'PRD')", code)
+        Dim oldTechnician = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, RelgestAccess, IsTecnico, EmailId) VALUES (@p0, 0, 1, 'old@localhost')", code & "T1")
+        Dim newTechnician = Insert("INSERT INTO DormeVelEmployeeBasics (EmployeeName, RelgestAccess, IsTecnico, EmailId) VALUES (@p0, 0, 1, 'new@localhost')", code & "T2")
+        Dim day = Date.Today.AddDays(3)
+        Dim schedule = NewSchedule(code, product, oldTechnician, day.AddHours(9))
+        Insert("INSERT INTO DormeVelAgendamentorTimings (AgendamentorId, ScheduleDate, StartTime, EndTime) VALUES (@p0, @p1, @p1, @p2)", schedule, day.AddHours(9), day.AddHours(11))
+        Scalar("INSERT INTO PI_ProductSettings (ClientID_DormeVelClientBasic, PIServiceTypeId_PI_tblMasterserviceType, ScheduleAlert, ReScheduleAlert, CreatorUserId, CreationDate) " &
+               "SELECT ClientId, PIServiceTypeID, 1, 1, 1, GETDATE() FROM DormeVelProjectBasics WHERE ProjectCode = @p0", code)
+
+        Assert.True(New CH.ProInspectorJson().UpdateScheduleTime(schedule, day.AddHours(9), day.AddHours(11), newTechnician, newTechnician))
+
+        Using dc As New BralaVex.BrareVio()
+            Dim recorded = (From c In dc.PI_InspectionCommunications Where c.AgendamentorId_CH_tblagendamentor = schedule Order By c.ID Select c.NotificationFrom).ToArray()
+            Assert.Equal({"BO_INSPECTOR_SCHEDULE_CANCEL", "BO_INSPECTOR_SCHEDULE"}, recorded)
+        End Using
+    End Sub
+
 End Class

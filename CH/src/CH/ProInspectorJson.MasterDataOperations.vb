@@ -1208,10 +1208,9 @@ Namespace CH
             Return New BLAgendamentor().UpdateBulkOfflineInspectionStatus(userId, scheduleId, isDownloaded)
         End Function
 
-        Public Function GetDocumentDetails(ByVal clientId As Integer, ByVal filterCondition As String, ByVal startIndex As Integer, ByVal pageSize As Integer, ByVal sorting As String, ByVal recordCount As Long) As List(Of Documents) Implements CH.ServiceContract.IProInspectorJson.GetDocumentDetails
+        Public Function GetDocumentDetails(ByVal clientId As Integer, ByVal filterCondition As String, ByVal startIndex As Integer, ByVal pageSize As Integer, ByVal sorting As String, ByRef recordCount As Long) As List(Of Documents) Implements CH.ServiceContract.IProInspectorJson.GetDocumentDetails
             ' A page of the library's documents; filterCondition as BLDocumentsList takes it.
-            Dim count As Integer
-            Return New BLDocumentsList().GetDocumentListPagingData(startIndex, pageSize, count, filterCondition, 0).Select(Function(a) ToDocument(a)).ToList()
+            Return New BLDocumentsList().GetDocumentListPagingData(startIndex, pageSize, recordCount, filterCondition, 0).Select(Function(a) ToDocument(a)).ToList()
         End Function
 
         Public Function SaveIPadTheme(ByVal clientId As Integer, ByVal vertcalId As Long, objData As MobilityThemeConfiguration) As Long Implements CH.ServiceContract.IProInspectorJson.SaveIPadTheme

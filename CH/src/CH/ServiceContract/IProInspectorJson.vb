@@ -2407,7 +2407,7 @@ BodyStyle:=WebMessageBodyStyle.Wrapped)>
                             Method:="GET",
                             ResponseFormat:=WebMessageFormat.Json,
                             BodyStyle:=WebMessageBodyStyle.Wrapped)>
-        Function GetDocumentDetails(ByVal clientId As Integer, ByVal filterCondition As String, ByVal startIndex As Integer, ByVal pageSize As Integer, ByVal sorting As String, ByVal recordCount As Long) As List(Of Documents)
+        Function GetDocumentDetails(ByVal clientId As Integer, ByVal filterCondition As String, ByVal startIndex As Integer, ByVal pageSize As Integer, ByVal sorting As String, ByRef recordCount As Long) As List(Of Documents)
 
         <OperationContract>
         <WebInvoke(UriTemplate:="SaveIPadTheme",
