@@ -1796,9 +1796,7 @@ Namespace CH
                 If projectObject.dbRelatorioTypeId.GetValueOrDefault(Integer.MaxValue) = Integer.MaxValue Then
                     projectObject.dbRelatorioTypeId = db.DormeVelProjectBasics.Where(Function(a) a.ProjectId = projectObject.dbProjectId).Select(Function(a) a.RelatorioTypeId).FirstOrDefault()
                 End If
-                BLProjectObjects.InsertProjectObjects(New List(Of BLProjectObjects) From {projectObject}, New List(Of BLProjectObjectAttributes))
-                Return db.DormeVelProjectObjects.Where(Function(a) a.ProjectId = projectObject.dbProjectId AndAlso a.Code = projectObject.dbCode).
-                    Select(Function(a) CType(a.ProjectObjectId, Integer?)).Max().GetValueOrDefault()
+                Return CInt(BLProjectObjects.InsertProjectObjects(New List(Of BLProjectObjects) From {projectObject}, New List(Of BLProjectObjectAttributes)))
             End Using
         End Function
 
